@@ -1,0 +1,41 @@
+Imports Tormevo.Common.Logging
+Imports System.ServiceModel
+''' <summary>
+''' As with the other contracts here, renaming this interface or any method changes its default
+''' SOAP actions and breaks existing clients.
+''' </summary>
+<ServiceContract(Namespace:="www.fns.usda.gov/WIC/Tormevo")> 'Namespace is to identify the service 
+Public Interface ILoginDataService
+    Inherits Common.WebServices.IServiceContract
+ 
+#Region "Login"
+    ''' <summary>
+    ''' ByRef makes AppUserTypeID part of the reply, so the caller receives it along with the
+    ''' Boolean result.
+    ''' </summary>
+    <OperationContract()>
+    Function GetAppUserTypeByUserName(UserName As String, ByRef AppUserTypeID As Integer) As Boolean
+
+    <OperationContract()>
+    Function GetAssociatedUserLocationStatus(UserID As Integer) As AssociatedLocationStatus
+    <OperationContract()>
+    Function UpdateAppUserLoginHistory(UserID As Integer, NavPageID As Integer, IsSuccessFul As Boolean) As Boolean
+
+    <OperationContract()>
+    Function GetIPAddress() As Net.IPAddress
+    <OperationContract()>
+    Function IsDisconnectedHub() As Boolean
+    <OperationContract()>
+    Function GetSystemConfiguration() As String
+    <OperationContract()>
+    Function IsForcePaymentsMultipleChecks() As Boolean
+#End Region
+    <OperationContract()>
+    Function GetServerName() As String
+    <OperationContract()>
+    Function GetClientType(machineName As String) As ClientTypeEnum
+    <OperationContract()>
+    Function GetServerTime() As Date
+    <OperationContract()>
+    Function GetServerID() As Integer
+End Interface

@@ -1,0 +1,16 @@
+''' <summary>
+''' Orders people from youngest to oldest. A later birth date sorts first.
+''' </summary>
+Public Class IndividualComparerForFoodIssuance
+    Public Function Compare(x As Individual, y As Individual) As Integer
+        ' Equal birth dates compare as 0, so their relative order is left to the sort.
+        If x.DateOfBirth = y.DateOfBirth Then
+            Return 0
+        ElseIf x.DateOfBirth < y.DateOfBirth Then
+            Return 1
+        Else
+            Return -1
+        End If
+    End Function
+
+End Class

@@ -1,0 +1,194 @@
+Imports System.Runtime.Serialization
+Imports System.Linq
+Imports System.Collections.Generic
+
+<DataContract()>
+<Serializable()>
+Public Partial Class LocalAgencyContactPerson
+    Inherits ModelBase
+
+    ''' <summary>
+    ''' AddTelephoneObject and RemoveTelephoneObject write m_Telephones directly rather than
+    ''' through the getter, so the list must exist from construction.
+    ''' </summary>
+    Public Sub New()
+        m_Telephones = New List(Of Phone)
+    End Sub
+
+    <DataMember()>
+    Public Overridable Property LocalAgencyID() As Int32
+        Get
+            Return _LocalAgencyID
+        End Get
+        Set(value As Int32)
+            _LocalAgencyID = value
+        End Set
+    End Property
+    <DataMember()>
+    Public Overridable Property PersonID As Int32
+        Get
+            Return m_PersonID
+        End Get
+        Set(value As Int32)
+            ' This drops a Person whose ID no longer matches, so PersonID and Person stay in
+            ' step. When FixupPerson calls in, the IDs match and Person is kept.
+            If Not Object.Equals(m_PersonID, value) Then
+                If Person IsNot Nothing AndAlso Not Object.Equals(Person.ID, value) Then
+                    Person = Nothing
+                End If
+                m_PersonID = value
+            End If
+        End Set
+    End Property
+    <DataMember()>
+    Public Overridable Property Title As String
+        Get
+            Return _Title
+        End Get
+        Set(value As String)
+            _Title = value
+        End Set
+    End Property
+    <DataMember()>
+    Public Overridable Property IsActive As Boolean
+        Get
+            Return _IsActive
+        End Get
+        Set(value As Boolean)
+            _IsActive = value
+        End Set
+    End Property
+
+    <DataMember()>
+    Public Overridable Property IsPrimary As Boolean?
+        Get
+            Return _IsPrimary
+        End Get
+        Set(value As Boolean?)
+            _IsPrimary = value
+        End Set
+    End Property
+    <DataMember()>
+    Public Overridable Property Telephones As IList(Of Phone)
+        Get
+            ' The data contract serializer skips constructors, so a received object can reach
+            ' this getter with no list.
+            If m_Telephones Is Nothing Then
+                m_Telephones = New List(Of Phone)
+            End If
+            Return m_Telephones
+        End Get
+        Set(value As IList(Of Phone))
+            ' ToList copies into a new list, so later changes to the caller's list are not
+            ' seen here. A Nothing value throws, so pass an empty list to clear the phones.
+            m_Telephones = value.ToList()
+            If m_Telephones IsNot Nothing AndAlso m_Telephones.Count > 0 Then
+                ' Unordered members are read in alphabetical order, so PrimaryTelephoneID is
+                ' already set when a received Telephones list is matched here. Only the
+                ' matching phone is flagged; other phones keep whatever IsPrimary value they
+                ' came with.
+                Dim primary = m_Telephones.Where(Function(x) (x.ID = PrimaryTelephoneID)).FirstOrDefault()
+                If primary IsNot Nothing Then
+                    primary.IsPrimary = True
+                End If
+            End If
+        End Set
+    End Property
+
+    <DataMember()>
+    Public Overridable Property Person As Person
+        Get
+            Return m_Person
+        End Get
+        Set(value As Person)
+            If Not m_Person Is value Then
+                Dim previousValue As Person = m_Person
+                m_Person = value
+                FixupPerson(previousValue)
+            End If
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' Order 11 makes this member read after the unordered ones. Its setter therefore runs last
+    ''' and overwrites PrimaryTelephoneID with the phone's ID, or with Nothing when no phone
+    ''' came.
+    ''' </summary>
+    <DataMember(Order:=11)>
+    Public Property PrimaryTelephone As Phone
+        Get
+            Return m_PrimaryTelephone
+        End Get
+        Set(value As Phone)
+            m_PrimaryTelephone = value
+            If (value Is Nothing) Then
+                m_PrimaryTelephoneID = Nothing
+            Else
+                m_PrimaryTelephoneID = value.ID
+            End If
+        End Set
+    End Property
+
+    <DataMember()>
+    Public Property PrimaryTelephoneID As Integer?
+        Get
+            Return m_PrimaryTelephoneID
+        End Get
+        Set(value As Integer?)
+            m_PrimaryTelephoneID = value
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' This copies the new Person's ID into PersonID. Setting Person to Nothing leaves PersonID
+    ''' unchanged.
+    ''' </summary>
+    Private Sub FixupPerson(previousValue As Person)
+        If Person IsNot Nothing Then
+            If Not Object.Equals(PersonID, Person.ID) Then
+                PersonID = Person.ID
+            End If
+        End If
+    End Sub
+
+    Public Sub AddTelephoneObject(phone As Phone)
+        AddTelephoneObject(phone, False)
+    End Sub
+
+    ''' <summary>
+    ''' The phone is appended with no duplicate check. With setPrimary, the old primary loses
+    ''' its flag before the new phone takes over PrimaryTelephone and its ID.
+    ''' </summary>
+    Public Sub AddTelephoneObject(phone As Phone, setPrimary As Boolean)
+        m_Telephones.Add(phone)
+        If (setPrimary) Then
+            If (PrimaryTelephone IsNot Nothing) Then
+                PrimaryTelephone.IsPrimary = False
+            End If
+            PrimaryTelephone = phone
+            phone.IsPrimary = True
+        End If
+    End Sub
+
+    Public Sub RemoveTelephoneObject(phone As Phone)
+        If (phone IsNot Nothing) Then
+            Dim match As Phone = Nothing
+            If (Telephones.Contains(phone)) Then
+                match = phone
+            Else
+                ' Falls back to the first phone for which IsValueSameAs holds; only one entry
+                ' is ever removed.
+                match = Telephones.Where(Function(_Ph) _Ph.IsValueSameAs(phone)).FirstOrDefault()
+            End If
+            If (match IsNot Nothing) Then
+                m_Telephones.Remove(match)
+                ' Clearing through the setter also clears PrimaryTelephoneID, but only when
+                ' the removed instance is the primary one.
+                If (PrimaryTelephone IsNot Nothing AndAlso PrimaryTelephone Is match) Then
+                    PrimaryTelephone = Nothing
+                End If
+            End If
+        End If
+    End Sub
+
+End Class

@@ -1,0 +1,55 @@
+Imports System.Runtime.Serialization
+
+Namespace Lookup
+    ''' <summary>
+    ''' Flags are independent; a cancel reason may be marked online, clinic, both or neither, and
+    ''' each defaults to False when unset.
+    ''' </summary>
+    <Serializable()> _
+    Public Class AppointmentCancelReason
+        Inherits LookupBase
+
+#Region "   Properties  "
+
+        <DataMember()> _
+        Public Property IsOnline() As Boolean
+            Get
+                Return m_IsOnline
+            End Get
+            Set(ByVal value As Boolean)
+                m_IsOnline = value
+            End Set
+        End Property
+        Private m_IsOnline As Boolean
+
+
+        <DataMember()> _
+       Public Property IsClinic() As Boolean
+            Get
+                Return m_IsClinic
+            End Get
+            Set(ByVal value As Boolean)
+                m_IsClinic = value
+            End Set
+        End Property
+        Private m_IsClinic As Boolean
+
+
+        ''' <summary>
+        ''' IsSystemDefined drives no logic in this class; any meaning is applied by callers.
+        ''' </summary>
+        <DataMember()> _
+        Public Property IsSystemDefined() As Boolean
+            Get
+                Return m_IsSystemDefined
+            End Get
+            Set(ByVal value As Boolean)
+                m_IsSystemDefined = value
+            End Set
+        End Property
+        Private m_IsSystemDefined As Boolean
+
+#End Region
+
+    End Class
+End Namespace

@@ -1,0 +1,9 @@
+Namespace Lookup
+    ''' <summary>
+    ''' Adds no members; all data and behavior come from LookupBase.
+    ''' </summary>
+    <Serializable()> Public Class BreastPumpIssuanceReason
+        Inherits LookupBase
+
+    End Class
+End Namespace

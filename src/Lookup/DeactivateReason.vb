@@ -1,0 +1,11 @@
+Imports System.Runtime.Serialization
+
+Namespace Lookup
+    ''' <summary>
+    ''' Adds no members; all data and behavior come from LookupBase.
+    ''' </summary>
+    <Serializable(), DataContract()> Public Class DeactivateReason
+        Inherits LookupBase
+
+    End Class
+End Namespace

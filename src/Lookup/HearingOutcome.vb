@@ -1,0 +1,10 @@
+Namespace Lookup
+    ''' <summary>
+    ''' Outcome values hold nothing beyond what LookupBase provides.
+    ''' </summary>
+    <Serializable()>
+    Public Class HearingOutcome
+        Inherits LookupBase
+
+    End Class
+End Namespace

@@ -1,0 +1,13 @@
+Namespace Lookup
+''' <summary>
+''' Lookup entry with no fields beyond name, display order and active flag.
+''' </summary>
+<Serializable()> _
+Public Class HomelessStatus
+    Inherits LookupBase
+
+    Public Sub New()
+    End Sub
+
+End Class
+End Namespace

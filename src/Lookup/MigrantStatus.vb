@@ -1,0 +1,12 @@
+Namespace Lookup
+''' <summary>
+''' Lookup entry with no fields beyond name, display order and active flag.
+''' </summary>
+<Serializable()> _
+Public Class MigrantStatus
+    Inherits LookupBase
+
+    Public Sub New()
+    End Sub
+End Class
+End Namespace

@@ -1,0 +1,22 @@
+Imports System.Runtime.Serialization
+
+Namespace Lookup
+''' <summary>
+''' Pregnancy proof entry; IsNoProof stays Nothing when unset, which is distinct from False.
+''' </summary>
+<Serializable()> _
+Public Class ProofOfPregnancy
+    Inherits LookupBase
+
+    Public Sub New()
+    End Sub
+
+#Region "Properties"
+
+    <DataMember()> _
+    Public Property IsNoProof As Boolean?
+
+#End Region
+
+End Class
+End Namespace

@@ -1,0 +1,19 @@
+Namespace Lookup
+''' <summary>
+''' Lookup entry that declares its own IsActive property.
+''' </summary>
+<Serializable()> _
+Public Class ReferralRefusedReason
+    Inherits LookupBase
+
+    Public Sub New()
+    End Sub
+
+#Region "Properties"
+
+    Public Property IsActive As Boolean
+
+#End Region
+
+End Class
+End Namespace

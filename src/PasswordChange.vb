@@ -1,0 +1,51 @@
+<System.Runtime.Serialization.DataContract()> _
+    Partial Public Class PasswordChange
+        Inherits ModelBase
+
+        <System.Runtime.Serialization.DataMember()> _
+        Public Property Password() As String
+            Get
+                Return m_Password
+            End Get
+            Set(ByVal value As String)
+                m_Password = value
+            End Set
+        End Property
+
+        <System.Runtime.Serialization.DataMember()> _
+        Public Property ChangedDate() As Date
+            Get
+                Return m_ChangedDate
+            End Get
+            Set(ByVal value As Date)
+                m_ChangedDate = value
+            End Set
+        End Property
+
+        <System.Runtime.Serialization.DataMember()> _
+         Public Property AppUser() As AppUser
+            Get
+                Return m_AppUser
+            End Get
+            Set(ByVal value As AppUser)
+                m_AppUser = value
+                ' Assigning Nothing leaves the previous AppUserID in place.
+                If Not (m_AppUser Is Nothing) Then
+                    m_AppUserID = m_AppUser.ID
+                End If
+
+            End Set
+        End Property
+        ''' <summary>
+        ''' AppUserID can also be set on its own, so it is not guaranteed to match AppUser.ID.
+        ''' </summary>
+        <System.Runtime.Serialization.DataMember()> _
+     Public Property AppUserID() As Integer
+            Get
+                Return m_AppUserID
+            End Get
+            Set(ByVal value As Integer)
+                m_AppUserID = value
+            End Set
+        End Property
+    End Class

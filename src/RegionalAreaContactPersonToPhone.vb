@@ -1,0 +1,60 @@
+Imports System.Runtime.Serialization
+
+''' <summary>
+''' Links a contact person to a phone by ID, keeping the Phone object in step.
+''' </summary>
+<Serializable>
+<DataContract>
+Public Class RegionalAreaContactPersonToPhone
+    Inherits ModelBase
+
+    Sub New()
+        MyBase.New()
+    End Sub
+    <DataMember()>
+    Public Overridable Property RegionalAreaContactPersonID As Integer
+
+    <DataMember()>
+    Public Overridable Property PhoneID As Integer
+        Get
+            Return Me.m_PhoneID
+        End Get
+        Set(value As Integer)
+            ' If the new ID is not the attached Phone's ID, the Phone is dropped.
+            If Not Object.Equals(Me.m_PhoneID, value) Then
+                If Me.Phone IsNot Nothing Then
+                    If Not Object.Equals(Me.Phone.ID, value) Then Me.Phone = Nothing
+                End If
+                Me.m_PhoneID = value
+            End If
+        End Set
+    End Property
+    Friend m_PhoneID As Integer
+
+    <DataMember()>
+    Public Overridable Property IsActive() As Boolean
+
+    <DataMember()>
+    Public Overridable Property Phone As Phone
+        Get
+            Return Me.m_Phone
+        End Get
+        Set(value As Phone)
+            ' m_Phone is set before the fixup, so the PhoneID setter keeps the new Phone.
+            ' Assigning Nothing leaves PhoneID unchanged.
+            If Not (Me.m_Phone Is value) Then
+                Dim previousValue As Phone = Me.m_Phone
+                Me.m_Phone = value
+                FixupPhone(previousValue)
+            End If
+        End Set
+    End Property
+    Friend m_Phone As Phone
+
+    Private Sub FixupPhone(previousValue As Phone)
+        If Me.Phone IsNot Nothing Then
+            If Not Object.Equals(Me.PhoneID, Me.Phone.ID) Then Me.PhoneID = Me.Phone.ID
+        End If
+    End Sub
+
+End Class

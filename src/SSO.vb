@@ -1,0 +1,90 @@
+Imports Tormevo.Framework
+Imports Tormevo.Framework.Encryption
+Imports Tormevo.Framework.Serialization
+
+<Serializable()> _
+Partial Public Class SSO
+    Inherits ModelBase
+
+
+    Public Sub New()
+
+    End Sub
+
+
+    Property UserName As String
+        Get
+            Return m_UserName
+        End Get
+        Set(value As String)
+            m_UserName = value
+        End Set
+    End Property
+
+    Property Password As String
+        Get
+            Return m_Password
+        End Get
+        Set(value As String)
+            m_Password = value
+        End Set
+    End Property
+
+    Property RedirectUrl As String
+        Get
+            Return m_RedirectUrl
+        End Get
+        Set(value As String)
+            m_RedirectUrl = value
+        End Set
+    End Property
+
+    Property SessionID As String
+        Get
+            Return m_SessionID
+        End Get
+        Set(value As String)
+            m_SessionID = value
+        End Set
+    End Property
+
+    ReadOnly Property SSOPasskey As String
+        Get
+            Return m_SSOPasskey
+        End Get
+    End Property
+
+    Function SSOEncrypt() As Boolean
+        Try
+            ''TDES the object itself
+            Dim ByteArray As Byte() = Binary.SerializeToByteArray(Me)
+
+            m_SSOPasskey = TripleDES.EncryptByteArray(ByteArray, "")
+            Return True
+        Catch
+            Return False
+        End Try
+    End Function
+
+    Function SSODecrypt(SSOPasskey As String) As Boolean
+        Dim DeserializedObject As New Object
+        Dim MySSO = New SSO
+        Dim ReturnedBytes As Byte()
+
+        Try
+            ReturnedBytes = TripleDES.DecryptToByteArray(SSOPasskey, "")
+            DeserializedObject = Binary.Deserialize(ReturnedBytes)
+            MySSO = DirectCast(DeserializedObject, SSO)
+
+            Me.UserName = MySSO.UserName
+            Me.Password = MySSO.Password
+            Me.RedirectUrl = MySSO.RedirectUrl
+            Me.SessionID = MySSO.SessionID
+
+            Return True
+        Catch
+            Return False
+        End Try
+    End Function
+
+End Class

@@ -1,0 +1,10 @@
+''' <summary>
+''' Numbering starts at 0, so an unset SortMethod means WicID.
+''' </summary>
+Public Enum SortMethod
+    WicID
+    ParticipantID
+    LastName
+    FirstName
+    MiddleName
+End Enum

@@ -1,0 +1,6 @@
+''' <summary>
+''' Declares no members; it adds only a named type.
+''' </summary>
+Public Class VendorBusinessLogic
+
+End Class

@@ -1,0 +1,39 @@
+Imports System.Runtime.Serialization
+
+<Serializable()> _
+<DataContract()> _
+Public Class WHOWeightToAge
+    Inherits GrowthStatistic
+
+    <DataMember()> _
+    Public Overridable Property GenderValue As String
+    ''' <summary>
+    ''' Gender is not serialized; GenderValue carries it. Anything other than "M", including
+    ''' Nothing, maps to F, and writing F stores "F".
+    ''' </summary>
+    Public Property Gender As Gender
+        Get
+            Return If(GenderValue = "M", Model.Gender.M, Model.Gender.F)
+        End Get
+        Set(value As Gender)
+            GenderValue = If(value = Gender.M, "M", "F")
+        End Set
+    End Property
+
+    <DataMember()> _
+    Public Property AgeInMonths As Decimal
+        Get
+            Return m_AgeInMonths
+        End Get
+        Set(value As Decimal)
+            m_AgeInMonths = value
+        End Set
+    End Property
+    Private m_AgeInMonths As Decimal
+
+    Public Shared Function GetWHOWeightToAgeStatistics() As IList(Of WHOWeightToAge)
+        Dim certificationDataservice As ICertificationDataService = DataServicesFactory.GetCertificationDataService()
+        Return certificationDataservice.GetWHOWeightToAgeStatistics()
+    End Function
+
+End Class
