@@ -15,7 +15,7 @@ Public Class AdjunctDetail
 
     Private m_IncomeContactID As Integer
     Private m_ctWICCategoryID As Integer
-    Private m_WicCategory As WICCategory
+    Private m_WicCategory As Lookup.WICCategory
     Private m_lkAdjunctProofID As Integer?
     Private m_AdjunctProof As AdjunctProof
     Private m_adjunctProgramID As Integer
@@ -54,7 +54,7 @@ Public Class AdjunctDetail
     ''' <summary>
     ''' The Category that the AdjunctProgram is for.
     ''' </summary>
-    Public Property WICCategory As WICCategory
+    Public Property WICCategory As Lookup.WICCategory
         Get
             ' The category is looked up from configuration only while nothing is cached and the ID
             ' is positive, and Single throws if no category matches. Once cached, the object stays
@@ -64,7 +64,7 @@ Public Class AdjunctDetail
             End If
             Return m_WicCategory
         End Get
-        Set(ByVal value As WICCategory)
+        Set(ByVal value As Lookup.WICCategory)
             m_WicCategory = value
             ' Assigning Nothing clears the object but keeps ctWICCategoryID, so the next read
             ' loads the category again from that ID.

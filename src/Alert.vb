@@ -17,7 +17,7 @@ Public MustInherit Class Alert
     Private m_IsActive As Boolean
     Private m_IsDismissed As Boolean
     Private m_AlertTemplate As AlertTemplate
-    Private m_SystemAlert As SystemAlert
+    Private m_SystemAlert As Lookup.SystemAlert
 
     Protected Sub New()
     End Sub
@@ -112,7 +112,7 @@ Public MustInherit Class Alert
         End Set
     End Property
 
-    Public Property SystemAlert As SystemAlert
+    Public Property SystemAlert As Lookup.SystemAlert
         Get
             ' This follows the same rule as AlertTemplate. It is looked up only while uncached,
             ' and Single throws on an ID missing from configuration.
@@ -121,7 +121,7 @@ Public MustInherit Class Alert
             End If
             Return m_SystemAlert
         End Get
-        Set(ByVal value As SystemAlert)
+        Set(ByVal value As Lookup.SystemAlert)
             m_SystemAlert = value
             ' Assigning Nothing likewise resets SystemAlertID to no value.
             SystemAlertID = If(m_SystemAlert Is Nothing, New Integer?(), m_SystemAlert.ID)

@@ -333,12 +333,12 @@ Partial Public Class Algorithm
                     If Not (prevStack Is Nothing Or nextStack Is Nothing) AndAlso
                        (prevStack.ctAlgorithmPlaceholderID IsNot Nothing Or prevStack.Operand IsNot Nothing Or
                         (prevStack.ctAlgorithmOperatorID IsNot Nothing AndAlso
-                         (prevStack.ctAlgorithmOperatorID = AlgorithmOperator.Operator.CloseParenthesis Or
+                         (prevStack.ctAlgorithmOperatorID = AlgorithmOperator.Operator.RightParenthesis Or
                          prevStack.ctAlgorithmOperatorID = AlgorithmOperator.Operator.Percentage))) AndAlso
                         (nextStack.ctAlgorithmPlaceholderID IsNot Nothing Or nextStack.ctAlgorithmFunctionID IsNot Nothing Or
                          nextStack.Operand IsNot Nothing Or
                          (nextStack.ctAlgorithmOperatorID IsNot Nothing AndAlso
-                         nextStack.ctAlgorithmOperatorID = AlgorithmOperator.Operator.OpenParenthesis)) Then
+                         nextStack.ctAlgorithmOperatorID = AlgorithmOperator.Operator.LeftParenthesis)) Then
                         'Item is a binary operator good
                     Else
                         message = "Formula operators out of order."
@@ -357,10 +357,10 @@ Partial Public Class Algorithm
                 ' MAX(a, b).
                 ElseIf .ctAlgorithmFunctionID IsNot Nothing Then
                     If (prevStack IsNot Nothing AndAlso (prevStack.ctAlgorithmOperatorID Is Nothing OrElse
-                        prevStack.ctAlgorithmOperatorID <> AlgorithmOperator.Operator.OpenParenthesis AndAlso
+                        prevStack.ctAlgorithmOperatorID <> AlgorithmOperator.Operator.LeftParenthesis AndAlso
                         Not (AlgorithmOperator.IsBinaryOperator(prevStack.ctAlgorithmOperatorID)))) OrElse
                        (nextStack Is Nothing OrElse Not (nextStack.ctAlgorithmOperatorID IsNot Nothing AndAlso
-                        nextStack.ctAlgorithmOperatorID = AlgorithmOperator.Operator.OpenParenthesis)) Then
+                        nextStack.ctAlgorithmOperatorID = AlgorithmOperator.Operator.LeftParenthesis)) Then
                         message = "Function out of place."
                         Return False
                     End If
@@ -477,9 +477,9 @@ Partial Public Class Algorithm
             ' parenthesis, a comma or a weaker operator moves them out. A function is pushed
             ' like an open parenthesis and is moved to output only after its closing
             ' parenthesis, so MAX(a, b) becomes a b MAX. An incoming operator whose
-            ' associativity value is 0 first moves out any stacked binary operator of equal or
-            ' higher precedence. One whose associativity is Right moves out only strictly
-            ' higher ones.
+            ' associativity is Left first moves out any stacked binary operator of equal or
+            ' higher precedence, so 2 * 3 + 4 becomes 2 3 * 4 +. One whose associativity is
+            ' Right moves out only strictly higher ones.
             For Each formulaStack In infix
                 With formulaStack
                     ' Percentage goes to output together with the values, so in postfix it
@@ -494,7 +494,7 @@ Partial Public Class Algorithm
                         output.Add(formulaStack)
                     ElseIf (.ctAlgorithmFunctionID IsNot Nothing OrElse
                             (.ctAlgorithmOperatorID IsNot Nothing AndAlso
-                             .ctAlgorithmOperatorID = AlgorithmOperator.Operator.OpenParenthesis)) Then
+                             .ctAlgorithmOperatorID = AlgorithmOperator.Operator.LeftParenthesis)) Then
                         'Put an open parenthesis on the stack
                         buildStack.Push(formulaStack)
                     ElseIf (.ctAlgorithmOperatorID IsNot Nothing And
@@ -513,7 +513,7 @@ Partial Public Class Algorithm
                         ' Reaching the bottom of the stack means the comma has no enclosing
                         ' parenthesis.
                         While Not (buildStack.Peek.ctAlgorithmOperatorID IsNot Nothing And
-                                   buildStack.Peek.ctAlgorithmOperatorID.Value = AlgorithmOperator.Operator.OpenParenthesis)
+                                   buildStack.Peek.ctAlgorithmOperatorID.Value = AlgorithmOperator.Operator.LeftParenthesis)
                             output.Add(buildStack.Pop())
                             If buildStack.Count = 0 Then
                                 Throw New ApplicationException("Invalid formula. Mismatched parentheses or misplaced comma.")
@@ -530,7 +530,7 @@ Partial Public Class Algorithm
                         While buildStack.Count > 0 AndAlso
                              (buildStack.Peek.ctAlgorithmOperatorID IsNot Nothing AndAlso
                               AlgorithmOperator.IsBinaryOperator(buildStack.Peek.ctAlgorithmOperatorID)) AndAlso
-                              ((AlgorithmOperator.GetOperatorAssociativity(.ctAlgorithmOperatorID) = 0 AndAlso
+                              ((AlgorithmOperator.GetOperatorAssociativity(.ctAlgorithmOperatorID) = AlgorithmOperator.Associativity.Left AndAlso
                                   (AlgorithmOperator.GetOperatorPrecedence(.ctAlgorithmOperatorID) <=
                                    AlgorithmOperator.GetOperatorPrecedence(buildStack.Peek.ctAlgorithmOperatorID))) OrElse
                               (AlgorithmOperator.GetOperatorAssociativity(.ctAlgorithmOperatorID) =
@@ -546,7 +546,7 @@ Partial Public Class Algorithm
                         'So push onto top of the stack for later processing
                         buildStack.Push(formulaStack)
                     ElseIf Not (.ctAlgorithmOperatorID Is Nothing) AndAlso
-                        (.ctAlgorithmOperatorID = AlgorithmOperator.Operator.CloseParenthesis) Then
+                        (.ctAlgorithmOperatorID = AlgorithmOperator.Operator.RightParenthesis) Then
                         'Remove stack items from the top of the stack
                         'until an open parenthesis is encountered.
 
@@ -558,7 +558,7 @@ Partial Public Class Algorithm
                         ' parenthesis. Emptying the stack before one is found means there are
                         ' more closing than opening parentheses.
                         While (buildStack.Peek.ctAlgorithmOperatorID Is Nothing OrElse
-                               buildStack.Peek.ctAlgorithmOperatorID <> AlgorithmOperator.Operator.OpenParenthesis)
+                               buildStack.Peek.ctAlgorithmOperatorID <> AlgorithmOperator.Operator.LeftParenthesis)
                             output.Add(buildStack.Pop())
                             If buildStack.Count = 0 Then
                                 Throw New ApplicationException("Invalid formula. Mismatched parentheses or misplaced comma.")

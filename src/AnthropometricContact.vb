@@ -65,11 +65,11 @@ Partial Public MustInherit Class AnthropometricContact
                 ' Nothing is not stored. Height becomes a zero metric Length, which GetBMI treats
                 ' as unset.
                 Me.HeightInCentimeters = 0
-            ElseIf value.TotalLengthInCentimeters() < 0 Then
+            ElseIf value.TotalCentimeters < 0 Then
                 Throw New Exceptions.InvalidDimensionException
             Else
                 m_Height = value
-                m_HeightInCentimeters = value.TotalLengthInCentimeters
+                m_HeightInCentimeters = value.TotalCentimeters
             End If
         End Set
     End Property
@@ -97,7 +97,7 @@ Partial Public MustInherit Class AnthropometricContact
                 ' Nothing becomes a zero metric Weight, so GetBMI returns 0 rather than failing on
                 ' a null.
                 Me.WeightInGrams = 0
-            ElseIf value.TotalGrams < 0 Then
+            ElseIf value.TotalWeightInGrams < 0 Then
                 Throw New Exceptions.InvalidDimensionException
             Else
                 m_Weight = value
@@ -222,7 +222,7 @@ Partial Public MustInherit Class AnthropometricContact
         Dim returnValue = 0D
 
         'If weight and height aren't set, return 0 and quit.
-        If weight.TotalGrams = 0 OrElse height.TotalLengthInCentimeters() = 0 Then
+        If weight.TotalWeightInGrams = 0 OrElse height.TotalCentimeters = 0 Then
             Return returnValue
         End If
 
@@ -238,7 +238,7 @@ Partial Public MustInherit Class AnthropometricContact
         Else
             ' Metric example: 70 kg at 175 cm gives 70 / (1.75 * 1.75) ≈ 22.86, which rounds to
             ' 22.9.
-            Dim heightInMeters = height.TotalLengthInCentimeters() / 100
+            Dim heightInMeters = height.TotalCentimeters / 100
             Dim weightInKilograms = weight.TotalWeightInGrams() / 1000
 
             returnValue = weightInKilograms / (heightInMeters * heightInMeters)
@@ -271,6 +271,11 @@ Partial Public MustInherit Class AnthropometricContact
         End Set
     End Property
 
+
+    ''' <summary>
+    ''' The birth date of the person measured (the child or the woman), from which Age is built.
+    ''' </summary>
+    Protected MustOverride Function GetDateOfBirth() As Date
 
 #End Region
 

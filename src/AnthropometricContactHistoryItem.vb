@@ -53,6 +53,7 @@ Partial Public MustInherit Class AnthropometricContactHistoryItem
         End Set
     End Property
 
+    Private m_CurrentContact As AnthropometricContact
     <DataMember>
     Public Property CurrentAnthropometricContact As AnthropometricContact
         Get

@@ -51,7 +51,7 @@ Public Class AppPermission
   ''' </summary>
   Public Function GetAllAppPermissions() As IList(Of Model.AppPermission)
 
-    Dim dataservice As Common.IModelDataService = DataServicesFactory.GetSecurityDataservice()
+    Dim dataservice As ISecurityDataService = DataServicesFactory.GetSecurityDataservice()
 
     Dim appPermissions = dataservice.GetAllAppPermissions()
 
@@ -64,7 +64,7 @@ Public Class AppPermission
 	''' </summary>
   Public Function GetAllAppPermissionsAndSystemTasks() As List(Of AppPermission)
 
-    Dim dataservice As Common.IModelDataService = DataServicesFactory.GetSecurityDataservice()
+    Dim dataservice As ISecurityDataService = DataServicesFactory.GetSecurityDataservice()
     Dim appPermissions = dataservice.GetAllAppPermissionsAndSystemTasks()
     Return appPermissions
 
@@ -72,7 +72,7 @@ Public Class AppPermission
 
   Public Function GetAllAppPermissionsByParentCode(ByVal AppPermissionCode As Integer) As List(Of AppPermission)
 
-    Dim dataservice As Common.IModelDataService = DataServicesFactory.GetSecurityDataservice()
+    Dim dataservice As ISecurityDataService = DataServicesFactory.GetSecurityDataservice()
     Dim appPermissions = dataservice.GetAllAppPermissionsByParentCode(AppPermissionCode)
     Return appPermissions
 

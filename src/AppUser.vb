@@ -889,7 +889,7 @@ Partial Public Class AppUser
         Return ApplicationUser
     End Function
 
-    Public Shared Function AuthenticateNonExistentUserExternally(ByVal userName As String, ByVal password As String, ByVal AppUserType As AppUserType, ByRef Status As ReturnCode, ByRef ExternalAutheticationResponseMessage As String) As Boolean
+    Public Shared Function AuthenticateNonExistentUserExternally(ByVal userName As String, ByVal password As String, ByVal AppUserType As Lookup.AppUserType, ByRef Status As ReturnCode, ByRef ExternalAutheticationResponseMessage As String) As Boolean
         Return DataServicesFactory.GetSecurityDataservice.AuthenticateNonExistentUserExternally(userName, password, AppUserType, Status, ExternalAutheticationResponseMessage)
     End Function
 

@@ -9,6 +9,7 @@ Partial Public Class AppUserToFamily
 
 #Region "Properties"
 
+    Private _AppUserID As Integer
     ''' <summary>
     ''' Gets or sets AppUserID
     ''' </summary>
@@ -22,6 +23,7 @@ Partial Public Class AppUserToFamily
         End Set
     End Property
 
+    Private _FamilyID As Integer
     ''' <summary>
     ''' Gets or sets FamilyID
     ''' </summary>
@@ -35,6 +37,7 @@ Partial Public Class AppUserToFamily
         End Set
     End Property
 
+    Private _IsActive As Boolean
     ''' <summary>
     ''' Gets or sets IsActive
     ''' </summary>

@@ -9,6 +9,7 @@ Partial Public Class Application
 
 #Region " Declaration "
 
+    Private m_IndividualID As Integer
     <DataMember()> _
     Public Property IndividualID As Integer
         Get
@@ -19,6 +20,7 @@ Partial Public Class Application
         End Set
     End Property
 
+    Private m_WICCategoryID As Nullable(Of Integer)
     <DataMember()> _
     Public Property WICCategoryID As Nullable(Of Integer)
         Get
@@ -58,6 +60,7 @@ Partial Public Class Application
         End Set
     End Property
 
+    Private m_PregnancyOutcomeID As Nullable(Of Integer)
     <DataMember()> _
     Public Property PregnancyOutcomeID As Nullable(Of Integer)
         Get
@@ -68,6 +71,7 @@ Partial Public Class Application
         End Set
     End Property
 
+    Private m_ApplicationDate As DateTime
     <DataMember()> _
     Public Property ApplicationDate As DateTime
         Get
@@ -78,6 +82,7 @@ Partial Public Class Application
         End Set
     End Property
 
+    Private m_ApplicationStatusID As Integer
     <DataMember()> _
     Public Property ApplicationStatusID As Integer
         Get
@@ -121,6 +126,7 @@ Partial Public Class Application
         End Get
     End Property
 
+    Private m_IdentityProofID As Nullable(Of Integer)
     <DataMember()> _
     Public Property IdentityDocumentID As Nullable(Of Integer)
         Get
@@ -132,6 +138,7 @@ Partial Public Class Application
         End Set
     End Property
 
+    Private m_PregnancyID As Nullable(Of Integer)
     <DataMember()> _
     Public Property PregnancyID As Nullable(Of Integer)
         Get
@@ -142,6 +149,7 @@ Partial Public Class Application
         End Set
     End Property
 
+    Private m_AnthropometricContactID As Nullable(Of Integer)
     <DataMember()> _
     Public Property AnthropometricContactID As Nullable(Of Integer)
         Get
@@ -152,6 +160,7 @@ Partial Public Class Application
         End Set
     End Property
 
+    Private m_BloodworkContactID As Nullable(Of Integer)
     <DataMember()> _
     Public Property BloodworkContactID As Nullable(Of Integer)
         Get
@@ -162,6 +171,7 @@ Partial Public Class Application
         End Set
     End Property
 
+    Private m_LeadTestContactID As Nullable(Of Integer)
     <DataMember()> _
     Public Property LeadTestContactID As Nullable(Of Integer)
         Get
@@ -172,6 +182,7 @@ Partial Public Class Application
         End Set
     End Property
 
+    Private m_SocialContactID As Nullable(Of Integer)
     <DataMember()> _
     Public Property SocialContactID As Nullable(Of Integer)
         Get
@@ -182,6 +193,7 @@ Partial Public Class Application
         End Set
     End Property
 
+    Private m_DietaryContactID As Nullable(Of Integer)
     <DataMember()> _
     Public Property DietaryContactID As Nullable(Of Integer)
         Get
@@ -192,6 +204,7 @@ Partial Public Class Application
         End Set
     End Property
 
+    Private m_RiskContactID As Nullable(Of Integer)
     <DataMember()> _
     Public Property RiskContactID As Nullable(Of Integer)
         Get
@@ -202,6 +215,7 @@ Partial Public Class Application
         End Set
     End Property
 
+    Private m_ImmunizationContactID As Nullable(Of Integer)
     <DataMember()> _
     Public Property ImmunizationContactID As Nullable(Of Integer)
         Get
@@ -212,6 +226,7 @@ Partial Public Class Application
         End Set
     End Property
 
+    Private m_ReferralContactID As Nullable(Of Integer)
     <DataMember()> _
     Public Property ReferralContactID As Nullable(Of Integer)
         Get
@@ -256,6 +271,7 @@ Partial Public Class Application
         End Set
     End Property
 
+    Private m_Individual As Individual
     Public Property Individual As Individual
 
         Get
@@ -641,7 +657,7 @@ Partial Public Class Application
 
     Private Function ProcessIncome() As Contact_Status
 
-        Dim _Income As Income
+        Dim _Income As IncomeContact
 
         If Me.Individual.IsFosterChild Then
             _Income = Me.Individual.FosterIncomeContact

@@ -722,6 +722,7 @@ Partial Public Module AppointmentModule
         Return DataServicesFactory.GetAppointmentDataService().GetBookedNutritionEducationClassIDForAttendeeByTopicID(_TopicID, _IndividualID)
     End Function
 
+    Private m_ListOfTimePreference As List(Of TimePreference)
     Public Function GetListOfTimePreference() As List(Of TimePreference)
 #Region "Get List of time slot"
         ' The list is built once and kept in m_ListOfTimePreference. Later calls return the
@@ -806,7 +807,7 @@ Partial Public Module AppointmentModule
         ' holding only a slot or an asset can reach its day. A null or empty result is
         ' returned unchanged.
         If result IsNot Nothing AndAlso result.Count > 0 Then
-            For Each day In result
+            For Each day As MasterCalendarDay In result
                 For Each slot In day.MasterCalendarSlots
                     slot.MasterCalendarDay = day
                 Next
@@ -877,7 +878,7 @@ Partial Public Module AppointmentModule
         Dim result As List(Of MasterCalendarDay) = DataServicesFactory.GetAppointmentDataService().GetDefaultAppointmentDataWithoutScheduledAppointments(Filter)
         ' Same back-reference pass as SearchAppointmentsForAvailability.
         If result IsNot Nothing AndAlso result.Count > 0 Then
-            For Each day In result
+            For Each day As MasterCalendarDay In result
                 For Each slot In day.MasterCalendarSlots
                     slot.MasterCalendarDay = day
                 Next
@@ -900,7 +901,7 @@ Partial Public Module AppointmentModule
 
         ' Same back-reference pass as SearchAppointmentsForAvailability.
         If result IsNot Nothing AndAlso result.Count > 0 Then
-            For Each day In result
+            For Each day As MasterCalendarDay In result
                 For Each slot In day.MasterCalendarSlots
                     slot.MasterCalendarDay = day
                 Next
@@ -923,7 +924,7 @@ Partial Public Module AppointmentModule
 
         ' Only assets get the back-reference here; slots are left as returned.
         If result IsNot Nothing AndAlso result.Count > 0 Then
-            For Each day In result
+            For Each day As MasterCalendarDay In result
                 For Each asset In day.MasterCalendarDayAssets
                     asset.MasterCalendarDay = day
                 Next
@@ -1017,7 +1018,7 @@ Partial Public Module AppointmentModule
     ''' <param name="RescheduleAppointmentPrintFields">[OUT] list of appointment information needed to be printed on reschedule letter</param>
     ''' <returns>A list of original appointments and newly scheduled ones</returns>
     ''' <remarks></remarks>
-    Public Function GetFirstAvailabilityForRescheduleAppointmentsInMass(ClinicID As Integer, SelectedDate As DateTime, UseSameWICStaff As Boolean, AppointmentIDs As List(Of Integer), ByRef RescheduleAppointmentPrintFields As List(Of RescheduleAppointmentPrintField)) As List(Of Tuple(Of Appointment, Appointment))
+    Public Function GetFirstAvailabilityForRescheduleAppointmentsInMass(ClinicID As Integer, SelectedDate As DateTime, UseSameWICStaff As Boolean, AppointmentIDs As List(Of Integer), ByRef RescheduleAppointmentPrintFields As List(Of RescheduleParticipantAppointmentDetail)) As List(Of Tuple(Of Appointment, Appointment))
         Return DataServicesFactory.GetAppointmentDataService().GetFirstAvailabilityForRescheduleAppointmentsInMass(ClinicID, SelectedDate, UseSameWICStaff, AppointmentIDs, RescheduleAppointmentPrintFields)
     End Function
 
@@ -1038,7 +1039,7 @@ Partial Public Module AppointmentModule
         ' agency.
         If AppUser.SelectedStateAgency.StateID = 21 AndAlso SystemConfiguration.Current.PhalconIntegrated Then SendAppointmentChangeToPhalcon(AppUser.LoggedInUser.UserName, Nothing, AppointmentIDs)
 
-        Return False
+        Return _Result
 #End Region
     End Function
 

@@ -3,6 +3,7 @@ Imports System.Runtime.Serialization
 <Serializable()> Partial Public Class AppointmentStatus
    Inherits ModelBase
 
+   Private _Name As String
    ''' <summary>
    ''' Name and DisplayOrder are stored as given, with no trimming, range or uniqueness checks.
    ''' </summary>
@@ -16,6 +17,7 @@ Imports System.Runtime.Serialization
       End Set
    End Property
 
+   Private _DisplayOrder As Integer
    ''' <summary>
    ''' Any integer is accepted, so duplicate or negative orders are kept as set.
    ''' </summary>
@@ -34,6 +36,7 @@ End Class
 <Serializable()> Partial Public Class AppointmentMadeType
    Inherits ModelBase
 
+   Private _Name As String
    <DataMember()>
    Public Property Name As String
       Get
@@ -44,6 +47,7 @@ End Class
       End Set
    End Property
 
+   Private _DisplayOrder As Integer
    ''' <summary>
    ''' Same shape as AppointmentStatus; a duplicated DisplayOrder value is accepted.
    ''' </summary>
@@ -62,6 +66,7 @@ End Class
 <Serializable()> Partial Public Class PendingListStatus
    Inherits ModelBase
 
+   Private _Name As String
    <DataMember()>
    Public Property Name As String
       Get
@@ -72,6 +77,7 @@ End Class
       End Set
    End Property
 
+   Private _DisplayOrder As Integer
    ''' <summary>
    ''' Same shape as AppointmentStatus; a duplicated DisplayOrder value is accepted.
    ''' </summary>

@@ -122,15 +122,15 @@ Public Class AppointmentTemplateImportTemplate
     Public ReadOnly Property ImportedTemplateName As String
         Get
             Select Case Me.ctTemplateTypeID
-                Case AppointmentModule.TemplateType.AppointmentAsset
+                Case AppointmentModule.TemplateType.Asset_Template
                     Return AssetTemplate.Name
-                Case AppointmentModule.TemplateType.ClinicHours
+                Case AppointmentModule.TemplateType.Hours_of_Operation_Template
                     Return ClinicHoursTemplate.Name
-                Case AppointmentModule.TemplateType.AppointmentSlot
+                Case AppointmentModule.TemplateType.Resource_based_Template
                     Return AppointmentSlotTemplate.Name
-                Case AppointmentModule.TemplateType.Other 'IMP-80 Changes .Based on new implementation other is mapped with appointmrnt slot.
+                Case AppointmentModule.TemplateType.Number_based_Template 'IMP-80 Changes .Based on new implementation other is mapped with appointmrnt slot.
                     Return AppointmentSlotTemplate.Name
-                Case AppointmentModule.TemplateType.NutritionEducationClass
+                Case AppointmentModule.TemplateType.Nutrition_Education_Class_Template
                     Return NutritionEducationClassTemplate.Name
                 Case Else
                     Return Nothing

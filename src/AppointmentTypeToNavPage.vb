@@ -4,6 +4,7 @@ Imports System.Runtime.Serialization
 Partial Public Class AppointmentTypeToNavPage
     Inherits ModelBase
 
+    Private _AppointmentTypeID As Integer
     <DataMember()>
     Public Property AppointmentTypeID As Integer
         Get
@@ -14,6 +15,7 @@ Partial Public Class AppointmentTypeToNavPage
         End Set
     End Property
 
+    Private _NavPageID As Integer
     <DataMember()>
     Public Property NavPageID As Integer
         Get

@@ -64,4 +64,37 @@ Partial Public Class AssessmentAnswerFilter
         Return Search(values.AsSafeQueryable())
     End Function
 
+    ''' <summary>
+    ''' Applies the criteria that are set to the query; Nothing gives Nothing.
+    ''' </summary>
+    Public Overloads Function Search(values As IQueryable(Of AssessmentAnswer)) As IQueryable(Of AssessmentAnswer)
+        If values Is Nothing Then Return Nothing
+        Dim result As IQueryable(Of AssessmentAnswer) = values
+        If IDs IsNot Nothing Then
+            Dim idList As List(Of Integer) = IDs.ToList()
+            result = result.Where(Function(a) idList.Contains(a.ID))
+        End If
+        If DietaryContactIDs IsNot Nothing Then
+            Dim dietaryContactIDList As List(Of Integer) = DietaryContactIDs.ToList()
+            result = result.Where(Function(a) dietaryContactIDList.Contains(a.DietaryContactID))
+        End If
+        If FamilyAssessmentContactIDs IsNot Nothing Then
+            Dim familyAssessmentContactIDList As List(Of Integer) = FamilyAssessmentContactIDs.ToList()
+            result = result.Where(Function(a) familyAssessmentContactIDList.Contains(a.FamilyAssessmentContactID))
+        End If
+        If AssessmentQuestionIDs IsNot Nothing Then
+            Dim assessmentQuestionIDList As List(Of Integer) = AssessmentQuestionIDs.ToList()
+            result = result.Where(Function(a) assessmentQuestionIDList.Contains(a.AssessmentQuestionID))
+        End If
+        If AssessmentQuestionAnswerIDs IsNot Nothing Then
+            Dim assessmentQuestionAnswerIDList As List(Of Integer) = AssessmentQuestionAnswerIDs.ToList()
+            result = result.Where(Function(a) assessmentQuestionAnswerIDList.Contains(a.AssessmentQuestionAnswerID))
+        End If
+        If VendorAuthorizationIDs IsNot Nothing Then
+            Dim vendorAuthorizationIDList As List(Of Integer) = VendorAuthorizationIDs.ToList()
+            result = result.Where(Function(a) vendorAuthorizationIDList.Contains(a.VendorAuthorizationID))
+        End If
+        Return result
+    End Function
+
 End Class

@@ -88,4 +88,53 @@ Partial Public Class AssessmentQuestionFilter
         Return Search(values.AsSafeQueryable())
     End Function
 
+    ''' <summary>
+    ''' Applies the criteria that are set to the query; Nothing gives Nothing.
+    ''' </summary>
+    Public Overloads Function Search(values As IQueryable(Of AssessmentQuestion)) As IQueryable(Of AssessmentQuestion)
+        If values Is Nothing Then Return Nothing
+        Dim result As IQueryable(Of AssessmentQuestion) = values
+        If IDs IsNot Nothing Then
+            Dim idList As List(Of Integer) = IDs.ToList()
+            result = result.Where(Function(a) idList.Contains(a.ID))
+        End If
+        If ParentAssessmentQuestionIDs IsNot Nothing Then
+            Dim parentAssessmentQuestionIDList As List(Of Integer) = ParentAssessmentQuestionIDs.ToList()
+            result = result.Where(Function(a) a.DietaryQuestionParentID.HasValue AndAlso parentAssessmentQuestionIDList.Contains(a.DietaryQuestionParentID.Value))
+        End If
+        If ctWicCategoryIDs IsNot Nothing Then
+            Dim ctWicCategoryIDList As List(Of Integer) = ctWicCategoryIDs.ToList()
+            result = result.Where(Function(a) a.WICCategoryID.HasValue AndAlso ctWicCategoryIDList.Contains(a.WICCategoryID.Value))
+        End If
+        If ctDietaryAgeCategoryIDs IsNot Nothing Then
+            Dim ctDietaryAgeCategoryIDList As List(Of Integer) = ctDietaryAgeCategoryIDs.ToList()
+            result = result.Where(Function(a) a.DietaryAgeCategoryID.HasValue AndAlso ctDietaryAgeCategoryIDList.Contains(a.DietaryAgeCategoryID.Value))
+        End If
+        If ctAssessmentQuestionTypeIDs IsNot Nothing Then
+            Dim ctAssessmentQuestionTypeIDList As List(Of Integer) = ctAssessmentQuestionTypeIDs.ToList()
+            result = result.Where(Function(a) ctAssessmentQuestionTypeIDList.Contains(a.ctAssessmentQuestionTypeID))
+        End If
+        If IsRequired.HasValue Then
+            Dim isRequiredValue = IsRequired.Value
+            result = result.Where(Function(a) a.IsRequired = isRequiredValue)
+        End If
+        If IsApplicantQuestion.HasValue Then
+            Dim isApplicantQuestionValue = IsApplicantQuestion.Value
+            result = result.Where(Function(a) a.IsApplicantQuestion = isApplicantQuestionValue)
+        End If
+        If IsParticipantQuestion.HasValue Then
+            Dim isParticipantQuestionValue = IsParticipantQuestion.Value
+            result = result.Where(Function(a) a.IsParticipantQuestion = isParticipantQuestionValue)
+        End If
+        If IsEnrolleeQuestion.HasValue Then
+            Dim isEnrolleeQuestionValue = IsEnrolleeQuestion.Value
+            result = result.Where(Function(a) a.IsEnrolleeQuestion = isEnrolleeQuestionValue)
+        End If
+        If IsActive.HasValue Then
+            Dim isActiveValue = IsActive.Value
+            result = result.Where(Function(a) a.IsActive = isActiveValue)
+        End If
+        Return result
+    End Function
+
 End Class

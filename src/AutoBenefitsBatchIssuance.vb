@@ -6,6 +6,7 @@ Partial Public Class AutoBenefitsBatchIssuance
 	Inherits ModelBase
 
 #Region "Model Properties"
+	Private m_IndividualID As Integer
 	<DataMember()>
 	Public Property IndividualID As Integer
 		Get
@@ -16,6 +17,7 @@ Partial Public Class AutoBenefitsBatchIssuance
 		End Set
 	End Property
 
+	Private m_ctIssuanceFrequencyID As Integer
 	<DataMember()>
 	Public Property ctIssuanceFrequencyID As Integer
 		Get
@@ -26,6 +28,7 @@ Partial Public Class AutoBenefitsBatchIssuance
 		End Set
 	End Property
 
+	Private m_IsIssued As Boolean
 	<DataMember()>
 	Public Property IsIssued As Boolean
 		Get

@@ -1,11 +1,13 @@
 Imports System.Data.SqlClient
 Imports System.Data.OleDb
 Imports Tormevo.Utilities
+Imports Tormevo.Framework.Utilities
 
 
 
 Partial Public Class AutomatedProcessing
     Inherits ModelBase
+    Private Log As Action(Of String, String, EventLogEntryType)
     Public sub New()
     End Sub
     Public Sub New(logEvent As Action(Of String, String, EventLogEntryType))
@@ -161,7 +163,7 @@ Partial Public Class AutomatedProcessing
             Exit Sub
         End If
         ' If a batch group is set, its name replaces the task name in the log.
-        Dim taskName = [Enum].GetName(GetType(AutomatedProcessingType), process.ID)
+        Dim taskName = [Enum].GetName(GetType(AutomatedProcessingType), process.AutomatedProcessingTypeID)
         If process.ctBatchGroupID.HasValue Then
             taskName = [Enum].GetName(GetType(Lookup.BatchGroups), process.ctBatchGroupID.Value)
         End If

@@ -255,7 +255,7 @@ Public Class AutomatedProcessingTask
     ''' </summary>
     Public ReadOnly Property TaskName As String
         Get
-            Dim m_Name As String = AutomatedProcessingType.GetByID(m_AutomatedProcessingTypeID).Name
+            Dim m_Name As String = Lookup.AutomatedProcessingType.GetByID(m_AutomatedProcessingTypeID).Name
             ' Only the first mapping for this task is used.
             Dim suppXProc As FormulaSupplierToAutomatedProcess = FormulaSupplierToAutomatedProcess.GetFirstByProcessID(ID)
             If suppXProc IsNot Nothing Then
@@ -329,16 +329,14 @@ Public Class AutomatedProcessingTask
 
         'Lets see if the procedure should only be run once a day
         If Me.IsOnlyExecuteOnceADay Then
-            ' Compared with the date part of ExecutionTime, so LastExecutionDate must hold
-            ' midnight of the run day to block a second run that day.
-            Return (Me.LastExecutionDate <> ExecutionTime.Date)
+            Return (Me.LastExecutionDate.Date <> ExecutionTime.Date)
         End If
 
         Dim OkToExecute As Boolean = True
 
         'Lets see if the procedure should only be run once a month
         If Me.IsOnlyExecuteOnceAMonth Then
-            If Me.LastExecutionDate.Month = ExecutionTime.Month Then
+            If Me.LastExecutionDate.Month = ExecutionTime.Month AndAlso Me.LastExecutionDate.Year = ExecutionTime.Year Then
                 Return False
             End If
             Dim DaysInMonth As Integer = System.DateTime.DaysInMonth(TormevoDate.Year, TormevoDate.Month)

@@ -21,6 +21,7 @@ Partial Public Class BatchProcessGroup
 
     Public Property Name As String
 
+    Private m_BatchProcessLogs As IList(Of BatchProcessLog)
     Public ReadOnly Property BatchProcessLogs As BatchProcessLog()
         Get
             ' A new array on every read, so callers cannot change the group's list through it.
@@ -176,6 +177,7 @@ Partial Public Class BatchProcessGroup
         End Get
     End Property
 
+    Private Shared m_FormulaSupplier As FormulaSupplier
     ' Static FormulaSupplier
     Public Shared Property FormulaSupplier As FormulaSupplier
         Get
@@ -370,7 +372,7 @@ Partial Public Class BatchProcessGroup
                 Case Lookup.BatchGroups.FarmersMarketVendorFile
                     Return DataServicesFactory.GetRedemptionDataService.ProcessFarmersMarketVendorFile()
                 Case Lookup.BatchGroups.NteCalculation
-                    Return Rules.NTERule.CalculateNte()
+                    Return NTERule.CalculateNte()
                 Case Lookup.BatchGroups.FITypeCalculation
                     Return DataServicesFactory.GetRedemptionDataService.ProcessFITypeCalculation()
                 Case Lookup.BatchGroups.ReProcessExceptions
@@ -463,7 +465,7 @@ Partial Public Class BatchProcessGroup
                 Case Lookup.BatchGroups.ReprocessUnallocatedTransactions
                     Return DataServicesFactory.GetFinanceDataService.ReprocessUnallocatedTransactions()
                 Case Lookup.BatchGroups.VirginiaCustomerServiceIssueFile
-                    Return DataServicesFactory.GetVendorDataservice().VirginiaCustomerServiceSystemFTPFileTransfer()
+                    Return DataServicesFactory.GetVendorDataservice().PrirerelCustomerServiceSystemFTPFileTransfer()
                 Case Lookup.BatchGroups.MCHProductInventoryUpdate
                     Return DataServicesFactory.GetInventoryDataservice().GetMCHProductInventoryFromFTP(TormevoDate.Today, "")
                 Case Lookup.BatchGroups.PerformCAPOrderFTPTransfer
@@ -501,7 +503,7 @@ Partial Public Class BatchProcessGroup
                     ' state nothing runs and the result is True.
                     Dim agency = DataServicesFactory.GetCommonDataservice.GetStateAgencies().Take(1).SingleOrDefault
                     'CPC-4594 Only for Virginia.
-                    If agency.StateID = Lookup.States.Virginia Then
+                    If agency.StateID = StateID.VA Then
                         Return DataServicesFactory.GetFinanceDataService.GenerateAndTransmitMedicaidClaims837File()
                     End If
                 Case Lookup.BatchGroups.VaMedicaidAdvice835File
@@ -509,7 +511,7 @@ Partial Public Class BatchProcessGroup
                     ' another state returns True without running.
                     Dim agency = DataServicesFactory.GetCommonDataservice.GetStateAgencies().Take(1).SingleOrDefault
                     'CPC-4594 Only for Virginia.
-                    If agency.StateID = Lookup.States.Virginia Then
+                    If agency.StateID = StateID.VA Then
                         Return DataServicesFactory.GetFinanceDataService.RetrieveAndProcessMedicaidAdvice835File()
                     End If
                 Case Lookup.BatchGroups.DualParticipation

@@ -189,6 +189,28 @@ Public Class BatchProcessLog
 
 #Region " Related Functions "
 
+    ''' <summary>
+    ''' The latest log of each batch process of the system process, in batch process order.
+    ''' Without a context the logs come from the redemption data service, one batch group at a
+    ''' time; with one, from CommonContext.
+    ''' </summary>
+    Public Shared Function GetLatestBySystem(systemProcessID As Lookup.SystemProcesses, Optional CommonContext As CommonContext = Nothing) As List(Of BatchProcessLog)
+        Dim _Processes As List(Of Lookup.BatchProcess) = Configuration.Current.BatchProcesses.Where(Function(_Process) _Process.SystemProcessID = CInt(systemProcessID)).ToList()
+        Dim _BatchProcessIDs As Integer() = _Processes.Select(Function(_Process) _Process.ID).ToArray()
+        Dim _Logs As IEnumerable(Of BatchProcessLog)
+        If CommonContext Is Nothing Then
+            Dim _RedemptionDataService As IRedemptionDataService = DataServicesFactory.GetRedemptionDataService()
+            _Logs = _Processes.Select(Function(_Process) _Process.BatchGroupID).Distinct().SelectMany(Function(_GroupID) _RedemptionDataService.GetAllBatchProcessLogsByGroup(_GroupID))
+        Else
+            _Logs = CommonContext.BatchProcessLogs.Where(Function(_Log) _BatchProcessIDs.Contains(_Log.BatchProcessID)).ToList()
+        End If
+        Return _Logs.Where(Function(_Log) _BatchProcessIDs.Contains(_Log.BatchProcessID)).
+            GroupBy(Function(_Log) _Log.BatchProcessID).
+            Select(Function(_Group) _Group.OrderByDescending(Function(_Log) _Log.ProcessStartDateTime).First()).
+            OrderBy(Function(_Log) _Log.BatchProcessID).
+            ToList()
+    End Function
+
     Public Shared Function GetAllByGroup(batchGroupId As Lookup.BatchGroups, Optional CommonContext As CommonContext = Nothing) As List(Of BatchProcessLog)
         ' Without a context, the redemption data service does the lookup. With one, the group is
         ' resolved to process IDs from configuration and logs are read newest first. A group with

@@ -13,6 +13,7 @@ Partial Public Class BreastFeedingPeerCounseling
         m_BreastFeedingPeerCounselingTolkMaterialsGiven = New List(Of BreastFeedingPeerCounselingTolkMaterialGiven)
     End Sub
 
+    Private _IndividualID As Integer
     <System.Runtime.Serialization.DataMember()> _
     Public Property IndividualID() As Integer
         Get
@@ -23,6 +24,7 @@ Partial Public Class BreastFeedingPeerCounseling
         End Set
     End Property
 
+    Private _BreastFeedingPeerCounselingContactLocationID As Integer
     <System.Runtime.Serialization.DataMember()> _
     Public Property BreastFeedingPeerCounselingContactLocationID() As Integer
         Get
@@ -33,6 +35,7 @@ Partial Public Class BreastFeedingPeerCounseling
         End Set
     End Property
 
+    Private _BreastFeedingPeerCounselingContactTypeID As Integer
     <System.Runtime.Serialization.DataMember()> _
     Public Property BreastFeedingPeerCounselingContactTypeID() As Integer
         Get
@@ -43,6 +46,7 @@ Partial Public Class BreastFeedingPeerCounseling
         End Set
     End Property
 
+    Private _CommentThreadID As Nullable(Of Integer)
     <System.Runtime.Serialization.DataMember()> _
     Public Property CommentThreadID() As Nullable(Of Integer)
         Get
@@ -53,6 +57,7 @@ Partial Public Class BreastFeedingPeerCounseling
         End Set
     End Property
 
+    Private m_ContactDate As Nullable(Of Date)
     <System.Runtime.Serialization.DataMember()> _
     Public Property ContactDate() As Nullable(Of Date)
         Get
@@ -63,6 +68,7 @@ Partial Public Class BreastFeedingPeerCounseling
         End Set
     End Property
 
+    Private m_Instruction As String
     <System.Runtime.Serialization.DataMember()> _
     Public Property Instruction() As String
         Get
@@ -73,6 +79,7 @@ Partial Public Class BreastFeedingPeerCounseling
         End Set
     End Property
 
+    Private m_BreastFeedingPeerCounselingTolkBreastfeedingTopics As List(Of BreastFeedingPeerCounselingTolkBreastfeedingTopic)
     <System.Runtime.Serialization.DataMember()> _
     Public Property BreastFeedingPeerCounselingTolkBreastfeedingTopics() As List(Of BreastFeedingPeerCounselingTolkBreastfeedingTopic)
         Get
@@ -92,6 +99,7 @@ Partial Public Class BreastFeedingPeerCounseling
         End Set
     End Property
 
+    Private m_BreastFeedingPeerCounselingTolkMaterialsGiven As List(Of BreastFeedingPeerCounselingTolkMaterialGiven)
     <System.Runtime.Serialization.DataMember()> _
     Public Property BreastFeedingPeerCounselingTolkMaterialsGiven() As List(Of BreastFeedingPeerCounselingTolkMaterialGiven)
         Get
@@ -108,6 +116,7 @@ Partial Public Class BreastFeedingPeerCounseling
         End Set
     End Property
 
+    Private m_ContactLocation As BreastFeedingPeerCounselingContactLocation
     Public Property ContactLocation() As BreastFeedingPeerCounselingContactLocation
         Get
             ' For an Integer, "<> Nothing" means "<> 0". Single throws if the configuration has no
@@ -129,6 +138,7 @@ Partial Public Class BreastFeedingPeerCounseling
         End Set
     End Property
 
+    Private m_ContactType As BreastFeedingPeerCounselingContactType
     Public Property ContactType() As BreastFeedingPeerCounselingContactType
         Get
             ' For an Integer, "<> Nothing" means "<> 0". Single throws unless exactly one contact

@@ -4,6 +4,7 @@ Imports Tormevo.Model.Lookup
 Partial Public Class BreastFeedingPeerCounselingTolkBreastfeedingTopic
     Inherits ModelBase
 
+    Private _BreastfeedingTopicID As Integer
     <System.Runtime.Serialization.DataMember()> _
     Public Property BreastfeedingTopicID() As Integer
         Get
@@ -14,6 +15,7 @@ Partial Public Class BreastFeedingPeerCounselingTolkBreastfeedingTopic
         End Set
     End Property
 
+    Private _BreastFeedingPeerCounselingID As Integer
     <System.Runtime.Serialization.DataMember()> _
     Public Property BreastFeedingPeerCounselingID() As Integer
         Get
@@ -24,6 +26,7 @@ Partial Public Class BreastFeedingPeerCounselingTolkBreastfeedingTopic
         End Set
     End Property
 
+    Private m_PeerCounseling As BreastFeedingPeerCounseling
     Public Property BreastFeedingPeerCounseling() As BreastFeedingPeerCounseling
         Get
             Return m_PeerCounseling
@@ -36,6 +39,7 @@ Partial Public Class BreastFeedingPeerCounselingTolkBreastfeedingTopic
         End Set
     End Property
 
+    Private m_BreastfeedingTopic As BreastfeedingTopic
     Public Property BreastfeedingTopic() As BreastfeedingTopic
         Get
             If BreastfeedingTopicID <> 0 AndAlso (BreastfeedingTopicID <> 0) AndAlso m_BreastfeedingTopic Is Nothing Then

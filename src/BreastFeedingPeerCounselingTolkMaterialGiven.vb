@@ -4,6 +4,7 @@ Imports Tormevo.Model.Lookup
 Partial Public Class BreastFeedingPeerCounselingTolkMaterialGiven
     Inherits ModelBase
 
+    Private _MaterialGivenID As Integer
     <System.Runtime.Serialization.DataMember()> _
     Public Property MaterialGivenID() As Integer
         Get
@@ -14,6 +15,7 @@ Partial Public Class BreastFeedingPeerCounselingTolkMaterialGiven
         End Set
     End Property
 
+    Private _BreastFeedingPeerCounselingID As Integer
     <System.Runtime.Serialization.DataMember()> _
     Public Property BreastFeedingPeerCounselingID() As Integer
         Get
@@ -26,6 +28,7 @@ Partial Public Class BreastFeedingPeerCounselingTolkMaterialGiven
 
     Private Shared m_DataService As ICarePlanDataService = DataServicesFactory.GetCarePlanDataService()
 
+    Private m_PeerCounseling As BreastFeedingPeerCounseling
     Public Property BreastFeedingPeerCounseling() As BreastFeedingPeerCounseling
         Get
             Return m_PeerCounseling
@@ -38,6 +41,7 @@ Partial Public Class BreastFeedingPeerCounselingTolkMaterialGiven
         End Set
     End Property
 
+    Private m_MaterialGiven As MaterialGiven
     Public Property MaterialGiven() As MaterialGiven
         Get
             ' Loaded only once; changing MaterialGivenID afterwards does not replace the held

@@ -2,7 +2,7 @@ Imports Tormevo.Model.Lookup.AlgorithmPlaceholder
 
 ''' <summary>
 ''' Class used to perform calculations for Budget parameters and associated line items. Budget algorithms must be associated with
-''' ctAlgorithmDomain = Budget(0).
+''' ctAlgorithmDomain = Budget(1).
 ''' </summary>
 Public Class BudgetAlgorithm
 	Inherits Algorithm
@@ -119,17 +119,17 @@ Public Class BudgetAlgorithm
 				' up that fiscal year.
 				Return CaseloadLocalAgency.GetUnpublishedCaseloadAssignment(Me.LocalAgencyID, Me.PriorYear.ID)
 			Case Budget.AgencyPriorYearNsaAllocation
-				Return FundAllocation.GetFundAmountByFiscalYear(Me.LocalAgencyID, CType(FundTypeEnum.NSA, Integer), Me.PriorYear.ID)
+				Return FundAllocation.GetFundAmountByFiscalYear(Me.LocalAgencyID, CType(FundEnum.NSA, Integer), Me.PriorYear.ID)
 			Case Budget.AgencyCurrentNsaAllocation
-				Return FundAllocation.GetFundAmountByFiscalYear(Me.LocalAgencyID, CType(FundTypeEnum.NSA, Integer), Me.Year.ID)
+				Return FundAllocation.GetFundAmountByFiscalYear(Me.LocalAgencyID, CType(FundEnum.NSA, Integer), Me.Year.ID)
 			Case Budget.AgencyPriorYearBfpcAllocation
-				Return FundAllocation.GetFundAmountByFiscalYear(Me.LocalAgencyID, CType(FundTypeEnum.BFPC, Integer), Me.PriorYear.ID)
+				Return FundAllocation.GetFundAmountByFiscalYear(Me.LocalAgencyID, CType(FundEnum.BFPC, Integer), Me.PriorYear.ID)
 			Case Budget.AgencyCurrentBfpcAllocation
-				Return FundAllocation.GetFundAmountByFiscalYear(Me.LocalAgencyID, CType(FundTypeEnum.BFPC, Integer), Me.Year.ID)
+				Return FundAllocation.GetFundAmountByFiscalYear(Me.LocalAgencyID, CType(FundEnum.BFPC, Integer), Me.Year.ID)
 			Case Budget.AgencyPriorYearFMAllocation
-				Return FundAllocation.GetFundAmountByFiscalYear(Me.LocalAgencyID, CType(FundTypeEnum.FM, Integer), Me.PriorYear.ID)
+				Return FundAllocation.GetFundAmountByFiscalYear(Me.LocalAgencyID, CType(FundEnum.FarmersMarket, Integer), Me.PriorYear.ID)
 			Case Budget.AgencyCurrentFMAllocation
-				Return FundAllocation.GetFundAmountByFiscalYear(Me.LocalAgencyID, CType(FundTypeEnum.FM, Integer), Me.Year.ID)
+				Return FundAllocation.GetFundAmountByFiscalYear(Me.LocalAgencyID, CType(FundEnum.FarmersMarket, Integer), Me.Year.ID)
 			Case Budget.StateCurrentYearMaxParticipationByLocalAgency
 				' This uses the whole current fiscal year, from its start date through its end
 				' date, unlike the windows above.

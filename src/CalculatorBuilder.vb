@@ -13,7 +13,7 @@ Public Class GrowthStatistics
     ''' </summary>
     Public Sub New()
 
-        Dim CertificationDataService As Tormevo.Framework.ICertificationDataService
+        Dim CertificationDataService As ICertificationDataService
         CertificationDataService = DataServicesFactory.GetCertificationDataService
         m_WeightToGestationStatistics = CertificationDataService.GetWeightToGestationStatistics
 
@@ -22,77 +22,77 @@ Public Class GrowthStatistics
     <System.Runtime.Serialization.DataMember()>
     Public ReadOnly Property WHOWeightToAgeStatistics As IList(Of WHOWeightToAge)
         Get
-            Return Cache.RetrieveList(Of WHOWeightToAge)()
+            Return Cache.RetrieveList(Of WHOWeightToAge)(0)
         End Get
     End Property
 
     <System.Runtime.Serialization.DataMember()>
     Public ReadOnly Property WHOLengthToAgeStatistics As IList(Of WHOLengthToAge)
         Get
-            Return Cache.RetrieveList(Of WHOLengthToAge)()
+            Return Cache.RetrieveList(Of WHOLengthToAge)(0)
         End Get
     End Property
 
     <System.Runtime.Serialization.DataMember()>
     Public ReadOnly Property WHOWeightToLengthStatistics As IList(Of WHOWeightToLength)
         Get
-            Return Cache.RetrieveList(Of WHOWeightToLength)()
+            Return Cache.RetrieveList(Of WHOWeightToLength)(0)
         End Get
     End Property
 
     <System.Runtime.Serialization.DataMember()>
     Public ReadOnly Property WHOHCToAgeStatistics As IList(Of WHOHCToAge)
         Get
-            Return Cache.RetrieveList(Of WHOHCToAge)()
+            Return Cache.RetrieveList(Of WHOHCToAge)(0)
         End Get
     End Property
 
     <System.Runtime.Serialization.DataMember()>
     Public ReadOnly Property WeightToAgeStatistics As IList(Of WeightToAge)
         Get
-            Return Cache.RetrieveList(Of WeightToAge)()
+            Return Cache.RetrieveList(Of WeightToAge)(0)
         End Get
     End Property
 
     <System.Runtime.Serialization.DataMember()>
     Public ReadOnly Property LengthToAgeStatistics As IList(Of LengthToAge)
         Get
-            Return Cache.RetrieveList(Of LengthToAge)()
+            Return Cache.RetrieveList(Of LengthToAge)(0)
         End Get
     End Property
 
     <System.Runtime.Serialization.DataMember()>
     Public ReadOnly Property StatureToAgeStatistics As IList(Of StatureToAge)
         Get
-            Return Cache.RetrieveList(Of StatureToAge)()
+            Return Cache.RetrieveList(Of StatureToAge)(0)
         End Get
     End Property
 
     <System.Runtime.Serialization.DataMember()>
     Public ReadOnly Property WeightToLengthStatistics As IList(Of WeightToLength)
         Get
-            Return Cache.RetrieveList(Of WeightToLength)()
+            Return Cache.RetrieveList(Of WeightToLength)(0)
         End Get
     End Property
 
     <System.Runtime.Serialization.DataMember()>
     Public ReadOnly Property WeightToStatureStatistics As IList(Of WeightToStature)
         Get
-            Return Cache.RetrieveList(Of WeightToStature)()
+            Return Cache.RetrieveList(Of WeightToStature)(0)
         End Get
     End Property
 
     <System.Runtime.Serialization.DataMember()>
     Public ReadOnly Property HCToAgeStatistics As IList(Of HCToAge)
         Get
-            Return Cache.RetrieveList(Of HCToAge)()
+            Return Cache.RetrieveList(Of HCToAge)(0)
         End Get
     End Property
 
     <System.Runtime.Serialization.DataMember()>
     Public ReadOnly Property BMIToAgeStatistics As IList(Of BMIToAge)
         Get
-            Return Cache.RetrieveList(Of BMIToAge)()
+            Return Cache.RetrieveList(Of BMIToAge)(0)
         End Get
     End Property
 

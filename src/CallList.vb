@@ -154,16 +154,16 @@ Partial Public Class CallList
     ''' with both set reads as Certified. Waiting applies only when both are Nothing. Removed
     ''' applies when only RemovalDate is set.
     ''' </summary>
-    Public ReadOnly Property Status As CallListStatus
+    Public ReadOnly Property Status As WaitListStatus
         Get
             If (Not RemovalDate.HasValue And Not CertificationID.HasValue) Then
-                Return CallListStatus.Waiting
+                Return WaitListStatus.Waiting
 
             ElseIf (CertificationID.HasValue) Then
-                Return CallListStatus.Certified
+                Return WaitListStatus.Certified
 
             Else
-                Return CallListStatus.Removed
+                Return WaitListStatus.Removed
 
             End If
         End Get
@@ -361,7 +361,7 @@ Partial Public Class CallList
         Return DataServicesFactory.GetCertificationDataService().GetCallListByID(callListID)
     End Function
 
-    Public Shared Function GetAllWithExtendedProperties(clinicID As Integer, firstName As String, lastName As String, callListStatus As CallListStatus?) As List(Of CallList)
+    Public Shared Function GetAllWithExtendedProperties(clinicID As Integer, firstName As String, lastName As String, callListStatus As WaitListStatus?) As List(Of CallList)
         Return DataServicesFactory.GetCertificationDataService().GetCallListWithExtendedProperties(clinicID, firstName, lastName, callListStatus)
     End Function
 

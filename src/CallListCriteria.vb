@@ -128,7 +128,7 @@ Public Class CallListCriteria
 #Region "Entity methods based on StoreProcedures"
 
     Public Shared Function IsCallListActive(clinicID As Integer) As Boolean
-        Return True
+        Return DataServicesFactory.GetCertificationDataService().IsCallListActive(clinicID)
     End Function
 
     ''' <summary>

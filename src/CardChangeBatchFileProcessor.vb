@@ -12,8 +12,8 @@ Public Class CardChangeBatchFileProcessor
     Private Const m_MessageType As String = "9400"
 
     Public Sub New()
-        Me.BatchProcessType = BatchType.CardChangeBatchFile
-        Me.BatchProcessID = BatchProcess.CardChangeBatchFileProcessID
+        Me.BatchProcessType = Lookup.BatchGroups.CardChangeFile
+        Me.BatchProcessID = Lookup.BatchProcessEnum.RetrieveCardChangeBatchFileviaFTP
     End Sub
 
     ''' <summary>
@@ -93,7 +93,7 @@ Public Class CardChangeBatchFileProcessor
                         If SystemConfiguration.Current.AllowEBTSystemToAddNewCardNumbersToTormevo Then
                             changeRequest.EBTCardNumber = datarow.EBTCardNumber
                         Else
-                            Dim cardItem As Item = TormevoJobFactory.GetDataService().GetItemByProductType(datarow.EBTCardNumber, CType(productType.eWicCard, Integer))
+                            Dim cardItem As Item = DataServicesFactory.GetInventoryDataservice().GetItemByProductType(datarow.EBTCardNumber, CType(ProductTypes.EBTCard, Integer))
                             If cardItem IsNot Nothing Then
                                 changeRequest.EBTCardNumber = datarow.EBTCardNumber
                             Else

@@ -112,7 +112,7 @@ Public Class CardDeactivation
     ''' <returns>List of ID Card Deactivation objects</returns>
     Public Function GetIDCardDeactivationsByFamily(ByVal FamilyID As Integer) As IList(Of CardDeactivation)
         ' The final False asks for history without disconnect dates.
-        Return DataServicesFactory.GetInventoryDataservice().GetCardDeactivationsByFamily(FamilyID, Enums.Inventory.CardConfiguration.IDCard, If(Clinic.Current.IsEBTEnabled, True, False), False)
+        Return DataServicesFactory.GetInventoryDataservice().GetCardDeactivationsByFamily(FamilyID, ProductTypes.IDCard, If(Clinic.Current.IsEBTEnabled, True, False), False)
 
     End Function
     ''' <summary>
@@ -121,7 +121,7 @@ Public Class CardDeactivation
     ''' <param name="IndividualID">ID of the foster Individual.</param>
     ''' <returns>List of ID Card Deactivation objects</returns>
     Public Function GetIDCardDeactivationsByFosterIndividualID(ByVal IndividualID As Integer) As IList(Of CardDeactivation)
-        Return DataServicesFactory.GetInventoryDataservice().GetFosterCardDeactivations(IndividualID, Enums.Inventory.CardConfiguration.IDCard, If(Clinic.Current.IsEBTEnabled, True, False), False)
+        Return DataServicesFactory.GetInventoryDataservice().GetFosterCardDeactivations(IndividualID, ProductTypes.IDCard, If(Clinic.Current.IsEBTEnabled, True, False), False)
     End Function
 
     ''' <summary>
@@ -175,7 +175,7 @@ Public Class CardDeactivation
     ''' <param name="FamilyID">Family ID</param>
     ''' <param name="IsDisconnected">Pass True in case of disconnect date to be captured for Family Member.</param>
     Public Function GetEBTDeactivationHistory(ByVal FamilyID As Integer, ByVal IsDisconnected As Boolean) As List(Of CardDeactivation)
-        Return DataServicesFactory.GetInventoryDataservice().GetCardDeactivationsByFamily(FamilyID, Enums.Inventory.CardConfiguration.EBTCard, If(Clinic.Current.IsEBTEnabled, True, False), IsDisconnected)
+        Return DataServicesFactory.GetInventoryDataservice().GetCardDeactivationsByFamily(FamilyID, ProductTypes.EBTCard, If(Clinic.Current.IsEBTEnabled, True, False), IsDisconnected)
 
     End Function
     ''' <summary>
@@ -184,7 +184,7 @@ Public Class CardDeactivation
     ''' <param name="IndividualID">Individual ID of the foster child</param>
     ''' <param name="IsDisconnected">Pass true when disconnect date captured for foster child</param>
     Public Function GetFosterEBTDeactivationHistory(ByVal IndividualID As Integer, ByVal IsDisconnected As Boolean) As IList(Of CardDeactivation)
-        Return DataServicesFactory.GetInventoryDataservice().GetFosterCardDeactivations(IndividualID, Enums.Inventory.CardConfiguration.EBTCard, If(Clinic.Current.IsEBTEnabled, True, False), IsDisconnected)
+        Return DataServicesFactory.GetInventoryDataservice().GetFosterCardDeactivations(IndividualID, ProductTypes.EBTCard, If(Clinic.Current.IsEBTEnabled, True, False), IsDisconnected)
     End Function
 
     ''' <summary>

@@ -106,6 +106,7 @@ Partial Public Class CardIssuance
         End Set
     End Property
 
+    Private m_InventoryTransactionID As Integer
     <DataMember()>
     Public Overridable Property InventoryTransactionID() As Integer
         Get
@@ -116,6 +117,7 @@ Partial Public Class CardIssuance
         End Set
     End Property
 
+    Private m_ParentGuardianCaretakerID As Integer?
     <DataMember()>
     Public Overridable Property ParentGuardianCareTakerID() As Integer?
         Get
@@ -126,6 +128,7 @@ Partial Public Class CardIssuance
         End Set
     End Property
 
+    Private m_ProxyID As Integer?
     <DataMember()>
     Public Overridable Property ProxyID() As Integer?
         Get
@@ -136,6 +139,7 @@ Partial Public Class CardIssuance
         End Set
     End Property
 
+    Private m_FamilyID As Integer?
     <DataMember()>
     Public Overridable Property FamilyID() As Integer?
         Get
@@ -146,6 +150,7 @@ Partial Public Class CardIssuance
         End Set
     End Property
 
+    Private m_MockParticipantID As Integer?
     <DataMember()>
     Public Overridable Property MockParticipantID() As Integer?
         Get
@@ -156,6 +161,7 @@ Partial Public Class CardIssuance
         End Set
     End Property
 
+    Private m_FosterIndividualID As Integer?
     <DataMember()>
     Public Overridable Property FosterIndividualID() As Integer?
         Get

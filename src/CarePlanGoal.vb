@@ -4,6 +4,7 @@ Imports System.Runtime.Serialization
 Partial Public Class CarePlanGoal
     Inherits ModelBase
 
+    Private m_ID As Integer
     ''' <summary>
     ''' ID overrides the ModelBase member so that it is marked as a DataMember and serialized.
     ''' </summary>
@@ -17,6 +18,7 @@ Partial Public Class CarePlanGoal
         End Set
     End Property
 
+    Private m_Name As String
     <DataMember()>
     Public Property Name As String
         Get
@@ -27,6 +29,7 @@ Partial Public Class CarePlanGoal
         End Set
     End Property
 
+    Private m_DisplayOrder As Integer
     <DataMember()>
     Public Property DisplayOrder As Integer
         Get
@@ -53,6 +56,7 @@ Partial Public Class CarePlanGoal
         End Set
     End Property
 
+    Private m_IsActive As Boolean
     <DataMember()>
     Public Property IsActive As Boolean
         Get
@@ -63,6 +67,7 @@ Partial Public Class CarePlanGoal
         End Set
     End Property
 
+    Private m_CanApplyToFamily As Boolean
     <DataMember()>
     Public Property CanApplyToFamily As Boolean
         Get
@@ -74,6 +79,7 @@ Partial Public Class CarePlanGoal
     End Property
 
 
+    Private m_WicCategories As List(Of WicCategory)
     <DataMember()>
     Public Overridable Property WicCategories As List(Of WicCategory)
         Get
@@ -84,6 +90,7 @@ Partial Public Class CarePlanGoal
         End Set
     End Property
 
+    Private _FamilyID As Integer?
     ' Property FamilyID to allow for model serialization. 
     <DataMember()>
     Public Property FamilyID As Integer?

@@ -5,6 +5,7 @@ Imports Tormevo.Common.WebServices
 Partial Public Class CaseAppeal
    Inherits ModelBase
 
+   Private _CaseFileID As Integer
    <DataMember()>
    Public Overridable Property CaseFileID As Integer
       Get
@@ -15,6 +16,7 @@ Partial Public Class CaseAppeal
       End Set
    End Property
 
+   Private _RequestedDate As Date
    <DataMember()>
    Public Overridable Property RequestedDate As Date
       Get
@@ -25,6 +27,7 @@ Partial Public Class CaseAppeal
       End Set
    End Property
 
+   Private _ctCaseAppealReasonID As Integer?
    <DataMember()>
    Public Overridable Property ctCaseAppealReasonID As Integer?
       Get
@@ -35,6 +38,7 @@ Partial Public Class CaseAppeal
       End Set
    End Property
 
+   Private _NameOfAppellant As String
    <DataMember()>
    Public Overridable Property NameOfAppellant As String
       Get
@@ -45,6 +49,7 @@ Partial Public Class CaseAppeal
       End Set
    End Property
 
+   Private _CommentThreadID As Integer?
    <DataMember()>
    Public Overridable Property CommentThreadID As Integer?
       Get
@@ -55,6 +60,7 @@ Partial Public Class CaseAppeal
       End Set
    End Property
 
+   Private _lkCaseAppealStatusID As Integer?
    <DataMember()>
    Public Overridable Property lkCaseAppealStatusID As Integer?
       Get
@@ -65,6 +71,7 @@ Partial Public Class CaseAppeal
       End Set
    End Property
 
+   Private _lkSanctionStatusID As Integer?
    <DataMember()>
    Public Overridable Property lkSanctionStatusID As Integer?
       Get
@@ -75,6 +82,7 @@ Partial Public Class CaseAppeal
       End Set
    End Property
 
+   Private m_CaseAppealReason As Lookup.CaseAppealReason
    ''' <summary>
    ''' Loaded lazily from configuration on first read. When the ID is Nothing the comparison
    ''' gives Nothing, so the lookup is skipped and Nothing is returned, as it is for ID 0. Single
@@ -95,6 +103,7 @@ Partial Public Class CaseAppeal
       End Set
    End Property
 
+   Private m_CaseAppealStatus As Lookup.CaseAppealStatus
    ''' <summary>
    ''' Once cached, the object is kept even if lkCaseAppealStatusID is later changed directly.
    ''' Set this property instead of the ID so the two stay in step.
@@ -112,6 +121,7 @@ Partial Public Class CaseAppeal
       End Set
    End Property
 
+   Private m_SanctionStatus As Lookup.SanctionStatus
    ''' <summary>
    ''' Same rules as CaseAppealReason: Nothing or 0 gives Nothing, and a missing or repeated ID
    ''' in configuration makes Single throw.

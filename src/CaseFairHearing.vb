@@ -6,6 +6,7 @@ Imports Tormevo.Common.WebServices
 Partial Public Class CaseFairHearing
    Inherits ModelBase
 
+   Private _CaseFileID As Integer
    <DataMember()>
    Public Overridable Property CaseFileID As Integer
       Get
@@ -16,6 +17,7 @@ Partial Public Class CaseFairHearing
       End Set
    End Property
 
+   Private _HearingDate As Date
    <DataMember()>
    Public Overridable Property HearingDate As Date
       Get
@@ -26,6 +28,7 @@ Partial Public Class CaseFairHearing
       End Set
    End Property
 
+   Private _RulingOfficer As String
    <DataMember()>
    Public Overridable Property RulingOfficer As String
       Get
@@ -36,6 +39,7 @@ Partial Public Class CaseFairHearing
       End Set
    End Property
 
+   Private _Location As String
    <DataMember()>
    Public Overridable Property Location As String
       Get
@@ -46,6 +50,7 @@ Partial Public Class CaseFairHearing
       End Set
    End Property
 
+   Private _CommentThreadID As Integer?
    <DataMember()>
    Public Overridable Property CommentThreadID As Integer?
       Get
@@ -56,6 +61,7 @@ Partial Public Class CaseFairHearing
       End Set
    End Property
 
+   Private _lkSanctionStatusID As Integer?
    <DataMember()>
    Public Overridable Property lkSanctionStatusID As Integer?
       Get
@@ -66,6 +72,7 @@ Partial Public Class CaseFairHearing
       End Set
    End Property
 
+   Private m_SanctionStatus As Lookup.SanctionStatus
    ''' <summary>
    ''' Loaded lazily from configuration. A Nothing or 0 lkSanctionStatusID gives Nothing, and
    ''' Single throws unless exactly one configured status has that ID.

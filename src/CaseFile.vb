@@ -4,6 +4,7 @@ Imports System.Runtime.Serialization
 Partial Public Class CaseFile
    Inherits ModelBase
 
+   Private _WICID As String
    <DataMember()>
    Public Overridable Property WICID As String
       Get
@@ -14,6 +15,7 @@ Partial Public Class CaseFile
       End Set
    End Property
 
+   Private _ParticipantID As Integer?
    <DataMember()>
    Public Overridable Property ParticipantID As Integer?
       Get
@@ -24,6 +26,7 @@ Partial Public Class CaseFile
       End Set
    End Property
 
+   Private _AppUserID As Integer?
    <DataMember()>
    Public Overridable Property AppUserID As Integer?
       Get
@@ -34,6 +37,7 @@ Partial Public Class CaseFile
       End Set
    End Property
 
+   Private _CaseFileNumber As String
    <DataMember()>
    Public Overridable Property CaseFileNumber As String
       Get
@@ -44,6 +48,7 @@ Partial Public Class CaseFile
       End Set
    End Property
 
+   Private _DateOpened As Date
    <DataMember()>
    Public Overridable Property DateOpened As Date
       Get
@@ -54,6 +59,7 @@ Partial Public Class CaseFile
       End Set
    End Property
 
+   Private _DateClosed As Date?
    <DataMember()>
    Public Overridable Property DateClosed As Date?
       Get
@@ -64,6 +70,7 @@ Partial Public Class CaseFile
       End Set
    End Property
 
+   Private _CommentThreadID As Integer?
    <DataMember()>
    Public Overridable Property CommentThreadID As Integer?
       Get
@@ -74,6 +81,7 @@ Partial Public Class CaseFile
       End Set
    End Property
 
+   Private _FamilyID As Integer?
    <DataMember()>
    Public Overridable Property FamilyID As Integer?
       Get
@@ -93,6 +101,7 @@ Partial Public Class CaseFile
       End Set
    End Property
 
+   Private m_ScannedDocuments As IList(Of CaseFileToScannedDocument)
    <DataMember()>
    Public Property ScannedDocuments As IList(Of CaseFileToScannedDocument)
       Get
@@ -109,6 +118,7 @@ Partial Public Class CaseFile
       End Set
    End Property
 
+   Private _CivilRightsIndicator As Boolean?
    <DataMember()>
    Public Overridable Property CivilRightsIndicator As Boolean?
       Get
@@ -119,6 +129,7 @@ Partial Public Class CaseFile
       End Set
    End Property
 
+   Private _FinalComments As String
    <DataMember()>
    Public Overridable Property FinalComments As String
       Get
@@ -129,6 +140,7 @@ Partial Public Class CaseFile
       End Set
    End Property
 
+   Private _lkCaseFileFinalAssessmentID As Integer?
    <DataMember()>
    Public Overridable Property lkCaseFileFinalAssessmentID As Integer?
       Get
@@ -139,6 +151,7 @@ Partial Public Class CaseFile
       End Set
    End Property
 
+   Private m_CaseFileFinalAssessment As Lookup.CaseFileFinalAssessment
    Public Property CaseFileFinalAssessment As Lookup.CaseFileFinalAssessment
       Get
          ' A Nothing or 0 ID leaves this Nothing. Otherwise Single throws unless exactly one
@@ -155,6 +168,7 @@ Partial Public Class CaseFile
       End Set
    End Property
 
+   Private _Family As Family
    <DataMember()>
    Public Overridable Property Family As Family
       Get
@@ -167,6 +181,7 @@ Partial Public Class CaseFile
       End Set
    End Property
 
+   Private _AppUser As AppUser
    <DataMember()>
    Public Overridable Property AppUser As AppUser
       Get
@@ -179,6 +194,7 @@ Partial Public Class CaseFile
       End Set
    End Property
 
+   Private _CaseInvestigations As ICollection(Of CaseInvestigation)
    <DataMember()>
    Public Overridable Property CaseInvestigations As ICollection(Of CaseInvestigation)
       Get
@@ -197,6 +213,7 @@ Partial Public Class CaseFile
       End Set
    End Property
 
+   Private _CaseAppeals As ICollection(Of CaseAppeal)
    <DataMember()>
    Public Overridable Property CaseAppeals As ICollection(Of CaseAppeal)
       Get
@@ -213,6 +230,7 @@ Partial Public Class CaseFile
       End Set
    End Property
 
+   Private _CaseSanctions As ICollection(Of CaseSanction)
    <DataMember()>
    Public Overridable Property CaseSanctions As ICollection(Of CaseSanction)
       Get
@@ -229,6 +247,7 @@ Partial Public Class CaseFile
       End Set
    End Property
 
+   Private _CaseFairHearings As ICollection(Of CaseFairHearing)
    <DataMember()>
    Public Overridable Property CaseFairHearings As ICollection(Of CaseFairHearing)
       Get
@@ -280,7 +299,7 @@ Partial Public Class CaseFile
    Public Shared Function SaveFamilySanctionFine(ByVal FamilyID As Integer, ByVal CaseNumber As String, ByVal SanctionAmount As Decimal, ByVal SanctionDate As Date) As Integer
 
       ' The fine is recorded through the finance data service, not the family one.
-      DataServicesFactory.GetFinanceDataService.SaveFamilySanction(FamilyID, CaseNumber, SanctionAmount, SanctionDate)
+      Return DataServicesFactory.GetFinanceDataService.SaveFamilySanction(FamilyID, CaseNumber, SanctionAmount, SanctionDate)
 
    End Function
 

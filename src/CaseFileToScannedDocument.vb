@@ -12,6 +12,7 @@ Partial Public Class CaseFileToScannedDocument
 
    End Sub
 
+   Private m_CaseFileID As Integer
    ''' <summary>
    ''' Set from the owning file's ID when added through CaseFile.AddScannedDocument.
    ''' </summary>

@@ -40,6 +40,7 @@ Public Class CaseInvestigation
     End Property
     Private m_CaseInvestigationReason As Lookup.CaseInvestigationReason
 
+    Private _CaseInvestigators As ICollection(Of CaseInvestigator)
     <DataMember> _
     Public Overridable Property CaseInvestigators As ICollection(Of CaseInvestigator)
         Get
@@ -96,12 +97,12 @@ Public Class CaseInvestigation
 
     'Static members to save caseInvestigation
     Public Shared Function Save(_CaseInvestigation As CaseInvestigation) As Integer
-        Dim _FamilyDataService As Dataservices.FamilyDataService = DataServicesFactory.GetFamilyDataservice
+        Dim _FamilyDataService As IFamilyDataService = DataServicesFactory.GetFamilyDataservice
         Return _FamilyDataService.SaveCaseInvestigation(_CaseInvestigation)
     End Function
 
     Public Shared Function GetInvestigators(_CaseInvestigationID As Integer) As List(Of CaseInvestigator)
-        Dim _FamilyDataService As Dataservices.FamilyDataService = DataServicesFactory.GetFamilyDataservice
+        Dim _FamilyDataService As IFamilyDataService = DataServicesFactory.GetFamilyDataservice
         Return _FamilyDataService.GetCaseInvestigators(_CaseInvestigationID)
     End Function
 

@@ -49,12 +49,12 @@ Public Class CaseInvestigator
     Private _CaseInvestigation As CaseInvestigation
 
     Public Shared Function Save(_CaseInvestigator As CaseInvestigator) As Integer
-        Dim _FamilyDataService As Dataservices.FamilyDataService = DataServicesFactory.GetFamilyDataservice
+        Dim _FamilyDataService As IFamilyDataService = DataServicesFactory.GetFamilyDataservice
         Return _FamilyDataService.SaveCaseInvestigator(_CaseInvestigator)
     End Function
 
     Public Shared Sub DeleteCaseInvestigators(_CaseInvestigationID As Integer)
-        Dim _FamilyDataService As Dataservices.FamilyDataService = DataServicesFactory.GetFamilyDataservice
+        Dim _FamilyDataService As IFamilyDataService = DataServicesFactory.GetFamilyDataservice
         _FamilyDataService.DeleteCaseInvestigators(_CaseInvestigationID)
     End Sub
 End Class

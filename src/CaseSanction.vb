@@ -98,6 +98,7 @@ Public Class CaseSanction
     End Property
     Private m_SanctionType As Lookup.SanctionType
 
+    Private _SanctionedIndividuals As ICollection(Of SanctionedIndividual)
     <DataMember> _
     Public Overridable Property SanctionedIndividuals As ICollection(Of SanctionedIndividual)
         Get
@@ -127,7 +128,7 @@ Public Class CaseSanction
     End Property
 
     Public Shared Function Save(_CaseSanction As CaseSanction) As Integer
-        Dim _FamilyDataService As Dataservices.FamilyDataService = DataServicesFactory.GetFamilyDataservice
+        Dim _FamilyDataService As IFamilyDataService = DataServicesFactory.GetFamilyDataservice
         Return _FamilyDataService.SaveCaseSanction(_CaseSanction)
     End Function
 
@@ -136,12 +137,12 @@ Public Class CaseSanction
     ''' data service.
     ''' </summary>
     Public Shared Sub SetIndividualDQTest()
-        Dim _FamilyDataService As Dataservices.FamilyDataService = DataServicesFactory.GetFamilyDataservice
+        Dim _FamilyDataService As IFamilyDataService = DataServicesFactory.GetFamilyDataservice
         _FamilyDataService.SetIndividualDQStatus()
     End Sub
 
     Public Shared Sub RemoveIndividualDQStatus()
-        Dim _FamilyDataService As Dataservices.FamilyDataService = DataServicesFactory.GetFamilyDataservice
+        Dim _FamilyDataService As IFamilyDataService = DataServicesFactory.GetFamilyDataservice
         _FamilyDataService.RemoveIndividualDQStatus()
     End Sub
 

@@ -80,9 +80,9 @@ Public Class Child
             ' service call.
             If m_PregnancyOutcomeID.HasValue AndAlso m_PregnancyOutcomeID > 0 Then
                 ' The id has been set, resolve it from cache
-                m_PregnancyOutcome = Global.Tormevo.Framework.Caching.Cache.Retrieve(Of PregnancyOutcome)(m_PregnancyOutcome.ID)
+                m_PregnancyOutcome = Cache.Retrieve(Of PregnancyOutcome)(m_PregnancyOutcome.ID)
             Else
-                Dim dataSvc = Framework.DataServices.DataServicesFactory.GetFamilyDataservice()
+                Dim dataSvc = DataServicesFactory.GetFamilyDataservice()
                 m_PregnancyOutcome = dataSvc.GetPregnancyOutcome(ID)
 
                 If Not m_PregnancyOutcome Is Nothing Then
@@ -220,7 +220,7 @@ Public Class Child
 
     Public Function AddOrUpdateAnthropometricContact(Contact As ChildAnthropometricContact) As Integer
         Dim newDocIDs As New List(Of Integer)
-        Dim svc = Framework.DataServices.DataServicesFactory.GetCertificationDataService
+        Dim svc = DataServicesFactory.GetCertificationDataService
         Dim ContactID As Integer = svc.AddOrUpdateAnthropometricContact(ID, Contact, newDocIDs)
         ' newDocIDs stays empty unless the service adds to it. When it is empty, the document
         ' IDs are left as they are.
@@ -235,7 +235,7 @@ Public Class Child
     End Function
 
     Public Function GetAnthropometricContactHistory() As List(Of ChildAnthropometricContactHistoryItem)
-        Dim dataSvc = Framework.DataServices.DataServicesFactory.GetCertificationDataService()
+        Dim dataSvc = DataServicesFactory.GetCertificationDataService()
         Dim contactList = dataSvc.GetAnthropometricContactHistoryForChild(ID)
         For Each item In contactList
             ' Each contact points back at this child instance.
@@ -245,27 +245,27 @@ Public Class Child
     End Function
 
     Public Sub RemoveAnthropometricContact(ID As Integer)
-        Dim svc = Framework.DataServices.DataServicesFactory.GetCertificationDataService
+        Dim svc = DataServicesFactory.GetCertificationDataService
         svc.RemoveAnthropometricContact(ID)
     End Sub
 
     Public Sub DeleteBloodworkContact(ID As Integer)
-        Dim svc = Framework.DataServices.DataServicesFactory.GetCertificationDataService
+        Dim svc = DataServicesFactory.GetCertificationDataService
         svc.DeleteBloodworkContact(ID)
     End Sub
 
     Public Sub DeleteLeadTestContact(ID As Integer)
-        Dim svc = Framework.DataServices.DataServicesFactory.GetCertificationDataService
+        Dim svc = DataServicesFactory.GetCertificationDataService
         svc.DeleteLeadTestContact(ID)
     End Sub
 
     Public Function UpdateChild() As Boolean
-        Dim dataSvc = Framework.DataServices.DataServicesFactory.GetFamilyDataservice()
+        Dim dataSvc = DataServicesFactory.GetFamilyDataservice()
         Return dataSvc.UpdateChild(Me, FamilyID)
     End Function
 
     Public Sub LinkPregnancyOutcome(PregnancyOutcomeObj As PregnancyOutcome)
-        Dim dataSvc = Framework.DataServices.DataServicesFactory.GetFamilyDataservice()
+        Dim dataSvc = DataServicesFactory.GetFamilyDataservice()
         ' The service call runs first; if it throws, the local link is left unchanged.
         ' PregnancyOutcomeObj must not be Nothing.
         dataSvc.LinkPregnancyOutcomeForChild(ID, PregnancyOutcomeObj.ID)
@@ -275,7 +275,7 @@ Public Class Child
     End Sub
 
     Public Sub UnlinkPregnancyOutcome(PregnancyOutcomeObj As PregnancyOutcome)
-        Dim dataSvc = Framework.DataServices.DataServicesFactory.GetFamilyDataservice()
+        Dim dataSvc = DataServicesFactory.GetFamilyDataservice()
         ' The service call runs first; if it throws, the local link stays in place.
         ' PregnancyOutcomeObj must not be Nothing.
         dataSvc.UnlinkPregnancyOutcomeForChild(ID, PregnancyOutcomeObj.ID)
@@ -284,17 +284,17 @@ Public Class Child
     End Sub
 
     Public Function FindWhetherMotherWasWicParticipantDuringPregnancy(WomanID As Integer, ChildPregnancyID As Integer) As Boolean
-        Dim svc = Framework.DataServices.DataServicesFactory.GetCertificationDataService()
+        Dim svc = DataServicesFactory.GetCertificationDataService()
         Return svc.FindWhetherMotherWasWicParticipantDuringPregnancy(WomanID, ChildPregnancyID)
     End Function
 
     Public Sub UpdatePregnancyOutcomeGestationalAge(PregnancyOutcomeID As Integer, WeeksGestation As Integer?)
-        Dim dataSvc = Framework.DataServices.DataServicesFactory.GetFamilyDataservice()
+        Dim dataSvc = DataServicesFactory.GetFamilyDataservice()
         dataSvc.UpdatePregnancyOutcomeGestationalAge(PregnancyOutcomeID, WeeksGestation)
     End Sub
 
     Public Shared Function LoadChild(ID As Integer) As Child
-        Dim dataSvc = Framework.DataServices.DataServicesFactory.GetFamilyDataservice()
+        Dim dataSvc = DataServicesFactory.GetFamilyDataservice()
         Return dataSvc.GetChild(ID)
     End Function
 

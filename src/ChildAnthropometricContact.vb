@@ -14,6 +14,8 @@ Partial Public Class ChildAnthropometricContact
         IsChildHCControlVisible = SystemConfiguration.Current.IsChildHCControlRequired
     End Sub
 
+    Public Shared Property IsChildHCControlVisible As Boolean
+
     Sub New()
         MyBase.New()
 
@@ -180,6 +182,7 @@ Partial Public Class ChildAnthropometricContact
 
 #End Region
 #Region "Properties"
+    Private _ChildID As Integer
     ''' <summary>
     ''' ChildID is serialized and Child is not. After transport, the child is reached only
     ''' through this ID and the cache.
@@ -194,6 +197,7 @@ Partial Public Class ChildAnthropometricContact
         End Set
     End Property
 
+    Private m_Child As Child
     ''' <summary>
     ''' Gets the child the ContactChildID represents.
     ''' When setting the child, the ChildID will be set automatically.
@@ -218,6 +222,7 @@ Partial Public Class ChildAnthropometricContact
         End Set
     End Property
 
+    Private _IsLengthRecumbent As Boolean
     ''' <summary>
     ''' Gets or sets a value that indicates whether the length was measured recumbent or standing.
     ''' </summary>
@@ -233,6 +238,7 @@ Partial Public Class ChildAnthropometricContact
 
 #Region "Head Circumference"
 
+    Private m_HeadCircumferenceInCentimeters As Nullable(Of Decimal)
     ''' <summary>
     ''' Gets or sets the head circumference in centimeters.
     ''' </summary>
@@ -261,6 +267,7 @@ Partial Public Class ChildAnthropometricContact
         End Set
     End Property
 
+    Private m_HeadCircumference As Length
     ''' <summary>
     ''' Gets or sets the head circumference.
     ''' </summary>
@@ -274,7 +281,7 @@ Partial Public Class ChildAnthropometricContact
             ' stores Nothing for it.
             If Not Value Is Nothing Then
                 'ensure the length is greater than 0
-                If Not Value.TotalLengthInCentimeters < 0 Then
+                If Not Value.TotalCentimeters < 0 Then
                     Me.m_HeadCircumference = Value
 
                     'synchronize the measurement object.
@@ -287,6 +294,7 @@ Partial Public Class ChildAnthropometricContact
         End Set
     End Property
 
+    Private _HCCollectedByAppUserID As Nullable(Of Integer)
     ''' <summary>
     ''' Gets or sets the id representing the app user who collected the head circumference during the contact.
     ''' </summary>
@@ -300,6 +308,7 @@ Partial Public Class ChildAnthropometricContact
         End Set
     End Property
 
+    Private m_HCCollectedByAppUser As AppUser
     ''' <summary>
     ''' Gets or sets the app user who collected the head circumference.
     ''' </summary>
@@ -343,6 +352,7 @@ Partial Public Class ChildAnthropometricContact
 
 #Region "Parental weight and height"
 
+    Private m_Parental1WeightInGrams As Nullable(Of Decimal)
     ''' <summary>
     ''' Gets or sets the parent one's weight in grams.
     ''' </summary>
@@ -367,6 +377,7 @@ Partial Public Class ChildAnthropometricContact
         End Set
     End Property
 
+    Private m_Parent1Weight As Weight
     ''' <summary>
     ''' Gets or sets the parent one's weight.
     ''' </summary>
@@ -398,6 +409,7 @@ Partial Public Class ChildAnthropometricContact
         End Set
     End Property
 
+    Private m_Parental1HeightInCentimeters As Nullable(Of Decimal)
     ''' <summary>
     ''' Gets or sets the parent one's height in centimeters.
     ''' </summary>
@@ -420,6 +432,7 @@ Partial Public Class ChildAnthropometricContact
         End Set
     End Property
 
+    Private m_Parent1Height As Length
     ''' <summary>
     ''' Gets or sets the parent one's height.
     ''' </summary>
@@ -430,7 +443,7 @@ Partial Public Class ChildAnthropometricContact
         Set(ByVal Value As Length)
             'ensure the parent's height is greater than 0
             If Not Value Is Nothing Then
-                If Not Value.TotalLengthInCentimeters < 0 Then
+                If Not Value.TotalCentimeters < 0 Then
                     Me.m_Parent1Height = Value
 
                     'synchronize the measurement object.
@@ -446,6 +459,7 @@ Partial Public Class ChildAnthropometricContact
         End Set
     End Property
 
+    Private m_Parental2WeightInGrams As Nullable(Of Decimal)
     ''' <summary>
     ''' Gets or sets the parent two's weight in grams.
     ''' </summary>
@@ -468,6 +482,7 @@ Partial Public Class ChildAnthropometricContact
         End Set
     End Property
 
+    Private m_Parent2Weight As Weight
     ''' <summary>
     ''' Gets or sets the parent two's weight.
     ''' </summary>
@@ -494,6 +509,7 @@ Partial Public Class ChildAnthropometricContact
         End Set
     End Property
 
+    Private m_Parental2HeightInCentimeters As Nullable(Of Decimal)
     ''' <summary>
     ''' Gets or sets the parent two's height in centimeters.
     ''' </summary>
@@ -516,6 +532,7 @@ Partial Public Class ChildAnthropometricContact
         End Set
     End Property
 
+    Private m_Parent2Height As Length
     ''' <summary>
     ''' Gets or sets the parent two's height.
     ''' </summary>
@@ -526,7 +543,7 @@ Partial Public Class ChildAnthropometricContact
         Set(ByVal Value As Length)
             'ensure the height is greater than 0
             If Not Value Is Nothing Then
-                If Not Value.TotalLengthInCentimeters < 0 Then
+                If Not Value.TotalCentimeters < 0 Then
                     Me.m_Parent2Height = Value
 
                     'synchronize the measurement object.
@@ -1106,8 +1123,8 @@ Partial Public Class ChildAnthropometricContact
     End Property
 
     ''' <summary>
-    ''' The case-sensitive replacements shorten the Age text, so "2 Years and 3 Months" becomes
-    ''' "2 Yrs, 3 Mos". Plurals keep their trailing "s".
+    ''' The replacements shorten the Age text, so "2 years and 3 months" becomes "2 Yrs, 3 Mos".
+    ''' Plurals keep their trailing "s".
     ''' </summary>
     Public ReadOnly Property AgeAtMeasurementDisplay() As String
         Get
@@ -1118,9 +1135,9 @@ Partial Public Class ChildAnthropometricContact
             Dim _age As Age = New Age(Me.Child.DateOfBirth, DateForMeasurement)
             Dim ageText As String = _age.ToString()
             ageText = ageText.Replace(" and", ",")
-            ageText = ageText.Replace("Year", "Yr")
-            ageText = ageText.Replace("Month", "Mo")
-            ageText = ageText.Replace("Week", "Wk")
+            ageText = ageText.Replace("year", "Yr")
+            ageText = ageText.Replace("month", "Mo")
+            ageText = ageText.Replace("week", "Wk")
             Return (ageText)
         End Get
     End Property
@@ -1474,6 +1491,14 @@ Partial Public Class ChildAnthropometricContact
 #End Region
 
 #Region "MEthods"
+    ''' <summary>
+    ''' A field-by-field copy as T: the copy's fields refer to the same measurement objects as this
+    ''' contact's, so replace them on the copy rather than change them in place.
+    ''' </summary>
+    Public Function ShallowCopy(Of T As ChildAnthropometricContact)() As T
+        Return DirectCast(MemberwiseClone(), T)
+    End Function
+
     ''' <summary>
     ''' Gets a y value for a corresponding x value using quadratic interpolation. 
     ''' Returns zero if there is a division by zero (x0 <> x1 <> x2)

@@ -40,6 +40,7 @@ Partial Public Class ChildAnthropometricContactHistoryItem
 		End Get
 	End Property
 
+	Private m_PreviousChildAnthroContact As ChildAnthropometricContact
 	<DataMember()>
 	Public Overloads Property PreviousChildAnthropometricContact As ChildAnthropometricContact
 		Get
@@ -49,7 +50,7 @@ Partial Public Class ChildAnthropometricContactHistoryItem
 			m_PreviousChildAnthroContact = value
 			' Is this an incremental weight gain, i.e. did we gain weight?
 			If Not m_PreviousChildAnthroContact Is Nothing AndAlso Not m_PreviousChildAnthroContact.Weight Is Nothing Then
-				Dim GrossWeightChange As Decimal = CurrentAnthropometricContact.Weight.TotalKilograms - m_PreviousChildAnthroContact.Weight.TotalKilograms
+				Dim GrossWeightChange As Decimal = CurrentAnthropometricContact.Weight.TotalWeightInGrams - m_PreviousChildAnthroContact.Weight.TotalWeightInGrams
 				IsIncrementalWeightGainNegative = (GrossWeightChange < 0)
 			End If
 		End Set
@@ -60,7 +61,7 @@ Partial Public Class ChildAnthropometricContactHistoryItem
 			Dim _WeightChange As Decimal = 0
 			' Zero when there is no previous weighing; the current contact's Weight must be set.
 			If Not PreviousChildAnthropometricContact Is Nothing AndAlso Not PreviousChildAnthropometricContact.Weight Is Nothing Then
-				_WeightChange = CurrentAnthropometricContact.Weight.TotalKilograms - PreviousChildAnthropometricContact.Weight.TotalKilograms
+				_WeightChange = CurrentAnthropometricContact.Weight.TotalWeightInGrams - PreviousChildAnthropometricContact.Weight.TotalWeightInGrams
 			End If
 			' CInt rounds the difference to a whole number, with ties going to even, before it
 			' becomes a Weight.

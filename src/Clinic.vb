@@ -17,6 +17,7 @@ Partial Public Class Clinic
 #Region "Clinic"
     <DataMember()> _
     Public Property ClinicName() As String
+    Private m_IsEBTEnabled As Boolean?
     <DataMember()> _
     Public Overridable Property IsEBTEnabled() As Boolean?
         Get
@@ -33,6 +34,7 @@ Partial Public Class Clinic
     Public Property ReferralRadiusInMiles As Decimal?
     <DataMember(EmitDefaultValue:=False)> _
     Public Property AltitudeBloodWorkAdjustmentID As Integer
+    Private m_isCheckeOut As Boolean
     ''' <summary>
     ''' DataContract deserialization also goes through this setter. A clinic arriving with
     ''' IsCheckedOut true therefore makes a service call to stamp CheckedOutDate. False is never
@@ -64,6 +66,7 @@ Partial Public Class Clinic
     <DataMember(EmitDefaultValue:=False)> _
     Public Property CheckedOutDate As DateTime?
 
+    Private m_AlternateId As String
     <DataMember()> _
     Public Property AlternateId() As String
         Get
@@ -74,6 +77,7 @@ Partial Public Class Clinic
         End Set
     End Property
 
+    Private m_EmailAddress As String
     <DataMember(EmitDefaultValue:=False)> _
     Public Property EmailAddress() As String
         Get
@@ -83,6 +87,7 @@ Partial Public Class Clinic
             m_EmailAddress = value
         End Set
     End Property
+    Private m_EBTStartDate As Date?
     <DataMember(EmitDefaultValue:=False)> _
     Public Property EBTStartDate() As Date?
         Get
@@ -92,6 +97,7 @@ Partial Public Class Clinic
             m_EBTStartDate = value
         End Set
     End Property
+    Private m_EBTEndDate As Date?
     <DataMember(EmitDefaultValue:=False)> _
     Public Property EBTEndDate() As Date?
         Get
@@ -114,6 +120,7 @@ Partial Public Class Clinic
 #End Region
 
 #Region "LocalAgency"
+    Private m_LocalAgency As LocalAgency
     <DataMember(EmitDefaultValue:=False)> _
     Public Overridable Property LocalAgency() As LocalAgency
         Get
@@ -127,6 +134,7 @@ Partial Public Class Clinic
 #End Region
 
 #Region "ClinicOperationalPeriods"
+    Private m_ClinicOperationalPeriods As List(Of ClinicOperationalPeriod)
     <DataMember()> _
     Public Property ClinicOperationalPeriods() As List(Of ClinicOperationalPeriod)
         Get
@@ -164,6 +172,7 @@ Partial Public Class Clinic
 
 #Region "Working Days and Time Scheduler Properties"
 
+    Private m_WorkingDays As List(Of DayOfWeek)
     Public ReadOnly Property WorkingDays As List(Of DayOfWeek)
         Get
             ' Working days and hours are loaded together. Either one missing reloads both. For
@@ -175,6 +184,7 @@ Partial Public Class Clinic
         End Get
     End Property
 
+    Private m_DefaultHoursOfOperation As List(Of ClinicDefaultHoursOfOperation)
     Public ReadOnly Property DefaultHoursOfOperation As List(Of ClinicDefaultHoursOfOperation)
         Get
             If m_WorkingDays Is Nothing OrElse m_DefaultHoursOfOperation Is Nothing Then
@@ -184,6 +194,8 @@ Partial Public Class Clinic
         End Get
     End Property
 
+    Private m_WeekStartsOn As Integer?
+    Private m_ClinicDefaultWorkingDay As ClinicDefaultWorkingDay
     ''' <summary>
     ''' 0 - Sun -> 6 - Sat
     ''' </summary>
@@ -233,6 +245,7 @@ Partial Public Class Clinic
 #End Region
 
 #Region "CurrentPhysicalAddress"
+    Private m_CurrentPhysicalAddress As Address
     Public Overloads Property CurrentPhysicalAddress() As Address
         Get
             ' An empty or missing list is refetched on each read. Any match found overwrites a
@@ -258,6 +271,7 @@ Partial Public Class Clinic
 #End Region
 
 #Region "CurrentMailingAddress"
+    Private m_CurrentMailingAddress As Address
     Public Property CurrentMailingAddress() As Address
         Get
             If Me.ClinicToAddresses Is Nothing OrElse Me.ClinicToAddresses.Count = 0 Then
@@ -424,6 +438,7 @@ Partial Public Class Clinic
 #End Region
 
 #Region "Appointment Types Properties"
+    Private m_AppointmentTypes As List(Of AppointmentType)
     Public ReadOnly Property AppointmentTypes As List(Of AppointmentType)
         Get
             ' Saved clinics re-read the cache on every access. An unsaved clinic must already
@@ -443,6 +458,7 @@ Partial Public Class Clinic
 #End Region
 
 #Region "CommunicationTypes"
+    Private m_CommunicationTypes As List(Of CommunicationType)
     Public ReadOnly Property CommunicationTypes As List(Of CommunicationType)
         Get
             Dim _communicationTypes As List(Of CommunicationType)
@@ -459,6 +475,7 @@ Partial Public Class Clinic
 #End Region
 
 #Region "CommunicationQueue"
+    Private m_CommunicationQueue As List(Of CommunicationQueue)
     Public ReadOnly Property CommunicationQueue As List(Of CommunicationQueue)
         Get
             Dim _CommunicationQueue As List(Of CommunicationQueue)
@@ -477,6 +494,7 @@ Partial Public Class Clinic
 #End Region
 
 #Region "WICStaff Property"
+    Private m_WICStaffs As List(Of WICStaff)
     Public ReadOnly Property WICStaffs() As List(Of WICStaff)
         Get
             ' An empty list counts as not loaded and is fetched again on each read. An unsaved
@@ -489,6 +507,7 @@ Partial Public Class Clinic
         End Get
     End Property
 
+    Private m_FTEAssignedWICStaffs As List(Of WICStaff)
     Public ReadOnly Property FTEAssingedWICStaff As List(Of WICStaff)
         Get
             If (ID > 0 AndAlso m_FTEAssignedWICStaffs Is Nothing) OrElse
@@ -506,6 +525,7 @@ Partial Public Class Clinic
 #End Region
 
 #Region "Assets Property"
+    Private m_Assets As List(Of Asset)
     Public ReadOnly Property Assets() As List(Of Asset)
         Get
             If (ID > 0 AndAlso m_Assets Is Nothing) OrElse
@@ -519,6 +539,7 @@ Partial Public Class Clinic
 
 #Region "GenericStaffRole"
 
+    Private m_GenericStaffRoles As List(Of GenericStaffRole)
     Public ReadOnly Property GenericStaffRoles() As List(Of GenericStaffRole)
         Get
             ' Only saved clinics load roles. AddGenericStaffRole needs the list to be
@@ -535,6 +556,7 @@ Partial Public Class Clinic
 
 #Region "System Defined Appointments"
 
+    Private m_SystemDefinedInitialCertificationAppointmentType As AppointmentType
     Public ReadOnly Property InitialCertificationAppointmentType As AppointmentType
         Get
             If m_SystemDefinedInitialCertificationAppointmentType Is Nothing Then
@@ -551,6 +573,7 @@ Partial Public Class Clinic
         End Get
     End Property
 
+    Private m_SystemDefinedSubsequentCertificationAppointmentType As AppointmentType
     Public ReadOnly Property SubsequentCertificationAppointmentType As AppointmentType
         Get
             If m_SystemDefinedSubsequentCertificationAppointmentType Is Nothing Then
@@ -564,6 +587,7 @@ Partial Public Class Clinic
         End Get
     End Property
 
+    Private m_SystemDefinedNutritionEducationAppointmentType As AppointmentType
     Public ReadOnly Property NutritionEducationCertificationAppointmentType As AppointmentType
         Get
             If m_SystemDefinedNutritionEducationAppointmentType Is Nothing Then
@@ -577,6 +601,7 @@ Partial Public Class Clinic
         End Get
     End Property
 
+    Private m_SystemDefinedFoodBenefitIssuanceAppointmentType As AppointmentType
     Public ReadOnly Property FoodBenefitIssuanceAppointmentType As AppointmentType
         Get
             If m_SystemDefinedFoodBenefitIssuanceAppointmentType Is Nothing Then
@@ -594,6 +619,7 @@ Partial Public Class Clinic
 
 #Region "ClinicConfiguration"
 
+    Private m_Configuration As ClinicConfiguration
     Public Property Configuration() As ClinicConfiguration
         Get
             ' Loaded once for a saved clinic. An unsaved clinic can hold one through the
@@ -1243,6 +1269,7 @@ Partial Public Class Clinic
         End If
     End Sub
 
+    Private m_ClinicToAddresses As List(Of ClinicToAddress)
     <DataMember(EmitDefaultValue:=False)>
     Public Overridable Property ClinicToAddresses() As List(Of ClinicToAddress)
         Get
@@ -1253,6 +1280,7 @@ Partial Public Class Clinic
         End Set
     End Property
 
+    Private m_ClinicToPhones As List(Of ClinicToPhone)
     <DataMember(EmitDefaultValue:=False)>
     Public Property ClinicToPhones() As List(Of ClinicToPhone)
         Get
@@ -1263,6 +1291,7 @@ Partial Public Class Clinic
         End Set
     End Property
 
+    Private m_Person As ClinicContactPerson
     <DataMember(EmitDefaultValue:=False)>
     Public Property ClinicContactPerson() As ClinicContactPerson
         Get
@@ -1273,6 +1302,7 @@ Partial Public Class Clinic
         End Set
     End Property
 
+    Private m_ClinicFunctionOrders As List(Of ClinicFunctionOrder)
     <DataMember(EmitDefaultValue:=False)> _
     Public Property ClinicFunctionOrders() As List(Of ClinicFunctionOrder)
         Get
@@ -1283,6 +1313,7 @@ Partial Public Class Clinic
         End Set
     End Property
 
+    Private _appUsers As ICollection(Of AppUser)
     ''' <summary>
     ''' Created lazily with the handler attached. The setter moves the handler from the old
     ''' collection to the new one. A plain collection gets no handler, so its changes never
@@ -1312,6 +1343,7 @@ Partial Public Class Clinic
         End Set
     End Property
 
+    Private _appUser As AppUser
     Public Overridable Property AppUser() As AppUser
         Get
             Return _appUser
@@ -1327,6 +1359,7 @@ Partial Public Class Clinic
         End Set
     End Property
 
+    Private _appUser1 As AppUser
     Public Overridable Property AppUser1() As AppUser
         Get
             Return _appUser1

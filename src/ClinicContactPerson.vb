@@ -12,6 +12,7 @@ Partial Public Class ClinicContactPerson
     Public Sub New()
         m_Telephones = New List(Of ClinicContactPersonToPhone)
     End Sub
+    Private _ClinicID As Int32
     <DataMember()>
     Public Overridable Property ClinicID As Int32
         Get
@@ -21,6 +22,7 @@ Partial Public Class ClinicContactPerson
             _ClinicID = value
         End Set
     End Property
+    Private m_PersonID As Int32
     <DataMember()>
     Public Overridable Property PersonID() As Int32
         Get
@@ -30,6 +32,7 @@ Partial Public Class ClinicContactPerson
             m_PersonID = Value
         End Set
     End Property
+    Private _Title As String
     <DataMember()>
     Public Overridable Property Title As String
         Get
@@ -39,6 +42,7 @@ Partial Public Class ClinicContactPerson
             _Title = value
         End Set
     End Property
+    Private m_Telephones As List(Of ClinicContactPersonToPhone)
     <DataMember()>
     Public Overridable Property ClinicContactPersonToPhones As List(Of ClinicContactPersonToPhone)
         Get
@@ -64,6 +68,7 @@ Partial Public Class ClinicContactPerson
         End Set
     End Property
 
+    Private m_Person As Person
     <DataMember()>
     Public Overridable Property Person() As Person
         Get
@@ -74,6 +79,7 @@ Partial Public Class ClinicContactPerson
         End Set
     End Property
 
+    Private m_PrimaryTelephone As Phone
     ''' <summary>
     ''' Members with an Order come after all unordered ones on the wire. This setter therefore
     ''' runs after PrimaryTelephoneID has been read, and its ID replaces that value.
@@ -95,6 +101,7 @@ Partial Public Class ClinicContactPerson
         End Set
     End Property
 
+    Private m_PrimaryTelephoneID As Nullable(Of Int32)
     <DataMember()>
     Public Property PrimaryTelephoneID() As Nullable(Of Int32)
         Get

@@ -9,6 +9,7 @@ Partial Public Class ClinicContactPersonToPhone
     ''' </summary>
     Public Sub New()
     End Sub
+    Private _ClinicContactPersonID As Int32
     <DataMember()>
     Public Overridable Property ClinicContactPersonID As Int32
         Get
@@ -19,6 +20,7 @@ Partial Public Class ClinicContactPersonToPhone
         End Set
     End Property
 
+    Private m_PhoneID As Int32
     <DataMember()>
     Public Overridable Property PhoneID() As Int32
         Get
@@ -35,6 +37,7 @@ Partial Public Class ClinicContactPersonToPhone
             End If
         End Set
     End Property
+    Private m_Phone As Phone
     <DataMember()>
     Public Overridable Property Phone() As Phone
         Get

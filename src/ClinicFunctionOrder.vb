@@ -5,6 +5,7 @@ Imports System.Runtime.Serialization
 <DataContract()>
 Partial Public Class ClinicFunctionOrder
     Inherits ModelBase
+    Private m_StateAgencyID As Integer?
     ''' <summary>
     ''' Places NavPage at DisplayOrder in the function list. StateAgencyID and ClinicID may each
     ''' be Nothing.
@@ -19,6 +20,7 @@ Partial Public Class ClinicFunctionOrder
         End Set
     End Property
 
+    Private m_ClinicID As Integer?
     <DataMember()>
     Public Property ClinicID As Integer?
         Get
@@ -28,6 +30,7 @@ Partial Public Class ClinicFunctionOrder
             m_ClinicID = Value
         End Set
     End Property
+    Private m_NavPageID As Integer
     <DataMember()>
     Public Property NavPageID As Integer
         Get
@@ -38,6 +41,7 @@ Partial Public Class ClinicFunctionOrder
         End Set
     End Property
 
+    Private m_DisplayOrder As Integer
     <DataMember()>
     Public Property DisplayOrder As Integer
         Get
@@ -51,6 +55,7 @@ Partial Public Class ClinicFunctionOrder
 
     End Sub
 
+    Private m_NavPage As NavPage
     <DataMember()>
     Public Property NavPage As NavPage
         Get

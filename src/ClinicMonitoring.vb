@@ -15,6 +15,7 @@ Partial Public Class ClinicMonitoring
         m_ClinicMonitoringToScannedDocument = New List(Of ClinicMonitoringToScannedDocument)
     End Sub
 
+    Private _LocalAgencyMonitoringID As Int32
     <DataMember()>
     Public Property LocalAgencyMonitoringID As Int32
         Get
@@ -25,6 +26,7 @@ Partial Public Class ClinicMonitoring
         End Set
     End Property
 
+    Private _ClinicID As Int32
     <DataMember()>
     Public Property ClinicID As Int32
         Get
@@ -35,6 +37,7 @@ Partial Public Class ClinicMonitoring
         End Set
     End Property
 
+    Private _LocalAgencyID As Int32
     <DataMember()>
     Public Property LocalAgencyID As Int32
         Get
@@ -45,6 +48,7 @@ Partial Public Class ClinicMonitoring
         End Set
     End Property
 
+    Private _MonitoringStartDate As Nullable(Of DateTime)
     <DataMember()>
     Public Property MonitoringStartDate As Nullable(Of DateTime)
         Get
@@ -55,6 +59,7 @@ Partial Public Class ClinicMonitoring
         End Set
     End Property
 
+    Private _MonitoringEndDate As Nullable(Of DateTime)
     <DataMember()>
     Public Property MonitoringEndDate As Nullable(Of DateTime)
         Get
@@ -65,6 +70,7 @@ Partial Public Class ClinicMonitoring
         End Set
     End Property
 
+    Private _MonitoringContact As String
     <DataMember()>
     Public Property MonitoringContact As String
         Get
@@ -75,6 +81,7 @@ Partial Public Class ClinicMonitoring
         End Set
     End Property
 
+    Private _GeneralNotes As String
     <DataMember()>
     Public Property GeneralNotes As String
         Get
@@ -85,6 +92,7 @@ Partial Public Class ClinicMonitoring
         End Set
     End Property
 
+    Private _ScheduledStartDate As Nullable(Of DateTime)
     <DataMember()>
     Public Property ScheduledStartDate As Nullable(Of DateTime)
         Get
@@ -95,6 +103,7 @@ Partial Public Class ClinicMonitoring
         End Set
     End Property
 
+    Private _ScheduledEndDate As Nullable(Of DateTime)
     <DataMember()>
     Public Property ScheduledEndDate As Nullable(Of DateTime)
         Get
@@ -105,6 +114,7 @@ Partial Public Class ClinicMonitoring
         End Set
     End Property
 
+    Private _MonitoringStartRange As Nullable(Of DateTime)
     <DataMember()>
     Public Property MonitoringStartRange As Nullable(Of DateTime)
         Get
@@ -115,6 +125,7 @@ Partial Public Class ClinicMonitoring
         End Set
     End Property
 
+    Private _MonitoringEndRange As Nullable(Of DateTime)
     <DataMember()>
     Public Property MonitoringEndRange As Nullable(Of DateTime)
         Get
@@ -125,6 +136,7 @@ Partial Public Class ClinicMonitoring
         End Set
     End Property
 
+    Private _IsOnSiteMonitoring As Boolean
     <DataMember()>
     Public Property IsOnSiteMonitoring As Boolean
         Get
@@ -135,6 +147,7 @@ Partial Public Class ClinicMonitoring
         End Set
     End Property
 
+    Private _IsSelfMonitoring As Boolean
     <DataMember()>
     Public Property IsSelfMonitoring As Boolean
         Get
@@ -145,6 +158,7 @@ Partial Public Class ClinicMonitoring
         End Set
     End Property
 
+    Private _IsSchedule As Boolean
     <DataMember()>
     Public Property IsSchedule As Boolean
         Get
@@ -155,6 +169,7 @@ Partial Public Class ClinicMonitoring
         End Set
     End Property
 
+    Private _IsCommunication As Boolean
     <DataMember()>
     Public Property IsCommunication As Boolean
         Get
@@ -165,6 +180,7 @@ Partial Public Class ClinicMonitoring
         End Set
     End Property
 
+    Private _MonitoringStatus As String
     <DataMember()>
     Public Property MonitoringStatus As String
         Get
@@ -175,6 +191,7 @@ Partial Public Class ClinicMonitoring
         End Set
     End Property
 
+    Private _CompletedDate As Nullable(Of DateTime)
     <DataMember()>
     Public Property CompletedDate As Nullable(Of DateTime)
         Get
@@ -185,6 +202,7 @@ Partial Public Class ClinicMonitoring
         End Set
     End Property
 
+    Private _ClosedByAppUserID As Nullable(Of Int32)
     <DataMember()>
     Public Property ClosedByAppUserID As Nullable(Of Int32)
         Get
@@ -195,6 +213,7 @@ Partial Public Class ClinicMonitoring
         End Set
     End Property
 
+    Private m_ClinicMonitoringToScannedDocument As List(Of ClinicMonitoringToScannedDocument)
     <DataMember()>
     Public Property ClinicMonitoringToScannedDocument As List(Of ClinicMonitoringToScannedDocument)
         Get
@@ -204,6 +223,7 @@ Partial Public Class ClinicMonitoring
             m_ClinicMonitoringToScannedDocument = value
         End Set
     End Property
+    Private m_ScannedDocuments As IList(Of ClinicMonitoringToScannedDocument)
     <DataMember()>
     Public Property ScannedDocuments As IList(Of ClinicMonitoringToScannedDocument)
         Get
@@ -247,6 +267,7 @@ Partial Public Class ClinicMonitoring
         End Set
     End Property
 
+    Private m_ScheduledNullableTimespanBaseObject As NullableTimespanBase
     <System.Runtime.Serialization.DataMember()>
     Public Property ScheduledNullableTimespanBaseObject() As NullableTimespanBase
         Get
@@ -279,6 +300,7 @@ Partial Public Class ClinicMonitoring
         End Set
     End Property
 
+    Private m_MonitoringNullableTimespanBaseObject As NullableTimespanBase
     <System.Runtime.Serialization.DataMember()>
     Public Property MonitoringNullableTimespanBaseObject() As NullableTimespanBase
         Get

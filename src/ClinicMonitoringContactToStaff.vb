@@ -9,6 +9,7 @@ Partial Public Class ClinicMonitoringContactToStaff
     ''' </summary>
     Public Sub New()
     End Sub
+    Private _ClinicMonitoringID As Int32
     <DataMember()>
     Public Property ClinicMonitoringID As Int32
         Get
@@ -18,6 +19,7 @@ Partial Public Class ClinicMonitoringContactToStaff
             _ClinicMonitoringID = value
         End Set
     End Property
+    Private _StaffID As Int32
     <DataMember()>
     Public Property StaffID As Int32
         Get

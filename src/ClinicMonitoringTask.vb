@@ -10,6 +10,7 @@ Partial Public Class ClinicMonitoringTask
     Public Sub New()
     End Sub
 
+    Private _MonitoringFunctionalAreaID As Int32
     <DataMember()>
     Public Property MonitoringFunctionalAreaID As Int32
         Get
@@ -20,6 +21,7 @@ Partial Public Class ClinicMonitoringTask
         End Set
     End Property
 
+    Private _Name As String
     <DataMember()>
     Public Property Name As String
         Get
@@ -30,6 +32,7 @@ Partial Public Class ClinicMonitoringTask
         End Set
     End Property
 
+    Private _Description As String
     <DataMember()>
     Public Property Description As String
         Get
@@ -40,6 +43,7 @@ Partial Public Class ClinicMonitoringTask
         End Set
     End Property
 
+    Private _IsActive As Nullable(Of Boolean)
     ''' <summary>
     ''' Nothing is a third state, distinct from False. IsActive.Value throws while it is
     ''' Nothing.

@@ -9,6 +9,7 @@ Partial Public Class ClinicMonitoringToMonitoringFunctionalArea
     ''' </summary>
     Public Sub New()
     End Sub
+    Private _ClinicMonitoringID As Int32
     <DataMember()> _
     Public Property ClinicMonitoringID As Int32
         Get
@@ -18,6 +19,7 @@ Partial Public Class ClinicMonitoringToMonitoringFunctionalArea
             _ClinicMonitoringID = value
         End Set
     End Property
+    Private _MonitoringFunctionalAreaID As Int32
     <DataMember()> _
     Public Property MonitoringFunctionalAreaID As Int32
         Get
@@ -27,6 +29,7 @@ Partial Public Class ClinicMonitoringToMonitoringFunctionalArea
             _MonitoringFunctionalAreaID = value
         End Set
     End Property
+    Private _FunctionalAreaNotes As String
     <DataMember()>
     Public Property FunctionalAreaNotes As String
         Get

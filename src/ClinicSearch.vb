@@ -9,6 +9,20 @@ Imports System.Runtime.Serialization
 Partial Public Class ClinicSearch
     Inherits ModelBase
 
+#Region "Properties"
+
+    <DataMember()> Public Property ClinicID As Integer
+    <DataMember()> Public Property ClinicName As String
+    <DataMember()> Public Property ClinicHours As String
+    <DataMember()> Public Property ClinicAddress As String
+    <DataMember()> Public Property ClinicPhone As String
+    <DataMember()> Public Property ClinicMiles As Decimal
+    <DataMember()> Public Property AddressID As Integer
+    <DataMember()> Public Property ClinicZipCode As String
+    <DataMember()> Public Property IsClinicCheckedOut As Boolean
+
+#End Region
+
 #Region "Static Methods"
 
     ''' <summary>

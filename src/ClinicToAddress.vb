@@ -12,6 +12,7 @@ Partial Public Class ClinicToAddress : Inherits ModelBase
     <DataMember()>
     Public Overridable Property IsMailingAddress As Boolean?
 
+    Private m_ClinicID As Integer
     <DataMember()>
     Public Overridable Property ClinicID As Integer
         Get
@@ -33,6 +34,7 @@ Partial Public Class ClinicToAddress : Inherits ModelBase
     Public Overridable Property ExpiryDate As Date?
     <DataMember()>
     Public Overridable Property AddressID As Integer
+    Private m_Address As Address
     <DataMember()>
     Public Overridable Property Address() As Address
         Get
@@ -48,6 +50,7 @@ Partial Public Class ClinicToAddress : Inherits ModelBase
     End Property
 
 
+    Private m_Clinic As Clinic
     Public Overridable Property Clinic() As Clinic
         Get
             Return m_Clinic

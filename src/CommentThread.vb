@@ -32,7 +32,7 @@ Imports System.Runtime.Serialization
 			Dim CommentText As String = Nothing
 
 			If Comments.Count > 0 Then
-				CommentText = Tormevo.Framework.Xaml.GetTextFromFlowDocumentXml(m_Comments(0).Content)
+				CommentText = m_Comments(0).GetPlainTextFromFlowDocument(m_Comments(0).Content)
 
 				If CommentText.Length > 100 Then
 					CommentText = Left(CommentText, 100) & "..."

@@ -619,12 +619,11 @@ Public Module ComparisonExtensions
     ''' <typeparam name="T">Type of list to merge.</typeparam>
     ''' <param name="self">Current list object</param>
     ''' <param name="collection">Objects to merge to current list object.</param>
-    ''' <Extension>
+    <Extension()>
     Public Sub MergeRange(Of T)(self As IList(Of T), collection As IEnumerable(Of T))
 
-        ' No Extension attribute is applied, so call this as MergeRange(list, items). Merging
-        ' a list into itself would add nothing, because every element is already present. A
-        ' Nothing on either side is a no-op.
+        ' Merging a list into itself would add nothing, because every element is already
+        ' present. A Nothing on either side is a no-op.
         If self Is Nothing OrElse collection Is Nothing OrElse self Is collection Then
             Exit Sub
         End If
@@ -646,7 +645,7 @@ Public Module ComparisonExtensions
     ''' <typeparam name="T">Type of collection to merge.</typeparam>
     ''' <param name="self">Current collection object</param>
     ''' <param name="collection">Objects to merge to current collection object.</param>
-    ''' <Extension>
+    <Extension()>
     Public Sub MergeRange(Of T)(self As ICollection(Of T), collection As IEnumerable(Of T))
 
 

@@ -15,6 +15,7 @@ Partial Public Class Configuration
 
     ' This value should be a multiple of 60 seconds and not less than zero
     Private Shared m_RefreshTimeLimit As New TimeSpan(0, 0, 60)
+    Private m_ConfigurationTablesList As Dictionary(Of Integer, DateTime)
 
     ''' <summary>Global instance of the configuration.</summary>
     Public Shared ReadOnly Property Current As Configuration
@@ -48,10 +49,11 @@ Partial Public Class Configuration
     End Sub
 
 
+    Private m_FundConversionTypes As IList(Of FundConversionType)
     <DataMember()> Public Property FundConversionTypes As IList(Of FundConversionType)
         Get
             If Me.m_FundConversionTypes Is Nothing Then
-                Me.m_FundConversionTypes = DeserializeLookup(Of List(Of FundConversionType))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("FundConversionTypes"))
+                Me.m_FundConversionTypes = DeserializeLookup(Of List(Of FundConversionType))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("FundConversionTypes"))
             End If
 
             Return Me.m_FundConversionTypes
@@ -61,11 +63,12 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_FIOverridePaymentReasons As IList(Of FIOverridePaymentReason)
     <DataMember()> Public Property FIOverridePaymentReasons As IList(Of FIOverridePaymentReason)
 
         Get
             If Me.m_FIOverridePaymentReasons Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctFIOverridePaymentReasons) > m_RefreshTimeLimit Then
-                Me.m_FIOverridePaymentReasons = DeserializeLookup(Of List(Of FIOverridePaymentReason))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("FIOverridePaymentReasons"))
+                Me.m_FIOverridePaymentReasons = DeserializeLookup(Of List(Of FIOverridePaymentReason))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("FIOverridePaymentReasons"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctFIOverridePaymentReasons) = TormevoDateTime.Now
             End If
             Return Me.m_FIOverridePaymentReasons
@@ -76,10 +79,11 @@ Partial Public Class Configuration
     End Property
 
 
+    Private m_FIReconciliationExceptions As IList(Of FIReconciliationException)
     <DataMember()> Public Property FIReconciliationExceptions As IList(Of FIReconciliationException)
         Get
             If Me.m_FIReconciliationExceptions Is Nothing Then
-                Me.m_FIReconciliationExceptions = DeserializeLookup(Of List(Of FIReconciliationException))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("FIReconciliationExceptions"))
+                Me.m_FIReconciliationExceptions = DeserializeLookup(Of List(Of FIReconciliationException))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("FIReconciliationExceptions"))
             End If
 
             Return Me.m_FIReconciliationExceptions
@@ -89,10 +93,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_AddressStates As IList(Of State)
     <DataMember()> Public Property AddressStates As IList(Of State)
         Get
             If Me.m_AddressStates Is Nothing Then
-                Me.m_AddressStates = DeserializeLookup(Of List(Of State))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("AddressStates"))
+                Me.m_AddressStates = DeserializeLookup(Of List(Of State))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("AddressStates"))
             End If
 
             Return Me.m_AddressStates
@@ -102,10 +107,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_LanguagesRead As IList(Of LanguageRead)
     <DataMember()> Public Property LanguagesRead As IList(Of LanguageRead)
         Get
             If Me.m_LanguagesRead Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctLanguagesRead) > m_RefreshTimeLimit Then
-                Me.m_LanguagesRead = DeserializeLookup(Of List(Of LanguageRead))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("LanguagesRead"))
+                Me.m_LanguagesRead = DeserializeLookup(Of List(Of LanguageRead))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("LanguagesRead"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctLanguagesRead) = TormevoDateTime.Now
             End If
 
@@ -116,10 +122,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_LanguagesSpoken As IList(Of LanguageSpoken)
     <DataMember()> Public Property LanguagesSpoken As IList(Of LanguageSpoken)
         Get
             If Me.m_LanguagesSpoken Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctLanguagesSpoken) > m_RefreshTimeLimit Then
-                Me.m_LanguagesSpoken = DeserializeLookup(Of List(Of LanguageSpoken))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("LanguagesSpoken"))
+                Me.m_LanguagesSpoken = DeserializeLookup(Of List(Of LanguageSpoken))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("LanguagesSpoken"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctLanguagesSpoken) = TormevoDateTime.Now
             End If
             Return Me.m_LanguagesSpoken
@@ -129,10 +136,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_PhysicalPresenceExceptions As IList(Of ExceptionReason)
     <DataMember()> Public Property PhysicalPresenceExceptions As IList(Of ExceptionReason)
         Get
             If Me.m_PhysicalPresenceExceptions Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctPhysicalPresenceExceptions) > m_RefreshTimeLimit Then
-                Me.m_PhysicalPresenceExceptions = DeserializeLookup(Of List(Of ExceptionReason))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("PhysicalPresenceExceptions"))
+                Me.m_PhysicalPresenceExceptions = DeserializeLookup(Of List(Of ExceptionReason))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("PhysicalPresenceExceptions"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctPhysicalPresenceExceptions) = TormevoDateTime.Now
             End If
             Return Me.m_PhysicalPresenceExceptions
@@ -142,10 +150,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_SpecialNeeds As IList(Of SpecialNeed)
     <DataMember()> Public Property SpecialNeeds As IList(Of SpecialNeed)
         Get
             If Me.m_SpecialNeeds Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctSpecialNeeds) > m_RefreshTimeLimit Then
-                Me.m_SpecialNeeds = DeserializeLookup(Of List(Of SpecialNeed))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("SpecialNeeds"))
+                Me.m_SpecialNeeds = DeserializeLookup(Of List(Of SpecialNeed))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("SpecialNeeds"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctSpecialNeeds) = TormevoDateTime.Now
             End If
             Return Me.m_SpecialNeeds
@@ -155,10 +164,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_FoodDistributionRuleMaximumQuantityPerFIs As IList(Of FoodDistributionRuleMaximumQuantityPerFI)
     <DataMember()> Public Property FoodDistributionRuleMaximumQuantityPerFIs As IList(Of FoodDistributionRuleMaximumQuantityPerFI)
         Get
             If Me.m_FoodDistributionRuleMaximumQuantityPerFIs Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctFoodDistributionRuleToctMaximumQuantityPerFIs) > m_RefreshTimeLimit Then
-                Me.m_FoodDistributionRuleMaximumQuantityPerFIs = DeserializeLookup(Of List(Of FoodDistributionRuleMaximumQuantityPerFI))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("FoodDistributionRuleToctMaximumQuantityPerFIs"))
+                Me.m_FoodDistributionRuleMaximumQuantityPerFIs = DeserializeLookup(Of List(Of FoodDistributionRuleMaximumQuantityPerFI))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("FoodDistributionRuleToctMaximumQuantityPerFIs"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctFoodDistributionRuleToctMaximumQuantityPerFIs) = TormevoDateTime.Now
             End If
             Return Me.m_FoodDistributionRuleMaximumQuantityPerFIs
@@ -168,10 +178,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_FoodPurchaseSizes As IList(Of FoodPurchaseSize)
     <DataMember()> Public Property FoodPurchaseSizes As IList(Of FoodPurchaseSize)
         Get
             If Me.m_FoodPurchaseSizes Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctFoodPurchaseSizes) > m_RefreshTimeLimit Then
-                Me.m_FoodPurchaseSizes = DeserializeLookup(Of List(Of FoodPurchaseSize))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("FoodPurchaseSizes"))
+                Me.m_FoodPurchaseSizes = DeserializeLookup(Of List(Of FoodPurchaseSize))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("FoodPurchaseSizes"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctFoodPurchaseSizes) = TormevoDateTime.Now
             End If
             Return Me.m_FoodPurchaseSizes
@@ -181,10 +192,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_ParticipationMonths As IList(Of ParticipationMonth)
     <DataMember()> Public Property ParticipationMonths As IList(Of ParticipationMonth)
         Get
             If Me.m_ParticipationMonths Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctParticipationMonths) > m_RefreshTimeLimit Then
-                Me.m_ParticipationMonths = DeserializeLookup(Of List(Of ParticipationMonth))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("ParticipationMonths"))
+                Me.m_ParticipationMonths = DeserializeLookup(Of List(Of ParticipationMonth))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("ParticipationMonths"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctParticipationMonths) = TormevoDateTime.Now
             End If
             Return Me.m_ParticipationMonths
@@ -194,10 +206,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_IdentityDocuments As IList(Of IdentityDocument)
     <DataMember()> Public Property IdentityDocuments As IList(Of IdentityDocument)
         Get
             If Me.m_IdentityDocuments Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctIdentityDocuments) > m_RefreshTimeLimit Then
-                Me.m_IdentityDocuments = DeserializeLookup(Of List(Of IdentityDocument))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("IdentityDocuments"))
+                Me.m_IdentityDocuments = DeserializeLookup(Of List(Of IdentityDocument))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("IdentityDocuments"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctIdentityDocuments) = TormevoDateTime.Now
             End If
             Return Me.m_IdentityDocuments
@@ -207,10 +220,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_Races As IList(Of Race)
     <DataMember()> Public Property Races As IList(Of Race)
         Get
             If Me.m_Races Is Nothing Then
-                Me.m_Races = DeserializeLookup(Of List(Of Race))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("Races"))
+                Me.m_Races = DeserializeLookup(Of List(Of Race))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("Races"))
             End If
             Return Me.m_Races
         End Get
@@ -219,10 +233,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_Ethnicities As IList(Of Ethnicity)
     <DataMember()> Public Property Ethnicities As IList(Of Ethnicity)
         Get
             If Me.m_Ethnicities Is Nothing Then
-                Me.m_Ethnicities = DeserializeLookup(Of List(Of Ethnicity))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("Ethnicities"))
+                Me.m_Ethnicities = DeserializeLookup(Of List(Of Ethnicity))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("Ethnicities"))
             End If
 
             Return Me.m_Ethnicities
@@ -232,10 +247,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_EducationLevels As IList(Of EducationLevel)
     <DataMember()> Public Property EducationLevels As IList(Of EducationLevel)
         Get
             If Me.m_EducationLevels Is Nothing Then
-                Me.m_EducationLevels = DeserializeLookup(Of List(Of EducationLevel))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("EducationLevels"))
+                Me.m_EducationLevels = DeserializeLookup(Of List(Of EducationLevel))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("EducationLevels"))
             End If
 
             Return Me.m_EducationLevels
@@ -245,10 +261,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_EmploymentStatuses As IList(Of EmploymentStatus)
     <DataMember()> Public Property EmploymentStatuses As IList(Of EmploymentStatus)
         Get
             If Me.m_EmploymentStatuses Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctEmploymentStatuses) > m_RefreshTimeLimit Then
-                Me.m_EmploymentStatuses = DeserializeLookup(Of List(Of EmploymentStatus))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("EmploymentStatuses"))
+                Me.m_EmploymentStatuses = DeserializeLookup(Of List(Of EmploymentStatus))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("EmploymentStatuses"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctEmploymentStatuses) = TormevoDateTime.Now
             End If
             Return Me.m_EmploymentStatuses
@@ -258,10 +275,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_HomelessStatuses As IList(Of HomelessStatus)
     <DataMember()> Public Property HomelessStatuses As IList(Of HomelessStatus)
         Get
             If (Me.m_HomelessStatuses Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctHomelessStatuses) > m_RefreshTimeLimit) Then
-                Me.m_HomelessStatuses = DeserializeLookup(Of List(Of HomelessStatus))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("HomelessStatuses"))
+                Me.m_HomelessStatuses = DeserializeLookup(Of List(Of HomelessStatus))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("HomelessStatuses"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctHomelessStatuses) = TormevoDateTime.Now
             End If
             Return Me.m_HomelessStatuses
@@ -271,10 +289,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_MilitaryStatuses As IList(Of MilitaryStatus)
     <DataMember()> Public Property MilitaryStatuses As IList(Of MilitaryStatus)
         Get
             If Me.m_MilitaryStatuses Is Nothing Then
-                Me.m_MilitaryStatuses = DeserializeLookup(Of List(Of MilitaryStatus))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("MilitaryStatuses"))
+                Me.m_MilitaryStatuses = DeserializeLookup(Of List(Of MilitaryStatus))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("MilitaryStatuses"))
             End If
 
             Return Me.m_MilitaryStatuses
@@ -284,10 +303,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_DisposeReasons As IList(Of DisposeReason)
     <DataMember()> Public Property DisposeReasons As IList(Of DisposeReason)
         Get
             If Me.m_DisposeReasons Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctDisposeReasons) > m_RefreshTimeLimit Then
-                Me.m_DisposeReasons = DeserializeLookup(Of List(Of DisposeReason))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("DisposeReasons"))
+                Me.m_DisposeReasons = DeserializeLookup(Of List(Of DisposeReason))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("DisposeReasons"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctDisposeReasons) = TormevoDateTime.Now
             End If
             Return Me.m_DisposeReasons
@@ -297,10 +317,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_InventoryReturnStatuses As IList(Of InventoryReturnStatus)
     <DataMember()> Public Property InventoryReturnStatuses As IList(Of InventoryReturnStatus)
         Get
             If Me.m_InventoryReturnStatuses Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctInventoryReturnStatuses) > m_RefreshTimeLimit Then
-                Me.m_InventoryReturnStatuses = DeserializeLookup(Of List(Of InventoryReturnStatus))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("InventoryReturnStatuses"))
+                Me.m_InventoryReturnStatuses = DeserializeLookup(Of List(Of InventoryReturnStatus))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("InventoryReturnStatuses"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctInventoryReturnStatuses) = TormevoDateTime.Now
             End If
             Return Me.m_InventoryReturnStatuses
@@ -310,10 +331,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_MaritalStatuses As IList(Of MaritalStatus)
     <DataMember()> Public Property MaritalStatuses As IList(Of MaritalStatus)
         Get
             If Me.m_MaritalStatuses Is Nothing Then
-                Me.m_MaritalStatuses = DeserializeLookup(Of List(Of MaritalStatus))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("MaritalStatuses"))
+                Me.m_MaritalStatuses = DeserializeLookup(Of List(Of MaritalStatus))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("MaritalStatuses"))
             End If
 
             Return Me.m_MaritalStatuses
@@ -323,10 +345,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_ProxyReasonsInactivated As IList(Of ReasonInactivated)
     <DataMember()> Public Property ProxyReasonsInactivated As IList(Of ReasonInactivated)
         Get
             If Me.m_ProxyReasonsInactivated Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctProxyReasonsInactivated) > m_RefreshTimeLimit Then
-                Me.m_ProxyReasonsInactivated = DeserializeLookup(Of List(Of ReasonInactivated))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("ProxyReasonsInactivated"))
+                Me.m_ProxyReasonsInactivated = DeserializeLookup(Of List(Of ReasonInactivated))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("ProxyReasonsInactivated"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctProxyReasonsInactivated) = TormevoDateTime.Now
             End If
             Return Me.m_ProxyReasonsInactivated
@@ -336,10 +359,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_MigrantStatuses As IList(Of MigrantStatus)
     <DataMember()> Public Property MigrantStatuses As IList(Of MigrantStatus)
         Get
             If Me.m_MigrantStatuses Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctMigrantStatuses) > m_RefreshTimeLimit Then
-                Me.m_MigrantStatuses = DeserializeLookup(Of List(Of MigrantStatus))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("MigrantStatuses"))
+                Me.m_MigrantStatuses = DeserializeLookup(Of List(Of MigrantStatus))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("MigrantStatuses"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctMigrantStatuses) = TormevoDateTime.Now
             End If
             Return Me.m_MigrantStatuses
@@ -349,10 +373,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_VoterRegistrations As IList(Of VoterRegistration)
     <DataMember()> Public Property VoterRegistrations As IList(Of VoterRegistration)
         Get
             If Me.m_VoterRegistrations Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctVoterRegistrations) > m_RefreshTimeLimit Then
-                Me.m_VoterRegistrations = DeserializeLookup(Of List(Of VoterRegistration))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("VoterRegistrations"))
+                Me.m_VoterRegistrations = DeserializeLookup(Of List(Of VoterRegistration))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("VoterRegistrations"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctVoterRegistrations) = TormevoDateTime.Now
             End If
             Return Me.m_VoterRegistrations
@@ -362,10 +387,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_ProofsOfFosterCare As IList(Of ProofOfFosterCare)
     <DataMember()> Public Property ProofsOfFosterCare As IList(Of ProofOfFosterCare)
         Get
             If Me.m_ProofsOfFosterCare Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctProofsOfFosterCare) > m_RefreshTimeLimit Then
-                Me.m_ProofsOfFosterCare = DeserializeLookup(Of List(Of ProofOfFosterCare))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("ProofsOfFosterCare"))
+                Me.m_ProofsOfFosterCare = DeserializeLookup(Of List(Of ProofOfFosterCare))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("ProofsOfFosterCare"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctProofsOfFosterCare) = TormevoDateTime.Now
             End If
             Return Me.m_ProofsOfFosterCare
@@ -375,10 +401,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_ZeroIncomeReasons As IList(Of ZeroIncomeReason)
     <DataMember()> Public Property ZeroIncomeReasons As IList(Of ZeroIncomeReason)
         Get
             If Me.m_ZeroIncomeReasons Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctZeroIncomeReasons) > m_RefreshTimeLimit Then
-                Me.m_ZeroIncomeReasons = DeserializeLookup(Of List(Of ZeroIncomeReason))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("ZeroIncomeReasons"))
+                Me.m_ZeroIncomeReasons = DeserializeLookup(Of List(Of ZeroIncomeReason))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("ZeroIncomeReasons"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctZeroIncomeReasons) = TormevoDateTime.Now
             End If
             Return Me.m_ZeroIncomeReasons
@@ -388,10 +415,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_IncomeSources As IList(Of IncomeSource)
     <DataMember()> Public Property IncomeSources As IList(Of IncomeSource)
         Get
             If Me.m_IncomeSources Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctIncomeSources) > m_RefreshTimeLimit Then
-                Me.m_IncomeSources = DeserializeLookup(Of List(Of IncomeSource))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("IncomeSources"))
+                Me.m_IncomeSources = DeserializeLookup(Of List(Of IncomeSource))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("IncomeSources"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctIncomeSources) = TormevoDateTime.Now
             End If
             Return Me.m_IncomeSources
@@ -401,10 +429,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_IncomeProofs As IList(Of IncomeProof)
     <DataMember()> Public Property IncomeProofs As IList(Of IncomeProof)
         Get
             If Me.m_IncomeProofs Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctIncomeProofs) > m_RefreshTimeLimit Then
-                Me.m_IncomeProofs = DeserializeLookup(Of List(Of IncomeProof))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("IncomeProofs"))
+                Me.m_IncomeProofs = DeserializeLookup(Of List(Of IncomeProof))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("IncomeProofs"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctIncomeProofs) = TormevoDateTime.Now
             End If
             Return Me.m_IncomeProofs
@@ -414,10 +443,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_AdjunctProofs As IList(Of AdjunctProof)
     <DataMember()> Public Property AdjunctProofs As IList(Of AdjunctProof)
         Get
             If Me.m_AdjunctProofs Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctAdjunctProofs) > m_RefreshTimeLimit Then
-                Me.m_AdjunctProofs = DeserializeLookup(Of List(Of AdjunctProof))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("AdjunctProofs"))
+                Me.m_AdjunctProofs = DeserializeLookup(Of List(Of AdjunctProof))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("AdjunctProofs"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctAdjunctProofs) = TormevoDateTime.Now
             End If
             Return Me.m_AdjunctProofs
@@ -427,10 +457,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_PregnancyBirthResults As IList(Of PregnancyBirthResult)
     <DataMember()> Public Property PregnancyBirthResults As IList(Of PregnancyBirthResult)
         Get
             If Me.m_PregnancyBirthResults Is Nothing Then
-                Me.m_PregnancyBirthResults = DeserializeLookup(Of List(Of PregnancyBirthResult))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("PregnancyBirthResults"))
+                Me.m_PregnancyBirthResults = DeserializeLookup(Of List(Of PregnancyBirthResult))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("PregnancyBirthResults"))
             End If
 
             Return Me.m_PregnancyBirthResults
@@ -440,10 +471,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_DeliveryTypes As IList(Of DeliveryType)
     <DataMember()> Public Property DeliveryTypes As IList(Of DeliveryType)
         Get
             If Me.m_DeliveryTypes Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctDeliveryTypes) > m_RefreshTimeLimit Then
-                Me.m_DeliveryTypes = DeserializeLookup(Of List(Of DeliveryType))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("DeliveryTypes"))
+                Me.m_DeliveryTypes = DeserializeLookup(Of List(Of DeliveryType))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("DeliveryTypes"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctDeliveryTypes) = TormevoDateTime.Now
             End If
             Return Me.m_DeliveryTypes
@@ -453,10 +485,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_CellPhoneCarriers As IList(Of CellPhoneCarrier)
     <DataMember()> Public Property CellPhoneCarriers As IList(Of CellPhoneCarrier)
         Get
             If Me.m_CellPhoneCarriers Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctCellPhoneCarriers) > m_RefreshTimeLimit Then
-                Me.m_CellPhoneCarriers = DeserializeLookup(Of List(Of CellPhoneCarrier))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("CellPhoneCarriers"))
+                Me.m_CellPhoneCarriers = DeserializeLookup(Of List(Of CellPhoneCarrier))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("CellPhoneCarriers"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctCellPhoneCarriers) = TormevoDateTime.Now
             End If
             Return Me.m_CellPhoneCarriers
@@ -466,10 +499,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_BreastfeedingFrequencies As IList(Of BreastFeedingFrequency)
     <DataMember()> Public Property BreastfeedingFrequencies As IList(Of BreastFeedingFrequency)
         Get
             If Me.m_BreastfeedingFrequencies Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctBreastfeedingFrequencies) > m_RefreshTimeLimit Then
-                Me.m_BreastfeedingFrequencies = DeserializeLookup(Of List(Of BreastFeedingFrequency))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("BreastfeedingFrequencies"))
+                Me.m_BreastfeedingFrequencies = DeserializeLookup(Of List(Of BreastFeedingFrequency))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("BreastfeedingFrequencies"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctBreastfeedingFrequencies) = TormevoDateTime.Now
             End If
             Return Me.m_BreastfeedingFrequencies
@@ -479,10 +513,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_BreastfeedingStoppedReasons As IList(Of BreastFeedingStoppedReason)
     <DataMember()> Public Property BreastfeedingStoppedReasons As IList(Of BreastFeedingStoppedReason)
         Get
             If Me.m_BreastfeedingStoppedReasons Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctBreastfeedingStoppedReasons) > m_RefreshTimeLimit Then
-                Me.m_BreastfeedingStoppedReasons = DeserializeLookup(Of List(Of BreastFeedingStoppedReason))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("BreastfeedingStoppedReasons"))
+                Me.m_BreastfeedingStoppedReasons = DeserializeLookup(Of List(Of BreastFeedingStoppedReason))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("BreastfeedingStoppedReasons"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctBreastfeedingStoppedReasons) = TormevoDateTime.Now
             End If
             Return Me.m_BreastfeedingStoppedReasons
@@ -492,10 +527,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_HealthConditions As IList(Of HealthCondition)
     <DataMember()> Public Property HealthConditions As IList(Of HealthCondition)
         Get
             If Me.m_HealthConditions Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctHealthConditions) > m_RefreshTimeLimit Then
-                Me.m_HealthConditions = DeserializeLookup(Of List(Of HealthCondition))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("HealthConditions"))
+                Me.m_HealthConditions = DeserializeLookup(Of List(Of HealthCondition))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("HealthConditions"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctHealthConditions) = TormevoDateTime.Now
             End If
             Return Me.m_HealthConditions
@@ -505,10 +541,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_InappropriateNutritionPractices As IList(Of InappropriateNutritionPractice)
     <DataMember()> Public Property InappropriateNutritionPractices As IList(Of InappropriateNutritionPractice)
         Get
             If Me.m_InappropriateNutritionPractices Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctInappropriateNutritionPractices) > m_RefreshTimeLimit Then
-                Me.m_InappropriateNutritionPractices = DeserializeLookup(Of List(Of InappropriateNutritionPractice))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("InappropriateNutritionPractices"))
+                Me.m_InappropriateNutritionPractices = DeserializeLookup(Of List(Of InappropriateNutritionPractice))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("InappropriateNutritionPractices"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctInappropriateNutritionPractices) = TormevoDateTime.Now
             End If
             Return Me.m_InappropriateNutritionPractices
@@ -518,10 +555,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_HealthConditionType As IList(Of HealthConditionType)
     <DataMember()> Public Property HealthConditionType As IList(Of HealthConditionType)
         Get
             If Me.m_HealthConditionType Is Nothing Then
-                Me.m_HealthConditionType = DeserializeLookup(Of List(Of HealthConditionType))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("HealthConditionType"))
+                Me.m_HealthConditionType = DeserializeLookup(Of List(Of HealthConditionType))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("HealthConditionType"))
             End If
 
             Return Me.m_HealthConditionType
@@ -531,10 +569,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_MedicalHomes As IList(Of MedicalHome)
     <DataMember()> Public Property MedicalHomes As IList(Of MedicalHome)
         Get
             If Me.m_MedicalHomes Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctMedicalHomes) > m_RefreshTimeLimit Then
-                Me.m_MedicalHomes = DeserializeLookup(Of List(Of MedicalHome))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("MedicalHomes"))
+                Me.m_MedicalHomes = DeserializeLookup(Of List(Of MedicalHome))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("MedicalHomes"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctMedicalHomes) = TormevoDateTime.Now
             End If
 
@@ -545,10 +584,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_BioChemicalReferralSources As IList(Of BioChemicalReferralSource)
     <DataMember()> Public Property BioChemicalReferralSources As IList(Of BioChemicalReferralSource)
         Get
             If Me.m_BioChemicalReferralSources Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctBioChemicalReferralSources) > m_RefreshTimeLimit Then
-                Me.m_BioChemicalReferralSources = DeserializeLookup(Of List(Of BioChemicalReferralSource))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("BioChemicalReferralSources"))
+                Me.m_BioChemicalReferralSources = DeserializeLookup(Of List(Of BioChemicalReferralSource))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("BioChemicalReferralSources"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctBioChemicalReferralSources) = TormevoDateTime.Now
             End If
             Return Me.m_BioChemicalReferralSources
@@ -558,11 +598,12 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_BloodworkExemptReasons As IList(Of BloodworkExemptReason)
     <DataMember()> Public Property BloodworkExemptReasons As IList(Of BloodworkExemptReason)
 
         Get
             If Me.m_BloodworkExemptReasons Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctBloodworkExemptReasons) > m_RefreshTimeLimit Then
-                Me.m_BloodworkExemptReasons = DeserializeLookup(Of List(Of BloodworkExemptReason))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("BloodworkExemptReasons"))
+                Me.m_BloodworkExemptReasons = DeserializeLookup(Of List(Of BloodworkExemptReason))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("BloodworkExemptReasons"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctBloodworkExemptReasons) = TormevoDateTime.Now
             End If
             Return Me.m_BloodworkExemptReasons
@@ -572,10 +613,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_BloodworkDeferredReasons As IList(Of BloodworkDeferredReason)
     <DataMember()> Public Property BloodworkDeferredReasons As IList(Of BloodworkDeferredReason)
         Get
             If Me.m_BloodworkDeferredReasons Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctBloodworkDeferredReasons) > m_RefreshTimeLimit Then
-                Me.m_BloodworkDeferredReasons = DeserializeLookup(Of List(Of BloodworkDeferredReason))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("BloodworkDeferredReasons"))
+                Me.m_BloodworkDeferredReasons = DeserializeLookup(Of List(Of BloodworkDeferredReason))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("BloodworkDeferredReasons"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctBloodworkDeferredReasons) = TormevoDateTime.Now
             End If
             Return Me.m_BloodworkDeferredReasons
@@ -585,10 +627,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_HeightWeightDeferredReasons As IList(Of HeightWeightDeferredReason)
     <DataMember()> Public Property HeightWeightDeferredReasons As IList(Of HeightWeightDeferredReason)
         Get
             If Me.m_HeightWeightDeferredReasons Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctHeightWeightDeferredReasons) > m_RefreshTimeLimit Then
-                Me.m_HeightWeightDeferredReasons = DeserializeLookup(Of List(Of HeightWeightDeferredReason))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("HeightWeightDeferredReasons"))
+                Me.m_HeightWeightDeferredReasons = DeserializeLookup(Of List(Of HeightWeightDeferredReason))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("HeightWeightDeferredReasons"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctHeightWeightDeferredReasons) = TormevoDateTime.Now
             End If
             Return Me.m_HeightWeightDeferredReasons
@@ -598,10 +641,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_ProofOfPregnancy As IList(Of ProofOfPregnancy)
     <DataMember()> Public Property ProofOfPregnancy As IList(Of ProofOfPregnancy)
         Get
             If Me.m_ProofOfPregnancy Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctProofOfPregnancy) > m_RefreshTimeLimit Then
-                Me.m_ProofOfPregnancy = DeserializeLookup(Of List(Of ProofOfPregnancy))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("ProofOfPregnancy"))
+                Me.m_ProofOfPregnancy = DeserializeLookup(Of List(Of ProofOfPregnancy))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("ProofOfPregnancy"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctProofOfPregnancy) = TormevoDateTime.Now
             End If
             Return Me.m_ProofOfPregnancy
@@ -611,10 +655,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_ResidenceProofs As IList(Of ResidenceProof)
     <DataMember()> Public Property ResidenceProofs As IList(Of ResidenceProof)
         Get
             If Me.m_ResidenceProofs Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctResidenceProofs) > m_RefreshTimeLimit Then
-                Me.m_ResidenceProofs = DeserializeLookup(Of List(Of ResidenceProof))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("ResidenceProofs"))
+                Me.m_ResidenceProofs = DeserializeLookup(Of List(Of ResidenceProof))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("ResidenceProofs"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctResidenceProofs) = TormevoDateTime.Now
             End If
             Return Me.m_ResidenceProofs
@@ -624,10 +669,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_BreastFeedingComplications As IList(Of BreastFeedingComplication)
     <DataMember()> Public Property BreastFeedingComplications As IList(Of BreastFeedingComplication)
         Get
             If Me.m_BreastFeedingComplications Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctBreastFeedingComplications) > m_RefreshTimeLimit Then
-                Me.m_BreastFeedingComplications = DeserializeLookup(Of List(Of BreastFeedingComplication))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("BreastFeedingComplications"))
+                Me.m_BreastFeedingComplications = DeserializeLookup(Of List(Of BreastFeedingComplication))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("BreastFeedingComplications"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctBreastFeedingComplications) = TormevoDateTime.Now
             End If
             Return Me.m_BreastFeedingComplications
@@ -637,10 +683,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_LaborMedications As IList(Of LaborMedication)
     <DataMember()> Public Property LaborMedications As IList(Of LaborMedication)
         Get
             If Me.m_LaborMedications Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctLaborMedications) > m_RefreshTimeLimit Then
-                Me.m_LaborMedications = DeserializeLookup(Of List(Of LaborMedication))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("LaborMedications"))
+                Me.m_LaborMedications = DeserializeLookup(Of List(Of LaborMedication))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("LaborMedications"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctLaborMedications) = TormevoDateTime.Now
             End If
             Return Me.m_LaborMedications
@@ -650,23 +697,25 @@ Partial Public Class Configuration
         End Set
     End Property
 
-    <DataMember()> Public Property NutritionEducationStatuses As IList(Of NutritionEducationStatus)
+    Private m_NutritionEducationStatuses As IList(Of Lookup.NutritionEducationStatus)
+    <DataMember()> Public Property NutritionEducationStatuses As IList(Of Lookup.NutritionEducationStatus)
         Get
             If Me.m_NutritionEducationStatuses Is Nothing Then
-                Me.m_NutritionEducationStatuses = DeserializeLookup(Of List(Of NutritionEducationStatus))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("NutritionEducationStatuses"))
+                Me.m_NutritionEducationStatuses = DeserializeLookup(Of List(Of Lookup.NutritionEducationStatus))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("NutritionEducationStatuses"))
             End If
 
             Return Me.m_NutritionEducationStatuses
         End Get
-        Set(value As IList(Of NutritionEducationStatus))
+        Set(value As IList(Of Lookup.NutritionEducationStatus))
             Me.m_NutritionEducationStatuses = value
         End Set
     End Property
 
+    Private m_NutritionalEducationRefusedReasons As IList(Of NutritionalEducationRefusedReason)
     <DataMember()> Public Property NutritionalEducationRefusedReasons As IList(Of NutritionalEducationRefusedReason)
         Get
             If Me.m_NutritionalEducationRefusedReasons Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctNutritionalEducationRefusedReasons) > m_RefreshTimeLimit Then
-                Me.m_NutritionalEducationRefusedReasons = DeserializeLookup(Of List(Of NutritionalEducationRefusedReason))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("NutritionalEducationRefusedReasons"))
+                Me.m_NutritionalEducationRefusedReasons = DeserializeLookup(Of List(Of NutritionalEducationRefusedReason))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("NutritionalEducationRefusedReasons"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctNutritionalEducationRefusedReasons) = TormevoDateTime.Now
             End If
             Return Me.m_NutritionalEducationRefusedReasons
@@ -676,24 +725,26 @@ Partial Public Class Configuration
         End Set
     End Property
 
-    <DataMember()> Public Property NutritionEducationTypes As IList(Of NutritionEducationType)
+    Private m_NutritionEducationTypes As IList(Of Lookup.NutritionEducationType)
+    <DataMember()> Public Property NutritionEducationTypes As IList(Of Lookup.NutritionEducationType)
 
         Get
             If Me.m_NutritionEducationTypes Is Nothing Then
-                Me.m_NutritionEducationTypes = DeserializeLookup(Of List(Of NutritionEducationType))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("NutritionEducationTypes"))
+                Me.m_NutritionEducationTypes = DeserializeLookup(Of List(Of Lookup.NutritionEducationType))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("NutritionEducationTypes"))
             End If
 
             Return Me.m_NutritionEducationTypes
         End Get
-        Set(value As IList(Of NutritionEducationType))
+        Set(value As IList(Of Lookup.NutritionEducationType))
             Me.m_NutritionEducationTypes = value
         End Set
     End Property
 
+    Private m_BreastPumpIssuanceReasons As IList(Of BreastPumpIssuanceReason)
     <DataMember()> Public Property BreastPumpIssuanceReasons As IList(Of BreastPumpIssuanceReason)
         Get
             If Me.m_BreastPumpIssuanceReasons Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctBreastPumpIssuanceReasons) > m_RefreshTimeLimit Then
-                Me.m_BreastPumpIssuanceReasons = DeserializeLookup(Of List(Of BreastPumpIssuanceReason))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("BreastPumpIssuanceReasons"))
+                Me.m_BreastPumpIssuanceReasons = DeserializeLookup(Of List(Of BreastPumpIssuanceReason))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("BreastPumpIssuanceReasons"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctBreastPumpIssuanceReasons) = TormevoDateTime.Now
             End If
             Return Me.m_BreastPumpIssuanceReasons
@@ -703,11 +754,12 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_TransactionTypes As IList(Of TransactionType)
     <DataMember()> Public Property TransactionTypes As IList(Of TransactionType)
 
         Get
             If Me.m_TransactionTypes Is Nothing Then
-                Me.m_TransactionTypes = DeserializeLookup(Of List(Of TransactionType))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("TransactionTypes"))
+                Me.m_TransactionTypes = DeserializeLookup(Of List(Of TransactionType))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("TransactionTypes"))
             End If
 
             Return Me.m_TransactionTypes
@@ -717,10 +769,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_PhysicalActivity As IList(Of PhysicalActivity)
     <DataMember()> Public Property PhysicalActivity As IList(Of PhysicalActivity)
         Get
             If Me.m_PhysicalActivity Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctPhysicalActivityTable) > m_RefreshTimeLimit Then
-                Me.m_PhysicalActivity = DeserializeLookup(Of List(Of PhysicalActivity))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("PhysicalActivity"))
+                Me.m_PhysicalActivity = DeserializeLookup(Of List(Of PhysicalActivity))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("PhysicalActivity"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctPhysicalActivityTable) = TormevoDateTime.Now
             End If
             Return Me.m_PhysicalActivity
@@ -730,10 +783,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_TVVideoViewing As IList(Of TVVideoViewing)
     <DataMember()> Public Property TVVideoViewing As IList(Of TVVideoViewing)
         Get
             If Me.m_TVVideoViewing Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctTVVideoViewing) > m_RefreshTimeLimit Then
-                Me.m_TVVideoViewing = DeserializeLookup(Of List(Of TVVideoViewing))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("TVVideoViewing"))
+                Me.m_TVVideoViewing = DeserializeLookup(Of List(Of TVVideoViewing))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("TVVideoViewing"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctTVVideoViewing) = TormevoDateTime.Now
             End If
             Return Me.m_TVVideoViewing
@@ -743,11 +797,12 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_PriorityLevels As IList(Of PriorityLevel)
     <DataMember()> Public Property PriorityLevels As IList(Of PriorityLevel)
 
         Get
             If Me.m_PriorityLevels Is Nothing Then
-                Me.m_PriorityLevels = DeserializeLookup(Of List(Of PriorityLevel))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("PriorityLevels"))
+                Me.m_PriorityLevels = DeserializeLookup(Of List(Of PriorityLevel))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("PriorityLevels"))
             End If
 
             Return Me.m_PriorityLevels
@@ -757,6 +812,7 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_UnitOfMeasures As IList(Of UnitOfMeasure)
     <DataMember()> Public Property UnitOfMeasures As IList(Of UnitOfMeasure)
 
         Get
@@ -768,11 +824,12 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_RiskTypes As IList(Of RiskType)
     <DataMember()> Public Property RiskTypes As IList(Of RiskType)
 
         Get
             If Me.m_RiskTypes Is Nothing Then
-                Me.m_RiskTypes = DeserializeLookup(Of List(Of RiskType))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("RiskTypes"))
+                Me.m_RiskTypes = DeserializeLookup(Of List(Of RiskType))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("RiskTypes"))
             End If
 
             Return Me.m_RiskTypes
@@ -783,10 +840,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_ImmunizationStatuses As IList(Of ImmunizationStatus)
     <DataMember()> Public Property ImmunizationStatuses As IList(Of ImmunizationStatus)
         Get
             If Me.m_ImmunizationStatuses Is Nothing Then
-                Me.m_ImmunizationStatuses = DeserializeLookup(Of List(Of ImmunizationStatus))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("ImmunizationStatuses"))
+                Me.m_ImmunizationStatuses = DeserializeLookup(Of List(Of ImmunizationStatus))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("ImmunizationStatuses"))
             End If
 
             Return Me.m_ImmunizationStatuses
@@ -796,10 +854,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_GrowthChartTypes As IList(Of GrowthChartType)
     <DataMember()> Public Property GrowthChartTypes As IList(Of GrowthChartType)
         Get
             If Me.m_GrowthChartTypes Is Nothing Then
-                Me.m_GrowthChartTypes = DeserializeLookup(Of List(Of GrowthChartType))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("GrowthChartTypes"))
+                Me.m_GrowthChartTypes = DeserializeLookup(Of List(Of GrowthChartType))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("GrowthChartTypes"))
             End If
 
             Return Me.m_GrowthChartTypes
@@ -809,11 +868,12 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_FormulaGivenAmount As IList(Of FormulaGivenAmount)
     <DataMember()> Public Property FormulaGivenAmount As IList(Of FormulaGivenAmount)
 
         Get
             If Me.m_FormulaGivenAmount Is Nothing Then
-                Me.m_FormulaGivenAmount = DeserializeLookup(Of List(Of FormulaGivenAmount))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("FormulaGivenAmount"))
+                Me.m_FormulaGivenAmount = DeserializeLookup(Of List(Of FormulaGivenAmount))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("FormulaGivenAmount"))
             End If
 
             Return Me.m_FormulaGivenAmount
@@ -824,11 +884,12 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_RiskAgeCategories As IList(Of RiskAgeCategory)
     <DataMember()> Public Property RiskAgeCategories As IList(Of RiskAgeCategory)
 
         Get
             If Me.m_RiskAgeCategories Is Nothing Then
-                Me.m_RiskAgeCategories = DeserializeLookup(Of List(Of RiskAgeCategory))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("RiskAgeCategories"))
+                Me.m_RiskAgeCategories = DeserializeLookup(Of List(Of RiskAgeCategory))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("RiskAgeCategories"))
             End If
 
             Return Me.m_RiskAgeCategories
@@ -839,10 +900,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_FoodAgeCategories As IList(Of FoodAgeCategory)
     <DataMember()> Public Property FoodAgeCategories As IList(Of FoodAgeCategory)
         Get
             If Me.m_FoodAgeCategories Is Nothing Then
-                Me.m_FoodAgeCategories = DeserializeLookup(Of List(Of FoodAgeCategory))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("FoodAgeCategories"))
+                Me.m_FoodAgeCategories = DeserializeLookup(Of List(Of FoodAgeCategory))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("FoodAgeCategories"))
             End If
 
             Return Me.m_FoodAgeCategories
@@ -852,10 +914,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_ManufacturerTypes As IList(Of ManufacturerType)
     <DataMember()> Public Property ManufacturerTypes As IList(Of ManufacturerType)
         Get
             If Me.m_ManufacturerTypes Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctManufacturerTypes) > m_RefreshTimeLimit Then
-                Me.m_ManufacturerTypes = DeserializeLookup(Of List(Of ManufacturerType))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("ManufacturerTypes"))
+                Me.m_ManufacturerTypes = DeserializeLookup(Of List(Of ManufacturerType))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("ManufacturerTypes"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctManufacturerTypes) = TormevoDateTime.Now
             End If
             Return Me.m_ManufacturerTypes
@@ -865,11 +928,12 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_SurveyDistributionSystems As IList(Of SurveyDistributionSystem)
     <DataMember()> Public Property SurveyDistributionSystems As IList(Of SurveyDistributionSystem)
 
         Get
             If Me.m_SurveyDistributionSystems Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctSurveyDistributionSystems) > m_RefreshTimeLimit Then
-                Me.m_SurveyDistributionSystems = DeserializeLookup(Of List(Of SurveyDistributionSystem))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("SurveyDistributionSystems"))
+                Me.m_SurveyDistributionSystems = DeserializeLookup(Of List(Of SurveyDistributionSystem))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("SurveyDistributionSystems"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctSurveyDistributionSystems) = TormevoDateTime.Now
             End If
             Return Me.m_SurveyDistributionSystems
@@ -879,23 +943,25 @@ Partial Public Class Configuration
         End Set
     End Property
 
-    <DataMember()> Public Property PhoneTypes As IList(Of PhoneType)
+    Private m_PhoneTypes As IList(Of Lookup.PhoneType)
+    <DataMember()> Public Property PhoneTypes As IList(Of Lookup.PhoneType)
         Get
             If Me.m_PhoneTypes Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctPhoneTypes) > m_RefreshTimeLimit Then
-                Me.m_PhoneTypes = DeserializeLookup(Of List(Of PhoneType))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("PhoneTypes"))
+                Me.m_PhoneTypes = DeserializeLookup(Of List(Of Lookup.PhoneType))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("PhoneTypes"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctPhoneTypes) = TormevoDateTime.Now
             End If
             Return Me.m_PhoneTypes
         End Get
-        Set(value As IList(Of PhoneType))
+        Set(value As IList(Of Lookup.PhoneType))
             Me.m_PhoneTypes = value
         End Set
     End Property
 
+    Private m_FICreationStatuses As IList(Of FICreationStatus)
     <DataMember()> Public Property FICreationStatuses As IList(Of FICreationStatus)
         Get
             If Me.m_FICreationStatuses Is Nothing Then
-                Me.m_FICreationStatuses = DeserializeLookup(Of List(Of FICreationStatus))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("FICreationStatuses"))
+                Me.m_FICreationStatuses = DeserializeLookup(Of List(Of FICreationStatus))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("FICreationStatuses"))
             End If
 
             Return Me.m_FICreationStatuses
@@ -905,10 +971,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_ReferralRefusedReason As IList(Of ReferralRefusedReason)
     <DataMember()> Public Property ReferralRefusedReason As IList(Of ReferralRefusedReason)
         Get
             If Me.m_ReferralRefusedReason Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctReferralRefusedReason) > m_RefreshTimeLimit Then
-                Me.m_ReferralRefusedReason = DeserializeLookup(Of List(Of ReferralRefusedReason))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("ReferralRefusedReason"))
+                Me.m_ReferralRefusedReason = DeserializeLookup(Of List(Of ReferralRefusedReason))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("ReferralRefusedReason"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctReferralRefusedReason) = TormevoDateTime.Now
             End If
             Return Me.m_ReferralRefusedReason
@@ -918,11 +985,12 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_ChildCertificationAgeCategory As IList(Of ChildCertificationAgeCategory)
     <DataMember()> Public Property ChildCertificationAgeCategories As IList(Of ChildCertificationAgeCategory)
 
         Get
             If Me.m_ChildCertificationAgeCategory Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctChildCertificationAgeCategory) > m_RefreshTimeLimit Then
-                Me.m_ChildCertificationAgeCategory = DeserializeLookup(Of List(Of ChildCertificationAgeCategory))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("ChildCertificationAgeCategories"))
+                Me.m_ChildCertificationAgeCategory = DeserializeLookup(Of List(Of ChildCertificationAgeCategory))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("ChildCertificationAgeCategories"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctChildCertificationAgeCategory) = TormevoDateTime.Now
             End If
             Return Me.m_ChildCertificationAgeCategory
@@ -932,10 +1000,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_ReferralResult As IList(Of ReferralResult)
     <DataMember()> Public Property ReferralResult As IList(Of ReferralResult)
         Get
             If Me.m_ReferralResult Is Nothing Then
-                Me.m_ReferralResult = DeserializeLookup(Of List(Of ReferralResult))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("ReferralResult"))
+                Me.m_ReferralResult = DeserializeLookup(Of List(Of ReferralResult))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("ReferralResult"))
             End If
 
             Return Me.m_ReferralResult
@@ -945,23 +1014,25 @@ Partial Public Class Configuration
         End Set
     End Property
 
-    <DataMember()> Public Property ReferralType As IList(Of ReferralType)
+    Private m_ReferralType As IList(Of Lookup.ReferralType)
+    <DataMember()> Public Property ReferralType As IList(Of Lookup.ReferralType)
         Get
             If Me.m_ReferralType Is Nothing Then
-                Me.m_ReferralType = DeserializeLookup(Of List(Of ReferralType))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("ReferralType"))
+                Me.m_ReferralType = DeserializeLookup(Of List(Of Lookup.ReferralType))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("ReferralType"))
             End If
 
             Return Me.m_ReferralType
         End Get
-        Set(value As IList(Of ReferralType))
+        Set(value As IList(Of Lookup.ReferralType))
             Me.m_ReferralType = value
         End Set
     End Property
 
+    Private m_JournalActivity As IList(Of JournalActivity)
     <DataMember()> Public Property JournalActivity As IList(Of JournalActivity)
         Get
             If Me.m_JournalActivity Is Nothing Then
-                Me.m_JournalActivity = DeserializeLookup(Of List(Of JournalActivity))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("JournalActivity"))
+                Me.m_JournalActivity = DeserializeLookup(Of List(Of JournalActivity))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("JournalActivity"))
             End If
 
             Return Me.m_JournalActivity
@@ -971,11 +1042,12 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_DeactivateReason As IList(Of DeactivateReason)
     <DataMember()> Public Property DeactivateReason As IList(Of DeactivateReason)
 
         Get
             If Me.m_DeactivateReason Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctDeactivateReason) > m_RefreshTimeLimit Then
-                Me.m_DeactivateReason = DeserializeLookup(Of List(Of DeactivateReason))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("DeactivateReason"))
+                Me.m_DeactivateReason = DeserializeLookup(Of List(Of DeactivateReason))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("DeactivateReason"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctDeactivateReason) = TormevoDateTime.Now
             End If
             Return Me.m_DeactivateReason
@@ -985,10 +1057,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_CarePlanGoalOutcomes As IList(Of CarePlanGoalOutcome)
     <DataMember()> Public Property CarePlanGoalOutcomes As IList(Of CarePlanGoalOutcome)
         Get
             If Me.m_CarePlanGoalOutcomes Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctCarePlanGoalOutcomes) > m_RefreshTimeLimit Then
-                Me.m_CarePlanGoalOutcomes = DeserializeLookup(Of List(Of CarePlanGoalOutcome))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("CarePlanGoalOutcomes"))
+                Me.m_CarePlanGoalOutcomes = DeserializeLookup(Of List(Of CarePlanGoalOutcome))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("CarePlanGoalOutcomes"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctCarePlanGoalOutcomes) = TormevoDateTime.Now
             End If
             Return Me.m_CarePlanGoalOutcomes
@@ -998,10 +1071,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_IssuanceFrequency As IList(Of IssuanceFrequency)
     <DataMember()> Public Property IssuanceFrequency As IList(Of IssuanceFrequency)
         Get
             If Me.m_IssuanceFrequency Is Nothing Then
-                Me.m_IssuanceFrequency = DeserializeLookup(Of List(Of IssuanceFrequency))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("IssuanceFrequency"))
+                Me.m_IssuanceFrequency = DeserializeLookup(Of List(Of IssuanceFrequency))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("IssuanceFrequency"))
             End If
 
             Return Me.m_IssuanceFrequency
@@ -1011,10 +1085,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_BreastfeedingTopics As IList(Of BreastfeedingTopic)
     <DataMember()> Public Property BreastfeedingTopics As IList(Of BreastfeedingTopic)
         Get
             If Me.m_BreastfeedingTopics Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctBreastfeedingTopics) > m_RefreshTimeLimit Then
-                Me.m_BreastfeedingTopics = DeserializeLookup(Of List(Of BreastfeedingTopic))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("BreastfeedingTopics"))
+                Me.m_BreastfeedingTopics = DeserializeLookup(Of List(Of BreastfeedingTopic))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("BreastfeedingTopics"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctBreastfeedingTopics) = TormevoDateTime.Now
             End If
             Return Me.m_BreastfeedingTopics
@@ -1024,10 +1099,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_MaterialGivens As IList(Of MaterialGiven)
     <DataMember()> Public Property MaterialGivens As IList(Of MaterialGiven)
         Get
             If Me.m_MaterialGivens Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctMaterialGivens) > m_RefreshTimeLimit Then
-                Me.m_MaterialGivens = DeserializeLookup(Of List(Of MaterialGiven))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("MaterialGivens"))
+                Me.m_MaterialGivens = DeserializeLookup(Of List(Of MaterialGiven))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("MaterialGivens"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctMaterialGivens) = TormevoDateTime.Now
             End If
             Return Me.m_MaterialGivens
@@ -1037,10 +1113,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_BreastFeedingPeerCounselingContactLocations As IList(Of BreastFeedingPeerCounselingContactLocation)
     <DataMember()> Public Property BreastFeedingPeerCounselingContactLocations As IList(Of BreastFeedingPeerCounselingContactLocation)
         Get
             If Me.m_BreastFeedingPeerCounselingContactLocations Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctBreastFeedingPeerCounselingContactLocations) > m_RefreshTimeLimit Then
-                Me.m_BreastFeedingPeerCounselingContactLocations = DeserializeLookup(Of List(Of BreastFeedingPeerCounselingContactLocation))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("BreastFeedingPeerCounselingContactLocations"))
+                Me.m_BreastFeedingPeerCounselingContactLocations = DeserializeLookup(Of List(Of BreastFeedingPeerCounselingContactLocation))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("BreastFeedingPeerCounselingContactLocations"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctBreastFeedingPeerCounselingContactLocations) = TormevoDateTime.Now
             End If
             Return Me.m_BreastFeedingPeerCounselingContactLocations
@@ -1050,11 +1127,12 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_BreastFeedingPeerCounselingContactTypes As IList(Of BreastFeedingPeerCounselingContactType)
     <DataMember()> Public Property BreastFeedingPeerCounselingContactTypes As IList(Of BreastFeedingPeerCounselingContactType)
 
         Get
             If Me.m_BreastFeedingPeerCounselingContactTypes Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctBreastFeedingPeerCounselingContactTypes) > m_RefreshTimeLimit Then
-                Me.m_BreastFeedingPeerCounselingContactTypes = DeserializeLookup(Of List(Of BreastFeedingPeerCounselingContactType))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("BreastFeedingPeerCounselingContactTypes"))
+                Me.m_BreastFeedingPeerCounselingContactTypes = DeserializeLookup(Of List(Of BreastFeedingPeerCounselingContactType))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("BreastFeedingPeerCounselingContactTypes"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctBreastFeedingPeerCounselingContactTypes) = TormevoDateTime.Now
             End If
             Return Me.m_BreastFeedingPeerCounselingContactTypes
@@ -1064,10 +1142,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_QuestionTypes As IList(Of QuestionType)
     <DataMember()> Public Property QuestionTypes As IList(Of QuestionType)
         Get
             If Me.m_QuestionTypes Is Nothing Then
-                Me.m_QuestionTypes = DeserializeLookup(Of List(Of QuestionType))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("QuestionTypes"))
+                Me.m_QuestionTypes = DeserializeLookup(Of List(Of QuestionType))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("QuestionTypes"))
             End If
 
             Return Me.m_QuestionTypes
@@ -1077,11 +1156,12 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_DietaryAgeCategories As IList(Of DietaryAgeCategory)
     <DataMember()> Public Property DietaryAgeCategories As IList(Of DietaryAgeCategory)
 
         Get
             If Me.m_DietaryAgeCategories Is Nothing Then
-                Me.m_DietaryAgeCategories = DeserializeLookup(Of List(Of DietaryAgeCategory))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("DietaryAgeCategories"))
+                Me.m_DietaryAgeCategories = DeserializeLookup(Of List(Of DietaryAgeCategory))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("DietaryAgeCategories"))
             End If
 
             Return Me.m_DietaryAgeCategories
@@ -1091,11 +1171,12 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_Methods As IList(Of Method)
     <DataMember()> Public Property Methods As IList(Of Method)
 
         Get
             If Me.m_Methods Is Nothing Then
-                Me.m_Methods = DeserializeLookup(Of List(Of Method))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("Methods"))
+                Me.m_Methods = DeserializeLookup(Of List(Of Method))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("Methods"))
             End If
 
             Return Me.m_Methods
@@ -1105,10 +1186,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_CertificationTerminationReasons As IList(Of CertificationTerminationReason)
     <DataMember()> Public Property CertificationTerminationReasons As IList(Of CertificationTerminationReason)
         Get
             If Me.m_CertificationTerminationReasons Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctCertificationTerminationReasons) > m_RefreshTimeLimit Then
-                Me.m_CertificationTerminationReasons = DeserializeLookup(Of List(Of CertificationTerminationReason))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("CertificationTerminationReasons"))
+                Me.m_CertificationTerminationReasons = DeserializeLookup(Of List(Of CertificationTerminationReason))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("CertificationTerminationReasons"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctCertificationTerminationReasons) = TormevoDateTime.Now
             End If
             Return Me.m_CertificationTerminationReasons
@@ -1118,10 +1200,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_CertificationReinstatementReasons As IList(Of CertificationReinstatementReason)
     <DataMember()> Public Property CertificationReinstatementReasons As IList(Of CertificationReinstatementReason)
         Get
             If Me.m_CertificationReinstatementReasons Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctCertificationReinstatementReasons) > m_RefreshTimeLimit Then
-                Me.m_CertificationReinstatementReasons = DeserializeLookup(Of List(Of CertificationReinstatementReason))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("CertificationReinstatementReasons"))
+                Me.m_CertificationReinstatementReasons = DeserializeLookup(Of List(Of CertificationReinstatementReason))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("CertificationReinstatementReasons"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctCertificationReinstatementReasons) = TormevoDateTime.Now
             End If
             Return Me.m_CertificationReinstatementReasons
@@ -1131,11 +1214,12 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_AlertTemplates As IList(Of AlertTemplate)
     <DataMember()> Public Property AlertTemplates As IList(Of AlertTemplate)
 
         Get
             If Me.m_AlertTemplates Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctAlertTemplates) > m_RefreshTimeLimit Then
-                Me.m_AlertTemplates = DeserializeLookup(Of List(Of AlertTemplate))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("AlertTemplates"))
+                Me.m_AlertTemplates = DeserializeLookup(Of List(Of AlertTemplate))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("AlertTemplates"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctAlertTemplates) = TormevoDateTime.Now
             End If
             Return Me.m_AlertTemplates
@@ -1145,25 +1229,27 @@ Partial Public Class Configuration
         End Set
     End Property
 
-    <DataMember()> Public Property SystemAlerts As IList(Of SystemAlert)
+    Private m_SystemAlerts As IList(Of Lookup.SystemAlert)
+    <DataMember()> Public Property SystemAlerts As IList(Of Lookup.SystemAlert)
 
         Get
             If Me.m_SystemAlerts Is Nothing Then
-                Me.m_SystemAlerts = DeserializeLookup(Of List(Of SystemAlert))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("SystemAlerts"))
+                Me.m_SystemAlerts = DeserializeLookup(Of List(Of Lookup.SystemAlert))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("SystemAlerts"))
             End If
 
             Return Me.m_SystemAlerts
         End Get
-        Set(value As IList(Of SystemAlert))
+        Set(value As IList(Of Lookup.SystemAlert))
             Me.m_SystemAlerts = value
         End Set
     End Property
 
+    Private m_RiskFactorAssignmentTypes As IList(Of RiskFactorAssignmentType)
     <DataMember()> Public Property RiskFactorAssignmentTypes As IList(Of RiskFactorAssignmentType)
 
         Get
             If Me.m_RiskFactorAssignmentTypes Is Nothing Then
-                Me.m_RiskFactorAssignmentTypes = DeserializeLookup(Of List(Of RiskFactorAssignmentType))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("RiskFactorAssignmentTypes"))
+                Me.m_RiskFactorAssignmentTypes = DeserializeLookup(Of List(Of RiskFactorAssignmentType))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("RiskFactorAssignmentTypes"))
             End If
 
             Return Me.m_RiskFactorAssignmentTypes
@@ -1173,11 +1259,12 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_VerbalAlternateFormats As IList(Of VerbalAlternateFormat)
     <DataMember()> Public Property VerbalAlternateFormats As IList(Of VerbalAlternateFormat)
 
         Get
             If Me.m_VerbalAlternateFormats Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctVerbalAlternateFormats) > m_RefreshTimeLimit Then
-                Me.m_VerbalAlternateFormats = DeserializeLookup(Of List(Of VerbalAlternateFormat))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("VerbalAlternateFormats"))
+                Me.m_VerbalAlternateFormats = DeserializeLookup(Of List(Of VerbalAlternateFormat))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("VerbalAlternateFormats"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctVerbalAlternateFormats) = TormevoDateTime.Now
             End If
             Return Me.m_VerbalAlternateFormats
@@ -1189,11 +1276,12 @@ Partial Public Class Configuration
     End Property
 
 
+    Private m_MedicalReasons As IList(Of MedicalReason)
     <DataMember()> Public Property MedicalReasons As IList(Of MedicalReason)
 
         Get
             If Me.m_MedicalReasons Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctMedicalReasons) > m_RefreshTimeLimit Then
-                Me.m_MedicalReasons = DeserializeLookup(Of List(Of MedicalReason))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("MedicalReasons"))
+                Me.m_MedicalReasons = DeserializeLookup(Of List(Of MedicalReason))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("MedicalReasons"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctMedicalReasons) = TormevoDateTime.Now
             End If
             Return Me.m_MedicalReasons
@@ -1203,10 +1291,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_LengthWeightReferralSources As IList(Of LengthWeightReferralSource)
     <DataMember()> Public Property LengthWeightReferralSources As IList(Of LengthWeightReferralSource)
         Get
             If Me.m_LengthWeightReferralSources Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctLengthWeightReferralSources) > m_RefreshTimeLimit Then
-                Me.m_LengthWeightReferralSources = DeserializeLookup(Of List(Of LengthWeightReferralSource))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("LengthWeightReferralSources"))
+                Me.m_LengthWeightReferralSources = DeserializeLookup(Of List(Of LengthWeightReferralSource))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("LengthWeightReferralSources"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctLengthWeightReferralSources) = TormevoDateTime.Now
             End If
             Return Me.m_LengthWeightReferralSources
@@ -1216,10 +1305,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_CheckPositions As IList(Of CheckPosition)
     <DataMember()> Public Property CheckPositions As IList(Of CheckPosition)
         Get
             If Me.m_CheckPositions Is Nothing Then
-                Me.m_CheckPositions = DeserializeLookup(Of List(Of CheckPosition))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("CheckPositions"))
+                Me.m_CheckPositions = DeserializeLookup(Of List(Of CheckPosition))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("CheckPositions"))
             End If
             Return Me.m_CheckPositions
         End Get
@@ -1228,10 +1318,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_FoodDistributionRules As IList(Of FoodDistributionRule)
     <DataMember()> Public Property FoodDistributionRules As IList(Of FoodDistributionRule)
         Get
             If Me.m_FoodDistributionRules Is Nothing Then
-                Me.m_FoodDistributionRules = DeserializeLookup(Of List(Of FoodDistributionRule))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("FoodDistributionRules"))
+                Me.m_FoodDistributionRules = DeserializeLookup(Of List(Of FoodDistributionRule))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("FoodDistributionRules"))
             End If
 
             Return Me.m_FoodDistributionRules
@@ -1241,10 +1332,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_MaximumQuantityPerFIs As IList(Of MaximumQuantityPerFI)
     <DataMember()> Public Property MaximumQuantityPerFIs As IList(Of MaximumQuantityPerFI)
         Get
             If Me.m_MaximumQuantityPerFIs Is Nothing Then
-                Me.m_MaximumQuantityPerFIs = DeserializeLookup(Of List(Of MaximumQuantityPerFI))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("MaximumQuantityPerFIs"))
+                Me.m_MaximumQuantityPerFIs = DeserializeLookup(Of List(Of MaximumQuantityPerFI))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("MaximumQuantityPerFIs"))
             End If
 
             Return Me.m_MaximumQuantityPerFIs
@@ -1254,24 +1346,26 @@ Partial Public Class Configuration
         End Set
     End Property
 
-    <DataMember()> Public Property WICCategories As IList(Of WICCategory)
+    Private m_WICCategories As IList(Of Lookup.WICCategory)
+    <DataMember()> Public Property WICCategories As IList(Of Lookup.WICCategory)
         Get
             If Me.m_WICCategories Is Nothing Then
-                Me.m_WICCategories = DeserializeLookup(Of List(Of WICCategory))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("WICCategories"))
+                Me.m_WICCategories = DeserializeLookup(Of List(Of Lookup.WICCategory))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("WICCategories"))
             End If
 
             Return Me.m_WICCategories
         End Get
-        Set(value As IList(Of WICCategory))
+        Set(value As IList(Of Lookup.WICCategory))
             Me.m_WICCategories = value
         End Set
     End Property
 
+    Private m_NavModules As IList(Of NavModule)
     <DataMember()> Public Property NavModules As IList(Of NavModule)
 
         Get
             If Me.m_NavModules Is Nothing Then
-                Me.m_NavModules = DeserializeLookup(Of List(Of NavModule))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("NavModules"))
+                Me.m_NavModules = DeserializeLookup(Of List(Of NavModule))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("NavModules"))
             End If
             Return Me.m_NavModules
         End Get
@@ -1280,11 +1374,12 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_LocationTypes As IList(Of LocationType)
     <DataMember()> Public Property LocationTypes As IList(Of LocationType)
 
         Get
             If Me.m_LocationTypes Is Nothing Then
-                Me.m_LocationTypes = DeserializeLookup(Of List(Of LocationType))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("LocationTypes"))
+                Me.m_LocationTypes = DeserializeLookup(Of List(Of LocationType))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("LocationTypes"))
             End If
 
             Return Me.m_LocationTypes
@@ -1295,12 +1390,13 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_AppPermissionTypes As IList(Of AppPermissionType)
     'appPermissionType
     <DataMember()> Public Property AppPermissionTypes As IList(Of AppPermissionType)
 
         Get
             If Me.m_AppPermissionTypes Is Nothing Then
-                Me.m_AppPermissionTypes = DeserializeLookup(Of List(Of AppPermissionType))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("AppPermissionTypes"))
+                Me.m_AppPermissionTypes = DeserializeLookup(Of List(Of AppPermissionType))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("AppPermissionTypes"))
             End If
 
             Return Me.m_AppPermissionTypes
@@ -1311,11 +1407,12 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_CommunicationPreferences As IList(Of CommunicationPreference)
     <DataMember()> Public Property CommunicationPreferences As IList(Of CommunicationPreference)
 
         Get
             If Me.m_CommunicationPreferences Is Nothing Then
-                Me.m_CommunicationPreferences = DeserializeLookup(Of List(Of CommunicationPreference))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("CommunicationPreferences"))
+                Me.m_CommunicationPreferences = DeserializeLookup(Of List(Of CommunicationPreference))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("CommunicationPreferences"))
             End If
 
             Return Me.m_CommunicationPreferences
@@ -1326,11 +1423,12 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_SystemDefinedVendorAuthorizationSteps As IList(Of SystemDefinedVendorAuthorizationStep)
     <DataMember()> Public Property SystemDefinedVendorAuthorizationSteps As IList(Of SystemDefinedVendorAuthorizationStep)
 
         Get
             If Me.m_SystemDefinedVendorAuthorizationSteps Is Nothing Then
-                Me.m_SystemDefinedVendorAuthorizationSteps = DeserializeLookup(Of List(Of SystemDefinedVendorAuthorizationStep))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("SystemDefinedVendorAuthorizationSteps"))
+                Me.m_SystemDefinedVendorAuthorizationSteps = DeserializeLookup(Of List(Of SystemDefinedVendorAuthorizationStep))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("SystemDefinedVendorAuthorizationSteps"))
             End If
 
             Return Me.m_SystemDefinedVendorAuthorizationSteps
@@ -1341,11 +1439,12 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_UserDefinedVendorAuthorizationSteps As IList(Of UserDefinedVendorAuthorizationStep)
     <DataMember()> Public Property UserDefinedVendorAuthorizationSteps As IList(Of UserDefinedVendorAuthorizationStep)
 
         Get
             If Me.m_UserDefinedVendorAuthorizationSteps Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctUserDefinedVendorAuthorizationSteps) > m_RefreshTimeLimit Then
-                Me.m_UserDefinedVendorAuthorizationSteps = DeserializeLookup(Of List(Of UserDefinedVendorAuthorizationStep))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("UserDefinedVendorAuthorizationSteps"))
+                Me.m_UserDefinedVendorAuthorizationSteps = DeserializeLookup(Of List(Of UserDefinedVendorAuthorizationStep))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("UserDefinedVendorAuthorizationSteps"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctUserDefinedVendorAuthorizationSteps) = TormevoDateTime.Now
             End If
 
@@ -1357,11 +1456,12 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_VendorAuthorizationStatuses As IList(Of VendorAuthorizationStatus)
     <DataMember()> Public Property VendorAuthorizationStatuses As IList(Of VendorAuthorizationStatus)
 
         Get
             If Me.m_VendorAuthorizationStatuses Is Nothing Then
-                Me.m_VendorAuthorizationStatuses = DeserializeLookup(Of List(Of VendorAuthorizationStatus))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("VendorAuthorizationStatuses"))
+                Me.m_VendorAuthorizationStatuses = DeserializeLookup(Of List(Of VendorAuthorizationStatus))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("VendorAuthorizationStatuses"))
             End If
 
             Return Me.m_VendorAuthorizationStatuses
@@ -1374,16 +1474,17 @@ Partial Public Class Configuration
     End Property
 
     Private Function GetLookup(Of T)(EntitySetName As String) As List(Of T)
-        Dim lookupObjects = DeserializeLookup(Of List(Of Object))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup2(GetType(T).AssemblyQualifiedName, EntitySetName))
+        Dim lookupObjects = DeserializeLookup(Of List(Of Object))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup2(GetType(T).AssemblyQualifiedName, EntitySetName))
         Dim r = lookupObjects
 
         Return r.ConvertAll(Function(o) CType(o, T))
     End Function
 
+    Private m_VendorOwnershipTypes As IList(Of VendorOwnershipType)
     <DataMember()> Public Property VendorOwnershipTypes As IList(Of VendorOwnershipType)
         Get
             If Me.m_VendorOwnershipTypes Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctVendorOwnershipTypes) > m_RefreshTimeLimit Then
-                Me.m_VendorOwnershipTypes = DeserializeLookup(Of List(Of VendorOwnershipType))(DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("VendorOwnershipTypes"))
+                Me.m_VendorOwnershipTypes = DeserializeLookup(Of List(Of VendorOwnershipType))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("VendorOwnershipTypes"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctVendorOwnershipTypes) = TormevoDateTime.Now
             End If
             Return Me.m_VendorOwnershipTypes
@@ -1393,11 +1494,12 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_VendorStoreTypes As IList(Of VendorStoreType)
     <DataMember()> Public Property VendorStoreTypes As IList(Of VendorStoreType)
 
         Get
             If Me.m_VendorStoreTypes Is Nothing Then
-                Me.m_VendorStoreTypes = DeserializeLookup(Of List(Of VendorStoreType))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("VendorStoreTypes"))
+                Me.m_VendorStoreTypes = DeserializeLookup(Of List(Of VendorStoreType))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("VendorStoreTypes"))
             End If
 
             Return Me.m_VendorStoreTypes
@@ -1408,10 +1510,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_BreastFeedingStoppedAges As IList(Of BreastFeedingStoppedAge)
     <DataMember()> Public Property BreastFeedingStoppedAges As IList(Of BreastFeedingStoppedAge)
         Get
             If Me.m_BreastFeedingStoppedAges Is Nothing Then
-                Me.m_BreastFeedingStoppedAges = DeserializeLookup(Of List(Of BreastFeedingStoppedAge))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("BreastFeedingStoppedAges"))
+                Me.m_BreastFeedingStoppedAges = DeserializeLookup(Of List(Of BreastFeedingStoppedAge))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("BreastFeedingStoppedAges"))
             End If
 
             Return Me.m_BreastFeedingStoppedAges
@@ -1421,10 +1524,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_SupplementGivenAges As IList(Of SupplementGivenAge)
     <DataMember()> Public Property SupplementGivenAges As IList(Of SupplementGivenAge)
         Get
             If Me.m_SupplementGivenAges Is Nothing Then
-                Me.m_SupplementGivenAges = DeserializeLookup(Of List(Of SupplementGivenAge))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("SupplementGivenAges"))
+                Me.m_SupplementGivenAges = DeserializeLookup(Of List(Of SupplementGivenAge))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("SupplementGivenAges"))
             End If
 
             Return Me.m_SupplementGivenAges
@@ -1434,10 +1538,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_ApplicationInEligibilityReasons As IList(Of ApplicationInEligibilityReason)
     <DataMember()> Public Property ApplicationInEligibilityReasons As IList(Of ApplicationInEligibilityReason)
         Get
             If Me.m_ApplicationInEligibilityReasons Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctApplicationInEligibilityReasons) > m_RefreshTimeLimit Then
-                Me.m_ApplicationInEligibilityReasons = DeserializeLookup(Of List(Of ApplicationInEligibilityReason))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("ApplicationInEligibilityReasons"))
+                Me.m_ApplicationInEligibilityReasons = DeserializeLookup(Of List(Of ApplicationInEligibilityReason))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("ApplicationInEligibilityReasons"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctApplicationInEligibilityReasons) = TormevoDateTime.Now
             End If
 
@@ -1448,10 +1553,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_ApplicationStatuses As IList(Of ApplicationStatus)
     <DataMember()> Public Property ApplicationStatuses As IList(Of ApplicationStatus)
         Get
             If Me.m_ApplicationStatuses Is Nothing Then
-                Me.m_ApplicationStatuses = DeserializeLookup(Of List(Of ApplicationStatus))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("ApplicationStatuses"))
+                Me.m_ApplicationStatuses = DeserializeLookup(Of List(Of ApplicationStatus))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("ApplicationStatuses"))
             End If
 
             Return Me.m_ApplicationStatuses
@@ -1461,10 +1567,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_AppointmentAllTemplateApplyOptions As IList(Of AppointmentAllTemplateApplyOption)
     <DataMember()> Public Property AppointmentAllTemplateApplyOptions As IList(Of AppointmentAllTemplateApplyOption)
         Get
             If Me.m_AppointmentAllTemplateApplyOptions Is Nothing Then
-                Me.m_AppointmentAllTemplateApplyOptions = DeserializeLookup(Of List(Of AppointmentAllTemplateApplyOption))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("AppointmentAllTemplateApplyOptions"))
+                Me.m_AppointmentAllTemplateApplyOptions = DeserializeLookup(Of List(Of AppointmentAllTemplateApplyOption))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("AppointmentAllTemplateApplyOptions"))
             End If
 
             Return Me.m_AppointmentAllTemplateApplyOptions
@@ -1474,23 +1581,25 @@ Partial Public Class Configuration
         End Set
     End Property
 
-    <DataMember()> Public Property AppointmentTemplateDurationTypes As IList(Of AppointmentTemplateDurationType)
+    Private m_AppointmentTemplateDurationTypes As IList(Of Lookup.AppointmentTemplateDurationType)
+    <DataMember()> Public Property AppointmentTemplateDurationTypes As IList(Of Lookup.AppointmentTemplateDurationType)
         Get
             If Me.m_AppointmentTemplateDurationTypes Is Nothing Then
-                Me.m_AppointmentTemplateDurationTypes = DeserializeLookup(Of List(Of AppointmentTemplateDurationType))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("AppointmentTemplateDurationTypes"))
+                Me.m_AppointmentTemplateDurationTypes = DeserializeLookup(Of List(Of Lookup.AppointmentTemplateDurationType))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("AppointmentTemplateDurationTypes"))
             End If
 
             Return Me.m_AppointmentTemplateDurationTypes
         End Get
-        Set(value As IList(Of AppointmentTemplateDurationType))
+        Set(value As IList(Of Lookup.AppointmentTemplateDurationType))
             Me.m_AppointmentTemplateDurationTypes = value
         End Set
     End Property
 
+    Private m_IncomeFrequencies As IList(Of IncomeFrequency)
     <DataMember()> Public Property IncomeFrequencies As IList(Of IncomeFrequency)
         Get
             If Me.m_IncomeFrequencies Is Nothing Then
-                Me.m_IncomeFrequencies = DeserializeLookup(Of List(Of IncomeFrequency))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("IncomeFrequencies"))
+                Me.m_IncomeFrequencies = DeserializeLookup(Of List(Of IncomeFrequency))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("IncomeFrequencies"))
             End If
 
             Return Me.m_IncomeFrequencies
@@ -1500,10 +1609,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_TotalIncomeFrequencies As IList(Of TotalIncomeFrequency)
     <DataMember()> Public Property TotalIncomeFrequencies As IList(Of TotalIncomeFrequency)
         Get
             If Me.m_TotalIncomeFrequencies Is Nothing Then
-                Me.m_TotalIncomeFrequencies = DeserializeLookup(Of List(Of TotalIncomeFrequency))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("TotalIncomeFrequencies"))
+                Me.m_TotalIncomeFrequencies = DeserializeLookup(Of List(Of TotalIncomeFrequency))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("TotalIncomeFrequencies"))
             End If
 
             Return Me.m_TotalIncomeFrequencies
@@ -1513,10 +1623,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_PriceSurveyStatuses As IList(Of PriceSurveyStatus)
     <DataMember()> Public Property PriceSurveyStatuses As IList(Of PriceSurveyStatus)
         Get
             If Me.m_PriceSurveyStatuses Is Nothing Then
-                Me.m_PriceSurveyStatuses = DeserializeLookup(Of List(Of PriceSurveyStatus))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("PriceSurveyStatuses"))
+                Me.m_PriceSurveyStatuses = DeserializeLookup(Of List(Of PriceSurveyStatus))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("PriceSurveyStatuses"))
             End If
 
             Return Me.m_PriceSurveyStatuses
@@ -1526,36 +1637,39 @@ Partial Public Class Configuration
         End Set
     End Property
 
-    <DataMember()> Public Property InventoryTransferRequestStatuses As IList(Of InventoryTransferRequestStatus)
+    Private m_InventoryTransferRequestStatuses As IList(Of Lookup.InventoryTransferRequestStatus)
+    <DataMember()> Public Property InventoryTransferRequestStatuses As IList(Of Lookup.InventoryTransferRequestStatus)
         Get
             If Me.m_InventoryTransferRequestStatuses Is Nothing Then
-                Me.m_InventoryTransferRequestStatuses = DeserializeLookup(Of List(Of InventoryTransferRequestStatus))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("InventoryTransferRequestStatuses"))
+                Me.m_InventoryTransferRequestStatuses = DeserializeLookup(Of List(Of Lookup.InventoryTransferRequestStatus))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("InventoryTransferRequestStatuses"))
             End If
 
             Return Me.m_InventoryTransferRequestStatuses
         End Get
-        Set(value As IList(Of InventoryTransferRequestStatus))
+        Set(value As IList(Of Lookup.InventoryTransferRequestStatus))
             Me.m_InventoryTransferRequestStatuses = value
         End Set
     End Property
 
-    <DataMember()> Public Property InventoryTransferRequestSubmitToTypes As IList(Of InventoryTransferRequestSubmitToType)
+    Private m_InventoryTransferRequestSubmitToTypes As IList(Of Lookup.InventoryTransferRequestSubmitToType)
+    <DataMember()> Public Property InventoryTransferRequestSubmitToTypes As IList(Of Lookup.InventoryTransferRequestSubmitToType)
         Get
             If Me.m_InventoryTransferRequestSubmitToTypes Is Nothing Then
-                Me.m_InventoryTransferRequestSubmitToTypes = DeserializeLookup(Of List(Of InventoryTransferRequestSubmitToType))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("InventoryTransferRequestSubmitToTypes"))
+                Me.m_InventoryTransferRequestSubmitToTypes = DeserializeLookup(Of List(Of Lookup.InventoryTransferRequestSubmitToType))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("InventoryTransferRequestSubmitToTypes"))
             End If
 
             Return Me.m_InventoryTransferRequestSubmitToTypes
         End Get
-        Set(value As IList(Of InventoryTransferRequestSubmitToType))
+        Set(value As IList(Of Lookup.InventoryTransferRequestSubmitToType))
             Me.m_InventoryTransferRequestSubmitToTypes = value
         End Set
     End Property
 
+    Private m_ReportStatuses As IList(Of ReportStatus)
     <DataMember()> Public Property ReportStatuses As IList(Of ReportStatus)
         Get
             If Me.m_ReportStatuses Is Nothing Then
-                Me.m_ReportStatuses = DeserializeLookup(Of List(Of ReportStatus))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("ReportStatuses"))
+                Me.m_ReportStatuses = DeserializeLookup(Of List(Of ReportStatus))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("ReportStatuses"))
             End If
 
             Return Me.m_ReportStatuses
@@ -1565,10 +1679,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_BatchProcesses As IList(Of BatchProcess)
     <DataMember()> Public Property BatchProcesses As IList(Of BatchProcess)
         Get
             If Me.m_BatchProcesses Is Nothing Then
-                Me.m_BatchProcesses = DeserializeLookup(Of List(Of BatchProcess))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("BatchProcesses"))
+                Me.m_BatchProcesses = DeserializeLookup(Of List(Of BatchProcess))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("BatchProcesses"))
             End If
             Return Me.m_BatchProcesses
         End Get
@@ -1578,10 +1693,11 @@ Partial Public Class Configuration
     End Property
 
 
+    Private m_BatchGroups As IList(Of BatchGroup)
     <DataMember()> Public Property BatchGroups As IList(Of BatchGroup)
         Get
             If Me.m_BatchGroups Is Nothing Then
-                Me.m_BatchGroups = DeserializeLookup(Of List(Of BatchGroup))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("BatchGroups"))
+                Me.m_BatchGroups = DeserializeLookup(Of List(Of BatchGroup))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("BatchGroups"))
             End If
             Return Me.m_BatchGroups
         End Get
@@ -1590,10 +1706,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_BatchProcessSteps As IList(Of BatchProcessStep)
     <DataMember()> Public Property BatchProcessSteps As IList(Of BatchProcessStep)
         Get
             If Me.m_BatchProcessSteps Is Nothing Then
-                Me.m_BatchProcessSteps = DeserializeLookup(Of List(Of BatchProcessStep))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("BatchProcessSteps"))
+                Me.m_BatchProcessSteps = DeserializeLookup(Of List(Of BatchProcessStep))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("BatchProcessSteps"))
             End If
 
             Return Me.m_BatchProcessSteps
@@ -1603,11 +1720,12 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_SystemProcesses As IList(Of SystemProcess)
     <DataMember()> Public Property SystemProcesses As IList(Of SystemProcess)
 
         Get
             If Me.m_SystemProcesses Is Nothing Then
-                Me.m_SystemProcesses = DeserializeLookup(Of List(Of SystemProcess))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("SystemProcesses"))
+                Me.m_SystemProcesses = DeserializeLookup(Of List(Of SystemProcess))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("SystemProcesses"))
             End If
 
             Return Me.m_SystemProcesses
@@ -1617,11 +1735,12 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_BatchProcessErrors As IList(Of BatchProcessError)
     <DataMember()> Public Property BatchProcessErrors As IList(Of BatchProcessError)
 
         Get
             If Me.m_BatchProcessErrors Is Nothing Then
-                Me.m_BatchProcessErrors = DeserializeLookup(Of List(Of BatchProcessError))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("BatchProcessErrors"))
+                Me.m_BatchProcessErrors = DeserializeLookup(Of List(Of BatchProcessError))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("BatchProcessErrors"))
             End If
 
             Return Me.m_BatchProcessErrors
@@ -1631,10 +1750,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_FIRejectedReasons As IList(Of FIRejectedReason)
     <DataMember()> Public Property FIRejectedReasons As IList(Of FIRejectedReason)
         Get
             If Me.m_FIRejectedReasons Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctFIRejectedReasons) > m_RefreshTimeLimit Then
-                Me.m_FIRejectedReasons = DeserializeLookup(Of List(Of FIRejectedReason))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("FIRejectedReasons"))
+                Me.m_FIRejectedReasons = DeserializeLookup(Of List(Of FIRejectedReason))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("FIRejectedReasons"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctFIRejectedReasons) = TormevoDateTime.Now
             End If
 
@@ -1645,10 +1765,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_FMRejectedReasons As IList(Of FMRejectedReason)
     <DataMember()> Public Property FMRejectedReasons As IList(Of FMRejectedReason)
         Get
             If Me.m_FMRejectedReasons Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctFMRejectedReasons) > m_RefreshTimeLimit Then
-                Me.m_FMRejectedReasons = DeserializeLookup(Of List(Of FMRejectedReason))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("FMRejectedReasons"))
+                Me.m_FMRejectedReasons = DeserializeLookup(Of List(Of FMRejectedReason))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("FMRejectedReasons"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctFMRejectedReasons) = TormevoDateTime.Now
             End If
             Return Me.m_FMRejectedReasons
@@ -1659,10 +1780,11 @@ Partial Public Class Configuration
     End Property
 
 
+    Private m_HearAboutWICReferralSources As IList(Of HearAboutWICReferralSource)
     <DataMember()> Public Property HearAboutWICReferralSources As IList(Of HearAboutWICReferralSource)
         Get
             If Me.m_HearAboutWICReferralSources Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.cthearAboutWICReferralSources) > m_RefreshTimeLimit Then
-                Me.m_HearAboutWICReferralSources = DeserializeLookup(Of List(Of HearAboutWICReferralSource))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("HearAboutWICReferralSources"))
+                Me.m_HearAboutWICReferralSources = DeserializeLookup(Of List(Of HearAboutWICReferralSource))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("HearAboutWICReferralSources"))
                 m_ConfigurationTablesList(ConfigurationEntities.cthearAboutWICReferralSources) = TormevoDateTime.Now
             End If
 
@@ -1673,11 +1795,12 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_VoidReasons As IList(Of FIVoidReason)
     <DataMember()> Public Property VoidReasons As IList(Of FIVoidReason)
 
         Get
             If Me.m_VoidReasons Is Nothing Then
-                Me.m_VoidReasons = DeserializeLookup(Of List(Of FIVoidReason))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("VoidReasons"))
+                Me.m_VoidReasons = DeserializeLookup(Of List(Of FIVoidReason))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("VoidReasons"))
             End If
 
             Return Me.m_VoidReasons
@@ -1687,11 +1810,12 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_FarmersMarketAgeCategories As IList(Of FarmersMarketAgeCategory)
     <DataMember()> Public Property FarmersMarketAgeCategories As IList(Of FarmersMarketAgeCategory)
 
         Get
             If m_FarmersMarketAgeCategories Is Nothing Then
-                Me.m_FarmersMarketAgeCategories = DeserializeLookup(Of List(Of FarmersMarketAgeCategory))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("FarmersMarketAgeCategories"))
+                Me.m_FarmersMarketAgeCategories = DeserializeLookup(Of List(Of FarmersMarketAgeCategory))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("FarmersMarketAgeCategories"))
             End If
 
             Return Me.m_FarmersMarketAgeCategories
@@ -1701,11 +1825,12 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_WICTaskStatuses As IList(Of WICTaskStatus)
     <DataMember()> Public Property WICTaskStatuses As IList(Of WICTaskStatus)
 
         Get
             If Me.m_WICTaskStatuses Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctWICTaskStatuses) > m_RefreshTimeLimit Then
-                Me.m_WICTaskStatuses = DeserializeLookup(Of List(Of WICTaskStatus))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("WICTaskStatuses"))
+                Me.m_WICTaskStatuses = DeserializeLookup(Of List(Of WICTaskStatus))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("WICTaskStatuses"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctWICTaskStatuses) = TormevoDateTime.Now
             End If
             Return Me.m_WICTaskStatuses
@@ -1716,10 +1841,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_WICTaskPriorityLevels As IList(Of WICTaskPriorityLevel)
     <DataMember()> Public Property WICTaskPriorityLevels As IList(Of WICTaskPriorityLevel)
         Get
             If Me.m_WICTaskPriorityLevels Is Nothing Then
-                Me.m_WICTaskPriorityLevels = DeserializeLookup(Of List(Of WICTaskPriorityLevel))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("WICTaskPriorityLevels"))
+                Me.m_WICTaskPriorityLevels = DeserializeLookup(Of List(Of WICTaskPriorityLevel))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("WICTaskPriorityLevels"))
             End If
 
             Return Me.m_WICTaskPriorityLevels
@@ -1729,10 +1855,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_PeerGroupOverrideReasons As IList(Of PeerGroupAssignmentManualOverrideReason)
     <DataMember()> Public Property PeerGroupOverrideReasons As IList(Of PeerGroupAssignmentManualOverrideReason)
         Get
             If Me.m_PeerGroupOverrideReasons Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctPeerGroupOverrideReasons) > m_RefreshTimeLimit Then
-                Me.m_PeerGroupOverrideReasons = DeserializeLookup(Of List(Of PeerGroupAssignmentManualOverrideReason))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("PeerGroupOverrideReasons"))
+                Me.m_PeerGroupOverrideReasons = DeserializeLookup(Of List(Of PeerGroupAssignmentManualOverrideReason))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("PeerGroupOverrideReasons"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctPeerGroupOverrideReasons) = TormevoDateTime.Now
             End If
             Return Me.m_PeerGroupOverrideReasons
@@ -1742,10 +1869,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_MonitoringVisitAssessments As IList(Of MonitoringVisitAssessment)
     <DataMember()> Public Property MonitoringVisitAssessments As IList(Of MonitoringVisitAssessment)
         Get
             If Me.m_MonitoringVisitAssessments Is Nothing Then
-                Me.m_MonitoringVisitAssessments = DeserializeLookup(Of List(Of MonitoringVisitAssessment))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("MonitoringVisitAssessments"))
+                Me.m_MonitoringVisitAssessments = DeserializeLookup(Of List(Of MonitoringVisitAssessment))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("MonitoringVisitAssessments"))
             End If
 
             Return Me.m_MonitoringVisitAssessments
@@ -1755,11 +1883,12 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_MonitoringVisitStatuses As IList(Of MonitoringVisitStatus)
     <DataMember()> Public Property MonitoringVisitStatuses As IList(Of MonitoringVisitStatus)
 
         Get
             If Me.m_MonitoringVisitStatuses Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctMonitoringVisitStatuses) > m_RefreshTimeLimit Then
-                Me.m_MonitoringVisitStatuses = DeserializeLookup(Of List(Of MonitoringVisitStatus))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("MonitoringVisitStatuses"))
+                Me.m_MonitoringVisitStatuses = DeserializeLookup(Of List(Of MonitoringVisitStatus))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("MonitoringVisitStatuses"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctMonitoringVisitStatuses) = TormevoDateTime.Now
             End If
             Return Me.m_MonitoringVisitStatuses
@@ -1769,11 +1898,12 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_MonitoringVisitTypes As IList(Of MonitoringVisitType)
     <DataMember()> Public Property MonitoringVisitTypes As IList(Of MonitoringVisitType)
 
         Get
             If Me.m_MonitoringVisitTypes Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctMonitoringVisitTypes) > m_RefreshTimeLimit Then
-                Me.m_MonitoringVisitTypes = DeserializeLookup(Of List(Of MonitoringVisitType))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("MonitoringVisitTypes"))
+                Me.m_MonitoringVisitTypes = DeserializeLookup(Of List(Of MonitoringVisitType))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("MonitoringVisitTypes"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctMonitoringVisitTypes) = TormevoDateTime.Now
             End If
 
@@ -1784,25 +1914,27 @@ Partial Public Class Configuration
         End Set
     End Property
 
-    <DataMember()> Public Property MonitoringVisitObservations As IList(Of MonitoringVisitObservation)
+    Private m_MonitoringVisitObservations As IList(Of Lookup.MonitoringVisitObservation)
+    <DataMember()> Public Property MonitoringVisitObservations As IList(Of Lookup.MonitoringVisitObservation)
 
         Get
             If Me.m_MonitoringVisitObservations Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctMonitoringVisitObservations) > m_RefreshTimeLimit Then
-                Me.m_MonitoringVisitObservations = DeserializeLookup(Of List(Of MonitoringVisitObservation))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("MonitoringVisitObservations"))
+                Me.m_MonitoringVisitObservations = DeserializeLookup(Of List(Of Lookup.MonitoringVisitObservation))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("MonitoringVisitObservations"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctMonitoringVisitObservations) = TormevoDateTime.Now
             End If
             Return Me.m_MonitoringVisitObservations
         End Get
-        Set(value As IList(Of MonitoringVisitObservation))
+        Set(value As IList(Of Lookup.MonitoringVisitObservation))
             Me.m_MonitoringVisitObservations = value
         End Set
     End Property
 
+    Private m_SourcesOfDrinkingWater As IList(Of SourceOfDrinkingWater)
     <DataMember()> Public Property SourcesOfDrinkingWater As IList(Of SourceOfDrinkingWater)
 
         Get
             If Me.m_SourcesOfDrinkingWater Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctSourcesOfDrinkingWater) > m_RefreshTimeLimit Then
-                Me.m_SourcesOfDrinkingWater = DeserializeLookup(Of List(Of SourceOfDrinkingWater))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("SourcesOfDrinkingWater"))
+                Me.m_SourcesOfDrinkingWater = DeserializeLookup(Of List(Of SourceOfDrinkingWater))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("SourcesOfDrinkingWater"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctSourcesOfDrinkingWater) = TormevoDateTime.Now
             End If
             Return Me.m_SourcesOfDrinkingWater
@@ -1812,11 +1944,12 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_AppUserTypes As IList(Of AppUserType)
     <DataMember()> Public Property AppUserTypes As IList(Of AppUserType)
 
         Get
             If Me.m_AppUserTypes Is Nothing Then
-                Me.m_AppUserTypes = DeserializeLookup(Of List(Of AppUserType))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("AppUserTypes"))
+                Me.m_AppUserTypes = DeserializeLookup(Of List(Of AppUserType))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("AppUserTypes"))
             End If
 
             Return Me.m_AppUserTypes
@@ -1826,11 +1959,12 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_AutoBenefitsSearchFilters As IList(Of AutoBenefitsSearchFilter)
     <DataMember()> Public Property AutoBenefitsSearchFilters As IList(Of AutoBenefitsSearchFilter)
 
         Get
             If Me.m_AutoBenefitsSearchFilters Is Nothing Then
-                Me.m_AutoBenefitsSearchFilters = DeserializeLookup(Of List(Of AutoBenefitsSearchFilter))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("AutoBenefitsSearchFilters"))
+                Me.m_AutoBenefitsSearchFilters = DeserializeLookup(Of List(Of AutoBenefitsSearchFilter))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("AutoBenefitsSearchFilters"))
             End If
 
             Return Me.m_AutoBenefitsSearchFilters
@@ -1841,10 +1975,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_InvestigationStatuses As IList(Of InvestigationStatus)
     <DataMember()> Public Property InvestigationStatuses As IList(Of InvestigationStatus)
         Get
             If Me.m_InvestigationStatuses Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctInvestigationStatuses) > m_RefreshTimeLimit Then
-                Me.m_InvestigationStatuses = DeserializeLookup(Of List(Of InvestigationStatus))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("InvestigationStatuses"))
+                Me.m_InvestigationStatuses = DeserializeLookup(Of List(Of InvestigationStatus))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("InvestigationStatuses"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctInvestigationStatuses) = TormevoDateTime.Now
             End If
             Return Me.m_InvestigationStatuses
@@ -1854,11 +1989,12 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_FoodBasketAnalysisOutcomes As IList(Of FoodBasketAnalysisOutcome)
     <DataMember()> Public Property FoodBasketAnalysisOutcomes As IList(Of FoodBasketAnalysisOutcome)
 
         Get
             If Me.m_FoodBasketAnalysisOutcomes Is Nothing Then
-                Me.m_FoodBasketAnalysisOutcomes = DeserializeLookup(Of List(Of FoodBasketAnalysisOutcome))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("FoodBasketAnalysisOutcomes"))
+                Me.m_FoodBasketAnalysisOutcomes = DeserializeLookup(Of List(Of FoodBasketAnalysisOutcome))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("FoodBasketAnalysisOutcomes"))
             End If
 
             Return Me.m_FoodBasketAnalysisOutcomes
@@ -1868,10 +2004,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_PriceAnalysisExceptions As IList(Of PriceAnalysisException)
     <DataMember()> Public Property PriceAnalysisExceptions As IList(Of PriceAnalysisException)
         Get
             If Me.m_PriceAnalysisExceptions Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctPriceAnalysisExceptions) > m_RefreshTimeLimit Then
-                Me.m_PriceAnalysisExceptions = DeserializeLookup(Of List(Of PriceAnalysisException))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("PriceAnalysisExceptions"))
+                Me.m_PriceAnalysisExceptions = DeserializeLookup(Of List(Of PriceAnalysisException))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("PriceAnalysisExceptions"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctPriceAnalysisExceptions) = TormevoDateTime.Now
             End If
             Return Me.m_PriceAnalysisExceptions
@@ -1881,10 +2018,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_InvestigationAssessments As IList(Of InvestigationAssessment)
     <DataMember()> Public Property InvestigationAssessments As IList(Of InvestigationAssessment)
         Get
             If Me.m_InvestigationAssessments Is Nothing Then
-                Me.m_InvestigationAssessments = DeserializeLookup(Of List(Of InvestigationAssessment))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("InvestigationAssessments"))
+                Me.m_InvestigationAssessments = DeserializeLookup(Of List(Of InvestigationAssessment))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("InvestigationAssessments"))
             End If
 
             Return Me.m_InvestigationAssessments
@@ -1896,11 +2034,12 @@ Partial Public Class Configuration
     End Property
 
 
+    Private m_CustomerServiceIssueTypes As IList(Of CustomerServiceIssueType)
     <DataMember()> Public Property CustomerServiceIssueTypes As IList(Of CustomerServiceIssueType)
 
         Get
             If Me.m_CustomerServiceIssueTypes Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctCustomerServiceIssueTypes) > m_RefreshTimeLimit Then
-                Me.m_CustomerServiceIssueTypes = DeserializeLookup(Of List(Of CustomerServiceIssueType))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("CustomerServiceIssueTypes"))
+                Me.m_CustomerServiceIssueTypes = DeserializeLookup(Of List(Of CustomerServiceIssueType))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("CustomerServiceIssueTypes"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctCustomerServiceIssueTypes) = TormevoDateTime.Now
             End If
             Return Me.m_CustomerServiceIssueTypes
@@ -1910,10 +2049,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_CustomerServiceIssueResolutionTypes As IList(Of CustomerServiceIssueResolutionType)
     <DataMember()> Public Property CustomerServiceIssueResolutionTypes As IList(Of CustomerServiceIssueResolutionType)
         Get
             If Me.m_CustomerServiceIssueResolutionTypes Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctCustomerServiceIssueResolutionTypes) > m_RefreshTimeLimit Then
-                Me.m_CustomerServiceIssueResolutionTypes = DeserializeLookup(Of List(Of CustomerServiceIssueResolutionType))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("CustomerServiceIssueResolutionTypes"))
+                Me.m_CustomerServiceIssueResolutionTypes = DeserializeLookup(Of List(Of CustomerServiceIssueResolutionType))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("CustomerServiceIssueResolutionTypes"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctCustomerServiceIssueResolutionTypes) = TormevoDateTime.Now
             End If
             Return Me.m_CustomerServiceIssueResolutionTypes
@@ -1923,11 +2063,12 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_CustomerServiceIssueStatuses As IList(Of CustomerServiceIssueStatus)
     <DataMember()> Public Property CustomerServiceIssueStatuses As IList(Of CustomerServiceIssueStatus)
 
         Get
             If Me.m_CustomerServiceIssueStatuses Is Nothing Then
-                Me.m_CustomerServiceIssueStatuses = DeserializeLookup(Of List(Of CustomerServiceIssueStatus))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("CustomerServiceIssueStatuses"))
+                Me.m_CustomerServiceIssueStatuses = DeserializeLookup(Of List(Of CustomerServiceIssueStatus))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("CustomerServiceIssueStatuses"))
             End If
 
             Return Me.m_CustomerServiceIssueStatuses
@@ -1937,10 +2078,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_ViolationTypes As IList(Of ViolationType)
     <DataMember()> Public Property ViolationTypes As IList(Of ViolationType)
         Get
             If Me.m_ViolationTypes Is Nothing Then
-                Me.m_ViolationTypes = DeserializeLookup(Of List(Of ViolationType))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("ViolationTypes"))
+                Me.m_ViolationTypes = DeserializeLookup(Of List(Of ViolationType))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("ViolationTypes"))
             End If
 
             Return Me.m_ViolationTypes
@@ -1950,10 +2092,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_NTEAlgorithms As IList(Of NTEAlgorithm)
     <DataMember()> Public Property NTEAlgorithms As IList(Of NTEAlgorithm)
         Get
             If Me.m_NTEAlgorithms Is Nothing Then
-                Me.m_NTEAlgorithms = DeserializeLookup(Of List(Of NTEAlgorithm))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("NTEAlgorithms"))
+                Me.m_NTEAlgorithms = DeserializeLookup(Of List(Of NTEAlgorithm))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("NTEAlgorithms"))
             End If
 
             Return Me.m_NTEAlgorithms
@@ -1963,10 +2106,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_NTEDataInputs As IList(Of NTEDataInput)
     <DataMember()> Public Property NTEDataInputs As IList(Of NTEDataInput)
         Get
             If Me.m_NTEDataInputs Is Nothing Then
-                Me.m_NTEDataInputs = DeserializeLookup(Of List(Of NTEDataInput))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("NTEDataInputs"))
+                Me.m_NTEDataInputs = DeserializeLookup(Of List(Of NTEDataInput))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("NTEDataInputs"))
             End If
 
             Return Me.m_NTEDataInputs
@@ -1977,10 +2121,11 @@ Partial Public Class Configuration
     End Property
 
 
+    Private m_InventorySurveyAssessments As IList(Of InventorySurveyAssessment)
     <DataMember()> Public Property InventorySurveyAssessments As IList(Of InventorySurveyAssessment)
         Get
             If Me.m_InventorySurveyAssessments Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctInventorySurveyAssessments) > m_RefreshTimeLimit Then
-                Me.m_InventorySurveyAssessments = DeserializeLookup(Of List(Of InventorySurveyAssessment))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("InventorySurveyAssessments"))
+                Me.m_InventorySurveyAssessments = DeserializeLookup(Of List(Of InventorySurveyAssessment))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("InventorySurveyAssessments"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctInventorySurveyAssessments) = TormevoDateTime.Now
             End If
             Return Me.m_InventorySurveyAssessments
@@ -1990,10 +2135,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_InventorySurveyStatuses As IList(Of InventorySurveyStatus)
     <DataMember()> Public Property InventorySurveyStatuses As IList(Of InventorySurveyStatus)
         Get
             If Me.m_InventorySurveyStatuses Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctInventorySurveyStatuses) > m_RefreshTimeLimit Then
-                Me.m_InventorySurveyStatuses = DeserializeLookup(Of List(Of InventorySurveyStatus))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("InventorySurveyStatuses"))
+                Me.m_InventorySurveyStatuses = DeserializeLookup(Of List(Of InventorySurveyStatus))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("InventorySurveyStatuses"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctInventorySurveyStatuses) = TormevoDateTime.Now
             End If
             Return Me.m_InventorySurveyStatuses
@@ -2004,10 +2150,11 @@ Partial Public Class Configuration
     End Property
 
 
+    Private m_NewApplicantPriceAcceptanceMethods As IList(Of NewApplicantPriceAcceptanceMethod)
     <DataMember()> Public Property NewApplicantPriceAcceptanceMethods As IList(Of NewApplicantPriceAcceptanceMethod)
         Get
             If Me.m_NewApplicantPriceAcceptanceMethods Is Nothing Then
-                Me.m_NewApplicantPriceAcceptanceMethods = DeserializeLookup(Of List(Of NewApplicantPriceAcceptanceMethod))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("NewApplicantPriceAcceptanceMethods"))
+                Me.m_NewApplicantPriceAcceptanceMethods = DeserializeLookup(Of List(Of NewApplicantPriceAcceptanceMethod))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("NewApplicantPriceAcceptanceMethods"))
             End If
 
             Return Me.m_NewApplicantPriceAcceptanceMethods
@@ -2017,11 +2164,12 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_ViolationReviewPeriodDefinitions As IList(Of ViolationReviewPeriodDefinition)
     <DataMember()> Public Property ViolationReviewPeriodDefinitions As IList(Of ViolationReviewPeriodDefinition)
 
         Get
             If Me.m_ViolationReviewPeriodDefinitions Is Nothing Then
-                Me.m_ViolationReviewPeriodDefinitions = DeserializeLookup(Of List(Of ViolationReviewPeriodDefinition))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("ViolationReviewPeriodDefinitions"))
+                Me.m_ViolationReviewPeriodDefinitions = DeserializeLookup(Of List(Of ViolationReviewPeriodDefinition))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("ViolationReviewPeriodDefinitions"))
             End If
 
             Return Me.m_ViolationReviewPeriodDefinitions
@@ -2031,10 +2179,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_MultipleDisqualificationsImplementations As IList(Of MultipleDisqualificationsImplementation)
     <DataMember()> Public Property MultipleDisqualificationsImplementations As IList(Of MultipleDisqualificationsImplementation)
         Get
             If Me.m_MultipleDisqualificationsImplementations Is Nothing Then
-                Me.m_MultipleDisqualificationsImplementations = DeserializeLookup(Of List(Of MultipleDisqualificationsImplementation))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("MultipleDisqualificationsImplementations"))
+                Me.m_MultipleDisqualificationsImplementations = DeserializeLookup(Of List(Of MultipleDisqualificationsImplementation))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("MultipleDisqualificationsImplementations"))
             End If
 
             Return Me.m_MultipleDisqualificationsImplementations
@@ -2045,10 +2194,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_ExpenseRevenueCategories As IList(Of ExpenseRevenueCategory)
     <DataMember()> Public Property ExpenseRevenueCategories As IList(Of ExpenseRevenueCategory)
         Get
             If Me.m_ExpenseRevenueCategories Is Nothing Then
-                Me.m_ExpenseRevenueCategories = DeserializeLookup(Of List(Of ExpenseRevenueCategory))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("ExpenseRevenueCategories"))
+                Me.m_ExpenseRevenueCategories = DeserializeLookup(Of List(Of ExpenseRevenueCategory))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("ExpenseRevenueCategories"))
             End If
 
             Return Me.m_ExpenseRevenueCategories
@@ -2059,10 +2209,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_GrantTypes As IList(Of GrantType)
     <DataMember()> Public Property GrantTypes As IList(Of GrantType)
         Get
             If Me.m_GrantTypes Is Nothing Then
-                Me.m_GrantTypes = DeserializeLookup(Of List(Of GrantType))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("GrantTypes"))
+                Me.m_GrantTypes = DeserializeLookup(Of List(Of GrantType))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("GrantTypes"))
             End If
 
             Return Me.m_GrantTypes
@@ -2073,10 +2224,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_EncumbranceMethod As IList(Of EncumbranceMethod)
     <DataMember()> Public Property EncumbranceMethod As IList(Of EncumbranceMethod)
         Get
             If Me.m_EncumbranceMethod Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctencumbranceMethods) > m_RefreshTimeLimit Then
-                Me.m_EncumbranceMethod = DeserializeLookup(Of List(Of EncumbranceMethod))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("EncumbranceMethod"))
+                Me.m_EncumbranceMethod = DeserializeLookup(Of List(Of EncumbranceMethod))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("EncumbranceMethod"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctencumbranceMethods) = TormevoDateTime.Now
             End If
             Return Me.m_EncumbranceMethod
@@ -2086,10 +2238,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_ComplianceBuyAssessments As IList(Of ComplianceBuyAssessment)
     <DataMember()> Public Property ComplianceBuyAssessments As IList(Of ComplianceBuyAssessment)
         Get
             If Me.m_ComplianceBuyAssessments Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctComplianceBuyAssessments) > m_RefreshTimeLimit Then
-                Me.m_ComplianceBuyAssessments = DeserializeLookup(Of List(Of ComplianceBuyAssessment))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("ComplianceBuyAssessments"))
+                Me.m_ComplianceBuyAssessments = DeserializeLookup(Of List(Of ComplianceBuyAssessment))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("ComplianceBuyAssessments"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctComplianceBuyAssessments) = TormevoDateTime.Now
             End If
             Return Me.m_ComplianceBuyAssessments
@@ -2099,10 +2252,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_AssessmentType As IList(Of AssessmentType)
     <DataMember()> Public Property AssessmentType As IList(Of AssessmentType)
         Get
             If Me.m_AssessmentType Is Nothing Then
-                Me.m_AssessmentType = DeserializeLookup(Of List(Of AssessmentType))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("AssessmentType"))
+                Me.m_AssessmentType = DeserializeLookup(Of List(Of AssessmentType))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("AssessmentType"))
             End If
 
             Return Me.m_AssessmentType
@@ -2112,10 +2266,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_ComplianceBuyStatuses As IList(Of ComplianceBuyStatus)
     <DataMember()> Public Property ComplianceBuyStatuses As IList(Of ComplianceBuyStatus)
         Get
             If Me.m_ComplianceBuyStatuses Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctComplianceBuyStatuses) > m_RefreshTimeLimit Then
-                Me.m_ComplianceBuyStatuses = DeserializeLookup(Of List(Of ComplianceBuyStatus))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("ComplianceBuyStatuses"))
+                Me.m_ComplianceBuyStatuses = DeserializeLookup(Of List(Of ComplianceBuyStatus))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("ComplianceBuyStatuses"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctComplianceBuyStatuses) = TormevoDateTime.Now
             End If
             Return Me.m_ComplianceBuyStatuses
@@ -2125,10 +2280,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_InventoryAuditAssessments As IList(Of InventoryAuditAssessment)
     <DataMember()> Public Property InventoryAuditAssessments As IList(Of InventoryAuditAssessment)
         Get
             If Me.m_InventoryAuditAssessments Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctInventoryAuditAssessments) > m_RefreshTimeLimit Then
-                Me.m_InventoryAuditAssessments = DeserializeLookup(Of List(Of InventoryAuditAssessment))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("InventoryAuditAssessments"))
+                Me.m_InventoryAuditAssessments = DeserializeLookup(Of List(Of InventoryAuditAssessment))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("InventoryAuditAssessments"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctInventoryAuditAssessments) = TormevoDateTime.Now
             End If
             Return Me.m_InventoryAuditAssessments
@@ -2138,10 +2294,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_InventoryAuditStatuses As IList(Of InventoryAuditStatus)
     <DataMember()> Public Property InventoryAuditStatuses As IList(Of InventoryAuditStatus)
         Get
             If Me.m_InventoryAuditStatuses Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctInventoryAuditStatuses) > m_RefreshTimeLimit Then
-                Me.m_InventoryAuditStatuses = DeserializeLookup(Of List(Of InventoryAuditStatus))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("InventoryAuditStatuses"))
+                Me.m_InventoryAuditStatuses = DeserializeLookup(Of List(Of InventoryAuditStatus))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("InventoryAuditStatuses"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctInventoryAuditStatuses) = TormevoDateTime.Now
             End If
             Return Me.m_InventoryAuditStatuses
@@ -2151,10 +2308,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_VendorHighRiskReasons As IList(Of VendorHighRiskReason)
     <DataMember()> Public Property VendorHighRiskReasons As IList(Of VendorHighRiskReason)
         Get
             If Me.m_VendorHighRiskReasons Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctVendorHighRiskReasons) > m_RefreshTimeLimit Then
-                Me.m_VendorHighRiskReasons = DeserializeLookup(Of List(Of VendorHighRiskReason))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("VendorHighRiskReasons"))
+                Me.m_VendorHighRiskReasons = DeserializeLookup(Of List(Of VendorHighRiskReason))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("VendorHighRiskReasons"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctVendorHighRiskReasons) = TormevoDateTime.Now
             End If
             Return Me.m_VendorHighRiskReasons
@@ -2164,10 +2322,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_CommunicationTemplateTypes As IList(Of VendorCommunicationTemplateType)
     <DataMember()> Public Property CommunicationTemplateTypes As IList(Of VendorCommunicationTemplateType)
         Get
             If Me.m_CommunicationTemplateTypes Is Nothing Then
-                Me.m_CommunicationTemplateTypes = DeserializeLookup(Of List(Of VendorCommunicationTemplateType))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("CommunicationTemplateTypes"))
+                Me.m_CommunicationTemplateTypes = DeserializeLookup(Of List(Of VendorCommunicationTemplateType))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("CommunicationTemplateTypes"))
             End If
 
             Return Me.m_CommunicationTemplateTypes
@@ -2177,10 +2336,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_AlgorithmDomains As IList(Of AlgorithmDomain)
     <DataMember()> Public Property AlgorithmDomains As IList(Of AlgorithmDomain)
         Get
             If Me.m_AlgorithmDomains Is Nothing Then
-                Me.m_AlgorithmDomains = DeserializeLookup(Of List(Of AlgorithmDomain))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("AlgorithmDomains"))
+                Me.m_AlgorithmDomains = DeserializeLookup(Of List(Of AlgorithmDomain))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("AlgorithmDomains"))
             End If
 
             Return Me.m_AlgorithmDomains
@@ -2190,10 +2350,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_AlgorithmFunctions As IList(Of AlgorithmFunction)
     <DataMember()> Public Property AlgorithmFunctions As IList(Of AlgorithmFunction)
         Get
             If Me.m_AlgorithmFunctions Is Nothing Then
-                Me.m_AlgorithmFunctions = DeserializeLookup(Of List(Of AlgorithmFunction))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("AlgorithmFunctions"))
+                Me.m_AlgorithmFunctions = DeserializeLookup(Of List(Of AlgorithmFunction))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("AlgorithmFunctions"))
             End If
 
             Return Me.m_AlgorithmFunctions
@@ -2203,10 +2364,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_AlgorithmOperators As IList(Of AlgorithmOperator)
     <DataMember()> Public Property AlgorithmOperators As IList(Of AlgorithmOperator)
         Get
             If Me.m_AlgorithmOperators Is Nothing Then
-                Me.m_AlgorithmOperators = DeserializeLookup(Of List(Of AlgorithmOperator))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("AlgorithmOperators"))
+                Me.m_AlgorithmOperators = DeserializeLookup(Of List(Of AlgorithmOperator))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("AlgorithmOperators"))
             End If
 
             Return Me.m_AlgorithmOperators
@@ -2216,10 +2378,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_AlgorithmPlaceholders As IList(Of AlgorithmPlaceholder)
     <DataMember()> Public Property AlgorithmPlaceholders As IList(Of AlgorithmPlaceholder)
         Get
             If Me.m_AlgorithmPlaceholders Is Nothing Then
-                Me.m_AlgorithmPlaceholders = DeserializeLookup(Of List(Of AlgorithmPlaceholder))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("AlgorithmPlaceholders"))
+                Me.m_AlgorithmPlaceholders = DeserializeLookup(Of List(Of AlgorithmPlaceholder))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("AlgorithmPlaceholders"))
             End If
 
             Return Me.m_AlgorithmPlaceholders
@@ -2229,25 +2392,27 @@ Partial Public Class Configuration
         End Set
     End Property
 
-    <DataMember()> Public Property PreferredMethodsOfContact As IList(Of PreferredMethodOfContact)
+    Private m_PreferredMethodsOfContact As IList(Of Lookup.PreferredMethodOfContact)
+    <DataMember()> Public Property PreferredMethodsOfContact As IList(Of Lookup.PreferredMethodOfContact)
 
         Get
             If Me.m_PreferredMethodsOfContact Is Nothing Then
-                Me.m_PreferredMethodsOfContact = DeserializeLookup(Of List(Of PreferredMethodOfContact))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("PreferredMethodsOfContact"))
+                Me.m_PreferredMethodsOfContact = DeserializeLookup(Of List(Of Lookup.PreferredMethodOfContact))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("PreferredMethodsOfContact"))
             End If
 
             Return Me.m_PreferredMethodsOfContact
         End Get
-        Set(value As IList(Of PreferredMethodOfContact))
+        Set(value As IList(Of Lookup.PreferredMethodOfContact))
             Me.m_PreferredMethodsOfContact = value
         End Set
     End Property
 
+    Private m_ForecastComponentTypes As IList(Of ForecastComponentType)
     <DataMember()> Public Property ForecastComponentTypes As IList(Of ForecastComponentType)
 
         Get
             If Me.m_ForecastComponentTypes Is Nothing Then
-                Me.m_ForecastComponentTypes = DeserializeLookup(Of List(Of ForecastComponentType))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("ForecastComponentTypes"))
+                Me.m_ForecastComponentTypes = DeserializeLookup(Of List(Of ForecastComponentType))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("ForecastComponentTypes"))
             End If
 
             Return Me.m_ForecastComponentTypes
@@ -2257,10 +2422,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_ExternalFactorComparisonMetrics As IList(Of ExternalFactorComparisonMetric)
     <DataMember()> Public Property ExternalFactorComparisonMetrics As IList(Of ExternalFactorComparisonMetric)
         Get
             If Me.m_ExternalFactorComparisonMetrics Is Nothing Then
-                Me.m_ExternalFactorComparisonMetrics = DeserializeLookup(Of List(Of ExternalFactorComparisonMetric))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("ExternalFactorComparisonMetrics"))
+                Me.m_ExternalFactorComparisonMetrics = DeserializeLookup(Of List(Of ExternalFactorComparisonMetric))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("ExternalFactorComparisonMetrics"))
             End If
 
             Return Me.m_ExternalFactorComparisonMetrics
@@ -2270,10 +2436,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_VendorAppealOutcomes As IList(Of VendorAppealOutcome)
     <DataMember()> Public Property VendorAppealOutcomes As IList(Of VendorAppealOutcome)
         Get
             If Me.m_VendorAppealOutcomes Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctVendorAppealOutcomes) > m_RefreshTimeLimit Then
-                Me.m_VendorAppealOutcomes = DeserializeLookup(Of List(Of VendorAppealOutcome))(DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("VendorAppealOutcomes"))
+                Me.m_VendorAppealOutcomes = DeserializeLookup(Of List(Of VendorAppealOutcome))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("VendorAppealOutcomes"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctVendorAppealOutcomes) = TormevoDateTime.Now
             End If
             Return Me.m_VendorAppealOutcomes
@@ -2283,10 +2450,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_VendorAppealStatuses As IList(Of VendorAppealStatus)
     <DataMember()> Public Property VendorAppealStatuses As IList(Of VendorAppealStatus)
         Get
             If Me.m_VendorAppealStatuses Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctVendorAppealStatuses) > m_RefreshTimeLimit Then
-                Me.m_VendorAppealStatuses = DeserializeLookup(Of List(Of VendorAppealStatus))(DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("VendorAppealStatuses"))
+                Me.m_VendorAppealStatuses = DeserializeLookup(Of List(Of VendorAppealStatus))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("VendorAppealStatuses"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctVendorAppealStatuses) = TormevoDateTime.Now
             End If
             Return Me.m_VendorAppealStatuses
@@ -2296,10 +2464,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_HearingReasons As IList(Of HearingReason)
     <DataMember()> Public Property HearingReasons As IList(Of HearingReason)
         Get
             If Me.m_HearingReasons Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctHearingReasons) > m_RefreshTimeLimit Then
-                Me.m_HearingReasons = DeserializeLookup(Of List(Of HearingReason))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("HearingReasons"))
+                Me.m_HearingReasons = DeserializeLookup(Of List(Of HearingReason))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("HearingReasons"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctHearingReasons) = TormevoDateTime.Now
             End If
             Return Me.m_HearingReasons
@@ -2309,10 +2478,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_HearingOutcomes As IList(Of HearingOutcome)
     <DataMember()> Public Property HearingOutcomes As IList(Of HearingOutcome)
         Get
             If Me.m_HearingOutcomes Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctHearingOutcomes) > m_RefreshTimeLimit Then
-                Me.m_HearingOutcomes = DeserializeLookup(Of List(Of HearingOutcome))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("HearingOutcomes"))
+                Me.m_HearingOutcomes = DeserializeLookup(Of List(Of HearingOutcome))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("HearingOutcomes"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctHearingOutcomes) = TormevoDateTime.Now
             End If
             Return Me.m_HearingOutcomes
@@ -2322,10 +2492,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_HearingTypes As IList(Of HearingType)
     <DataMember()> Public Property HearingTypes As IList(Of HearingType)
         Get
             If Me.m_HearingTypes Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctHearingTypes) > m_RefreshTimeLimit Then
-                Me.m_HearingTypes = DeserializeLookup(Of List(Of HearingType))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("HearingTypes"))
+                Me.m_HearingTypes = DeserializeLookup(Of List(Of HearingType))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("HearingTypes"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctHearingTypes) = TormevoDateTime.Now
             End If
             Return Me.m_HearingTypes
@@ -2335,36 +2506,39 @@ Partial Public Class Configuration
         End Set
     End Property
 
-    <DataMember()> Public Property NutritionEducationClassModes As IList(Of NutritionEducationClassMode)
+    Private m_NutritionEducationClassModes As IList(Of Lookup.NutritionEducationClassMode)
+    <DataMember()> Public Property NutritionEducationClassModes As IList(Of Lookup.NutritionEducationClassMode)
         Get
             If Me.m_NutritionEducationClassModes Is Nothing Then
-                Me.m_NutritionEducationClassModes = DeserializeLookup(Of List(Of NutritionEducationClassMode))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("NutritionEducationClassModes"))
+                Me.m_NutritionEducationClassModes = DeserializeLookup(Of List(Of Lookup.NutritionEducationClassMode))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("NutritionEducationClassModes"))
             End If
 
             Return Me.m_NutritionEducationClassModes
         End Get
-        Set(value As IList(Of NutritionEducationClassMode))
+        Set(value As IList(Of Lookup.NutritionEducationClassMode))
             Me.m_NutritionEducationClassModes = value
         End Set
     End Property
 
-    <DataMember()> Public Property OnlineApplicantStatus As IList(Of OnlineApplicantStatus)
+    Private m_OnlineApplicantStatus As IList(Of Lookup.OnlineApplicantStatus)
+    <DataMember()> Public Property OnlineApplicantStatus As IList(Of Lookup.OnlineApplicantStatus)
         Get
             If Me.m_OnlineApplicantStatus Is Nothing Then
-                Me.m_OnlineApplicantStatus = DeserializeLookup(Of List(Of OnlineApplicantStatus))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("OnlineApplicantStatus"))
+                Me.m_OnlineApplicantStatus = DeserializeLookup(Of List(Of Lookup.OnlineApplicantStatus))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("OnlineApplicantStatus"))
             End If
 
             Return Me.m_OnlineApplicantStatus
         End Get
-        Set(value As IList(Of OnlineApplicantStatus))
+        Set(value As IList(Of Lookup.OnlineApplicantStatus))
             Me.m_OnlineApplicantStatus = value
         End Set
     End Property
 
+    Private m_AppointmentStatuses As IList(Of AppointmentStatus)
     <DataMember()> Public Property AppointmentStatuses As IList(Of AppointmentStatus)
         Get
             If Me.m_AppointmentStatuses Is Nothing Then
-                Me.m_AppointmentStatuses = DeserializeLookup(Of List(Of AppointmentStatus))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("AppointmentStatuses"))
+                Me.m_AppointmentStatuses = DeserializeLookup(Of List(Of AppointmentStatus))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("AppointmentStatuses"))
             End If
 
             Return Me.m_AppointmentStatuses
@@ -2374,10 +2548,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_AppointmentMadeTypes As IList(Of AppointmentMadeType)
     <DataMember()> Public Property AppointmentMadeTypes As IList(Of AppointmentMadeType)
         Get
             If Me.m_AppointmentMadeTypes Is Nothing Then
-                Me.m_AppointmentMadeTypes = DeserializeLookup(Of List(Of AppointmentMadeType))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("AppointmentMadeTypes"))
+                Me.m_AppointmentMadeTypes = DeserializeLookup(Of List(Of AppointmentMadeType))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("AppointmentMadeTypes"))
             End If
 
             Return Me.m_AppointmentMadeTypes
@@ -2387,11 +2562,12 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_AlternateFundingSources As IList(Of AlternateFundingSource)
     <DataMember()> Public Property AlternateFundingSources As IList(Of AlternateFundingSource)
 
         Get
             If Me.m_AlternateFundingSources Is Nothing Then
-                Me.m_AlternateFundingSources = DeserializeLookup(Of List(Of AlternateFundingSource))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("AlternateFundingSources"))
+                Me.m_AlternateFundingSources = DeserializeLookup(Of List(Of AlternateFundingSource))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("AlternateFundingSources"))
             End If
 
             Return Me.m_AlternateFundingSources
@@ -2401,10 +2577,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_PendingListOverrideReasons As IList(Of PendingListOverrideReason)
     <DataMember()> Public Property PendingListOverrideReasons As IList(Of PendingListOverrideReason)
         Get
             If Me.m_PendingListOverrideReasons Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctPendingListOverrideReasons) > m_RefreshTimeLimit Then
-                Me.m_PendingListOverrideReasons = DeserializeLookup(Of List(Of PendingListOverrideReason))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("PendingListOverrideReasons"))
+                Me.m_PendingListOverrideReasons = DeserializeLookup(Of List(Of PendingListOverrideReason))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("PendingListOverrideReasons"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctPendingListOverrideReasons) = TormevoDateTime.Now
             End If
             Return Me.m_PendingListOverrideReasons
@@ -2414,10 +2591,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_PendingListAddedReasons As IList(Of PendingListAddedReason)
     <DataMember()> Public Property PendingListAddedReasons As IList(Of PendingListAddedReason)
         Get
             If Me.m_PendingListAddedReasons Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctPendingListAddedReasons) > m_RefreshTimeLimit Then
-                Me.m_PendingListAddedReasons = DeserializeLookup(Of List(Of PendingListAddedReason))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("PendingListAddedReasons"))
+                Me.m_PendingListAddedReasons = DeserializeLookup(Of List(Of PendingListAddedReason))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("PendingListAddedReasons"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctPendingListAddedReasons) = TormevoDateTime.Now
             End If
             Return Me.m_PendingListAddedReasons
@@ -2427,10 +2605,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_PendingListRemovedReasons As IList(Of PendingListRemovedReason)
     <DataMember()> Public Property PendingListRemovedReasons As IList(Of PendingListRemovedReason)
         Get
             If Me.m_PendingListRemovedReasons Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctPendingListRemovedReasons) > m_RefreshTimeLimit Then
-                Me.m_PendingListRemovedReasons = DeserializeLookup(Of List(Of PendingListRemovedReason))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("PendingListRemovedReasons"))
+                Me.m_PendingListRemovedReasons = DeserializeLookup(Of List(Of PendingListRemovedReason))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("PendingListRemovedReasons"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctPendingListRemovedReasons) = TormevoDateTime.Now
             End If
             Return Me.m_PendingListRemovedReasons
@@ -2440,10 +2619,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_PendingListClearReasons As IList(Of PendingListClearReason)
     <DataMember()> Public Property PendingListClearReasons As IList(Of PendingListClearReason)
         Get
             If Me.m_PendingListClearReasons Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctPendingListClearReasons) > m_RefreshTimeLimit Then
-                Me.m_PendingListClearReasons = DeserializeLookup(Of List(Of PendingListClearReason))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("PendingListClearReasons"))
+                Me.m_PendingListClearReasons = DeserializeLookup(Of List(Of PendingListClearReason))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("PendingListClearReasons"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctPendingListClearReasons) = TormevoDateTime.Now
             End If
             Return Me.m_PendingListClearReasons
@@ -2453,10 +2633,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_PendingListStatuses As IList(Of PendingListStatus)
     <DataMember()> Public Property PendingListStatuses As IList(Of PendingListStatus)
         Get
             If Me.m_PendingListStatuses Is Nothing Then
-                Me.m_PendingListStatuses = DeserializeLookup(Of List(Of PendingListStatus))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("PendingListStatuses"))
+                Me.m_PendingListStatuses = DeserializeLookup(Of List(Of PendingListStatus))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("PendingListStatuses"))
             End If
 
             Return Me.m_PendingListStatuses
@@ -2466,10 +2647,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_AppointmentCancelReasons As IList(Of AppointmentCancelReason)
     <DataMember()> Public Property AppointmentCancelReasons As IList(Of AppointmentCancelReason)
         Get
             If Me.m_AppointmentCancelReasons Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctAppointmentCancelReasons) > m_RefreshTimeLimit Then
-                Me.m_AppointmentCancelReasons = DeserializeLookup(Of List(Of AppointmentCancelReason))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("AppointmentCancelReasons"))
+                Me.m_AppointmentCancelReasons = DeserializeLookup(Of List(Of AppointmentCancelReason))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("AppointmentCancelReasons"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctAppointmentCancelReasons) = TormevoDateTime.Now
             End If
             Return Me.m_AppointmentCancelReasons
@@ -2479,10 +2661,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_AppointmentRescheduleReasons As IList(Of AppointmentRescheduleReason)
     <DataMember()> Public Property AppointmentRescheduleReasons As IList(Of AppointmentRescheduleReason)
         Get
             If Me.m_AppointmentRescheduleReasons Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctAppointmentRescheduleReasons) > m_RefreshTimeLimit Then
-                Me.m_AppointmentRescheduleReasons = DeserializeLookup(Of List(Of AppointmentRescheduleReason))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("AppointmentRescheduleReasons"))
+                Me.m_AppointmentRescheduleReasons = DeserializeLookup(Of List(Of AppointmentRescheduleReason))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("AppointmentRescheduleReasons"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctAppointmentRescheduleReasons) = TormevoDateTime.Now
             End If
             Return Me.m_AppointmentRescheduleReasons
@@ -2492,11 +2675,12 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_EventTypes As IList(Of EventType)
     <DataMember()> Public Property EventTypes As IList(Of EventType)
 
         Get
             If Me.m_EventTypes Is Nothing Then
-                Me.m_EventTypes = DeserializeLookup(Of List(Of EventType))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("EventTypes"))
+                Me.m_EventTypes = DeserializeLookup(Of List(Of EventType))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("EventTypes"))
             End If
 
             Return Me.m_EventTypes
@@ -2506,11 +2690,12 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_TrainingEventTypes As IList(Of TrainingEventType)
     <DataMember()> Public Property TrainingEventTypes As IList(Of TrainingEventType)
 
         Get
             If Me.m_TrainingEventTypes Is Nothing Then
-                Me.m_TrainingEventTypes = DeserializeLookup(Of List(Of TrainingEventType))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("TrainingEventTypes"))
+                Me.m_TrainingEventTypes = DeserializeLookup(Of List(Of TrainingEventType))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("TrainingEventTypes"))
             End If
             Return Me.m_TrainingEventTypes
         End Get
@@ -2519,11 +2704,12 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_StaffRoleCodes As IList(Of StaffRoleCode)
     <DataMember()> Public Property StaffRoleCodes As IList(Of StaffRoleCode)
 
         Get
             If Me.m_StaffRoleCodes Is Nothing Then
-                Me.m_StaffRoleCodes = DeserializeLookup(Of List(Of StaffRoleCode))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("StaffRoleCodes"))
+                Me.m_StaffRoleCodes = DeserializeLookup(Of List(Of StaffRoleCode))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("StaffRoleCodes"))
 
             End If
 
@@ -2534,11 +2720,12 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_VendorRepresentativeTypes As IList(Of VendorRepresentativeType)
     <DataMember()> Public Property VendorRepresentativeTypes As IList(Of VendorRepresentativeType)
 
         Get
             If Me.m_VendorRepresentativeTypes Is Nothing Then
-                Me.m_VendorRepresentativeTypes = DeserializeLookup(Of List(Of VendorRepresentativeType))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("VendorRepresentativeTypes"))
+                Me.m_VendorRepresentativeTypes = DeserializeLookup(Of List(Of VendorRepresentativeType))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("VendorRepresentativeTypes"))
             End If
 
             Return Me.m_VendorRepresentativeTypes
@@ -2548,11 +2735,12 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_NonAnalysisOpenInvestigationReasons As IList(Of NonAnalysisOpenInvestigationReason)
     <DataMember()> Public Property NonAnalysisOpenInvestigationReasons As IList(Of NonAnalysisOpenInvestigationReason)
 
         Get
             If Me.m_NonAnalysisOpenInvestigationReasons Is Nothing Then
-                Me.m_NonAnalysisOpenInvestigationReasons = DeserializeLookup(Of List(Of NonAnalysisOpenInvestigationReason))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("NonAnalysisOpenInvestigationReasons"))
+                Me.m_NonAnalysisOpenInvestigationReasons = DeserializeLookup(Of List(Of NonAnalysisOpenInvestigationReason))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("NonAnalysisOpenInvestigationReasons"))
             End If
 
             Return Me.m_NonAnalysisOpenInvestigationReasons
@@ -2562,10 +2750,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_MedicaidVerificationResponses As IList(Of MedicaidVerificationResponse)
     <DataMember()> Public Property MedicaidVerificationResponses As IList(Of MedicaidVerificationResponse)
         Get
             If Me.m_MedicaidVerificationResponses Is Nothing Then
-                Me.m_MedicaidVerificationResponses = DeserializeLookup(Of List(Of MedicaidVerificationResponse))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("MedicaidVerificationResponses"))
+                Me.m_MedicaidVerificationResponses = DeserializeLookup(Of List(Of MedicaidVerificationResponse))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("MedicaidVerificationResponses"))
             End If
             Return Me.m_MedicaidVerificationResponses
         End Get
@@ -2574,11 +2763,12 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_ExpenseReportStatuses As IList(Of ExpenseReportStatus)
     <DataMember()> Public Property ExpenseReportStatuses As IList(Of ExpenseReportStatus)
 
         Get
             If Me.m_ExpenseReportStatuses Is Nothing Then
-                Me.m_ExpenseReportStatuses = DeserializeLookup(Of List(Of ExpenseReportStatus))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("ExpenseReportStatuses"))
+                Me.m_ExpenseReportStatuses = DeserializeLookup(Of List(Of ExpenseReportStatus))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("ExpenseReportStatuses"))
             End If
 
             Return Me.m_ExpenseReportStatuses
@@ -2588,10 +2778,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_PotentialEligibleType As IList(Of PotentialEligibleType)
     <DataMember()> Public Property PotentialEligibleType As IList(Of PotentialEligibleType)
         Get
             If Me.m_PotentialEligibleType Is Nothing Then
-                Me.m_PotentialEligibleType = DeserializeLookup(Of List(Of PotentialEligibleType))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("PotentialEligibleType"))
+                Me.m_PotentialEligibleType = DeserializeLookup(Of List(Of PotentialEligibleType))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("PotentialEligibleType"))
             End If
 
             Return Me.m_PotentialEligibleType
@@ -2601,10 +2792,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_MedicaidBillingDetailStatuses As IList(Of MedicaidBillingDetailStatus)
     <DataMember()> Public Property MedicaidBillingDetailStatuses As IList(Of MedicaidBillingDetailStatus)
         Get
             If Me.m_MedicaidBillingDetailStatuses Is Nothing Then
-                Me.m_MedicaidBillingDetailStatuses = DeserializeLookup(Of List(Of MedicaidBillingDetailStatus))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("MedicaidBillingDetailStatuses"))
+                Me.m_MedicaidBillingDetailStatuses = DeserializeLookup(Of List(Of MedicaidBillingDetailStatus))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("MedicaidBillingDetailStatuses"))
             End If
             Return Me.m_MedicaidBillingDetailStatuses
         End Get
@@ -2613,10 +2805,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_CaseInvestigationReasons As IList(Of CaseInvestigationReason)
     <DataMember()> Public Property CaseInvestigationReasons As IList(Of CaseInvestigationReason)
         Get
             If Me.m_CaseInvestigationReasons Is Nothing Then
-                Me.m_CaseInvestigationReasons = DeserializeLookup(Of List(Of CaseInvestigationReason))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("CaseInvestigationReasons"))
+                Me.m_CaseInvestigationReasons = DeserializeLookup(Of List(Of CaseInvestigationReason))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("CaseInvestigationReasons"))
             End If
             Return Me.m_CaseInvestigationReasons
         End Get
@@ -2625,11 +2818,12 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_SanctionStatuses As IList(Of SanctionStatus)
     <DataMember()> Public Property SanctionStatuses As IList(Of SanctionStatus)
 
         Get
             If Me.m_SanctionStatuses Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctSanctionStatuses) > m_RefreshTimeLimit Then
-                Me.m_SanctionStatuses = DeserializeLookup(Of List(Of SanctionStatus))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("SanctionStatuses"))
+                Me.m_SanctionStatuses = DeserializeLookup(Of List(Of SanctionStatus))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("SanctionStatuses"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctSanctionStatuses) = TormevoDateTime.Now
             End If
             Return Me.m_SanctionStatuses
@@ -2639,11 +2833,12 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_CaseFileFinalAssessments As IList(Of CaseFileFinalAssessment)
     <DataMember()> Public Property CaseFileFinalAssessments As IList(Of CaseFileFinalAssessment)
 
         Get
             If Me.m_CaseFileFinalAssessments Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctCaseFileFinalAssessments) > m_RefreshTimeLimit Then
-                Me.m_CaseFileFinalAssessments = DeserializeLookup(Of List(Of CaseFileFinalAssessment))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("CaseFileFinalAssessments"))
+                Me.m_CaseFileFinalAssessments = DeserializeLookup(Of List(Of CaseFileFinalAssessment))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("CaseFileFinalAssessments"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctCaseFileFinalAssessments) = TormevoDateTime.Now
             End If
             Return Me.m_CaseFileFinalAssessments
@@ -2653,11 +2848,12 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_SanctionTerms As IList(Of SanctionTerm)
     <DataMember()> Public Property SanctionTerms As IList(Of SanctionTerm)
 
         Get
             If Me.m_SanctionTerms Is Nothing Then
-                Me.m_SanctionTerms = DeserializeLookup(Of List(Of SanctionTerm))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("SanctionTerms"))
+                Me.m_SanctionTerms = DeserializeLookup(Of List(Of SanctionTerm))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("SanctionTerms"))
             End If
 
             Return Me.m_SanctionTerms
@@ -2667,11 +2863,12 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_SanctionTypes As IList(Of SanctionType)
     <DataMember()> Public Property SanctionTypes As IList(Of SanctionType)
 
         Get
             If Me.m_SanctionTypes Is Nothing Then
-                Me.m_SanctionTypes = DeserializeLookup(Of List(Of SanctionType))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("SanctionTypes"))
+                Me.m_SanctionTypes = DeserializeLookup(Of List(Of SanctionType))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("SanctionTypes"))
             End If
 
             Return Me.m_SanctionTypes
@@ -2681,10 +2878,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_CaseAppealReasons As IList(Of CaseAppealReason)
     <DataMember()> Public Property CaseAppealReasons As IList(Of CaseAppealReason)
         Get
             If Me.m_CaseAppealReasons Is Nothing Then
-                Me.m_CaseAppealReasons = DeserializeLookup(Of List(Of CaseAppealReason))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("CaseAppealReasons"))
+                Me.m_CaseAppealReasons = DeserializeLookup(Of List(Of CaseAppealReason))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("CaseAppealReasons"))
             End If
 
             Return Me.m_CaseAppealReasons
@@ -2694,11 +2892,12 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_CaseAppealStatuses As IList(Of CaseAppealStatus)
     <DataMember()> Public Property CaseAppealStatuses As IList(Of CaseAppealStatus)
 
         Get
             If Me.m_CaseAppealStatuses Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctCaseAppealStatuses) > m_RefreshTimeLimit Then
-                Me.m_CaseAppealStatuses = DeserializeLookup(Of List(Of CaseAppealStatus))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("CaseAppealStatuses"))
+                Me.m_CaseAppealStatuses = DeserializeLookup(Of List(Of CaseAppealStatus))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("CaseAppealStatuses"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctCaseAppealStatuses) = TormevoDateTime.Now
             End If
             Return Me.m_CaseAppealStatuses
@@ -2708,11 +2907,12 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_DashboardTypes As IList(Of DashboardType)
     <DataMember()> Public Property DashboardTypes As IList(Of DashboardType)
 
         Get
             If Me.m_DashboardTypes Is Nothing Then
-                Me.m_DashboardTypes = DeserializeLookup(Of List(Of DashboardType))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("DashboardTypes"))
+                Me.m_DashboardTypes = DeserializeLookup(Of List(Of DashboardType))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("DashboardTypes"))
             End If
             Return Me.m_DashboardTypes
         End Get
@@ -2721,11 +2921,12 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_WaitListRemovalReasons As IList(Of WaitListRemovalReason)
     <DataMember()> Public Property WaitListRemovalReasons As IList(Of WaitListRemovalReason)
 
         Get
             If Me.m_WaitListRemovalReasons Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctWaitListRemovalReasons) > m_RefreshTimeLimit Then
-                Me.m_WaitListRemovalReasons = DeserializeLookup(Of List(Of WaitListRemovalReason))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("WaitListRemovalReasons"))
+                Me.m_WaitListRemovalReasons = DeserializeLookup(Of List(Of WaitListRemovalReason))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("WaitListRemovalReasons"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctWaitListRemovalReasons) = TormevoDateTime.Now
             End If
             Return Me.m_WaitListRemovalReasons
@@ -2735,11 +2936,12 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_OrganizationTypes As IList(Of OrganizationType)
     <DataMember()> Public Property OrganizationTypes As IList(Of OrganizationType)
 
         Get
             If Me.m_OrganizationTypes Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctOrganizationTypes) > m_RefreshTimeLimit Then
-                Me.m_OrganizationTypes = DeserializeLookup(Of List(Of OrganizationType))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("OrganizationTypes"))
+                Me.m_OrganizationTypes = DeserializeLookup(Of List(Of OrganizationType))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("OrganizationTypes"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctOrganizationTypes) = TormevoDateTime.Now
             End If
             Return Me.m_OrganizationTypes
@@ -2749,10 +2951,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_OutreachOrganizationTypes As IList(Of OutreachOrganizationType)
     <DataMember()> Public Property OutreachOrganizationTypes As IList(Of OutreachOrganizationType)
         Get
             If Me.m_OutreachOrganizationTypes Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctOutreachOrganizationTypes) > m_RefreshTimeLimit Then
-                Me.m_OutreachOrganizationTypes = DeserializeLookup(Of List(Of OutreachOrganizationType))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("OutreachOrganizationTypes"))
+                Me.m_OutreachOrganizationTypes = DeserializeLookup(Of List(Of OutreachOrganizationType))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("OutreachOrganizationTypes"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctOutreachOrganizationTypes) = TormevoDateTime.Now
             End If
             Return Me.m_OutreachOrganizationTypes
@@ -2762,10 +2965,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_OutreachOrganizationSiteTypes As IList(Of OutreachOrganizationSiteType)
     <DataMember()> Public Property OutreachOrganizationSiteTypes As IList(Of OutreachOrganizationSiteType)
         Get
             If Me.m_OutreachOrganizationSiteTypes Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctOutreachOrganizationSiteTypes) > m_RefreshTimeLimit Then
-                Me.m_OutreachOrganizationSiteTypes = DeserializeLookup(Of List(Of OutreachOrganizationSiteType))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("OutreachOrganizationSiteTypes"))
+                Me.m_OutreachOrganizationSiteTypes = DeserializeLookup(Of List(Of OutreachOrganizationSiteType))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("OutreachOrganizationSiteTypes"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctOutreachOrganizationSiteTypes) = TormevoDateTime.Now
             End If
             Return Me.m_OutreachOrganizationSiteTypes
@@ -2775,10 +2979,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_OutreachIndividualCommunicationPreferences As IList(Of OutreachIndividualCommunicationPreference)
     <DataMember()> Public Property OutreachIndividualCommunicationPreferences As IList(Of OutreachIndividualCommunicationPreference)
         Get
             If Me.m_OutreachIndividualCommunicationPreferences Is Nothing Then
-                Me.m_OutreachIndividualCommunicationPreferences = DeserializeLookup(Of List(Of OutreachIndividualCommunicationPreference))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("OutreachIndividualCommunicationPreferences"))
+                Me.m_OutreachIndividualCommunicationPreferences = DeserializeLookup(Of List(Of OutreachIndividualCommunicationPreference))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("OutreachIndividualCommunicationPreferences"))
             End If
 
             Return Me.m_OutreachIndividualCommunicationPreferences
@@ -2788,10 +2993,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_Regions As IList(Of Region)
     <DataMember()> Public Property Regions As IList(Of Region)
         Get
             If Me.m_Regions Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctRegions) > m_RefreshTimeLimit Then
-                Me.m_Regions = DeserializeLookup(Of List(Of Region))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("Regions"))
+                Me.m_Regions = DeserializeLookup(Of List(Of Region))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("Regions"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctRegions) = TormevoDateTime.Now
             End If
             Return Me.m_Regions
@@ -2801,37 +3007,40 @@ Partial Public Class Configuration
         End Set
     End Property
 
-    <DataMember()> Public Property StaffEventStatuses As IList(Of StaffEventStatus)
+    Private m_StaffEventStatuses As IList(Of Lookup.StaffEventStatus)
+    <DataMember()> Public Property StaffEventStatuses As IList(Of Lookup.StaffEventStatus)
         Get
             If Me.m_StaffEventStatuses Is Nothing Then
-                Me.m_StaffEventStatuses = DeserializeLookup(Of List(Of StaffEventStatus))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("StaffEventStatuses"))
+                Me.m_StaffEventStatuses = DeserializeLookup(Of List(Of Lookup.StaffEventStatus))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("StaffEventStatuses"))
             End If
 
             Return Me.m_StaffEventStatuses
         End Get
-        Set(value As IList(Of StaffEventStatus))
+        Set(value As IList(Of Lookup.StaffEventStatus))
             Me.m_StaffEventStatuses = value
         End Set
     End Property
 
-    <DataMember()> Public Property StaffTrainingStatuses As IList(Of StaffTrainingStatus)
+    Private m_StaffTrainingStatuses As IList(Of Lookup.StaffTrainingStatus)
+    <DataMember()> Public Property StaffTrainingStatuses As IList(Of Lookup.StaffTrainingStatus)
         Get
             If Me.m_StaffTrainingStatuses Is Nothing Then
-                Me.m_StaffTrainingStatuses = DeserializeLookup(Of List(Of StaffTrainingStatus))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("StaffTrainingStatuses"))
+                Me.m_StaffTrainingStatuses = DeserializeLookup(Of List(Of Lookup.StaffTrainingStatus))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("StaffTrainingStatuses"))
             End If
 
             Return Me.m_StaffTrainingStatuses
         End Get
-        Set(value As IList(Of StaffTrainingStatus))
+        Set(value As IList(Of Lookup.StaffTrainingStatus))
             Me.m_StaffTrainingStatuses = value
         End Set
     End Property
 
+    Private m_EBTRedemptionTransactionTypes As IList(Of EBTRedemptionTransactionType)
     <DataMember()> Public Property EBTRedemptionTransactionTypes As IList(Of EBTRedemptionTransactionType)
 
         Get
             If Me.m_EBTRedemptionTransactionTypes Is Nothing Then
-                Me.m_EBTRedemptionTransactionTypes = DeserializeLookup(Of List(Of EBTRedemptionTransactionType))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("EBTRedemptionTransactionTypes"))
+                Me.m_EBTRedemptionTransactionTypes = DeserializeLookup(Of List(Of EBTRedemptionTransactionType))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("EBTRedemptionTransactionTypes"))
             End If
             Return Me.m_EBTRedemptionTransactionTypes
         End Get
@@ -2840,11 +3049,12 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_EBTErrorCodes As IList(Of EBTErrorCode)
     <DataMember()> Public Property EBTErrorCodes As IList(Of EBTErrorCode)
 
         Get
             If Me.m_EBTErrorCodes Is Nothing Then
-                Me.m_EBTErrorCodes = DeserializeLookup(Of List(Of EBTErrorCode))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("EBTErrorCodes"))
+                Me.m_EBTErrorCodes = DeserializeLookup(Of List(Of EBTErrorCode))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("EBTErrorCodes"))
             End If
             Return Me.m_EBTErrorCodes
         End Get
@@ -2853,11 +3063,12 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_EbtMessageTypes As IList(Of EbtMessageType)
     <DataMember()> Public Property EbtMessageTypes As IList(Of EbtMessageType)
 
         Get
             If Me.m_EbtMessageTypes Is Nothing Then
-                Me.m_EbtMessageTypes = DeserializeLookup(Of List(Of EbtMessageType))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("EbtMessageTypes"))
+                Me.m_EbtMessageTypes = DeserializeLookup(Of List(Of EbtMessageType))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("EbtMessageTypes"))
             End If
             Return Me.m_EbtMessageTypes
         End Get
@@ -2866,11 +3077,12 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_AltitudeBloodWorkAdjustments As IList(Of AltitudeBloodWorkAdjustment)
     <DataMember()> Public Property AltitudeBloodWorkAdjustments As IList(Of AltitudeBloodWorkAdjustment)
 
         Get
             If Me.m_AltitudeBloodWorkAdjustments Is Nothing Then
-                Me.m_AltitudeBloodWorkAdjustments = DeserializeLookup(Of List(Of AltitudeBloodWorkAdjustment))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("AltitudeBloodWorkAdjustments"))
+                Me.m_AltitudeBloodWorkAdjustments = DeserializeLookup(Of List(Of AltitudeBloodWorkAdjustment))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("AltitudeBloodWorkAdjustments"))
             End If
 
             Return Me.m_AltitudeBloodWorkAdjustments
@@ -2880,11 +3092,12 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_LocalAgencyAndClinicAnalysisReportTypes As IList(Of LocalAgencyAndClinicAnalysisReportType)
     <DataMember()> Public Property LocalAgencyAndClinicAnalysisReportTypes As IList(Of LocalAgencyAndClinicAnalysisReportType)
 
         Get
             If Me.m_LocalAgencyAndClinicAnalysisReportTypes Is Nothing Then
-                Me.m_LocalAgencyAndClinicAnalysisReportTypes = DeserializeLookup(Of List(Of LocalAgencyAndClinicAnalysisReportType))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("LocalAgencyAndClinicAnalysisReportTypes"))
+                Me.m_LocalAgencyAndClinicAnalysisReportTypes = DeserializeLookup(Of List(Of LocalAgencyAndClinicAnalysisReportType))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("LocalAgencyAndClinicAnalysisReportTypes"))
             End If
 
             Return Me.m_LocalAgencyAndClinicAnalysisReportTypes
@@ -2894,11 +3107,12 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_StaffEducationStatuses As IList(Of StaffEducationStatus)
     <DataMember()> Public Property StaffEducationStatuses As IList(Of StaffEducationStatus)
 
         Get
             If Me.m_StaffEducationStatuses Is Nothing Then
-                Me.m_StaffEducationStatuses = DeserializeLookup(Of List(Of StaffEducationStatus))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("StaffEducationStatuses"))
+                Me.m_StaffEducationStatuses = DeserializeLookup(Of List(Of StaffEducationStatus))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("StaffEducationStatuses"))
             End If
 
             Return Me.m_StaffEducationStatuses
@@ -2908,11 +3122,12 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_PrintLabelTypes As IList(Of PrintLabelType)
     <DataMember()> Public Property PrintLabelTypes As IList(Of PrintLabelType)
 
         Get
             If Me.m_PrintLabelTypes Is Nothing Then
-                Me.m_PrintLabelTypes = DeserializeLookup(Of List(Of PrintLabelType))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("PrintLabelTypes"))
+                Me.m_PrintLabelTypes = DeserializeLookup(Of List(Of PrintLabelType))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("PrintLabelTypes"))
             End If
             Return Me.m_PrintLabelTypes
         End Get
@@ -2921,24 +3136,26 @@ Partial Public Class Configuration
         End Set
     End Property
 
-    <DataMember()> Public Property AutomatedProcessingTypes As IList(Of AutomatedProcessingType)
+    Private m_AutomatedProcessingTypes As IList(Of Lookup.AutomatedProcessingType)
+    <DataMember()> Public Property AutomatedProcessingTypes As IList(Of Lookup.AutomatedProcessingType)
 
         Get
             If Me.m_AutomatedProcessingTypes Is Nothing Then
-                Me.m_AutomatedProcessingTypes = DeserializeLookup(Of List(Of AutomatedProcessingType))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("AutomatedProcessingTypes"))
+                Me.m_AutomatedProcessingTypes = DeserializeLookup(Of List(Of Lookup.AutomatedProcessingType))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("AutomatedProcessingTypes"))
             End If
             Return Me.m_AutomatedProcessingTypes
         End Get
-        Set(value As IList(Of AutomatedProcessingType))
+        Set(value As IList(Of Lookup.AutomatedProcessingType))
             Me.m_AutomatedProcessingTypes = value
         End Set
     End Property
 
+    Private m_EBTBenefitReconciliationExceptions As IList(Of EBTBenefitReconciliationException)
     <DataMember()> Public Property EBTBenefitReconciliationExceptions As IList(Of EBTBenefitReconciliationException)
 
         Get
             If Me.m_EBTBenefitReconciliationExceptions Is Nothing Then
-                Me.m_EBTBenefitReconciliationExceptions = DeserializeLookup(Of List(Of EBTBenefitReconciliationException))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("EBTBenefitReconciliationException"))
+                Me.m_EBTBenefitReconciliationExceptions = DeserializeLookup(Of List(Of EBTBenefitReconciliationException))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("EBTBenefitReconciliationException"))
             End If
             Return Me.m_EBTBenefitReconciliationExceptions
         End Get
@@ -2947,10 +3164,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_VendorTerminationReasons As IList(Of VendorTerminationReason)
     <DataMember()> Public Property VendorTerminationReasons As IList(Of VendorTerminationReason)
         Get
             If Me.m_VendorTerminationReasons Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctVendorTerminationReasons) > m_RefreshTimeLimit Then
-                Me.m_VendorTerminationReasons = DeserializeLookup(Of List(Of VendorTerminationReason))(DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("VendorTerminationReasons"))
+                Me.m_VendorTerminationReasons = DeserializeLookup(Of List(Of VendorTerminationReason))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("VendorTerminationReasons"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctVendorTerminationReasons) = TormevoDateTime.Now
             End If
             Return Me.m_VendorTerminationReasons
@@ -2960,10 +3178,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_VendorTrainingLocations As IList(Of VendorTrainingLocation)
     <DataMember()> Public Property VendorTrainingLocations As IList(Of VendorTrainingLocation)
         Get
             If Me.m_VendorTrainingLocations Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctVendorTrainingLocations) > m_RefreshTimeLimit Then
-                Me.m_VendorTrainingLocations = DeserializeLookup(Of List(Of VendorTrainingLocation))(DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("VendorTrainingLocations"))
+                Me.m_VendorTrainingLocations = DeserializeLookup(Of List(Of VendorTrainingLocation))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("VendorTrainingLocations"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctVendorTrainingLocations) = TormevoDateTime.Now
             End If
             Return Me.m_VendorTrainingLocations
@@ -2973,11 +3192,12 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_EBTBenefitReconciliationExceptionOutcomes As IList(Of EBTBenefitReconciliationExceptionOutcome)
     <DataMember()> Public Property EBTBenefitReconciliationExceptionOutcomes As IList(Of EBTBenefitReconciliationExceptionOutcome)
 
         Get
             If Me.m_EBTBenefitReconciliationExceptionOutcomes Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctEBTBenefitReconciliationExceptionOutcome) > m_RefreshTimeLimit Then
-                Me.m_EBTBenefitReconciliationExceptionOutcomes = DeserializeLookup(Of List(Of EBTBenefitReconciliationExceptionOutcome))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("EBTBenefitReconciliationExceptionOutcome"))
+                Me.m_EBTBenefitReconciliationExceptionOutcomes = DeserializeLookup(Of List(Of EBTBenefitReconciliationExceptionOutcome))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("EBTBenefitReconciliationExceptionOutcome"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctEBTBenefitReconciliationExceptionOutcome) = TormevoDateTime.Now
             End If
             Return Me.m_EBTBenefitReconciliationExceptionOutcomes
@@ -2987,10 +3207,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_EBTRejectionReasons As IList(Of EBTRejectionReason)
     <DataMember()> Public Property EBTRejectionReasons As IList(Of EBTRejectionReason)
         Get
             If Me.m_EBTRejectionReasons Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctEBTRejectionReason) > m_RefreshTimeLimit Then
-                Me.m_EBTRejectionReasons = DeserializeLookup(Of List(Of EBTRejectionReason))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("EBTRejectionReasons"))
+                Me.m_EBTRejectionReasons = DeserializeLookup(Of List(Of EBTRejectionReason))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("EBTRejectionReasons"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctEBTRejectionReason) = TormevoDateTime.Now
             End If
             Return Me.m_EBTRejectionReasons
@@ -3000,11 +3221,12 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_InventoryAuditPriceFactorLevels As IList(Of InventoryAuditPriceFactorLevels)
     <DataMember()> Public Property InventoryAuditPriceFactorLevels As IList(Of InventoryAuditPriceFactorLevels)
 
         Get
             If Me.m_InventoryAuditPriceFactorLevels Is Nothing Then
-                Me.m_InventoryAuditPriceFactorLevels = DeserializeLookup(Of List(Of InventoryAuditPriceFactorLevels))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("InventoryAuditPriceFactorLevels"))
+                Me.m_InventoryAuditPriceFactorLevels = DeserializeLookup(Of List(Of InventoryAuditPriceFactorLevels))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("InventoryAuditPriceFactorLevels"))
             End If
             Return Me.m_InventoryAuditPriceFactorLevels
         End Get
@@ -3013,11 +3235,12 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_InventoryAuditDataSources As IList(Of InventoryAuditDataSources)
     <DataMember()> Public Property InventoryAuditDataSources As IList(Of InventoryAuditDataSources)
 
         Get
             If Me.m_InventoryAuditDataSources Is Nothing Then
-                Me.m_InventoryAuditDataSources = DeserializeLookup(Of List(Of InventoryAuditDataSources))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("InventoryAuditDataSources"))
+                Me.m_InventoryAuditDataSources = DeserializeLookup(Of List(Of InventoryAuditDataSources))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("InventoryAuditDataSources"))
             End If
             Return Me.m_InventoryAuditDataSources
         End Get
@@ -3026,10 +3249,11 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_ThirdPartyBillingParties As IList(Of ThirdPartyBillingParty)
     <DataMember()> Public Property ThirdPartyBillingParties As IList(Of ThirdPartyBillingParty)
         Get
             If Me.m_ThirdPartyBillingParties Is Nothing Then
-                Me.m_ThirdPartyBillingParties = DeserializeLookup(Of List(Of ThirdPartyBillingParty))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("ThirdPartyBillingParties"))
+                Me.m_ThirdPartyBillingParties = DeserializeLookup(Of List(Of ThirdPartyBillingParty))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("ThirdPartyBillingParties"))
             End If
             Return Me.m_ThirdPartyBillingParties
         End Get
@@ -3038,11 +3262,12 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_SanctionTransactionTypes As IList(Of SanctionTransactionType)
     <DataMember()> Public Property SanctionTransactionTypes As IList(Of SanctionTransactionType)
 
         Get
             If Me.m_SanctionTransactionTypes Is Nothing Then
-                Me.m_SanctionTransactionTypes = DeserializeLookup(Of List(Of SanctionTransactionType))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("SanctionTransactionTypes"))
+                Me.m_SanctionTransactionTypes = DeserializeLookup(Of List(Of SanctionTransactionType))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("SanctionTransactionTypes"))
             End If
             Return Me.m_SanctionTransactionTypes
         End Get
@@ -3051,6 +3276,7 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private _IsFoodLoaded As Boolean
     Public Property IsFoodLoaded() As Boolean
         Get
             Return _IsFoodLoaded
@@ -3061,10 +3287,11 @@ Partial Public Class Configuration
     End Property
 
 
+    Private m_AddressCounties As IList(Of County)
     <DataMember()> Public Property AddressCounties As IList(Of County)
         Get
             If Me.m_AddressCounties Is Nothing Then
-                Me.m_AddressCounties = DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetAllCounties
+                Me.m_AddressCounties = DataServicesFactory.GetCommonDataservice.GetAllCounties
             End If
 
             Return Me.m_AddressCounties
@@ -3074,11 +3301,12 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_CheckTemplates As IList(Of CheckTemplate)
     <DataMember()> Public Property CheckTemplates As IList(Of CheckTemplate)
 
         Get
             If Me.m_CheckTemplates Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctCheckTemplates) > m_RefreshTimeLimit Then
-                Me.m_CheckTemplates = DeserializeLookup(Of List(Of CheckTemplate))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("CheckTemplates"))
+                Me.m_CheckTemplates = DeserializeLookup(Of List(Of CheckTemplate))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("CheckTemplates"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctCheckTemplates) = TormevoDateTime.Now
             End If
             Return Me.m_CheckTemplates
@@ -3088,11 +3316,12 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_Fonts As IList(Of Font)
     <DataMember()> Public Property Fonts As IList(Of Font)
 
         Get
             If Me.m_Fonts Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctfonts) > m_RefreshTimeLimit Then
-                Me.m_Fonts = DeserializeLookup(Of List(Of Font))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("Fonts"))
+                Me.m_Fonts = DeserializeLookup(Of List(Of Font))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("Fonts"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctfonts) = TormevoDateTime.Now
             End If
             Return Me.m_Fonts
@@ -3102,11 +3331,12 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_FontStyles As IList(Of FontStyle)
     <DataMember()> Public Property FontStyles As IList(Of FontStyle)
 
         Get
             If Me.m_FontStyles Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctFontStyles) > m_RefreshTimeLimit Then
-                Me.m_FontStyles = DeserializeLookup(Of List(Of FontStyle))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("FontStyles"))
+                Me.m_FontStyles = DeserializeLookup(Of List(Of FontStyle))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("FontStyles"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctFontStyles) = TormevoDateTime.Now
             End If
             Return Me.m_FontStyles
@@ -3116,11 +3346,12 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_FontWeights As IList(Of FontWeight)
     <DataMember()> Public Property FontWeights As IList(Of FontWeight)
 
         Get
             If Me.m_FontWeights Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctFontWeights) > m_RefreshTimeLimit Then
-                Me.m_FontWeights = DeserializeLookup(Of List(Of FontWeight))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("FontWeights"))
+                Me.m_FontWeights = DeserializeLookup(Of List(Of FontWeight))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("FontWeights"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctFontWeights) = TormevoDateTime.Now
             End If
             Return Me.m_FontWeights
@@ -3130,11 +3361,12 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_PackageTypes As IList(Of PackageType)
     <DataMember()> Public Property PackageTypes As IList(Of PackageType)
 
         Get
             If Me.m_PackageTypes Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctPackageTypes) > m_RefreshTimeLimit Then
-                Me.m_PackageTypes = DeserializeLookup(Of List(Of PackageType))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("PackageTypes"))
+                Me.m_PackageTypes = DeserializeLookup(Of List(Of PackageType))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("PackageTypes"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctPackageTypes) = TormevoDateTime.Now
             End If
             Return Me.m_PackageTypes
@@ -3144,11 +3376,12 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_MinimumInventoryDefinitionTypes As IList(Of MinimumInventoryDefinitionType)
     <DataMember()> Public Property MinimumInventoryDefinitionTypes As IList(Of MinimumInventoryDefinitionType)
 
         Get
             If Me.m_MinimumInventoryDefinitionTypes Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctMinimumInventoryDefinitionTypes) > m_RefreshTimeLimit Then
-                Me.m_MinimumInventoryDefinitionTypes = DeserializeLookup(Of List(Of MinimumInventoryDefinitionType))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("MinimumInventoryDefinitionTypes"))
+                Me.m_MinimumInventoryDefinitionTypes = DeserializeLookup(Of List(Of MinimumInventoryDefinitionType))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("MinimumInventoryDefinitionTypes"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctMinimumInventoryDefinitionTypes) = TormevoDateTime.Now
             End If
             Return Me.m_MinimumInventoryDefinitionTypes
@@ -3158,11 +3391,12 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_ClinicMonitoringTaskAssessmentStatuses As IList(Of ClinicMonitoringTaskAssessmentStatus)
     <DataMember()> Public Property ClinicMonitoringTaskAssessmentStatuses As IList(Of ClinicMonitoringTaskAssessmentStatus)
 
         Get
             If Me.m_ClinicMonitoringTaskAssessmentStatuses Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctClinicMonitoringTaskAssessmentStatuses) > m_RefreshTimeLimit Then
-                Me.m_ClinicMonitoringTaskAssessmentStatuses = DeserializeLookup(Of List(Of ClinicMonitoringTaskAssessmentStatus))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("ClinicMonitoringTaskAssessmentStatuses"))
+                Me.m_ClinicMonitoringTaskAssessmentStatuses = DeserializeLookup(Of List(Of ClinicMonitoringTaskAssessmentStatus))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("ClinicMonitoringTaskAssessmentStatuses"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctClinicMonitoringTaskAssessmentStatuses) = TormevoDateTime.Now
             End If
             Return Me.m_ClinicMonitoringTaskAssessmentStatuses
@@ -3172,11 +3406,12 @@ Partial Public Class Configuration
         End Set
     End Property
 
+    Private m_ClinicMonitoringFollowUpStatuses As IList(Of ClinicMonitoringFollowUpStatus)
     <DataMember()> Public Property ClinicMonitoringFollowUpStatuses As IList(Of ClinicMonitoringFollowUpStatus)
 
         Get
             If Me.m_ClinicMonitoringFollowUpStatuses Is Nothing OrElse TormevoDateTime.Now - m_ConfigurationTablesList(ConfigurationEntities.ctClinicMonitoringFollowUpStatuses) > m_RefreshTimeLimit Then
-                Me.m_ClinicMonitoringFollowUpStatuses = DeserializeLookup(Of List(Of ClinicMonitoringFollowUpStatus))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("ClinicMonitoringFollowUpStatuses"))
+                Me.m_ClinicMonitoringFollowUpStatuses = DeserializeLookup(Of List(Of ClinicMonitoringFollowUpStatus))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup("ClinicMonitoringFollowUpStatuses"))
                 m_ConfigurationTablesList(ConfigurationEntities.ctClinicMonitoringFollowUpStatuses) = TormevoDateTime.Now
             End If
             Return Me.m_ClinicMonitoringFollowUpStatuses
@@ -3280,7 +3515,7 @@ Partial Public Class Configuration
 
     Private Function GetConfigurationEntityLookupItems(Of T As ModelBase)(configurationEntity As ConfigurationEntities) As List(Of T)
         Dim lookupName As String = GetConfigurationEntityLookupName(configurationEntity)
-        Return Me.DeserializeLookup(Of List(Of T))(Tormevo.DataServices.Factory.DataServicesFactory.GetCommonDataservice.GetConfigurationLookup(lookupName))
+        Return Me.DeserializeLookup(Of List(Of T))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup(lookupName))
     End Function
 
     Private Function PerformSynchronization(Of T As ModelBase)(configurationEntity As ConfigurationEntities, oldItems As IList(Of T)) As Boolean

@@ -73,12 +73,12 @@ Public Class AnthroContactSummary
 	Public Shared Function GetBMI(height As Length, weight As Weight) As Decimal
 		Dim _BMI As Decimal = 0
 		' A zero height or weight returns 0 instead of dividing by zero.
-		If weight.TotalKilograms = 0 OrElse height.TotalCentimeters = 0 Then
+		If weight.TotalWeightInGrams = 0 OrElse height.TotalCentimeters = 0 Then
 			Return _BMI
 		End If
 		Dim heightInMetre As Decimal = height.TotalCentimeters / 100
 		' The weight value is divided by 1000 before it is used as kilograms.
-		Dim weightInKilograms As Decimal = weight.TotalKilograms / 1000
+		Dim weightInKilograms As Decimal = weight.TotalWeightInGrams / 1000
 		_BMI = weightInKilograms / (heightInMetre * heightInMetre)
 		' For example, 110 cm and a weight value of 18500 give 18.5 / 1.21 = 15.29, which rounds
 		' to 15.3.

@@ -42,7 +42,7 @@ Public Class ContextBase : Inherits DbContext
 
 	Public Overrides Function SaveChanges() As Integer
 		'react to ModelBase objects
-		For Each entry In ChangeTracker.Entries().Where(Function(e) e.State = EntityState.Added OrElse e.State = EntityState.Modified).Select(Function(e) e)
+		For Each entry As DbEntityEntry In ChangeTracker.Entries().Where(Function(e) e.State = EntityState.Added OrElse e.State = EntityState.Modified).Select(Function(e) e)
 			If TypeOf entry.Entity Is ModelBase Then
 				Dim m = DirectCast(entry.Entity, ModelBase)
 				' Each entry takes its own Now, so stamps within one save can differ slightly.

@@ -579,7 +579,7 @@ Public Class CustomerServiceIssue
             ' and the search then repeats on every read. It throws if two entries share the
             ' ID.
             If m_CustomerServiceIssueStatus Is Nothing AndAlso ctCustomerServiceIssueStatusID <> Nothing Then
-                m_CustomerServiceIssueStatus = Lookup.Configuration.Current.CustomerServiceIssueStatuses.Where(Function(_Item) _Item.ID = ctCustomerServiceIssueStatusID).SingleOrDefault()
+                m_CustomerServiceIssueStatus = Configuration.Current.CustomerServiceIssueStatuses.Where(Function(_Item) _Item.ID = ctCustomerServiceIssueStatusID).SingleOrDefault()
             End If
             Return m_CustomerServiceIssueStatus
         End Get
@@ -595,7 +595,7 @@ Public Class CustomerServiceIssue
         Get
             ' This follows the same rule as the status: ID 0 means no type is looked up.
             If m_CustomerServiceIssueType Is Nothing AndAlso lkCustomerServiceIssueTypeID <> Nothing Then
-                m_CustomerServiceIssueType = Lookup.Configuration.Current.CustomerServiceIssueTypes.Where(Function(_Item) _Item.ID = lkCustomerServiceIssueTypeID).SingleOrDefault()
+                m_CustomerServiceIssueType = Configuration.Current.CustomerServiceIssueTypes.Where(Function(_Item) _Item.ID = lkCustomerServiceIssueTypeID).SingleOrDefault()
             End If
             Return m_CustomerServiceIssueType
         End Get
@@ -610,7 +610,7 @@ Public Class CustomerServiceIssue
             ' The ID is Nullable here. When it is Nothing, the comparison yields Nothing,
             ' which If treats as False, so no lookup runs; 0 also skips the lookup.
             If m_CustomerServiceIssueResolutionType Is Nothing AndAlso lkCustomerServiceIssueResolutionTypeID <> 0 Then
-                m_CustomerServiceIssueResolutionType = Lookup.Configuration.Current.CustomerServiceIssueResolutionTypes.Where(Function(_Item) _Item.ID = lkCustomerServiceIssueResolutionTypeID).SingleOrDefault()
+                m_CustomerServiceIssueResolutionType = Configuration.Current.CustomerServiceIssueResolutionTypes.Where(Function(_Item) _Item.ID = lkCustomerServiceIssueResolutionTypeID).SingleOrDefault()
             End If
             Return m_CustomerServiceIssueResolutionType
         End Get

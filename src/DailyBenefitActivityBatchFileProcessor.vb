@@ -447,8 +447,8 @@ ORDER BY E.RowID, E.[Rank]
     '''</summary>
     Public Sub New()
         MyBase.New()
-        Me.BatchProcessType = BatchProcessTypes.DailyBenefitActivityProcess
-        Me.BatchProcessID = BatchProcesses.DailyBenefitActivityProcess
+        Me.BatchProcessType = Lookup.BatchGroups.DailyBenefitActivityFile
+        Me.BatchProcessID = Lookup.BatchProcessEnum.RetrieveEBTDailyBenefitActivityFileviaFTP
     End Sub
     ''' <summary>
     ''' Use this constructor to pass along a data service (i.e. a fake)
@@ -626,7 +626,7 @@ ORDER BY E.RowID, E.[Rank]
     End Function
 
     Private Sub SetErrorValues()
-        BatchProcessError = BatchErrors.BatchFileInvalid
+        BatchProcessError = Lookup.BatchProcessErrorEnum.InvalidDataEncounteredinXMLFile
         IsSuccessful = False
     End Sub
 

@@ -15,7 +15,7 @@ Public Class DataServiceBase
 
     Public Shared Function CreateSessionToken(param1 As String, param2 As String) As String
         Dim sessionTokenString = String.Format("{0},{1},{2}", DateTime.UtcNow, param1, param2)
-        Dim encryptedSessionToken = CommonUtility.GetEncryptedQueryString(sessionTokenString, transferPublicKey)
+        Dim encryptedSessionToken = Encryption64.Encrypt(sessionTokenString, transferPublicKey)
         Return encryptedSessionToken
     End Function
 
@@ -59,7 +59,7 @@ Public Class DataServiceBase
                     If String.IsNullOrEmpty(EncryptedUsername) OrElse String.IsNullOrEmpty(EncryptedPassword) Then
 
                         Dim encryptedString = ConfigurationManager.AppSettings.Item("TormevoSecureServiceEncryptionKey")
-                        Dim decryptedString As String = CommonUtility.GetDecryptedQueryString(encryptedString, appConfigPublicKey)
+                        Dim decryptedString As String = Encryption64.Decrypt(encryptedString, appConfigPublicKey)
                         Dim clientUserName As String = String.Empty
                         Dim clientpwd As String = String.Empty
 
@@ -69,8 +69,8 @@ Public Class DataServiceBase
                             clientpwd = credentials(1)
                         End If
 
-                        EncryptedUsername = CommonUtility.GetEncryptedQueryString(clientUserName, transferPublicKey)
-                        EncryptedPassword = CommonUtility.GetEncryptedQueryString(clientpwd, transferPublicKey)
+                        EncryptedUsername = Encryption64.Encrypt(clientUserName, transferPublicKey)
+                        EncryptedPassword = Encryption64.Encrypt(clientpwd, transferPublicKey)
 
                         If ServicePointManager.ServerCertificateValidationCallback Is Nothing Then
                             ServicePointManager.ServerCertificateValidationCallback = AddressOf TormevoX509Validator.CertificateValidationCallBack
@@ -81,8 +81,8 @@ Public Class DataServiceBase
             clientCredential.UserName.UserName = EncryptedUsername
             clientCredential.UserName.Password = EncryptedPassword
         Else
-            clientCredential.UserName.UserName = CommonUtility.GetEncryptedQueryString(AppUser.LoginUserName, transferPublicKey)
-            clientCredential.UserName.Password = CommonUtility.GetEncryptedQueryString(AppUser.SessionToken, transferPublicKey)
+            clientCredential.UserName.UserName = Encryption64.Encrypt(AppUser.LoginUserName, transferPublicKey)
+            clientCredential.UserName.Password = Encryption64.Encrypt(AppUser.SessionToken, transferPublicKey)
         End If
 
 

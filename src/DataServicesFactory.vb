@@ -251,6 +251,7 @@ Public Module DataServicesFactory
             AppUser.LoggedInUser.LogOut()
         End If
         m_DocumentGenerationDataService = Nothing
+        m_LoginDataService = Nothing
         m_FamilyDataService = Nothing
         m_CommonDataService = Nothing
         m_CertificationDataService = Nothing

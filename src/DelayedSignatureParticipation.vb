@@ -45,6 +45,7 @@ Partial Public Class DelayedSignatureParticipation
     <DataMemberAttribute()> _
     Public Overridable Property IsDisregarded As Boolean
 
+    Private m_ParticipationMonth As ParticipationMonth
     <DataMemberAttribute()> _
     Public Overridable Property ParticipationMonth As ParticipationMonth
         Get
@@ -60,6 +61,7 @@ Partial Public Class DelayedSignatureParticipation
         End Set
     End Property
 
+    Private m_ParticipationToFoodInstruments As List(Of DelayedSignatureFoodInstrumentParticipation)
     <DataMemberAttribute()> _
     Public Property ParticipationToFoodInstruments As List(Of DelayedSignatureFoodInstrumentParticipation)
         Get
@@ -455,7 +457,7 @@ Partial Public Class DelayedSignatureParticipation
         DelayedSignatureParticipation.IsMigrant = If(SelectedFamily.lkMigrantStatusID.HasValue, True, False)
         ' Military is True only when a status is recorded and it is not NonMilitary; an
         ' unrecorded status gives False.
-        DelayedSignatureParticipation.IsMilitary = If(SelectedFamily.ctMilitaryStatusID.HasValue, (SelectedFamily.ctMilitaryStatusID <> Lookup.MilitaryStatus.NonMilitary), False)
+        DelayedSignatureParticipation.IsMilitary = If(SelectedFamily.ctMilitaryStatusID.HasValue, (SelectedFamily.ctMilitaryStatusID <> Lookup.MilitaryStatusIdEnum.NonMilitary), False)
         DelayedSignatureParticipation.IsMedicaid = Participation.DetermineMedicaid(FiIndividual, Cert, SelectedFamily)
         DelayedSignatureParticipation.IsDisregarded = False
         ' A priority level equal to its type's default counts as unset. In that case, or with
@@ -490,10 +492,10 @@ Partial Public Class DelayedSignatureParticipation
             ' breastfeeding classification of the same category and age when the latest
             ' breastfeeding contact reports breastfeeding. GetByID must return a
             ' classification for the prescription's ID.
-            If _FoodClassification.ctFormulaGivenAmountID = Lookup.FormulaGivenAmount.FormulaFeeding AndAlso _FoodClassification.ctWicCategoryID = Lookup.WicCategory.Infant Then
+            If _FoodClassification.ctFormulaGivenAmountID = FormulaGivenAmountEnum.FullyFormulaFed AndAlso _FoodClassification.ctWicCategoryID = WicCategory.I Then
                 Dim BFC As BreastFeedingContact = BreastFeedingContact.LoadLatestContactByIndividual(MemberID, 0)
                 If BFC IsNot Nothing AndAlso BFC.IsBreastfeeding Then
-                    _foodClassificationID = DataServicesFactory.GetFoodDataService.GetFoodClassification(_FoodClassification.ctWicCategoryID, _FoodClassification.ctFoodAgeCategoryID, Lookup.FormulaGivenAmount.ExclusivelyBreastFeeding, False).ID
+                    _foodClassificationID = DataServicesFactory.GetFoodDataService.GetFoodClassification(_FoodClassification.ctWicCategoryID, _FoodClassification.ctFoodAgeCategoryID, FormulaGivenAmountEnum.FullyBreastfed, False).ID
                 End If
             End If
         Else
@@ -508,21 +510,21 @@ Partial Public Class DelayedSignatureParticipation
                 If FiIndividual.IsChild AndAlso Wic2 = WicCategory.I Then
                     Dim _DeterofFoodClass As New FoodClassificationCalculation(FiIndividual, Cert, FDTS)
                     Dim FoodAgeCategory As Lookup.FoodAgeCategory = _DeterofFoodClass.DetermineAgeCategory()
-                    _FoodClassification = DataServicesFactory.GetFoodDataService.GetFoodClassification(Lookup.WicCategory.Infant, FoodAgeCategory.ID, Lookup.FormulaGivenAmount.MostlyFormulaFeeding, False)
+                    _FoodClassification = DataServicesFactory.GetFoodDataService.GetFoodClassification(WicCategory.I, FoodAgeCategory.ID, FormulaGivenAmountEnum.PartiallyBreastfedMoreThan50, False)
                     If _FoodClassification IsNot Nothing Then
                         _foodClassificationID = _FoodClassification.ID
                     Else
                         _foodClassificationID = 0
                     End If
                 ElseIf FiIndividual.IsWoman AndAlso Wic2 = WicCategory.B Then
-                    _FoodClassification = FoodClassificationCalculation.GetFoodClassification(Lookup.WicCategory.Breastfeeding, Lookup.FoodAgeCategory.None, Lookup.FormulaGivenAmount.FormulaFeeding, False)
+                    _FoodClassification = FoodClassificationCalculation.GetFoodClassification(WicCategory.B, FoodAgeCategoryEnum.None, FormulaGivenAmountEnum.FullyFormulaFed, False)
                     If _FoodClassification IsNot Nothing Then
                         _foodClassificationID = _FoodClassification.ID
                     Else
                         _foodClassificationID = 0
                     End If
                 ElseIf FiIndividual.IsWoman AndAlso Wic2 = WicCategory.N Then
-                    _FoodClassification = FoodClassificationCalculation.GetFoodClassification(Lookup.WicCategory.NonBreastfeeding, Lookup.FoodAgeCategory.None, Lookup.FormulaGivenAmount.FullDefaultFeeding, False)
+                    _FoodClassification = FoodClassificationCalculation.GetFoodClassification(WicCategory.N, FoodAgeCategoryEnum.None, FormulaGivenAmountEnum.NotApplicable, False)
                     If _FoodClassification IsNot Nothing Then
                         _foodClassificationID = _FoodClassification.ID
                     Else

@@ -2,6 +2,7 @@ Imports System.Runtime.Serialization
 <DataContract()> _
 Partial Public Class DisconnectedServer
     Inherits ModelBase
+    Private _MACAddress As String
     ''' <summary>
     ''' Sent over WCF as a plain string; no format is checked or enforced here.
     ''' </summary>

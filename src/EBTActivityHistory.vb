@@ -5,6 +5,7 @@ Imports System.Runtime.Serialization
 Partial Public Class EBTActivityHistory
     Inherits ModelBase
 
+    Private _FailureLogID As Integer
     <DataMember()> _
     Public Property FailureLogID As Integer
         Get
@@ -15,6 +16,7 @@ Partial Public Class EBTActivityHistory
         End Set
     End Property
 
+    Private _DateTime As DateTime
     <DataMember()> _
     Public Property DateTime As DateTime
         Get
@@ -25,6 +27,7 @@ Partial Public Class EBTActivityHistory
         End Set
     End Property
 
+    Private _Result As Boolean
     <DataMember()> _
     Public Property Result As Boolean
         Get
@@ -35,6 +38,7 @@ Partial Public Class EBTActivityHistory
         End Set
     End Property
 
+    Private _messageTypeID As Integer
     <DataMember()> _
     Public Property messageTypeID As Integer
         Get
@@ -45,6 +49,7 @@ Partial Public Class EBTActivityHistory
         End Set
     End Property
 
+    Private _ErrorCode As String
     <DataMember()>
     Public Property ErrorCode As String
         Get

@@ -143,6 +143,32 @@ Public Module EBTAdjustBenefitsRequestExtensions
         Return request IsNot Nothing AndAlso request.FailureLogID.GetValueOrDefault > 0 AndAlso request.IsDelayedParticipation.HasValue
     End Function
 
+    ''' <summary>
+    ''' Builds the participation update for the food instrument behind the request's failure log:
+    ''' the log's instrument, or the instrument of its void transaction. The individuals are those
+    ''' linked to that void transaction, or, for an issuance, to the replacement voids the
+    ''' instrument was issued for. An unknown log gives an empty request.
+    ''' </summary>
+    <Runtime.CompilerServices.Extension()>
+    Public Function ToEBTUpdateParticipationRequest(request As EBTAdjustBenefitsRequest, svc As IDataService) As EBTUpdateParticipationRequest
+        Dim logID As Integer = request.FailureLogID.GetValueOrDefault()
+        Using db As New FoodContext(svc)
+            Dim log As EBTAdjustBenefitsFailureLog = db.EBTAdjustBenefitsFailureLogs.FirstOrDefault(Function(l) l.ID = logID)
+            If log Is Nothing Then Return New EBTUpdateParticipationRequest()
+            Dim foodInstrumentID As Integer? = log.FoodInstrumentID
+            Dim voidTransactionIDs As New List(Of Integer)
+            If log.EBTVoidTransactionID.HasValue Then
+                Dim voidTransactionID As Integer = log.EBTVoidTransactionID.Value
+                voidTransactionIDs.Add(voidTransactionID)
+                foodInstrumentID = db.EBTVoidTransactions.Where(Function(t) t.ID = voidTransactionID).Select(Function(t) t.FoodInstrumentId).FirstOrDefault()
+            ElseIf foodInstrumentID.HasValue Then
+                voidTransactionIDs = db.EBTReplacementDetails.Where(Function(d) d.ReplacementFoodInstrumentID = foodInstrumentID).Select(Function(d) d.EBTVoidTransactionID).ToList()
+            End If
+            Dim individualIDs As List(Of Integer) = db.EBTVoidTransactionToIndividuals.Where(Function(t) voidTransactionIDs.Contains(t.EBTVoidTransactionID)).Select(Function(t) t.IndividualID).Distinct().ToList()
+            Return New EBTUpdateParticipationRequest(If(foodInstrumentID.HasValue, {foodInstrumentID.Value}, Nothing), individualIDs, request.IsDelayedParticipation)
+        End Using
+    End Function
+
     <Runtime.CompilerServices.Extension()>
     Public Function GetRequestString(request As EBTAdjustBenefitsRequest) As String
         Dim result As New Text.StringBuilder()

@@ -170,6 +170,23 @@ Partial Public Class EBTAdjustBenefitsWorkflow
         End Using
     End Function
 
+    ''' <summary>
+    ''' Farmers market counterpart of CreateEBTAdjustBenefitsRequest. The FM header query carries no
+    ''' benefit reason, so it is set here: a credit (1) while IsFMIssuance is set, a debit (2) once
+    ''' VoidFMEBTFoodInstruments has cleared it.
+    ''' </summary>
+    Public Function CreateFMEBTAdjustBenefitsRequest(SerialNumber As Decimal) As EBTAdjustBenefitsRequest
+        Using db = New FoodContext(Me.DataService)
+            Dim requestData = db.ExecuteScalar(Of EBTAdjustBenefitsRequest)(GetBaseFMEBTAdjustBenefitsQuery(Nothing, SerialNumber, False))
+            If requestData IsNot Nothing Then
+                requestData.BenefitReasonID = If(IsFMIssuance, 1, 2)
+                requestData.Benefits = db.ExecuteSQLQuery(Of EBTFoodBenefit)(GetBaseFMEBTAdjustBenefitsDetailQuery(Nothing, SerialNumber, False))
+            End If
+
+            Return requestData
+        End Using
+    End Function
+
     ''' <summary>  
     ''' Public method for creating a new EBTAdjustBenefitsRequest that can be sent to the adjust benefits service method and gets a response from the service.
     ''' </summary>
@@ -2850,6 +2867,65 @@ Partial Public Class EBTAdjustBenefitsWorkflow
         End If
 
         Return identifier
+    End Function
+
+    ''' <summary>
+    ''' Records a void transaction for each serial number. The result lines up by index with
+    ''' SerialNumbers: the new void serial number to send to EBT as the debit; 0 for an instrument
+    ''' still printing or pending, whose benefits never reached EBT, so it is voided here only; or
+    ''' Nothing when no void was made (unknown serial number, instrument already voided, or a void
+    ''' transaction already recorded for it).
+    ''' </summary>
+    Private Function CreateEBTVoidTransactions(SerialNumbers As List(Of Decimal)) As List(Of Decimal?)
+        Dim voidCodes As New List(Of Decimal?)
+        For Each serialNumber As Decimal In SerialNumbers
+            Dim statusID As Integer?
+            Using db = New FoodContext(Me.DataService)
+                statusID = db.FoodInstruments.Where(Function(fi) fi.SerialNumber = serialNumber).Select(Function(fi) CType(fi.ctFICreationStatusID, Integer?)).FirstOrDefault()
+            End Using
+            If Not statusID.HasValue OrElse statusID = Lookup.FICreationStatusEnum.Voided OrElse statusID = Lookup.FICreationStatusEnum.VoidedNotInHand Then
+                voidCodes.Add(Nothing)
+            ElseIf statusID < Lookup.FICreationStatusEnum.Issued Then
+                voidCodes.Add(0D)
+            Else
+                Dim voidSerialNumber As Decimal = GetNextSerialNumber(1)
+                voidCodes.Add(If(CreateUnduplicatedEBTVoidTransaction(serialNumber, voidSerialNumber).HasValue, voidSerialNumber, New Decimal?()))
+            End If
+        Next
+        Return voidCodes
+    End Function
+
+    ''' <summary>
+    ''' Records a farmers market void for each serial number. FM EBT voids the instrument itself, so
+    ''' the entry is the instrument's own serial number, or Nothing when no void was made (unknown
+    ''' serial number or instrument already voided).
+    ''' </summary>
+    Private Function CreateFMEBTVoidTransactions(SerialNumbers As List(Of Decimal)) As List(Of Decimal?)
+        Return SerialNumbers.Select(Function(s) If(CreateUnduplicatedFarmersMarketEBTVoid(s, s).HasValue, s, New Decimal?())).ToList()
+    End Function
+
+    ''' <summary>
+    ''' Serial numbers of the given food instruments, or of the farmers market instruments when
+    ''' IsFarmersMarket is set. Nothing gives an empty list.
+    ''' </summary>
+    Public Function GetFoodInstrumentSerialNumbersFromFoodInstrumentIds(FoodInstrumentIds As List(Of Integer), IsFarmersMarket As Boolean) As List(Of Decimal)
+        If FoodInstrumentIds Is Nothing Then Return New List(Of Decimal)
+        Using db = New FoodContext(Me.DataService)
+            If IsFarmersMarket Then
+                Return db.FarmersMarketFoodInstruments.Where(Function(fi) FoodInstrumentIds.Contains(fi.ID)).Select(Function(fi) fi.SerialNumber).ToList()
+            End If
+            Return db.FoodInstruments.Where(Function(fi) FoodInstrumentIds.Contains(fi.ID)).Select(Function(fi) fi.SerialNumber).ToList()
+        End Using
+    End Function
+
+    ''' <summary>
+    ''' IDs of the food instruments with the given serial numbers. Nothing gives an empty list.
+    ''' </summary>
+    Public Function GetFoodInstrumentIdsFromSerialNumbers(SerialNumbers As List(Of Decimal)) As List(Of Integer)
+        If SerialNumbers Is Nothing Then Return New List(Of Integer)
+        Using db = New FoodContext(Me.DataService)
+            Return db.FoodInstruments.Where(Function(fi) SerialNumbers.Contains(fi.SerialNumber)).Select(Function(fi) fi.ID).ToList()
+        End Using
     End Function
 
 #End Region

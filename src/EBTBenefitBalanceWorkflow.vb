@@ -203,4 +203,92 @@ Partial Public Class EBTBenefitBalanceWorkflow
 
     End Sub
 
+    ''' <summary>
+    ''' Food instruments, not voided, usable in the range by the date rules of
+    ''' GetRedeemableEBTBenefits: the foster child's (linked through a foster participation) when
+    ''' IndividualID is given, else the family's.
+    ''' </summary>
+    Private Function GetFoodInstrumentsInDateRange(Ctx As FoodContext, FamilyID As Integer?, IndividualID As Integer?, StartDate As Date?, EndDate As Date?) As IQueryable(Of FoodInstrument)
+        Dim BeginDate As Date = If(StartDate, TormevoDate.Today)
+        Dim Voided As Integer = Lookup.FICreationStatusEnum.Voided
+        Dim VoidedNotInHand As Integer = Lookup.FICreationStatusEnum.VoidedNotInHand
+        Dim Items = Ctx.FoodInstruments.Where(Function(fi) fi.ctFICreationStatusID <> Voided AndAlso fi.ctFICreationStatusID <> VoidedNotInHand _
+                                                  AndAlso fi.LastUseDate.HasValue AndAlso fi.LastUseDate >= BeginDate AndAlso fi.FirstUseDate.HasValue _
+                                                  AndAlso ((EndDate Is Nothing AndAlso fi.FirstUseDate >= BeginDate) OrElse fi.FirstUseDate <= EndDate))
+        If IndividualID.HasValue Then
+            Dim ID As Integer = IndividualID.Value
+            Return Items.Where(Function(fi) fi.FoodInstrumentParticipations.Any(Function(p) p.Participation.IndividualID = ID AndAlso p.Participation.IsFoster) _
+                                   OrElse fi.DelayedSignatureFoodInstrumentParticipations.Any(Function(p) p.DelayedSignatureParticipation.IndividualID = ID AndAlso p.DelayedSignatureParticipation.IsFoster))
+        End If
+        Return Items.Where(Function(fi) fi.FamilyID = FamilyID)
+    End Function
+
+    ''' <summary>
+    ''' True when the family has instruments in the range that are still printing or pending, so
+    ''' not yet issued to EBT and not in the EBT balance.
+    ''' </summary>
+    Private Function FamilyHasPendingBenefits(FamilyID As Integer?, StartDate As Date?, EndDate As Date?) As Boolean
+        Dim Issued As Integer = Lookup.FICreationStatusEnum.Issued
+        Using Ctx As New FoodContext(DataService)
+            Return GetFoodInstrumentsInDateRange(Ctx, FamilyID, Nothing, StartDate, EndDate).Any(Function(fi) fi.ctFICreationStatusID < Issued)
+        End Using
+    End Function
+
+    ''' <summary>
+    ''' Same as FamilyHasPendingBenefits for the instruments of a foster child.
+    ''' </summary>
+    Private Function FosterChildHasPendingBenefits(IndividualID As Integer?, StartDate As Date?, EndDate As Date?) As Boolean
+        Dim Issued As Integer = Lookup.FICreationStatusEnum.Issued
+        Using Ctx As New FoodContext(DataService)
+            Return GetFoodInstrumentsInDateRange(Ctx, Nothing, IndividualID, StartDate, EndDate).Any(Function(fi) fi.ctFICreationStatusID < Issued)
+        End Using
+    End Function
+
+    ''' <summary>
+    ''' Serial numbers of the foster child's instruments in the range; none without an individual.
+    ''' </summary>
+    Private Function GetFosterBenefitSerialNumbers(IndividualID As Integer?, StartDate As Date, EndDate As Date?) As List(Of Decimal)
+        If IndividualID.GetValueOrDefault <= 0 Then Return New List(Of Decimal)
+        Using Ctx As New FoodContext(DataService)
+            Return GetFoodInstrumentsInDateRange(Ctx, Nothing, IndividualID, StartDate, EndDate).Select(Function(fi) fi.SerialNumber).ToList()
+        End Using
+    End Function
+
+    ''' <summary>
+    ''' Serial numbers of the family's instruments in the range; none without a family.
+    ''' </summary>
+    Private Function GetFamilyBenefitSerialNumbers(FamilyID As Integer?, StartDate As Date, EndDate As Date?) As List(Of Decimal)
+        If FamilyID.GetValueOrDefault <= 0 Then Return New List(Of Decimal)
+        Using Ctx As New FoodContext(DataService)
+            Return GetFoodInstrumentsInDateRange(Ctx, FamilyID, Nothing, StartDate, EndDate).Select(Function(fi) fi.SerialNumber).ToList()
+        End Using
+    End Function
+
+    ''' <summary>
+    ''' The participation records, not deleted, of the family's given individuals for the current
+    ''' participation month.
+    ''' </summary>
+    Private Function GetCurrentMonthParticipationRecords(FamilyID As Integer, IndividualIDs As List(Of Integer)) As List(Of Participation)
+        Dim MonthID As Integer = ParticipationMonth.GetCurrentParticipationMonth().ID
+        Using Ctx As New FoodContext(DataService)
+            Return (From p In Ctx.Participations
+                    Join i In Ctx.Individuals On i.ID Equals p.IndividualID
+                    Where i.FamilyID = FamilyID AndAlso IndividualIDs.Contains(p.IndividualID) AndAlso p.ParticipationMonthID = MonthID AndAlso Not p.IsDeleted
+                    Select p).ToList()
+        End Using
+    End Function
+
+    ''' <summary>
+    ''' Same as GetCurrentMonthParticipationRecords for the delayed signature participation records.
+    ''' </summary>
+    Private Function GetCurrentMonthDelayedSignatureParticipationRecords(FamilyID As Integer, IndividualIDs As List(Of Integer)) As List(Of DelayedSignatureParticipation)
+        Dim MonthID As Integer = ParticipationMonth.GetCurrentParticipationMonth().ID
+        Using Ctx As New FoodContext(DataService)
+            Return (From p In Ctx.DelayedSignatureParticipations
+                    Join i In Ctx.Individuals On i.ID Equals p.IndividualID
+                    Where i.FamilyID = FamilyID AndAlso IndividualIDs.Contains(p.IndividualID) AndAlso p.ParticipationMonthID = MonthID AndAlso Not p.IsDeleted
+                    Select p).ToList()
+        End Using
+    End Function
+
 End Class

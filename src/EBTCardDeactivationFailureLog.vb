@@ -5,6 +5,7 @@ Imports System.Runtime.Serialization
 Partial Public Class EBTCardDeactivationFailureLog
     Inherits ModelBase
 
+    Private _CardDeactivationID As Integer
     <DataMember()> _
     Public Property CardDeactivationID As Integer
         Get
@@ -15,6 +16,7 @@ Partial Public Class EBTCardDeactivationFailureLog
         End Set
     End Property
 
+    Private _ctEBTErrorCodeID As Integer
     <DataMember()> _
     Public Property ctEBTErrorCodeID As Integer
         Get
@@ -25,6 +27,7 @@ Partial Public Class EBTCardDeactivationFailureLog
         End Set
     End Property
 
+    Private _IsSuccessfullyCommunicated As Boolean
     <DataMember()> _
     Public Property IsSuccessfullyCommunicated As Boolean
         Get
@@ -35,6 +38,7 @@ Partial Public Class EBTCardDeactivationFailureLog
         End Set
     End Property
 
+    Private _ErrorDateTime As Nullable(Of DateTime)
     ''' <summary>
     ''' Both times are nullable, so a log row can hold an error time, a success time, both or
     ''' neither.
@@ -49,6 +53,7 @@ Partial Public Class EBTCardDeactivationFailureLog
         End Set
     End Property
 
+    Private _SuccessfulDateTime As Nullable(Of DateTime)
     <DataMember()>
     Public Property SuccessfulDateTime As Nullable(Of DateTime)
         Get
@@ -76,6 +81,7 @@ End Class
 Partial Public Class EBTCardIssuanceFailureLog
     Inherits ModelBase
 
+    Private _CardIssuanceID As Integer
     ''' <summary>
     ''' This log has the same fields as the deactivation log but no error-code text lookup.
     ''' </summary>
@@ -89,6 +95,7 @@ Partial Public Class EBTCardIssuanceFailureLog
         End Set
     End Property
 
+    Private _ctEBTErrorCodeID As Integer
     <DataMember()> _
     Public Property ctEBTErrorCodeID As Integer
         Get
@@ -99,6 +106,7 @@ Partial Public Class EBTCardIssuanceFailureLog
         End Set
     End Property
 
+    Private _IsSuccessfullyCommunicated As Boolean
     <DataMember()> _
     Public Property IsSuccessfullyCommunicated As Boolean
         Get
@@ -109,6 +117,7 @@ Partial Public Class EBTCardIssuanceFailureLog
         End Set
     End Property
 
+    Private _ErrorDateTime As Nullable(Of DateTime)
     <DataMember()> _
     Public Property ErrorDateTime As Nullable(Of DateTime)
         Get
@@ -119,6 +128,7 @@ Partial Public Class EBTCardIssuanceFailureLog
         End Set
     End Property
 
+    Private _SuccessfulDateTime As Nullable(Of DateTime)
     <DataMember()> _
     Public Property SuccessfulDateTime As Nullable(Of DateTime)
         Get

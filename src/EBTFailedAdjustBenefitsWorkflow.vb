@@ -117,4 +117,25 @@ Partial Public Class EBTFailedAdjustBenefitsWorkflow
             Return request
         End Using
     End Function
+
+    ''' <summary>
+    ''' IDs of the failure logs not yet communicated successfully, oldest first: the issuance logs
+    ''' (tied to a food instrument) when IsIssuance is set, else the void logs (tied to a void
+    ''' transaction).
+    ''' </summary>
+    Private Function GetFailedAdjustBenefitsLogIDs(IsIssuance As Boolean) As List(Of Integer)
+        Using db As New FoodContext(DataService)
+            Return db.EBTAdjustBenefitsFailureLogs.Where(Function(l) Not l.IsSuccessfullyCommunicated AndAlso l.EBTVoidTransactionID.HasValue <> IsIssuance).OrderBy(Function(l) l.ID).Select(Function(l) l.ID).ToList()
+        End Using
+    End Function
+
+    ''' <summary>
+    ''' Same as GetFailedAdjustBenefitsLogIDs for the FM failure logs, where a void log is tied to a
+    ''' farmers market food instrument void.
+    ''' </summary>
+    Private Function GetFailedFMAdjustBenefitsLogIDs(IsIssuance As Boolean) As List(Of Integer)
+        Using db As New FoodContext(DataService)
+            Return db.FarmersMarketEBTAdjustBenefitsFailureLogs.Where(Function(l) Not l.IsSuccessfullyCommunicated AndAlso l.FarmersMarketFoodInstrumentVoidID.HasValue <> IsIssuance).OrderBy(Function(l) l.ID).Select(Function(l) l.ID).ToList()
+        End Using
+    End Function
 End Class

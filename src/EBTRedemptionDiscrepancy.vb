@@ -4,6 +4,7 @@ Imports System.Runtime.Serialization
 Partial Public Class EBTRedemptionDiscrepancy
     Inherits ModelBase
 
+    Private _RedemptionDiscrepancyId As Integer
     ''' <summary>
     ''' Holds the discrepancy type code. EBTRedemptionDiscrepancySearchObject.Description picks its
     ''' message by matching this value against EBTRedemptionDiscrepancyType.
@@ -17,6 +18,7 @@ Partial Public Class EBTRedemptionDiscrepancy
             _RedemptionDiscrepancyId = value
         End Set
     End Property
+    Private _EBTRedemptionTransactionID As Integer
     <DataMember()>
     Public Property EBTRedemptionTransactionID() As Integer
         Get
@@ -26,6 +28,7 @@ Partial Public Class EBTRedemptionDiscrepancy
             _EBTRedemptionTransactionID = value
         End Set
     End Property
+    Private _FamilyID As Integer?
     ''' <summary>
     ''' These links may each be Nothing. EBTRedemptionTransactionID is a plain Integer and always
     ''' has a value, 0 when unset.
@@ -39,6 +42,7 @@ Partial Public Class EBTRedemptionDiscrepancy
             _FamilyID = value
         End Set
     End Property
+    Private _IndividualID As Integer?
     <DataMember()>
     Public Property IndividualID() As Integer?
         Get
@@ -48,6 +52,7 @@ Partial Public Class EBTRedemptionDiscrepancy
             _IndividualID = value
         End Set
     End Property
+    Private _MockParticipantID As Integer?
     <DataMember()>
     Public Property MockParticipantID() As Integer?
         Get
@@ -57,6 +62,7 @@ Partial Public Class EBTRedemptionDiscrepancy
             _MockParticipantID = value
         End Set
     End Property
+    Private _NTEUPCID As Integer?
     <DataMember()>
     Public Property NTEUPCID() As Integer?
         Get
@@ -66,6 +72,7 @@ Partial Public Class EBTRedemptionDiscrepancy
             _NTEUPCID = value
         End Set
     End Property
+    Private _FoodSubcategoryID As Integer?
     <DataMember()>
     Public Property FoodSubcategoryID() As Integer?
         Get
@@ -75,6 +82,7 @@ Partial Public Class EBTRedemptionDiscrepancy
             _FoodSubcategoryID = value
         End Set
     End Property
+    Private _CardDeactivationID As Integer?
     <DataMember()>
     Public Property CardDeactivationID() As Integer?
         Get
@@ -84,6 +92,7 @@ Partial Public Class EBTRedemptionDiscrepancy
             _CardDeactivationID = value
         End Set
     End Property
+    Private _IsDismissed As Boolean
     ''' <summary>
     ''' A member added to this class also needs a line in
     ''' EBTRedemptionDiscrepancySearchObject.GetRedemptionDiscrepancy, or copies made there drop it.

@@ -3,6 +3,7 @@ Partial Public Class EBTRedemptionDiscrepancySearchObject
     Inherits EBTRedemptionDiscrepancy
 
 #Region " Properties "
+    Private _RedemptionTransaction As EBTRedemptionTransaction
     ''' <summary>
     ''' Adds display data for search results to the stored discrepancy fields. Description reads
     ''' this transaction, so it must be set before Description is used.
@@ -16,6 +17,7 @@ Partial Public Class EBTRedemptionDiscrepancySearchObject
             _RedemptionTransaction = value
         End Set
     End Property
+    Private _ParticipationMonthID As Integer
     <DataMember()>
     Public Property ParticipationMonthID() As Integer
         Get
@@ -25,6 +27,7 @@ Partial Public Class EBTRedemptionDiscrepancySearchObject
             _ParticipationMonthID = value
         End Set
     End Property
+    Private _FamilyWicID As String
     <DataMember()>
     Public Property FamilyWicID() As String
         Get
@@ -34,6 +37,7 @@ Partial Public Class EBTRedemptionDiscrepancySearchObject
             _FamilyWicID = value
         End Set
     End Property
+    Private _FoodSubcategoryDescription As String
     <DataMember()>
     Public Property FoodSubcategoryDescription() As String
         Get
@@ -43,6 +47,7 @@ Partial Public Class EBTRedemptionDiscrepancySearchObject
             _FoodSubcategoryDescription = value
         End Set
     End Property
+    Private _NTE As Decimal?
     <DataMember()>
     Public Property NTE() As Decimal?
         Get
@@ -52,6 +57,7 @@ Partial Public Class EBTRedemptionDiscrepancySearchObject
             _NTE = value
         End Set
     End Property
+    Private _NTEApprovedDate As Date?
     <DataMember()>
     Public Property NTEApprovedDate() As Date?
         Get
@@ -61,6 +67,7 @@ Partial Public Class EBTRedemptionDiscrepancySearchObject
             _NTEApprovedDate = value
         End Set
     End Property
+    Private _UPCCode As String
     <DataMember()>
     Public Property UPCCode() As String
         Get
@@ -70,6 +77,7 @@ Partial Public Class EBTRedemptionDiscrepancySearchObject
             _UPCCode = value
         End Set
     End Property
+    Private _UPCID As Integer?
     <DataMember()>
     Public Property UPCID() As Integer?
         Get
@@ -79,6 +87,7 @@ Partial Public Class EBTRedemptionDiscrepancySearchObject
             _UPCID = value
         End Set
     End Property
+    Private _UPCPurchaseAmount As String
     ''' <summary>
     ''' Held as a String, so it appears in the NTEExceeded message exactly as stored.
     ''' </summary>
@@ -91,6 +100,7 @@ Partial Public Class EBTRedemptionDiscrepancySearchObject
             _UPCPurchaseAmount = value
         End Set
     End Property
+    Private _VendorName As String
     <DataMember()>
     Public Property VendorName() As String
         Get
@@ -100,6 +110,7 @@ Partial Public Class EBTRedemptionDiscrepancySearchObject
             _VendorName = value
         End Set
     End Property
+    Private _CardNumber As String
     <DataMember()>
     Public Property CardNumber() As String
         Get
@@ -109,6 +120,7 @@ Partial Public Class EBTRedemptionDiscrepancySearchObject
             _CardNumber = value
         End Set
     End Property
+    Private _CardDeactivationDate As Date
     ''' <summary>
     ''' Not nullable, so an unset value holds DateTime.MinValue and prints that way in the
     ''' deactivation message.
@@ -122,6 +134,7 @@ Partial Public Class EBTRedemptionDiscrepancySearchObject
             _CardDeactivationDate = value
         End Set
     End Property
+    Private _ParticipationMonthDescription As String
     ''' <summary>
     ''' Not a DataMember, so it is not sent over WCF and has to be filled on the receiving side.
     ''' </summary>

@@ -3,6 +3,7 @@ Imports System.Runtime.Serialization
 Partial Public Class EBTRedemptionFoodSubcategoryCountsByVendor
     Inherits ModelBase
 
+    Private _FoodSubcategoryID As Integer
     ''' <summary>
     ''' Both counts arrive already filled in; nothing in this class computes or compares them.
     ''' </summary>
@@ -16,6 +17,7 @@ Partial Public Class EBTRedemptionFoodSubcategoryCountsByVendor
         End Set
     End Property
 
+    Private _FoodSubcategoryDescrip As String
     ''' <summary>
     ''' The description travels with the ID, so readers need no separate subcategory lookup.
     ''' </summary>
@@ -29,6 +31,7 @@ Partial Public Class EBTRedemptionFoodSubcategoryCountsByVendor
         End Set
     End Property
 
+    Private _RedemptionCount As Integer
     <DataMember()>
     Public Property RedemptionCount() As Integer
         Get
@@ -39,6 +42,7 @@ Partial Public Class EBTRedemptionFoodSubcategoryCountsByVendor
         End Set
     End Property
 
+    Private _RequiredRedemptionCount As Integer
     <DataMember()>
     Public Property RequiredRedemptionCount() As Integer
         Get

@@ -4,6 +4,7 @@ Partial Public Class EBTRedemptionTransaction
 	Inherits ModelBase
 
 
+	Private _FamilyID As Nullable(Of Integer)
 	<DataMember()>
 	Public Property FamilyID As Nullable(Of Integer)
 		Get
@@ -14,6 +15,7 @@ Partial Public Class EBTRedemptionTransaction
 		End Set
 	End Property
 
+	Private _MockParticipantID As Nullable(Of Integer)
 	<DataMember()>
 	Public Property MockParticipantID As Nullable(Of Integer)
 		Get
@@ -24,6 +26,7 @@ Partial Public Class EBTRedemptionTransaction
 		End Set
 	End Property
 
+	Private _IndividualID As Nullable(Of Integer)
 	<DataMember()>
 	Public Property IndividualID As Nullable(Of Integer)
 		Get
@@ -34,6 +37,7 @@ Partial Public Class EBTRedemptionTransaction
 		End Set
 	End Property
 
+	Private _FamilyWicID As String
 	<DataMember()>
 	Public Property FamilyWicID As String
 		Get
@@ -44,6 +48,7 @@ Partial Public Class EBTRedemptionTransaction
 		End Set
 	End Property
 
+	Private _VendorID As Integer
 	<DataMember()>
 	Public Property VendorID As Integer
 		Get
@@ -54,6 +59,7 @@ Partial Public Class EBTRedemptionTransaction
 		End Set
 	End Property
 
+	Private _StateAgencyID As Integer
 	<DataMember()>
 	Public Property StateAgencyID As Integer
 		Get
@@ -64,6 +70,7 @@ Partial Public Class EBTRedemptionTransaction
 		End Set
 	End Property
 
+	Private _ParticipationMonthID As Integer
 	<DataMember()>
 	Public Property ParticipationMonthID As Integer
 		Get
@@ -74,6 +81,7 @@ Partial Public Class EBTRedemptionTransaction
 		End Set
 	End Property
 
+	Private _PeerGroupID As Integer
 	<DataMember()>
 	Public Property PeerGroupID As Integer
 		Get
@@ -84,6 +92,7 @@ Partial Public Class EBTRedemptionTransaction
 		End Set
 	End Property
 
+	Private _IsDebit As Boolean
 	<DataMember()>
 	Public Property IsDebit As Boolean
 		Get
@@ -94,6 +103,7 @@ Partial Public Class EBTRedemptionTransaction
 		End Set
 	End Property
 
+	Private _PaidDate As Date
 	''' <summary>
 	''' This is a non-nullable Date, so an unset value reads as Date.MinValue, not Nothing.
 	''' </summary>
@@ -107,6 +117,7 @@ Partial Public Class EBTRedemptionTransaction
 		End Set
 	End Property
 
+	Private _RequestedAmount As Decimal
 	<DataMember()>
 	Public Property RequestedAmount As Decimal
 		Get
@@ -117,6 +128,7 @@ Partial Public Class EBTRedemptionTransaction
 		End Set
 	End Property
 
+	Private _PaidAmount As Decimal
 	<DataMember()>
 	Public Property PaidAmount As Decimal
 		Get
@@ -127,6 +139,7 @@ Partial Public Class EBTRedemptionTransaction
 		End Set
 	End Property
 
+	Private _TotalNTEAdjustment As Decimal
 	<DataMember()>
 	Public Property TotalNTEAdjustment As Decimal
 		Get
@@ -137,6 +150,7 @@ Partial Public Class EBTRedemptionTransaction
 		End Set
 	End Property
 
+	Private _DiscountAmount As Decimal
 	<DataMember()>
 	Public Property DiscountAmount As Decimal
 		Get
@@ -147,6 +161,7 @@ Partial Public Class EBTRedemptionTransaction
 		End Set
 	End Property
 
+	Private _EBTUniqueTransactionID As String
 	<DataMember()>
 	Public Property EBTUniqueTransactionID As String
 		Get
@@ -157,6 +172,7 @@ Partial Public Class EBTRedemptionTransaction
 		End Set
 	End Property
 
+	Private _EBTTransactionDateTime As DateTime
 	<DataMember()>
 	Public Property EBTTransactionDateTime As DateTime
 		Get
@@ -167,6 +183,7 @@ Partial Public Class EBTRedemptionTransaction
 		End Set
 	End Property
 
+	Private _ctEBTRedemptionTransactionTypeID As Integer
 	<DataMember()>
 	Public Property ctEBTRedemptionTransactionTypeID As Integer
 		Get
@@ -177,6 +194,7 @@ Partial Public Class EBTRedemptionTransaction
 		End Set
 	End Property
 
+	Private _lkEBTRejectionReasonID As Integer
 	<DataMember()>
 	Public Property lkEBTRejectionReasonID As Integer
 		Get
@@ -187,6 +205,7 @@ Partial Public Class EBTRedemptionTransaction
 		End Set
 	End Property
 
+	Private _EBTCardInventoryItemID As Nullable(Of Integer)
 	<DataMember()>
 	Public Property EBTCardInventoryItemID As Nullable(Of Integer)
 		Get
@@ -197,6 +216,7 @@ Partial Public Class EBTRedemptionTransaction
 		End Set
 	End Property
 
+	Private _FirstUseDate As DateTime?
 	<DataMember()>
 	Public Property FirstUseDate As DateTime?
 		Get
@@ -207,6 +227,7 @@ Partial Public Class EBTRedemptionTransaction
 		End Set
 	End Property
 
+	Private _LastUseDate As DateTime?
 	<DataMember()>
 	Public Property LastUseDate As DateTime?
 		Get
@@ -217,6 +238,7 @@ Partial Public Class EBTRedemptionTransaction
 		End Set
 	End Property
 
+	Private _VendorTransactionDateTime As DateTime?
 	<DataMember()>
 	Public Property VendorTransactionDateTime As DateTime?
 		Get
@@ -227,6 +249,7 @@ Partial Public Class EBTRedemptionTransaction
 		End Set
 	End Property
 
+	Private _VendorCardTerminalId As String
 	<DataMember()>
 	Public Property VendorCardTerminalId As String
 		Get
@@ -237,6 +260,7 @@ Partial Public Class EBTRedemptionTransaction
 		End Set
 	End Property
 
+	Private _ForwardingInstitutionId As String
 	<DataMember()>
 	Public Property ForwardingInstitutionId As String
 		Get
@@ -247,6 +271,7 @@ Partial Public Class EBTRedemptionTransaction
 		End Set
 	End Property
 
+	Private _ReceivingInstitutionId As String
 	<DataMember()>
 	Public Property ReceivingInstitutionId As String
 		Get
@@ -257,6 +282,7 @@ Partial Public Class EBTRedemptionTransaction
 		End Set
 	End Property
 
+	Private _AcquiringInstitutionId As String
 	<DataMember()>
 	Public Property AcquiringInstitutionId As String
 		Get
@@ -267,6 +293,7 @@ Partial Public Class EBTRedemptionTransaction
 		End Set
 	End Property
 
+	Private _IsReconciled As Boolean
 	<DataMember()>
 	Public Property IsReconciled As Boolean
 		Get
@@ -277,6 +304,7 @@ Partial Public Class EBTRedemptionTransaction
 		End Set
 	End Property
 
+	Private _ParticipationMonth As ParticipationMonth
 	''' <summary>
 	''' Unlike its neighbours, this property has no DataMember attribute. ParticipationMonthID is
 	''' the marked member for the month.
@@ -290,6 +318,7 @@ Partial Public Class EBTRedemptionTransaction
 		End Set
 	End Property
 
+	Private _NTEAvg As Nullable(Of Decimal)
 	<DataMember()>
 	Public Property NTEAvg As Nullable(Of Decimal)
 		Get
@@ -300,6 +329,7 @@ Partial Public Class EBTRedemptionTransaction
 		End Set
 	End Property
 
+	Private _NTEMax As Nullable(Of Decimal)
 	<DataMember()>
 	Public Property NTEMax As Nullable(Of Decimal)
 		Get
@@ -310,6 +340,7 @@ Partial Public Class EBTRedemptionTransaction
 		End Set
 	End Property
 
+	Private m_EBTRedemptionTransactionDetails As List(Of EBTRedemptionTransactionDetail)
 	''' <summary>
 	''' The getter creates an empty list on first read, so callers never get Nothing. Assigning
 	''' Nothing just means the next read makes a fresh empty list. The property is Overridable,
@@ -326,6 +357,7 @@ Partial Public Class EBTRedemptionTransaction
 		End Set
 	End Property
 
+	Private _VendorWicId As String
 	<DataMember()>
 	Public Property VendorWicId() As String
 		Get
@@ -349,6 +381,7 @@ Partial Public Class EBTRedemptionTransaction
 		End Get
 	End Property
 
+	Private m_VendorName As String
 	''' <summary>
 	''' Loaded the same way as VendorWicIdForDisplay. A vendor with a blank name is looked up again
 	''' on every read.
@@ -360,6 +393,7 @@ Partial Public Class EBTRedemptionTransaction
 		End Get
 	End Property
 
+	Private m_PeerGroupName As String
 	''' <summary>
 	''' Built as "ID - Name". For example, peer group 7 named "Large" gives "7 - Large". The value
 	''' is cached only once it is non-blank.

@@ -10,6 +10,7 @@ Partial Public Class EBTRedemptionTransactionDetail
 		BenefitUnitDescription = ""
 	End Sub
 
+	Private _EBTRedemptionTransactionID As Integer
 	<DataMember()>
 	Public Property EBTRedemptionTransactionID As Integer
 		Get
@@ -20,6 +21,7 @@ Partial Public Class EBTRedemptionTransactionDetail
 		End Set
 	End Property
 
+	Private _RequestedFoodSubcategoryID As Integer
 	<DataMember()>
 	Public Property RequestedFoodSubcategoryID As Integer
 		Get
@@ -30,6 +32,7 @@ Partial Public Class EBTRedemptionTransactionDetail
 		End Set
 	End Property
 
+	Private _RequestedPurchaseAmount As Decimal
 	<DataMember()>
 	Public Property RequestedPurchaseAmount As Decimal
 		Get
@@ -40,6 +43,7 @@ Partial Public Class EBTRedemptionTransactionDetail
 		End Set
 	End Property
 
+	Private _RequestedQuantity As Decimal
 	<DataMember()>
 	Public Property RequestedQuantity As Decimal
 		Get
@@ -50,6 +54,7 @@ Partial Public Class EBTRedemptionTransactionDetail
 		End Set
 	End Property
 
+	Private _ExchangeSize As Decimal
 	<DataMember()>
 	Public Property ExchangeSize As Decimal
 		Get
@@ -60,6 +65,7 @@ Partial Public Class EBTRedemptionTransactionDetail
 		End Set
 	End Property
 
+	Private _BenefitUnitDescription As String
 	<DataMember()>
 	Public Property BenefitUnitDescription As String
 		Get
@@ -70,6 +76,7 @@ Partial Public Class EBTRedemptionTransactionDetail
 		End Set
 	End Property
 
+	Private _PaidAmount As Decimal
 	<DataMember()>
 	Public Property PaidAmount As Decimal
 		Get
@@ -80,6 +87,7 @@ Partial Public Class EBTRedemptionTransactionDetail
 		End Set
 	End Property
 
+	Private _PaidQuantity As Decimal
 	<DataMember()>
 	Public Property PaidQuantity As Decimal
 		Get
@@ -90,6 +98,7 @@ Partial Public Class EBTRedemptionTransactionDetail
 		End Set
 	End Property
 
+	Private m_UpcID As Integer
 	<DataMember()>
 	Public Property UPCID As Integer
 		Get
@@ -103,6 +112,7 @@ Partial Public Class EBTRedemptionTransactionDetail
 		End Set
 	End Property
 
+	Private m_BenefitFoodSubcategoryID As Integer
 	<DataMember()>
 	Public Property BenefitFoodSubcategoryID As Integer
 		Get
@@ -115,6 +125,7 @@ Partial Public Class EBTRedemptionTransactionDetail
 		End Set
 	End Property
 
+	Private m_BenefitFoodSubcategory As FoodSubcategory
 	Public Property BenefitFoodSubcategory As FoodSubcategory
 		Get
 			' The lookup runs only for positive IDs. A result of Nothing is not cached, so the
@@ -131,6 +142,7 @@ Partial Public Class EBTRedemptionTransactionDetail
 		End Set
 	End Property
 
+	Private m_UPCModel As UPC
 	<DataMember()>
 	Public Property UPCModel As UPC
 		Get
@@ -151,6 +163,7 @@ Partial Public Class EBTRedemptionTransactionDetail
 		End Set
 	End Property
 
+	Private m_UPC As String
 	ReadOnly Property UPC As String
 		Get
 			' Returns the UPC description, not the code. It returns Nothing when UPCID is 0 or
@@ -162,6 +175,7 @@ Partial Public Class EBTRedemptionTransactionDetail
 		End Get
 	End Property
 
+	Private m_UPCCode As String
 	ReadOnly Property UPCCode As String
 		Get
 			If String.IsNullOrEmpty(m_UPCCode) And UPCID > 0 Then
@@ -171,6 +185,7 @@ Partial Public Class EBTRedemptionTransactionDetail
 		End Get
 	End Property
 
+	Private m_UPCDescription As String
 	ReadOnly Property UPCDescription As String
 		Get
 			' Holds the same value as UPC but is cached in its own field.

@@ -97,7 +97,7 @@ Public Class EBTTransferAdjustBenefitsWorkflow
 
             ' The transferred benefits go onto a new instrument for the receiving family, valid
             ' from NewFirstUseDate to NewLastUseDate.
-            Dim foodInstrument = foodInstrument.CreateFoodInstrument(NewFirstUseDate, NewLastUseDate, ReceivingFamilyID, SelectedClinicID, 1,
+            Dim foodInstrument = Model.FoodInstrument.CreateFoodInstrument(NewFirstUseDate, NewLastUseDate, ReceivingFamilyID, SelectedClinicID, 1,
                                                                                    PrintedName, FirstName, LastName, BenefitsTransferring)
             foodInstrument.Save(0)
             foodInstrumentIds.Add(foodInstrument.ID)
@@ -106,7 +106,7 @@ Public Class EBTTransferAdjustBenefitsWorkflow
         If (GAPBenefits IsNot Nothing AndAlso GAPBenefits.Count > 0) Then
             ' GAP benefits need their own instrument because each instrument carries only one pair
             ' of use dates.
-            Dim foodInstrument = foodInstrument.CreateFoodInstrument(GapFirstUseDate, GapLastUseDate, ReceivingFamilyID, SelectedClinicID, 1,
+            Dim foodInstrument = Model.FoodInstrument.CreateFoodInstrument(GapFirstUseDate, GapLastUseDate, ReceivingFamilyID, SelectedClinicID, 1,
                                                                                    PrintedName, FirstName, LastName, GAPBenefits)
             foodInstrument.Save(0)
             foodInstrumentIds.Add(foodInstrument.ID)
@@ -175,7 +175,7 @@ Public Class EBTTransferAdjustBenefitsWorkflow
         End If
 
         If (BenefitsToIssue IsNot Nothing AndAlso BenefitsToIssue.Count > 0) Then
-            Dim foodInstrument = foodInstrument.CreateFoodInstrument(CurrentFamilyFirstUseDate, CurrentFamilyLastUseDate, CurrentFamilyID, SelectedClinicID, 1,
+            Dim foodInstrument = Model.FoodInstrument.CreateFoodInstrument(CurrentFamilyFirstUseDate, CurrentFamilyLastUseDate, CurrentFamilyID, SelectedClinicID, 1,
                                                                      PrintedName, FirstName, LastName, BenefitsToIssue)
             foodInstrument.Save(0)
             foodInstrumentIds.Add(foodInstrument.ID)
@@ -435,6 +435,68 @@ Public Class EBTTransferAdjustBenefitsWorkflow
 
         ' The reversal voids recorded above are sent now, so their pairs join the caller's result.
         Return ProcessEBTAdjustBenefitsRequests(distinctIndividualIDs)
+
+    End Function
+
+    ''' <summary>
+    ''' Sends the debits recorded for the replacement, in the order they were recorded. Placeholder
+    ''' void transactions (GAP entries) carry no serial number and are skipped.
+    ''' </summary>
+    Private Function ExecuteAllVoidOperationsForTheReplacementFunction(ByVal SavedEBTReplacementId As Int32) As List(Of EBTRequestResponsePair(Of EBTAdjustBenefitsRequest))
+        Dim voidSerialNumbers As List(Of Decimal)
+        Using Context = New FoodContext(Me.DataService)
+            voidSerialNumbers = (From d In Context.EBTReplacementDetails
+                                 Join t In Context.EBTVoidTransactions On d.EBTVoidTransactionID Equals t.ID
+                                 Where d.EBTReplacementID = SavedEBTReplacementId AndAlso t.SerialNumber <> 0
+                                 Order By d.ID
+                                 Select t.SerialNumber).ToList()
+        End Using
+        Return ProcessEBTAdjustBenefitsRequests(voidSerialNumbers)
+    End Function
+
+    ''' <summary>
+    ''' Sends the credits for the new food instruments of the replacement.
+    ''' </summary>
+    Private Function ExecuteIssuanceOperationsForTheReplacementFunction(ByVal SavedEBTReplacementId As Int32) As List(Of EBTRequestResponsePair(Of EBTAdjustBenefitsRequest))
+        Dim newFoodInstrumentIds As List(Of Int32)
+        Using Context = New FoodContext(Me.DataService)
+            newFoodInstrumentIds = (From d In Context.EBTReplacementDetails
+                                    Where d.EBTReplacementID = SavedEBTReplacementId AndAlso d.ReplacementFoodInstrumentID.HasValue
+                                    Select d.ReplacementFoodInstrumentID.Value).Distinct().ToList()
+        End Using
+        Return ProcessEBTAdjustBenefitsRequests(GetFoodInstrumentSerialNumbersFromFoodInstrumentIds(newFoodInstrumentIds, False))
+    End Function
+
+    ''' <summary>
+    ''' For any previously succeeded VOID operations, gives the voided benefits back: each void
+    ''' that reached EBT, or whose logged code is not unrecoverable, is copied into a new food
+    ''' instrument, which is noted on the detail and issued to EBT.
+    ''' </summary>
+    Private Function ReverseVoidTransactionsThatSucceededPriorToFailure(ByVal SavedEBTReplacementId As Int32, SelectedIndividualIDs As List(Of Int32)) As List(Of EBTRequestResponsePair(Of EBTAdjustBenefitsRequest))
+
+        Dim reversalSerialNumbers As New List(Of Decimal)
+        Dim unrecoverableErrorCodeIDs As List(Of Int32) = EBTConfiguration.GetUnrecoverableEBTAdjustBenefitsErrorCodeIDs()
+
+        Using Context = New FoodContext(Me.DataService)
+            Dim voids = (From d In Context.EBTReplacementDetails
+                         Join t In Context.EBTVoidTransactions On d.EBTVoidTransactionID Equals t.ID
+                         Where d.EBTReplacementID = SavedEBTReplacementId AndAlso t.SerialNumber <> 0 _
+                             AndAlso Context.EBTAdjustBenefitsFailureLogs.Any(Function(l) l.EBTVoidTransactionID = d.EBTVoidTransactionID AndAlso (l.IsSuccessfullyCommunicated OrElse Not unrecoverableErrorCodeIDs.Contains(l.ctEBTErrorCodeID)))
+                         Select Detail = d, t.SerialNumber).ToList()
+
+            For Each v In voids
+                Dim reissue As Tuple(Of Integer?, Decimal) = CreateDuplicateIssuance(v.SerialNumber, SelectedIndividualIDs, True)
+                If reissue.Item1.HasValue Then
+                    'Note the Food Instrument that reverses the VOID Transaction here.
+                    v.Detail.ReversalFoodInstrumentID = reissue.Item1
+                    Context.EBTReplacementDetails.InsertOrUpdate(v.Detail)
+                    Context.SaveChanges()
+                    reversalSerialNumbers.Add(reissue.Item2)
+                End If
+            Next
+        End Using
+
+        Return ProcessEBTAdjustBenefitsRequests(reversalSerialNumbers)
 
     End Function
 

@@ -8,6 +8,7 @@ Partial Public Class EBTVoidTransaction
     Inherits ModelBase
 
 #Region "Properties"
+    Private _FoodInstrumentId As Nullable(Of Integer)
     ''' <summary>
     ''' Gets or sets the Food Instrument Id.
     ''' </summary>
@@ -21,6 +22,7 @@ Partial Public Class EBTVoidTransaction
         End Set
     End Property
 
+    Private _EBTVoidID As Nullable(Of Integer)
     ''' <summary>
     ''' Gets or sets the EBT Void ID.
     ''' </summary>
@@ -34,6 +36,7 @@ Partial Public Class EBTVoidTransaction
         End Set
     End Property
 
+    Private _SerialNumber As Decimal
     ''' <summary>
     ''' Gets or sets the Serial Number.
     ''' </summary>
@@ -47,6 +50,7 @@ Partial Public Class EBTVoidTransaction
         End Set
     End Property
 
+    Private _ctEBTErrorCodeID As Integer
     ''' <summary>
     ''' Gets or sets the EBT Error Code Id.
     ''' </summary>
@@ -60,6 +64,7 @@ Partial Public Class EBTVoidTransaction
         End Set
     End Property
 
+    Private _IsSuccessfullyCommunicated As Boolean
     ''' <summary>
     ''' Gets or sets the value indicating if the transaction was successfully communicated
     ''' </summary>
@@ -73,6 +78,7 @@ Partial Public Class EBTVoidTransaction
         End Set
     End Property
 
+    Private _ErrorDateTime As Nullable(Of Date)
     ''' <summary>
     ''' Gets or sets the Error Date Time.
     ''' </summary>
@@ -86,6 +92,7 @@ Partial Public Class EBTVoidTransaction
         End Set
     End Property
 
+    Private _SuccessfulDateTime As Nullable(Of Date)
     ''' <summary>
     ''' Gets or sets the Successful Date Time.
     ''' </summary>
@@ -100,6 +107,7 @@ Partial Public Class EBTVoidTransaction
     End Property
 
 
+    Private m_FoodInstrument As FoodInstrument
     ''' <summary>
     ''' Gets or sets the Food Instrument.
     ''' </summary>
@@ -123,6 +131,7 @@ Partial Public Class EBTVoidTransaction
         End Set
     End Property
 
+    Private m_EBTVoid As EBTVoid
     ''' <summary>
     ''' Gets or sets the EBT Void
     ''' </summary>

@@ -3,6 +3,7 @@ Imports System.Runtime.Serialization
 <DataContract()> _
 Partial Public Class EBTVoidTransactionToIndividual
     Inherits ModelBase
+    Private _EBTVoidTransactionID As Integer
     ''' <summary>
     ''' Link row between one void transaction and one individual. Both IDs are plain Integers, 0
     ''' when unset.
@@ -16,6 +17,7 @@ Partial Public Class EBTVoidTransactionToIndividual
             _EBTVoidTransactionID = value
         End Set
     End Property
+    Private _IndividualID As Integer
     <DataMember()> _
     Public Property IndividualID() As Integer
         Get

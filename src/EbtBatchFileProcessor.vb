@@ -175,9 +175,9 @@ Public MustInherit Class EbtBatchFileProcessor
         End If
 
         ' Only XeroxACS sets SecureFTP. Other systems leave it as it was.
-        Select Case SystemConfiguration.Current.WICEBTSystemID
+        Select Case CType(SystemConfiguration.Current.WICEBTSystemID, Lookup.WICEBTSystemEnum)
 
-            Case Global.Tormevo.Model.WicEbtSystemID.XeroxACS
+            Case Lookup.WICEBTSystemEnum.ACSXerox
                 ' Xerox ACS systems require secure FTP servers for upload
                 SecureFTP = True
 
@@ -204,7 +204,7 @@ Public MustInherit Class EbtBatchFileProcessor
 
             ' Gilbarco and DXC share one naming scheme, and both VENDOR and VendorProducts map
             ' to the .wvxml extension.
-            Case Global.Tormevo.Model.WicEbtSystemID.Gilbarco, Global.Tormevo.Model.WicEbtSystemID.DXC
+            Case Lookup.WICEBTSystemEnum.Gilbarco, Lookup.WICEBTSystemEnum.DXC
 
                 Select Case BatchProcessType
 
@@ -229,7 +229,7 @@ Public MustInherit Class EbtBatchFileProcessor
                     Case Else
                         Return String.Empty
                 End Select
-            Case Global.Tormevo.Model.WicEbtSystemID.Auxilium
+            Case Lookup.WICEBTSystemEnum.Auxilium
 
                 Select Case BatchProcessType
 
@@ -267,27 +267,27 @@ Public MustInherit Class EbtBatchFileProcessor
 
         Select Case SystemConfiguration.Current.EBTStateFIPSCode
 
-            Case FIPSStateCodes.Alabama
+            Case StateFIPSCodeEnum.Alabama
 
                 Return "2"
 
-            Case FIPSStateCodes.California
+            Case StateFIPSCodeEnum.California
 
                 Return "7"
 
-            Case FIPSStateCodes.NorthCarolina
+            Case StateFIPSCodeEnum.NorthCarolina
 
                 Return "54"
 
-            Case FIPSStateCodes.Virginia
+            Case StateFIPSCodeEnum.Virginia
 
                 Return "83"
 
-            Case FIPSStateCodes.WestVirginia
+            Case StateFIPSCodeEnum.WestVirginia
 
                 Return "87"
 
-            Case FIPSStateCodes.Washington
+            Case StateFIPSCodeEnum.Washington
 
                 Return "85"
 

@@ -61,19 +61,19 @@ Public MustInherit Class EbtMessageProcessor
                     m_ErrorFileName = ""
                     RecordCount = 0
                     Select Case SystemConfiguration.Current.WICEBTSystemID
-                        Case WICEBTSystemIDs.Indiana
+                        Case Lookup.WICEBTSystemEnum.Indiana
                             m_ErrorFileName = "Resp-"
                             m_ErrorFileName = m_ErrorFileName + Path.GetFileName(FileName)
-                        Case WICEBTSystemIDs.SPIRIT
+                        Case Lookup.WICEBTSystemEnum.SPIRIT
                             m_ErrorFileName = "RESP."
                             m_ErrorFileName = m_ErrorFileName + Path.GetFileName(FileName)
-                        Case WICEBTSystemIDs.TexasEPPICard, WICEBTSystemIDs.EPPICard
+                        Case Lookup.WICEBTSystemEnum.TexasEPPICard, Lookup.WICEBTSystemEnum.EPPICard
                             m_ErrorFileName = Path.GetFileName(FileName)
                             ' "abc.xml" becomes "abc.c.xml". A name with no dot gives an index of
                             ' -1, and Insert then throws. The outer Catch handles that, and the
                             ' files after it are not processed.
                             m_ErrorFileName = m_ErrorFileName.Insert(m_ErrorFileName.LastIndexOf("."), ".c")
-                        Case WICEBTSystemIDs.Florida
+                        Case Lookup.WICEBTSystemEnum.Florida
                             ' "abc.xml" becomes "CONFIRMATION_abc.xml".
                             m_ErrorFileName = "CONFIRMATION_" + Path.GetFileName(FileName)
                         Case Else

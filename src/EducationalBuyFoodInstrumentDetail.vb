@@ -6,6 +6,7 @@ Imports System.Runtime.Serialization
 Partial Public Class EducationalBuyFoodInstrumentDetail
     Inherits ModelBase
 
+    Private m_EducationalBuyID As Integer
     <DataMember()>
     Public Property EducationalBuyID() As Integer
         Set(Value As Integer)
@@ -16,6 +17,7 @@ Partial Public Class EducationalBuyFoodInstrumentDetail
         End Get
     End Property
 
+    Private m_FoodSubCategoryID As Integer
     <DataMember()>
     Public Property FoodSubcategoryID() As Integer
         Set(Value As Integer)
@@ -25,6 +27,7 @@ Partial Public Class EducationalBuyFoodInstrumentDetail
             Return Me.m_FoodSubCategoryID
         End Get
     End Property
+    Private m_FoodSubCategory As FoodSubcategory
     ''' <summary>
     ''' This property has no DataMember, so only FoodSubcategoryID crosses the service boundary.
     ''' Setting one of the two does not update the other.
@@ -38,6 +41,7 @@ Partial Public Class EducationalBuyFoodInstrumentDetail
         End Get
     End Property
 
+    Private m_Quantity As Decimal
     ''' <summary>
     ''' Decimal, so fractional quantities are kept.
     ''' </summary>

@@ -30,7 +30,7 @@ Public Class Encryption64
             End Using
 
         Catch ex As Exception
-            Return ex.Message
+            Return Nothing
         End Try
     End Function
 
@@ -58,7 +58,7 @@ Public Class Encryption64
             End Using
 
         Catch ex As Exception
-            Return ex.Message
+            Return Nothing
         End Try
     End Function
 

@@ -45,6 +45,7 @@ Partial Public Class EBTVoid
 
     Public Property FamilyWicID As String
 
+    Private m_EBTVoidDetails As List(Of EBTVoidDetail)
     <DataMember()>
     Public Property EBTVoidDetails As List(Of EBTVoidDetail)
         Get

@@ -234,7 +234,7 @@ Public Class ExcelAutomation
   ''' </summary>
   Public Sub AddColumns(ParamArray columnTypes As Type())
     ClearRows()
-    Rows = CreateObject("ADODB.Recordset")
+    Rows = Interaction.CreateObject("ADODB.Recordset")
     Rows.CursorLocation = CursorLocationEnum.adUseClient
     For Each item In columnTypes
       Me.ColumnCount += 1

@@ -62,9 +62,8 @@ Public Class FMFIRedemptionParser
         Select Case PType
             Case ParseType.Unknown
 
-            ' Both known types parse with the same five-character vendor and stamp layout.
             Case ParseType.SolutranExisting
-                RegExPattern = DocumentedRegEx
+                RegExPattern = SolutanRegEx
             Case ParseType.ECD029
                 RegExPattern = DocumentedRegEx
         End Select

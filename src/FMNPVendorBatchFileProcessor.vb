@@ -30,7 +30,7 @@ Public Class FMNPVendorBatchFileProcessor
     ''' </summary>
     Public Sub New()
         FileName = GetFileNameFormat(BatchGroupID.FMNPVendorRecord)
-        BatchProcessID = BatchProcess.FMNPVendorBatchFileGeneration
+        BatchProcessID = Lookup.BatchProcessEnum.GenerateEBTFMNPVendorBatchFile
         BatchGroup = BatchGroupID.FMNPVendorRecord
     End Sub
 
@@ -115,20 +115,18 @@ Public Class FMNPVendorBatchFileProcessor
                     VendorContactFirstName = vendor.VendorContactFirstName
                     VendorContactLastName = vendor.VendorContactLastName
                     VendorContactEmailAddress = vendor.VendorContactEmailAddress
-                    ' A blank field keeps the value the variable already holds. That is the
-                    ' default for the first vendor, and otherwise the value the previous
-                    ' vendor left.
-                    VendorPhysicalStreetAddressLine1 = If(Not String.IsNullOrWhiteSpace(vendor.VendorPhysicalStreetAddressLine1), vendor.VendorPhysicalStreetAddressLine1, VendorPhysicalStreetAddressLine1)
-                    VendorPhysicalCity = If(Not String.IsNullOrWhiteSpace(vendor.VendorPhysicalCity), vendor.VendorPhysicalCity, VendorPhysicalCity)
-                    VendorPhysicalStateAbbreviation = If(Not String.IsNullOrWhiteSpace(vendor.VendorPhysicalStateAbbreviation), vendor.VendorPhysicalStateAbbreviation, VendorPhysicalStateAbbreviation)
-                    VendorPhysicalZipCode = If(Not String.IsNullOrWhiteSpace(vendor.VendorPhysicalZipCode), vendor.VendorPhysicalZipCode, VendorPhysicalZipCode)
+                    ' A blank field gets the default above.
+                    VendorPhysicalStreetAddressLine1 = If(Not String.IsNullOrWhiteSpace(vendor.VendorPhysicalStreetAddressLine1), vendor.VendorPhysicalStreetAddressLine1, "100 Example Street")
+                    VendorPhysicalCity = If(Not String.IsNullOrWhiteSpace(vendor.VendorPhysicalCity), vendor.VendorPhysicalCity, "Sampleville")
+                    VendorPhysicalStateAbbreviation = If(Not String.IsNullOrWhiteSpace(vendor.VendorPhysicalStateAbbreviation), vendor.VendorPhysicalStateAbbreviation, "XX")
+                    VendorPhysicalZipCode = If(Not String.IsNullOrWhiteSpace(vendor.VendorPhysicalZipCode), vendor.VendorPhysicalZipCode, "00000")
                     ' Postal fields copy the physical ones only after the fallbacks above, so
                     ' they are never blank when the physical value was blank.
                     VendorPostalStreetAddressLine1 = VendorPhysicalStreetAddressLine1
                     VendorPostalCity = VendorPhysicalCity
                     VendorPostalStateAbbreviation = VendorPhysicalStateAbbreviation
                     VendorPostalZipCode = VendorPhysicalZipCode
-                    VendorPrimaryPhoneNumber = If(Not String.IsNullOrWhiteSpace(vendor.VendorPrimaryPhoneNumber), vendor.VendorPrimaryPhoneNumber, VendorPrimaryPhoneNumber)
+                    VendorPrimaryPhoneNumber = If(Not String.IsNullOrWhiteSpace(vendor.VendorPrimaryPhoneNumber), vendor.VendorPrimaryPhoneNumber, "8888888888")
                     ' These fields are cleared on every row, so no value carries over from an
                     ' earlier vendor.
                     ParentWarehouse = Nothing

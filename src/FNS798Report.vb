@@ -36,6 +36,7 @@ Partial Public Class FNS798Report
         End Set
     End Property
 
+    Private _StateAgencyID As Integer
     <DataMember()> _
     Public Overridable Property StateAgencyID As Integer
         Get
@@ -46,6 +47,7 @@ Partial Public Class FNS798Report
         End Set
     End Property
 
+    Private _ParticipationMonthID As Integer
     <DataMember()> _
     Public Overridable Property ParticipationMonthID As Integer
         Get
@@ -56,6 +58,7 @@ Partial Public Class FNS798Report
         End Set
     End Property
 
+    Private _Version As Integer
     <DataMember()> _
     Public Overridable Property Version As Integer
         Get
@@ -66,6 +69,7 @@ Partial Public Class FNS798Report
         End Set
     End Property
 
+    Private _ForecastModelID As Integer
     <DataMember()> _
     Public Overridable Property ForecastModelID As Integer
         Get
@@ -76,6 +80,7 @@ Partial Public Class FNS798Report
         End Set
     End Property
 
+    Private _IsExported As Boolean
     <DataMember()> _
     Public Overridable Property IsExported As Boolean
         Get
@@ -86,6 +91,7 @@ Partial Public Class FNS798Report
         End Set
     End Property
 
+    Private _IsImported As Boolean
     <DataMember()> _
     Public Overridable Property IsImported As Boolean
         Get
@@ -96,6 +102,7 @@ Partial Public Class FNS798Report
         End Set
     End Property
 
+    Private _ctReportStatusID As Integer
     <DataMember()> _
     Public Overridable Property ctReportStatusID As Integer
         Get
@@ -106,6 +113,7 @@ Partial Public Class FNS798Report
         End Set
     End Property
 
+    Private _Description As String
     <DataMember()> _
     Public Overridable Property Description As String
         Get
@@ -116,6 +124,7 @@ Partial Public Class FNS798Report
         End Set
     End Property
 
+    Private _GeneratedByAppUserID As Integer
     <DataMember()> _
     Public Overridable Property GeneratedByAppUserID As Integer
         Get
@@ -126,6 +135,7 @@ Partial Public Class FNS798Report
         End Set
     End Property
 
+    Private _GeneratedDate As Date
     <DataMember()> _
     Public Overridable Property GeneratedDate As Date
         Get
@@ -136,6 +146,7 @@ Partial Public Class FNS798Report
         End Set
     End Property
 
+    Private _ServerName As String
     <DataMember()> _
     Public Overridable Property ServerName As String
         Get
@@ -146,6 +157,7 @@ Partial Public Class FNS798Report
         End Set
     End Property
 
+    Private _PathName As String
     <DataMember()> _
     Public Overridable Property PathName As String
         Get
@@ -165,6 +177,7 @@ Partial Public Class FNS798Report
         End Get
     End Property
 
+    Private _Filename As String
     <DataMember()> _
     Public Overridable Property Filename As String
         Get
@@ -175,6 +188,7 @@ Partial Public Class FNS798Report
         End Set
     End Property
 
+    Private _Comment As String
     <DataMember()> _
     Public Overridable Property Comment As String
         Get
@@ -186,6 +200,7 @@ Partial Public Class FNS798Report
     End Property
 
 
+    Private m_ForecastModel As ForecastModel
     <DataMember()>
     Public Overridable Property ForecastModel As ForecastModel
         Get
@@ -199,6 +214,7 @@ Partial Public Class FNS798Report
     End Property
 
 
+    Private m_GeneratedByAppUser As AppUser
     <DataMember()>
     Public Overridable Property GeneratedByAppUser As AppUser
         Get

@@ -9,18 +9,23 @@ Imports System.Runtime.Serialization
 <DataContract()>
 Public Class Weight
 #Region "constructors"
+    Public Sub New()
+    End Sub
+
 #Region "Integer Values"
     ''' <summary>
-    ''' Metric treats smallValue as grams and Standard treats it as ounces, so 8 oz becomes
-    ''' 226.796185 g. A negative value is made positive rather than rejected. Any other
-    ''' measurement type leaves the weight at zero, which IsValid reports as invalid.
+    ''' Standard treats smallValue as ounces, so 8 oz becomes 226.796185 g, and Pounds as
+    ''' pounds; every other type (Metric, Actual, English, NotEntered) as grams. A negative
+    ''' value is made positive rather than rejected.
     ''' </summary>
     Public Sub New(ByVal measureType As Tormevo.Framework.MeasurementType, ByVal smallValue As Decimal)
         If smallValue < 0 Then smallValue = smallValue * -1
-        If measureType = Framework.MeasurementType.Metric Then
-            Me.m_Weight = smallValue
+        If measureType = Framework.MeasurementType.Pounds Then
+            Me.m_Weight = smallValue * 16 * 28.349523125D
         ElseIf measureType = Framework.MeasurementType.Standard Then
             Me.m_Weight = smallValue * 28.349523125D
+        Else
+            Me.m_Weight = smallValue
         End If
     End Sub
 
@@ -357,6 +362,15 @@ Public Class WomanAnthropometricContactHistoryItem
     Protected Shadows ReadOnly Property CurrentAnthropometricContact As WomanAnthropometricContact
         Get
             Return Contact
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Weeks of gestation at this contact's measurement date.
+    ''' </summary>
+    Public ReadOnly Property CurrentWeeksGestation As Integer
+        Get
+            Return Contact.CurrentWeeksGestation
         End Get
     End Property
 

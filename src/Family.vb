@@ -11,6 +11,7 @@ Partial Public Class Family
 
 #Region " Properties "
 
+    Private m_IsProxyRefused As Boolean
     ''' <summary>
     ''' Lookup properties in this class hold a stored ID, which is serialized and saved, and a
     ''' resolved object. The object is filled from Configuration.Current on first read and then
@@ -26,6 +27,7 @@ Partial Public Class Family
         End Set
     End Property
 
+    Private m_ClinicID As Integer
     <DataMember()>
     Public Property ClinicID() As Integer
         Get
@@ -36,6 +38,7 @@ Partial Public Class Family
         End Set
     End Property
 
+    Private m_Clinic As Clinic
     Public Overridable Property Clinic() As Clinic
         Get
             ' The clinic is loaded only while none is held; a ClinicID changed after the first
@@ -55,6 +58,7 @@ Partial Public Class Family
         End Set
     End Property
 
+    Private m_WicId As String
     <DataMember()>
     Public Property WicId() As String
         Get
@@ -65,6 +69,7 @@ Partial Public Class Family
         End Set
     End Property
 
+    Private m_ParentGuardian1ID As Integer
     <DataMember()>
     Public Property ParentGuardian1ID() As Integer
         Get
@@ -75,6 +80,7 @@ Partial Public Class Family
         End Set
     End Property
 
+    Private m_ParentGuardian2ID As Integer?
     <DataMember()>
     Public Property ParentGuardian2ID() As Integer?
         Get
@@ -85,6 +91,7 @@ Partial Public Class Family
         End Set
     End Property
 
+    Private m_CareTakerID As Integer?
     <DataMember()>
     Public Property CareTakerID() As Integer?
         Get
@@ -95,6 +102,7 @@ Partial Public Class Family
         End Set
     End Property
 
+    Private m_ParentGuardian1 As ParentGuardianCareTaker
     <DataMember(IsRequired:=True, Order:=1)>
     Public Property ParentGuardian1() As ParentGuardianCareTaker
         Get
@@ -105,6 +113,7 @@ Partial Public Class Family
         End Set
     End Property
 
+    Private m_ParentGuardian2 As ParentGuardianCareTaker
     <DataMember(Order:=2)>
     Public Property ParentGuardian2() As ParentGuardianCareTaker
         Get
@@ -115,6 +124,7 @@ Partial Public Class Family
         End Set
     End Property
 
+    Private m_CareTaker As ParentGuardianCareTaker
     <DataMember(Order:=3)>
     Public Property CareTaker() As ParentGuardianCareTaker
         Get
@@ -125,6 +135,7 @@ Partial Public Class Family
         End Set
     End Property
 
+    Private m_PhysicalAddress As Address
     <DataMember(Order:=4)>
     Public Property PhysicalAddress() As Address
         Get
@@ -135,6 +146,7 @@ Partial Public Class Family
         End Set
     End Property
 
+    Private m_MailingAddress As Address
     <DataMember(Order:=5)>
     Public Property MailingAddress() As Address
         Get
@@ -157,6 +169,7 @@ Partial Public Class Family
         End Set
     End Property
 
+    Private m_IsMailingAddressDifferent As Boolean
     <DataMember(Order:=6)>
     Public Property IsMailingAddressDifferent() As Boolean
         Get
@@ -173,6 +186,7 @@ Partial Public Class Family
         End Set
     End Property
 
+    Private m_lkHomelessStatusID As Integer?
     <DataMember(Order:=7)>
     Public Property lkHomelessStatusID() As Integer?
         Get
@@ -183,6 +197,7 @@ Partial Public Class Family
         End Set
     End Property
 
+    Private m_HomelessStatus As HomelessStatus
     Public Property HomelessStatus() As HomelessStatus
         Get
             ' Zero counts as no status. Single throws unless exactly one configured entry has
@@ -200,6 +215,7 @@ Partial Public Class Family
         End Set
     End Property
 
+    Private m_lkMigrantStatusID As Integer?
     <DataMember()>
     Public Property lkMigrantStatusID() As Integer?
         Get
@@ -210,6 +226,7 @@ Partial Public Class Family
         End Set
     End Property
 
+    Private m_MigrantStatus As MigrantStatus
     Public Property MigrantStatus() As MigrantStatus
         Get
             ' Same rules as HomelessStatus: zero means none, and Single needs exactly one
@@ -225,6 +242,7 @@ Partial Public Class Family
         End Set
     End Property
 
+    Private m_ctMilitaryStatusID As Integer?
     <DataMember()>
     Public Property ctMilitaryStatusID() As Integer?
         Get
@@ -235,6 +253,7 @@ Partial Public Class Family
         End Set
     End Property
 
+    Private m_MilitaryStatus As MilitaryStatus
     Public Property MilitaryStatus() As MilitaryStatus
         Get
             If m_ctMilitaryStatusID.HasValue AndAlso ctMilitaryStatusID <> 0 AndAlso m_MilitaryStatus Is Nothing Then
@@ -248,6 +267,7 @@ Partial Public Class Family
         End Set
     End Property
 
+    Private m_Telephones As IList(Of Phone)
     <DataMember(Order:=10)>
     Public Overridable Property Telephones() As IList(Of Phone)
         Get
@@ -263,6 +283,7 @@ Partial Public Class Family
         End Set
     End Property
 
+    Private m_PrimaryTelephoneID As Integer?
     <DataMember()>
     Public Property PrimaryTelephoneID() As Integer?
         Get
@@ -273,6 +294,7 @@ Partial Public Class Family
         End Set
     End Property
 
+    Private m_PrimaryTelephone As Phone
     <DataMember(Order:=11)>
     Public Property PrimaryTelephone() As Phone
         Get
@@ -306,6 +328,7 @@ Partial Public Class Family
         End Set
     End Property
 
+    Private m_EmailAddress As String
     <DataMember(Order:=12)>
     Public Property EmailAddress() As String
         Get
@@ -316,6 +339,7 @@ Partial Public Class Family
         End Set
     End Property
 
+    Private m_lkVoterRegistrationID As Integer?
     <DataMember()>
     Public Property lkVoterRegistrationID() As Integer?
         Get
@@ -326,6 +350,7 @@ Partial Public Class Family
         End Set
     End Property
 
+    Private m_VoterRegistration As VoterRegistration
     Public Property VoterRegistration() As VoterRegistration
         Get
             If m_lkVoterRegistrationID.HasValue AndAlso lkVoterRegistrationID <> 0 AndAlso m_VoterRegistration Is Nothing Then
@@ -339,6 +364,7 @@ Partial Public Class Family
         End Set
     End Property
 
+    Private m_lkResidenceProofID As Integer?
     <DataMember()>
     Public Property lkResidenceProofID() As Integer?
         Get
@@ -349,6 +375,7 @@ Partial Public Class Family
         End Set
     End Property
 
+    Private m_ResidenceProof As ResidenceProof
     Public Property ResidenceProof() As ResidenceProof
         Get
             If m_lkResidenceProofID.HasValue AndAlso lkResidenceProofID <> 0 AndAlso m_ResidenceProof Is Nothing Then
@@ -362,6 +389,7 @@ Partial Public Class Family
         End Set
     End Property
 
+    Private m_IsConfidentiality As Boolean
     <DataMember(Order:=18)>
     Public Property IsConfidentiality() As Boolean
         Get
@@ -372,6 +400,7 @@ Partial Public Class Family
         End Set
     End Property
 
+    Private m_lkLanguageReadID As Integer
     <DataMember()>
     Public Property lkLanguageReadID() As Integer
         Get
@@ -382,6 +411,7 @@ Partial Public Class Family
         End Set
     End Property
 
+    Private m_LanguageRead As LanguageRead
     Public Property LanguageRead() As LanguageRead
         Get
             ' Zero means no language. Unlike the nullable lookups above, assigning Nothing
@@ -400,6 +430,7 @@ Partial Public Class Family
         End Set
     End Property
 
+    Private m_lkLanguageSpokenID As Integer
     <DataMember()>
     Public Property lkLanguageSpokenID() As Integer
         Get
@@ -410,6 +441,7 @@ Partial Public Class Family
         End Set
     End Property
 
+    Private m_LanguageSpoken As LanguageSpoken
     Public Property LanguageSpoken() As LanguageSpoken
         Get
             If lkLanguageSpokenID <> 0 AndAlso m_LanguageSpoken Is Nothing Then
@@ -426,6 +458,7 @@ Partial Public Class Family
         End Set
     End Property
 
+    Private m_IsInterpreterNeeded As Boolean
     <DataMember()>
     Public Property IsInterpreterNeeded() As Boolean
         Get
@@ -436,6 +469,7 @@ Partial Public Class Family
         End Set
     End Property
 
+    Private m_IsSignLanguageInterpreterNeeded As Boolean
     <DataMember()>
     Public Property IsSignLanguageInterpreterNeeded() As Boolean
         Get
@@ -446,6 +480,8 @@ Partial Public Class Family
         End Set
     End Property
 
+    Private m_FamilyProxy1 As FamilyProxyActivation
+    Private m_Proxy1 As Proxy
     Public ReadOnly Property Proxy1() As Proxy
         Get
             ' The activation is looked up once and kept in m_FamilyProxy1. While
@@ -468,6 +504,8 @@ Partial Public Class Family
         End Get
     End Property
 
+    Private m_FamilyProxy2 As FamilyProxyActivation
+    Private m_Proxy2 As Proxy
     Public ReadOnly Property Proxy2() As Proxy
         Get
             If Not IsProxyRefused AndAlso m_FamilyProxy2 Is Nothing Then
@@ -498,6 +536,7 @@ Partial Public Class Family
         End Get
     End Property
 
+    Private m_IssuanceDay As Integer?
     <DataMember()>
     Public Property IssuanceDay() As Integer?
         Get
@@ -508,6 +547,7 @@ Partial Public Class Family
         End Set
     End Property
 
+    Private m_IsFoster As Boolean
     <DataMember(Order:=27)>
     Public Property IsFoster() As Boolean
         Get
@@ -521,6 +561,7 @@ Partial Public Class Family
     <DataMember()>
     Public Property IssuanceFrequencyID As Integer?
 
+    Private m_IssuanceFrequency As IssuanceFrequency
     Public Property IssuanceFrequency() As IssuanceFrequency
         Get
             ' The frequency is resolved in this order: the family's own IssuanceFrequencyID,
@@ -553,6 +594,7 @@ Partial Public Class Family
         End Get
     End Property
 
+    Private m_LivingIndividuals As List(Of Individual)
     Public ReadOnly Property LivingIndividuals() As List(Of Individual)
         Get
             If AllIndividuals IsNot Nothing Then
@@ -565,6 +607,7 @@ Partial Public Class Family
         End Get
     End Property
 
+    Private m_DeceasedIndividuals As List(Of Individual)
     Public ReadOnly Property DeceasedIndividuals() As List(Of Individual)
         Get
             If AllIndividuals IsNot Nothing Then
@@ -574,6 +617,7 @@ Partial Public Class Family
         End Get
     End Property
 
+    Private m_AllIndividuals As List(Of Individual)
     Private Property LocalIndividuals() As List(Of Individual)
         Get
             ' For an unsaved family (ID 0) the held list is returned as it is, so members
@@ -607,6 +651,7 @@ Partial Public Class Family
         End Set
     End Property
 
+    Private m_IncomeContactID As Integer?
     Public Property IncomeContactID() As Integer?
         Get
             Return m_IncomeContactID
@@ -616,6 +661,7 @@ Partial Public Class Family
         End Set
     End Property
 
+    Private m_IncomeContact As IncomeContact
     Public Property IncomeContact() As IncomeContact
         Get
             ' Not cached. With ID set, every read refetches: from the cache when
@@ -644,6 +690,7 @@ Partial Public Class Family
         End Set
     End Property
 
+    Private m_FamilyAssessmentContactID As Integer?
     Public Property FamilyAssessmentContactID() As Integer?
         Get
             Return m_FamilyAssessmentContactID
@@ -653,6 +700,7 @@ Partial Public Class Family
         End Set
     End Property
 
+    Private m_FamilyAssessmentContact As FamilyAssessmentContact
     Public Property FamilyAssessmentContact() As FamilyAssessmentContact
         Get
             ' Same refetch-on-read rule as IncomeContact, except that Family is not set on the
@@ -680,6 +728,7 @@ Partial Public Class Family
     <DataMember()>
     Public Property CommentThreadID As Integer?
 
+    Private m_PreferredMethodOfContactID As Integer?
     <DataMember()>
     Public Property PreferredMethodOfContactID() As Integer?
         Get
@@ -690,7 +739,8 @@ Partial Public Class Family
         End Set
     End Property
 
-    Public Property PreferredMethodOfContact() As PreferredMethodOfContact
+    Private m_PreferredMethodOfContact As Lookup.PreferredMethodOfContact
+    Public Property PreferredMethodOfContact() As Lookup.PreferredMethodOfContact
         Get
             ' Zero counts as no method; assigning Nothing below clears the ID as well.
             If PreferredMethodOfContactID.HasValue AndAlso PreferredMethodOfContactID <> 0 AndAlso m_PreferredMethodOfContact Is Nothing Then
@@ -698,7 +748,7 @@ Partial Public Class Family
             End If
             Return m_PreferredMethodOfContact
         End Get
-        Set(value As PreferredMethodOfContact)
+        Set(value As Lookup.PreferredMethodOfContact)
             m_PreferredMethodOfContact = value
             If m_PreferredMethodOfContact IsNot Nothing Then
                 m_PreferredMethodOfContactID = m_PreferredMethodOfContact.ID
@@ -708,6 +758,7 @@ Partial Public Class Family
         End Set
     End Property
 
+    Private m_CertificationSignature As CertificationSignature
     Public Property CertificationSignature() As CertificationSignature
         Get
             ' Loaded once per instance; GetUpdatedCertificationSignature forces a reload.
@@ -727,6 +778,7 @@ Partial Public Class Family
         End Set
     End Property
 
+    Private m_IsOnlineApplicant As Boolean
     <DataMember()>
     Public Property IsOnlineApplicant() As Boolean
         Get
@@ -740,14 +792,15 @@ Partial Public Class Family
     <DataMember()>
     Public Property OnlineApplicantStatusID As Integer?
 
-    Public Property OnlineApplicantStatus() As OnlineApplicantStatus
+    Private m_OnlineApplicantStatus As Lookup.OnlineApplicantStatus
+    Public Property OnlineApplicantStatus() As Lookup.OnlineApplicantStatus
         Get
             If OnlineApplicantStatusID.HasValue AndAlso OnlineApplicantStatusID <> 0 AndAlso m_OnlineApplicantStatus Is Nothing Then
                 m_OnlineApplicantStatus = Configuration.Current.OnlineApplicantStatus.Where(Function(x) x.ID = OnlineApplicantStatusID).Single()
             End If
             Return m_OnlineApplicantStatus
         End Get
-        Set(value As OnlineApplicantStatus)
+        Set(value As Lookup.OnlineApplicantStatus)
             m_OnlineApplicantStatus = value
             If m_OnlineApplicantStatus IsNot Nothing Then
                 OnlineApplicantStatusID = m_OnlineApplicantStatus.ID
@@ -759,6 +812,8 @@ Partial Public Class Family
 
 #End Region
 
+    Private m_CarePlanExportSchemaIsValid As Boolean
+    Private m_CarePlanExportXmlIsValid As Boolean
     ''' <summary>
     ''' New families start with proxies refused, so no proxy lookups run until IsProxyRefused is
     ''' cleared. The phone list exists from the start, so the telephone methods can use
@@ -900,11 +955,11 @@ Partial Public Class Family
         End If
     End Sub
 
-    Public Function AddTelephoneObject(ByVal phoneNumber As String, ByVal phoneType As PhoneType, ByVal isDoNotCall As Boolean, ByVal isAutoDial As Boolean) As Phone
+    Public Function AddTelephoneObject(ByVal phoneNumber As String, ByVal phoneType As Lookup.PhoneType, ByVal isDoNotCall As Boolean, ByVal isAutoDial As Boolean) As Phone
         Return AddTelephoneObject(phoneNumber, phoneType, isDoNotCall, isAutoDial, False)
     End Function
 
-    Public Function AddTelephoneObject(ByVal phoneNumber As String, ByVal phoneType As PhoneType, ByVal isDoNotCall As Boolean, ByVal isAutoDial As Boolean, setPrimary As Boolean) As Phone
+    Public Function AddTelephoneObject(ByVal phoneNumber As String, ByVal phoneType As Lookup.PhoneType, ByVal isDoNotCall As Boolean, ByVal isAutoDial As Boolean, setPrimary As Boolean) As Phone
 
         Dim phone As New Phone()
         phone.Number = phoneNumber
@@ -927,7 +982,7 @@ Partial Public Class Family
                 item = Me.Telephones.Where(Function(_Ph) _Ph.IsValueSameAs(phone)).FirstOrDefault()
             End If
             If Not item Is Nothing Then
-                m_Telephones.Remove(phone)
+                m_Telephones.Remove(item)
                 ' When the matched phone was the primary, both the primary and its ID are
                 ' cleared.
                 If Me.PrimaryTelephone Is item Then
@@ -1978,9 +2033,9 @@ Partial Public Class Family
         Dim carePlanGoalAssigned As IList(Of CarePlanGoalAssigned) = Nothing
         Dim goalID As Integer = 0
         If parentElement.Name.Contains("Family") Then
-            carePlanGoalAssigned = CarePlanGoalAssigned.GetCarePlanGoalAssignedForFamily(family)
+            carePlanGoalAssigned = Global.Tormevo.Model.CarePlanGoalAssigned.GetCarePlanGoalAssignedForFamily(family)
         ElseIf parentElement.Name.Contains("Participant") Then
-            carePlanGoalAssigned = CarePlanGoalAssigned.GetCarePlanGoalAssignedForIndividual(individual)
+            carePlanGoalAssigned = Global.Tormevo.Model.CarePlanGoalAssigned.GetCarePlanGoalAssignedForIndividual(individual)
         End If
         If carePlanGoalAssigned IsNot Nothing AndAlso carePlanGoalAssigned.Count > 0 Then
 

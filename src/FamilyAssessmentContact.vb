@@ -11,6 +11,7 @@ Partial Public Class FamilyAssessmentContact
     Inherits Contact
 
 
+    Private _FamilyID As Integer
     <DataMember()> _
     Public Property FamilyID() As Integer
         Get
@@ -24,14 +25,14 @@ Partial Public Class FamilyAssessmentContact
 
     Private m_Family As Family
     ''' <summary>
-    ''' The getter reloads from Framework.Cache on every read while FamilyID is nonzero, so that
+    ''' The getter reloads from Cache on every read while FamilyID is nonzero, so that
     ''' cached instance replaces any Family assigned through the setter. When FamilyID is 0, the
     ''' getter returns whatever was last assigned.
     ''' </summary>
     Public Property Family() As Family
         Get
             If FamilyID <> Nothing Then
-                m_Family = Framework.Cache.Retrieve(Of Family)(FamilyID)
+                m_Family = Cache.Retrieve(Of Family)(FamilyID)
             End If
 
             Return m_Family
@@ -94,6 +95,7 @@ Partial Public Class FamilyAssessmentContact
     End Property
     Private _VendorConflictOfInterest As Boolean?
 
+    Private _SourceOfDrinkingWaterID As Integer?
     <DataMember()>
     Public Property SourceOfDrinkingWaterID As Integer?
         Get
@@ -104,6 +106,7 @@ Partial Public Class FamilyAssessmentContact
         End Set
     End Property
 
+    Private _HearAboutWICReferralSourceID As Integer?
     <DataMember()>
     Public Property HearAboutWICReferralSourceID As Integer?
         Get
@@ -114,6 +117,7 @@ Partial Public Class FamilyAssessmentContact
         End Set
     End Property
 
+    Private _OutreachCampaignID As Integer?
     <DataMember()>
     Public Property OutreachCampaignID As Integer?
         Get
@@ -124,6 +128,7 @@ Partial Public Class FamilyAssessmentContact
         End Set
     End Property
 
+    Private _CommentThreadID As Integer?
     <DataMember()>
     Public Property CommentThreadID As Integer?
         Get
@@ -188,6 +193,7 @@ Partial Public Class FamilyAssessmentContact
 
     End Function
 
+    Private m_RemovedAssessmentAnswerIDs As List(Of Integer) = New List(Of Integer)
     Public Function AddorUpdateFamilyAssessmentContactWithAssessmentAnswers() As Integer
 
         ' This builds detached copies of only the answers that have a question

@@ -40,6 +40,7 @@ Partial Public Class FamilyProxyActivation
     <DataMember()>
     Public Property Proxy As Proxy
 
+    Private m_ReasonInactivated As Lookup.ReasonInactivated
     Public Property ReasonInactivated As Lookup.ReasonInactivated
         Get
             ' An ID of 0 counts as no reason, so the lookup runs only for a nonzero ID. Single

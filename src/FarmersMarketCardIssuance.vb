@@ -223,7 +223,7 @@ Public Class FarmersMarketCardIssuance
 
             ' The transaction must exist before the save below, because its ID is stored on this
             ' issuance.
-            InventoryTransaction = W.IssueItemFromInventory(NewItem.ID, 1, _FamilyID, _IndividualID)
+            InventoryTransaction = W.IssueItemFromInventory(NewItem.ID, 1, _FamilyID, _IndividualID, Nothing, Nothing)
             InventoryTransaction.Item = NewItem
             InventoryTransactionID = InventoryTransaction.ID
 

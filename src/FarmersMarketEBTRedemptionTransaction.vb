@@ -73,6 +73,7 @@ Partial Public Class FarmersMarketEBTRedemptionTransaction
 #End Region
 
 #Region "Collections"
+Private m_FMRedemptionTransactionDetails As List(Of FarmersMarketEBTRedemptionTransactionDetail)
 ''' <summary>
 ''' The getter never returns Nothing. The first read creates an empty list. Setting Nothing
 ''' is allowed, and the next read replaces it with a new empty list.
@@ -103,6 +104,7 @@ Public Property VendorWicId As String
             Return VendorWicId
         End Get
     End Property
+    Private m_VendorName As String
     ''' <summary>
     ''' The name is cached only once it is non-blank. If the vendor is not found, or the ID is 0
     ''' or less, every read repeats the lookup and returns Nothing.
@@ -115,6 +117,7 @@ Public Property VendorWicId As String
             Return m_VendorName
         End Get
     End Property
+    Private m_PeerGroupName As String
     ''' <summary>
     ''' Cached only when non-blank. A missing peer group or an ID of 0 or less makes every read
     ''' query again.

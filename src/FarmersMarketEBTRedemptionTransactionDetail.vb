@@ -21,6 +21,7 @@ Public Property PaidAmount As Decimal
 <DataMember()>
 Public Property PaidQuantity As Decimal
 
+Private m_UpcID As Integer
 ''' <summary>
 ''' Changing the ID clears the cached UPC text, so the next UPC read loads it for the new
 ''' ID.
@@ -36,6 +37,7 @@ m_UPC = Nothing
 End Set
 End Property
 
+Private m_BenefitFoodSubcategoryID As Integer
 ''' <summary>
 ''' Clearing the cached subcategory makes the next BenefitFoodSubcategory read load the
 ''' record for the new ID.
@@ -56,6 +58,7 @@ End Property
 
 #Region "Lazy-loaded relationship properties"
 
+Private m_BenefitFoodSubcategory As FoodSubcategory
 ''' <summary>
 ''' An ID of 0 or less means no subcategory, and the getter returns Nothing without a
 ''' lookup.
@@ -76,6 +79,7 @@ End Set
 End Property
 #End Region
 
+Private m_UPCModel As UPC
 <DataMember()>
 Public Property UPCModel As UPC
 Get
@@ -98,6 +102,7 @@ End If
 End Set
 End Property
 
+    Private m_UPC As String
     Public ReadOnly Property UPC As String
         Get
             ' An empty result is not treated as cached. With a positive UPCID and no model,
@@ -110,6 +115,7 @@ End Property
         End Get
     End Property
 
+    Private m_UPCCode As String
     Public ReadOnly Property UPCCode As String
         Get
             ' The caching follows the same rule as UPC, but takes the Code field.
@@ -121,6 +127,7 @@ End Property
         End Get
     End Property
 
+    Private m_UPCDescription As String
     Public ReadOnly Property UPCDescription As String
         Get
             If String.IsNullOrEmpty(m_UPCDescription) _

@@ -10,6 +10,7 @@ Partial Public Class Food
 
 #Region " Characteristics "
 
+    Private m_InitialQuantity As Decimal
     <DataMember()>
     Public Overridable Property InitialQuantity() As Decimal
         Get
@@ -34,6 +35,7 @@ Partial Public Class Food
         End Get
     End Property
 
+    Private m_MaximumQuantity As Decimal
     <DataMember()>
     Public Overridable Property MaximumQuantity() As Decimal
         Get
@@ -43,6 +45,7 @@ Partial Public Class Food
             m_MaximumQuantity = value
         End Set
     End Property
+    Private m_MedicalDocumentationQuantity As Decimal?
     <DataMember()>
     Public Overridable Property MedicalDocumentationQuantity() As Decimal?
         Get
@@ -52,6 +55,7 @@ Partial Public Class Food
             m_MedicalDocumentationQuantity = value
         End Set
     End Property
+    Private m_FoodCategoryID As Integer
     <DataMember()>
     Public Property FoodCategoryID() As Integer
         Get
@@ -62,6 +66,8 @@ Partial Public Class Food
         End Set
     End Property
 
+    Private m_FoodSubcategoryID As Integer
+    Private m_FoodSubcategory As FoodSubcategory
     <DataMember()> Public Property FoodSubcategoryID() As Integer
         Get
             Return m_FoodSubcategoryID
@@ -73,6 +79,8 @@ Partial Public Class Food
             m_FoodSubcategory = Nothing
         End Set
     End Property
+    Private m_FoodClasificationID As Integer
+    Private m_FoodClasification As FoodClassification
     <DataMember()> Public Property FoodClassificationID() As Integer
         Get
             Return m_FoodClasificationID
@@ -178,8 +186,8 @@ Partial Public Class Food
                    On _F.FoodSubcategoryID Equals _FS.ID
                    Where _F.FoodClassificationID = FoodClassificationID And
                             _FS.FoodCategoryID = FoodCategoryID And
-                                    _F.MaximumQuantity > 0D Or
-                                     MedicallyPrescribedSubcatIDs.Contains(_FS.ID)
+                                    (_F.MaximumQuantity > 0D Or
+                                     MedicallyPrescribedSubcatIDs.Contains(_FS.ID))
                    Select _FS).ToList
         End If
     End Function

@@ -30,7 +30,7 @@ Public Class FoodCategorySubcategoryBatchFileProcessor
         ' The name is fixed at construction, so its timestamp is creation time rather than the
         ' time data is generated. For XeroxACS this also sets SecureFTP.
         Me.FileName = GetFileNameFormat(BatchProcessType.CATSUBCAT)
-        Me.BatchProcessID = BatchProcessing.BatchProcesses.CatSubCat
+        Me.BatchProcessID = Lookup.BatchProcessEnum.GenerateEBTFoodCatSubcatBatchFile
         Me.BatchGroup = BatchProcessType.CATSUBCAT
     End Sub
 
@@ -142,8 +142,8 @@ Public Class FoodCategorySubcategoryBatchFileProcessor
                         UnitOfMeasureString = _element._FSC.GetAbbreviatedUnitOfMeasure
                     Else
                         Select Case SystemConfiguration.Current.EBTStateFIPSCode
-                            Case FIPSStateCodes.Virginia
-                                UnitOfMeasureString = _element._FSC.GetUnitOfMeasureByCategoryCodeForVirginiaCatSubcatFile
+                            Case StateFIPSCodeEnum.Virginia
+                                UnitOfMeasureString = _element._FSC.GetUnitOfMeasureByCategoryCodeForPrirerelCatSubcatFile
                             Case Else
                                 UnitOfMeasureString = _element._FSC.GetUnitOfMeasureByCategoryCode
                         End Select

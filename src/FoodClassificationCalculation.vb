@@ -5,6 +5,8 @@ Imports System.ServiceModel
 
 Partial Public Class FoodClassificationCalculation
 
+    Private m_Individual As Individual
+    Private m_IndividualsCertification As Certification
     Public Sub New(ByVal Individual As Individual, ByVal IndividualsCertification As Certification)
         m_Individual = Individual
         m_IndividualsCertification = IndividualsCertification
@@ -106,6 +108,7 @@ Partial Public Class FoodClassificationCalculation
             m_FoodAgeCategory = Nothing
         End Set
     End Property
+    Private m_FoodAgeCategory As Lookup.FoodAgeCategory
     ''' <summary>
     ''' A Nothing result is not cached, so each read queries again.
     ''' </summary>
@@ -150,6 +153,7 @@ Partial Public Class FoodClassificationCalculation
         Return m_FoodAgeCategory
 
     End Function
+    Private m_WicCategory As Lookup.WICCategory
     Private ReadOnly Property FoodWicCategory As Lookup.WICCategory
         Get
             If m_WicCategory Is Nothing Then

@@ -9,6 +9,7 @@ Partial Public Class FoodCostReport
     Inherits ModelBase
 
 
+    Private _ClinicName As String
     <DataMember()> _
     Public Property ClinicName() As String
         Get
@@ -19,6 +20,7 @@ Partial Public Class FoodCostReport
         End Set
     End Property
 
+    Private _ClinicID As Integer
     <DataMember()> _
     Public Property ClinicID() As Integer
         Get
@@ -29,6 +31,7 @@ Partial Public Class FoodCostReport
         End Set
     End Property
 
+    Private _FoodCost As decimal?
     ''' <summary>
     ''' Nullable, so Nothing and 0 are distinct food costs. ParticipantCount is a plain Integer
     ''' whose unset value is 0.
@@ -43,6 +46,7 @@ Partial Public Class FoodCostReport
         End Set
     End Property
 
+    Private _ParticipantCount As Integer
     <DataMember()> _
     Public Property ParticipantCount() As Integer
         Get

@@ -15,6 +15,12 @@ Partial Public Class FoodInstrument
     ''' </summary>
     Public Shared Property FoodInstrumentsToReplace() As List(Of FoodInstrument)
 
+    ''' <summary>
+    ''' The foster child a copied instrument is issued for; not a column of the instrument.
+    ''' </summary>
+    <DataMember()> <System.ComponentModel.DataAnnotations.Schema.NotMapped()>
+    Public Property IndividualID As Integer?
+
     <DataMember()> _
     Public Property SerialNumber() As Decimal
     <DataMember()> _
@@ -129,7 +135,7 @@ Public Property MockParticipantID() As Nullable(Of Integer)
             ' this returning the old status. SingleOrDefault throws if the lookup holds the ID
             ' twice.
             If m_FICreationStatus Is Nothing And ctFICreationStatusID > 0 Then
-                m_FICreationStatus = (From _cs As Tormevo.Model.Lookup.FICreationStatus In Tormevo.Model.Lookup.Configuration.Current.FICreationStatuses _
+                m_FICreationStatus = (From _cs As Tormevo.Model.Lookup.FICreationStatus In Tormevo.Model.Configuration.Current.FICreationStatuses _
                                      Where _cs.ID = ctFICreationStatusID).SingleOrDefault()
             End If
             Return m_FICreationStatus
@@ -289,10 +295,10 @@ Public Property MockParticipantID() As Nullable(Of Integer)
             Return DataServicesFactory.GetFoodDataService().GetFoodLastUseDateForFamily(familyId)
         End If
 
-        ' Only the context path excludes Voided and Cancelled instruments here. The other path
+        ' Only the context path excludes Voided and VoidedNotInHand instruments here. The other path
         ' leaves that to the data service.
         Dim query = From foodInst In foodContext.FoodInstruments _
-                    Where (foodInst.FamilyID = familyId) And (foodInst.ctFICreationStatusID <> FICreationStatusEnum.Voided) And (foodInst.ctFICreationStatusID <> FICreationStatusEnum.Cancelled)
+                    Where (foodInst.FamilyID = familyId) And (foodInst.ctFICreationStatusID <> Lookup.FICreationStatusEnum.Voided) And (foodInst.ctFICreationStatusID <> Lookup.FICreationStatusEnum.VoidedNotInHand)
 
         ' With no rows, or only rows without a LastUseDate, Max yields Nothing. The function
         ' then returns Nothing converted to DateTime, which is Date.MinValue. Callers should
@@ -715,7 +721,7 @@ Public Property MockParticipantID() As Nullable(Of Integer)
         ' Use this rather than assigning ctFICreationStatusID, so that the cached
         ' FICreationStatus follows the new ID.
         If ctFICreationStatusID > 0 Then
-            m_FICreationStatus = (From _cs As Tormevo.Model.Lookup.FICreationStatus In Tormevo.Model.Lookup.Configuration.Current.FICreationStatuses _
+            m_FICreationStatus = (From _cs As Tormevo.Model.Lookup.FICreationStatus In Tormevo.Model.Configuration.Current.FICreationStatuses _
                                  Where _cs.ID = ctFICreationStatusID).SingleOrDefault()
         End If
     End Sub
@@ -910,11 +916,11 @@ Public Property MockParticipantID() As Nullable(Of Integer)
         ' These hold the first match or a Boolean, not counts. Each reason appears at most
         ' once, however many instruments share it.
         Dim redeemedFICount As FoodInstrument = FoodInstruments.Find(Function(e As FoodInstrument) As Boolean
-                                                                         Return e.ctFICreationStatusID = FICreationStatusEnum.Redeemed Or e.ctFICreationStatusID = FICreationStatusEnum.RedeemedbyAnotherState Or e.ctFICreationStatusID = FICreationStatusEnum.RedeemedInClinic
+                                                                         Return e.ctFICreationStatusID = Lookup.FICreationStatusEnum.Redeemed Or e.ctFICreationStatusID = Lookup.FICreationStatusEnum.RedeemedAfterExpiration Or e.ctFICreationStatusID = Lookup.FICreationStatusEnum.RedeemedAfterLDTS
                                                                      End Function)
 
         Dim voidedFICount As FoodInstrument = FoodInstruments.Find(Function(e As FoodInstrument) As Boolean
-                                                                       Return e.ctFICreationStatusID = FICreationStatusEnum.Cancelled Or e.ctFICreationStatusID = FICreationStatusEnum.Voided
+                                                                       Return e.ctFICreationStatusID = Lookup.FICreationStatusEnum.VoidedNotInHand Or e.ctFICreationStatusID = Lookup.FICreationStatusEnum.Voided
                                                                    End Function)
 
         ' Expiry is tested without regard to status, so a redeemed instrument past its last
@@ -959,7 +965,7 @@ Public Property MockParticipantID() As Nullable(Of Integer)
         ' This filters on status and CAP orders only. An expired instrument with an open
         ' status is still returned.
         Dim ListOfVoidableFoodInstrument As List(Of FoodInstrument) = FoodInstruments.FindAll(Function(e As FoodInstrument) As Boolean
-                                                                                                  Return (CAPOrdersSent Is Nothing OrElse CAPOrdersSent.Count = 0 OrElse Not CAPOrdersSent.Contains(e.ID)) AndAlso (e.ctFICreationStatusID <> FICreationStatusEnum.Cancelled AndAlso e.ctFICreationStatusID <> FICreationStatusEnum.Voided AndAlso e.ctFICreationStatusID <> FICreationStatusEnum.Redeemed AndAlso e.ctFICreationStatusID <> FICreationStatusEnum.RedeemedInClinic AndAlso e.ctFICreationStatusID <> FICreationStatusEnum.RedeemedbyAnotherState)
+                                                                                                  Return (CAPOrdersSent Is Nothing OrElse CAPOrdersSent.Count = 0 OrElse Not CAPOrdersSent.Contains(e.ID)) AndAlso (e.ctFICreationStatusID <> Lookup.FICreationStatusEnum.VoidedNotInHand AndAlso e.ctFICreationStatusID <> Lookup.FICreationStatusEnum.Voided AndAlso e.ctFICreationStatusID <> Lookup.FICreationStatusEnum.Redeemed AndAlso e.ctFICreationStatusID <> Lookup.FICreationStatusEnum.RedeemedAfterLDTS AndAlso e.ctFICreationStatusID <> Lookup.FICreationStatusEnum.RedeemedAfterExpiration)
                                                                                               End Function
                                                                                               )
         Return ListOfVoidableFoodInstrument
@@ -988,15 +994,11 @@ Public Property MockParticipantID() As Nullable(Of Integer)
                         If(fi.FirstUseDate, Date.MinValue) Descending,
                         fi.SerialNumber Descending Select fi).ToList()
         Else
-            ' FoodInstrumentIDs only filters which instruments are returned. The order of the
-            ' IDs has no effect, and the same date and serial sort is applied. IDs with no
-            ' matching instrument are ignored, and repeating an ID does not repeat the
-            ' instrument.
+            ' The instruments come in the order of FoodInstrumentIDs. IDs with no matching
+            ' instrument are ignored, and repeating an ID does not repeat the instrument.
             Return (From fi In foodInstruments
                     Where FoodInstrumentIDs.Contains(fi.ID) Order By
-                    If(fi.LastUseDate, Date.MaxValue) Descending,
-                    If(fi.FirstUseDate, Date.MinValue) Descending,
-                    fi.SerialNumber Descending Select fi).ToList()
+                    FoodInstrumentIDs.ToList().IndexOf(fi.ID) Select fi).ToList()
         End If
     End Function
 
@@ -1019,9 +1021,7 @@ Public Property MockParticipantID() As Nullable(Of Integer)
         Else
             Return (From fi In foodInstruments
                     Where FoodInstrumentIDs.Contains(fi.ID) Order By
-                    If(fi.LastUseDate, Date.MaxValue) Descending,
-                    If(fi.FirstUseDate, Date.MinValue) Descending,
-                    fi.SerialNumber Descending Select fi.ID).ToList()
+                    FoodInstrumentIDs.ToList().IndexOf(fi.ID) Select fi.ID).ToList()
         End If
     End Function
 End Class

@@ -4,6 +4,7 @@ Imports System.Runtime.Serialization
 <DataContract()> Partial Public Class FoodInstrumentDetail
     Inherits ModelBase
 
+    Private m_FoodInstrument As FoodInstrument
     Public Property FoodInstrument As FoodInstrument
         Get
             Return m_FoodInstrument
@@ -14,6 +15,7 @@ Imports System.Runtime.Serialization
         End Set
     End Property
 
+    Private m_FoodSubCategory As FoodSubcategory
     Public Property FoodSubcategory As FoodSubcategory
         Get
 
@@ -47,6 +49,7 @@ Imports System.Runtime.Serialization
         End Get
     End Property
 
+    Private m_Quantity As Decimal
     <DataMember()> Public Property Quantity() As Decimal
         Get
             Return m_Quantity
@@ -56,6 +59,7 @@ Imports System.Runtime.Serialization
         End Set
     End Property
 
+    Private m_FoodSubCategoryID As Integer
     <DataMember()> Public Property FoodSubcategoryID() As Integer
         Get
             Return m_FoodSubCategoryID
@@ -65,6 +69,7 @@ Imports System.Runtime.Serialization
         End Set
     End Property
 
+    Private m_FoodInstrumentID As Integer
     <DataMember()> Public Property FoodInstrumentID() As Integer
         Get
             Return m_FoodInstrumentID
@@ -74,6 +79,7 @@ Imports System.Runtime.Serialization
         End Set
     End Property
 
+    Private m_IsOrOptionSelected As Boolean?
     <DataMember()> Public Property IsOrOptionSelected As Boolean?
         Get
             Return If(Me.m_IsOrOptionSelected, False)

@@ -81,7 +81,7 @@ Public Class FoodInstrumentIssuance
         Dim _Details = FoodRx.GetFoodPrescriptionDetails
 
         Dim _Medicaid = From _Detail In _Details
-                        Where _Detail.ctAlternateFundingSouceID = Enums.AlternativeFundingSource.Medicaid
+                        Where _Detail.ctAlternateFundingSouceID = Framework.Enums.AlternativeFundingSource.Medicaid
                         Select _Detail
         If _Medicaid.Count <> 0 Then
             m_HasMedicaidPrescription = True
@@ -122,7 +122,7 @@ Public Class FoodInstrumentIssuance
         Dim _Rx As FoodPrescription = RetrieveFoodPrescription(FDTU)
         Dim _Details = _Rx.GetFoodPrescriptionDetails
         Dim _Medicaid = From _Detail In _Details
-                        Where _Detail.ctAlternateFundingSouceID = Enums.AlternativeFundingSource.Medicaid
+                        Where _Detail.ctAlternateFundingSouceID = Framework.Enums.AlternativeFundingSource.Medicaid
                         Select _Detail
         Return _Medicaid.Count <> 0
     End Function

@@ -99,6 +99,7 @@ Partial Public Class FoodInstrumentIssuanceHelper
     Property DyadParticipations As List(Of Participation)
 
 
+    Private m_ParticipationMonths As IList(Of ParticipationMonth)
     ''' <summary>
     ''' Only medical-documentation expiry is worked out here. Eligibility flags and descriptions
     ''' keep their defaults until UpdateEligibility runs through a setter, Update or SetIsSelected.
@@ -195,6 +196,7 @@ Partial Public Class FoodInstrumentIssuanceHelper
         End Get
     End Property
 
+    Private m_FoodInstrumentParticipations As IList(Of Participation)
     Public Property FoodInstrumentParticipations As IList(Of Participation)
         Get
             Return m_FoodInstrumentParticipations
@@ -205,6 +207,7 @@ Partial Public Class FoodInstrumentIssuanceHelper
         End Set
     End Property
 
+    Private m_DelayedSignatureParticipations As IList(Of DelayedSignatureParticipation)
     Public Property DelayedSignatureParticipations As IList(Of DelayedSignatureParticipation)
         Get
             Return m_DelayedSignatureParticipations

@@ -18,6 +18,7 @@ Partial Public Class FoodInstrumentOverride
     <DataMember()>
     Public Property ClinicID As Integer?
 
+    Private m_FoodInstrument As FoodInstrument
     <DataMember()>
     Public Property FoodInstrument As FoodInstrument
         Get
@@ -33,6 +34,7 @@ Partial Public Class FoodInstrumentOverride
         End Set
     End Property
 
+    Private m_FIOverridePaymentReason As Lookup.FIOverridePaymentReason
     <DataMember()>
     Public Property FIOverridePaymentReason As Lookup.FIOverridePaymentReason
         Get
@@ -47,6 +49,7 @@ Partial Public Class FoodInstrumentOverride
         End Set
     End Property
 
+    Private m_OverridePaymentVendor As Vendor
     <DataMember()>
     Public Property OverridePaymentVendor As Vendor
         Get
@@ -61,6 +64,7 @@ Partial Public Class FoodInstrumentOverride
         End Set
     End Property
 
+    Private m_OverridePaymentAmount As Decimal
     <DataMember()>
     Public Property OverridePaymentAmount As Decimal
         Get
@@ -71,6 +75,7 @@ Partial Public Class FoodInstrumentOverride
         End Set
     End Property
 
+    Private m_OverrideComment As String
     <DataMember()>
     Public Property OverrideComment As String
         Get
@@ -81,6 +86,7 @@ Partial Public Class FoodInstrumentOverride
         End Set
     End Property
 
+    Private m_OverrideByAppUserID As Integer
     <DataMember()>
     Public Property OverrideByAppUserID As Integer
         Get
@@ -91,6 +97,7 @@ Partial Public Class FoodInstrumentOverride
         End Set
     End Property
 
+    Private m_OverrideDateTime As DateTime
     <DataMember()>
     Public Property OverrideDatetime As DateTime
         Get
@@ -101,6 +108,7 @@ Partial Public Class FoodInstrumentOverride
         End Set
     End Property
 
+    Private m_IsCommunicatedToBank As Boolean
     <DataMember()>
     Public Property IsCommunicatedToBank As Boolean
         Get
@@ -112,6 +120,7 @@ Partial Public Class FoodInstrumentOverride
     End Property
 
 
+    Private Shared m_ID As Integer
     ''' <summary>
     ''' Adds a food instrument override
     ''' </summary>

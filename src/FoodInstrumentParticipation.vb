@@ -9,6 +9,7 @@ Imports Tormevo.Framework.Model
     <DataMember()> Public Overridable Property ParticipationID As Integer
     <DataMember()> Public Overridable Property FoodInstrumentID As Integer
 
+    Private m_Participation As Participation
     <DataMember()> Public Overridable Property Participation As Participation
         Get
             Return m_Participation
@@ -21,6 +22,7 @@ Imports Tormevo.Framework.Model
         End Set
     End Property
 
+    Private m_FoodInstrument As FoodInstrument
     Public Overridable Property FoodInstrument As FoodInstrument
         Get
             Return m_FoodInstrument

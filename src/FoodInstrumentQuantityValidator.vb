@@ -4,6 +4,7 @@ Partial Public Class FoodInstrumentQuantityValidator
     Private WicCatID As WicCategory?
     Private m_TargetDate As DateTime
     Private m_IssueDate As DateTime
+    Private FI As FoodInstrument
 
     Public Sub New(ByVal participantID As String, ByVal targetDate As DateTime, ByVal SerialNumber As Decimal)
         FI = FoodInstrument.GetFoodInstrumentBySerialNumber(SerialNumber)

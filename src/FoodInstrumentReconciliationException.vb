@@ -70,6 +70,7 @@ Partial Public Class FoodInstrumentReconciliationException
     <DataMember()>
     Public Overridable Property PaidDate As DateTime
 
+    Private m_FIRejectionReason As Lookup.FIRejectedReason
     Public ReadOnly Property FIRejectionReason As Lookup.FIRejectedReason
         Get
             ' Without a reason ID this returns Nothing and does no lookup.

@@ -41,6 +41,7 @@ Partial Public Class FoodInstrumentSearchHelperClass
 
     Public Property IsExceptionCompleted As Boolean
 
+    Private m_PresentedSerialNumber As String
     ''' <summary>
     ''' Numeric text also sets SerialNumber, so "00123" gives 123. Non-numeric text such as "A12"
     ''' leaves SerialNumber at its previous value. Setting SerialNumber never updates this text.
@@ -71,6 +72,7 @@ Partial Public Class FoodInstrumentSearchHelperClass
 
     <DataMember()> Public Property ctFICreationStatusID As Int32?
 
+    Private m_FoodInstrumentID As Integer?
     ''' <summary>
     ''' This value is mirrored into ID, and Nothing sets ID to 0. It has no DataMember, unlike ID's
     ''' source fields.

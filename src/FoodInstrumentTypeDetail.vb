@@ -14,6 +14,7 @@ Partial Public Class FoodInstrumentTypeDetail
     <DataMember()>
     Public Overridable Property FoodSubcategoryID As Integer
 
+    Private m_FoodSubcategory As FoodSubcategory
     Public Property FoodSubcategory As FoodSubcategory
     Get
         ' For an Integer, Nothing compares as 0, so an ID of 0 skips the cache lookup and returns

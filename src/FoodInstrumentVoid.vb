@@ -8,6 +8,7 @@ Partial Public Class FoodInstrumentVoid
 #Region " Properties "
 
 
+    Private m_FoodInstrument As FoodInstrument
     ''' <summary>
     ''' Serialization reads this getter, so an instrument that is not yet loaded is fetched from the
     ''' data service while serializing.
@@ -30,6 +31,7 @@ Partial Public Class FoodInstrumentVoid
             End If
         End Set
     End Property
+    Private _FoodInstrumentID As Integer
     <DataMember()> _
     Public Property FoodInstrumentID() As Integer
         Get
@@ -39,6 +41,7 @@ Partial Public Class FoodInstrumentVoid
             _FoodInstrumentID = value
         End Set
     End Property
+    Private m_VoidReason As Lookup.FIVoidReason
     ''' <summary>
     ''' Not a DataMember; it is rebuilt from ctFIVoidReasonID on each read.
     ''' </summary>
@@ -52,6 +55,7 @@ Partial Public Class FoodInstrumentVoid
             Return m_VoidReason
         End Get
     End Property
+    Private _ctFIVoidReasonID As Integer
     <DataMember()> _
     Public Property ctFIVoidReasonID() As Integer
         Get
@@ -61,6 +65,7 @@ Partial Public Class FoodInstrumentVoid
             _ctFIVoidReasonID = value
         End Set
     End Property
+    Private _VoidDate As DateTime
     <DataMember()> _
     Public Property VoidDate() As DateTime
         Get

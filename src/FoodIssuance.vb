@@ -40,7 +40,7 @@ Public Class FoodIssuance
                 Dim AgeInMonths As Integer
                 If TypeOf _FoodInstrumentIssuance.Individual Is Child Then
                     Dim chld As Child = _FoodInstrumentIssuance.Individual
-                    If chld.WicCategory = Lookup.WicCategory.I Then
+                    If chld.WicCategory = Model.WicCategory.I Then
                         _Infant = chld
                         ' Age is taken at FDTU and picks the MonthFormula entry for this
                         ' month. AgeInMonths is set only for infants and read only on the
@@ -97,7 +97,7 @@ Public Class FoodIssuance
                                 If fsc.IsFruitAndVegetablesCashValue Then
                                     Dim startDate As Date = Date.MaxValue
                                     Dim endDate As Date = Date.MinValue
-                                    Dim wicCategory As Lookup.WicCategory = _FoodInstrumentIssuance.Individual.GetWICCategory()
+                                    Dim wicCategory As Model.WicCategory = _FoodInstrumentIssuance.Individual.GetWICCategory()
                                     Dim CvbQuantity As Decimal = _FpDetail.Quantity
                                     Dim MM8_Quantity As Decimal = _FpDetail.Quantity
                                     Dim MM9_Quantity As Decimal = _FpDetail.Quantity
@@ -121,15 +121,15 @@ Public Class FoodIssuance
                                         ' quantity as CvbQuantity. For category I, only food
                                         ' classifications 29 and 30 take an override.
                                         Select Case wicCategory
-                                            Case Lookup.WicCategory.I
+                                            Case Model.WicCategory.I
                                                 If New List(Of Integer) From {29, 30}.Contains(_FoodPrescription.FoodClassificationID) Then
                                                     CvbQuantity = MM8_Quantity
                                                 End If
-                                            Case Lookup.WicCategory.C
+                                            Case Model.WicCategory.C
                                                 'set for end of 8 month when we deploy
                                                 'For now will check dates below
                                                 CvbQuantity = MM8_Quantity
-                                            Case Lookup.WicCategory.P
+                                            Case Model.WicCategory.P
                                                 ' If Certification or Pregnancy is Nothing this
                                                 ' access throws. The Catch below absorbs it and
                                                 ' CvbQuantity keeps the prescribed quantity. A count
@@ -140,9 +140,9 @@ Public Class FoodIssuance
                                                 Else
                                                     CvbQuantity = MM9_Quantity
                                                 End If
-                                            Case Lookup.WicCategory.N
+                                            Case Model.WicCategory.N
                                                 CvbQuantity = MM9_Quantity
-                                            Case Lookup.WicCategory.B
+                                            Case Model.WicCategory.B
                                                 ' Classification 7 takes the fourth quantity. Every
                                                 ' other B classification is decided by the family
                                                 ' scan below.
@@ -1010,12 +1010,12 @@ Public Class FoodIssuance
     End Sub
 #End Region
 
-    Public Shared Function GetAllFoodClassifications() As List(Of Lookup.FoodClassification)
+    Public Shared Function GetAllFoodClassifications() As List(Of FoodClassification)
         Dim foodDataService As IFoodDataService = DataServicesFactory.GetFoodDataService()
         Return foodDataService.GetAllFoodClassifications()
     End Function
 
-    Public Shared Function GetFoodClassificationByID(foodClassificationId As Integer) As Lookup.FoodClassification
+    Public Shared Function GetFoodClassificationByID(foodClassificationId As Integer) As FoodClassification
         Dim foodDataService As IFoodDataService = DataServicesFactory.GetFoodDataService()
         Return foodDataService.GetFoodClassificationByID(foodClassificationId)
     End Function

@@ -49,6 +49,7 @@ Partial Public Class FoodIssuanceAggregation
 		End Set
 	End Property
 
+	Private m_FoodSubCategory As FoodSubcategory
 	<DataMember()>
 	Public Property FoodSubCategory() As FoodSubcategory
 		Get

@@ -39,9 +39,9 @@ Public Class FoodIssuanceAggregationHelper
     End Property
     Public ReadOnly Property StringQuantity As String
         Get
-            ' This uses the aggregation's default indexed property with the dates captured in
+            ' This uses the aggregation's QuantityString with the dates captured in
             ' the constructor. Showing the text for other dates needs a new helper.
-            Return m_FoodIssuanceAggregation(m_AsOfDate, m_AsOfIssueDate)
+            Return m_FoodIssuanceAggregation.QuantityString(m_AsOfDate, m_AsOfIssueDate)
         End Get
     End Property
     Public ReadOnly Property UoM As String

@@ -14,6 +14,7 @@ Partial Public Class FoodPrescriptionDetail
     Public Property FoodSubcategoryID As Integer
     <DataMember()>
     Public Property FoodPrescriptionID As Integer
+    Private m_IsOrOptionSelected As Boolean?
     <DataMember()>
     Public Property IsOrOptionSelected As Boolean?
         Get
@@ -25,6 +26,7 @@ Partial Public Class FoodPrescriptionDetail
             m_IsOrOptionSelected = value
         End Set
     End Property
+    Private m_IsAlternateSelected As Boolean?
     <DataMember()>
     Public Property IsAlternateSelected As Boolean?
         Get
@@ -39,6 +41,7 @@ Partial Public Class FoodPrescriptionDetail
     <DataMember()>
     Public Property ctAlternateFundingSouceID As Integer?
 
+    Private m_FoodSubcategory As FoodSubcategory
     Public Property FoodSubcategory As FoodSubcategory
         Get
             ' Loaded lazily and then held. Changing FoodSubcategoryID or the option flags
@@ -88,6 +91,11 @@ Partial Public Class FoodPrescriptionDetail
             End If
         End Get
     End Property
+    ''' <summary>
+    ''' Added before negating an or-option subcategory ID, so encoded or-option IDs land below
+    ''' -1000000 and stay apart from the alternate IDs.
+    ''' </summary>
+    Public Const OrOptionValue As Integer = 1000000
     Public Shared Function DetermineCorrectedFoodSubcategoryIDBasedOnOrOption(FoodSubcategoryID As Integer) As Integer
         Return -(FoodSubcategoryID + OrOptionValue)
     End Function
@@ -153,6 +161,7 @@ Partial Public Class FoodPurchaseSize
 
 #Region "Properties"
 
+    Private m_FoodSubcategory As FoodSubcategory
     ''' <summary>
     ''' Represents the Food Subcategory unit of measurement which this Food Purchase Sise is associated with. (i.e. US Dollars, etc).
     ''' </summary>
@@ -166,6 +175,7 @@ Partial Public Class FoodPurchaseSize
         End Set
     End Property
 
+    Private m_Name As String
     ''' <summary>
     ''' Represtents the name of the Food Purchase size (i.e. x-small,small,medium,etc.)
     ''' </summary>
@@ -179,6 +189,7 @@ Partial Public Class FoodPurchaseSize
         End Set
     End Property
 
+    Private m_ConversionFactor As Decimal
     ''' <summary>
     ''' Represents the Conversion Factor of this Food Purchase Size in comparison to another.
     ''' </summary>
@@ -192,6 +203,7 @@ Partial Public Class FoodPurchaseSize
         End Set
     End Property
 
+    Private m_FoodSubCategoryID As Integer
     ''' <summary>
     ''' An Integer that uniquely identifies the Food Subcategory which this Food Purchase Size is associated with.
     ''' </summary>

@@ -15,6 +15,7 @@ Public Property ShortDescription As String
     <DataMember()>
     Public Property FoodDistributionRuleMaximumQuantityPerFIID As Integer?
 
+    Private m_FoodDistributionRuleMaximumQuantityPerFI As FoodDistributionRuleMaximumQuantityPerFI
     <DataMember()>
     Public Property FoodDistributionRuleMaximumQuantityPerFI As FoodDistributionRuleMaximumQuantityPerFI
         Get
@@ -77,6 +78,7 @@ Public Property ShortDescription As String
 
     End Property
 
+    Private m_FoodCategory As FoodCategory
     Public Property FoodCategory() As FoodCategory
         Get
             ' Only IDs above 0 are looked up; 0 or below returns Nothing. Every category-code
@@ -93,6 +95,7 @@ Public Property ShortDescription As String
             If Value IsNot Nothing Then m_FoodCategoryID = Value.ID
         End Set
     End Property
+    Private m_FoodCategoryID As Integer
     <DataMember()>
     Public Property FoodCategoryID() As Integer
         Get
@@ -102,6 +105,7 @@ Public Property ShortDescription As String
             m_FoodCategoryID = Value
         End Set
     End Property
+    Private m_ProrationType As ProrationType
     <DataMember()>
     Public Property ProrationType() As ProrationType
         Get
@@ -112,6 +116,7 @@ Public Property ShortDescription As String
         End Set
     End Property
 
+    Private m_CategoryCode As String
     <DataMember()>
     Public Property CategoryCode() As String
         Get
@@ -122,6 +127,7 @@ Public Property ShortDescription As String
         End Set
     End Property
 
+    Private m_SubcategoryCode As String
     <DataMember()>
     Public Property SubcategoryCode() As String
         Get
@@ -132,6 +138,7 @@ Public Property ShortDescription As String
         End Set
     End Property
 
+    Private m_Description As String
     <DataMember()>
     Public Property Description() As String
         Get
@@ -160,6 +167,7 @@ Public Property ShortDescription As String
     End Property
 
 
+    Private m_CanProrate As Boolean
     <DataMember()>
     Public Property CanProrate() As Boolean
         Get
@@ -169,6 +177,7 @@ Public Property ShortDescription As String
             m_CanProrate = Value
         End Set
     End Property
+    Private m_MinimumProratedQuantity As Decimal
     <DataMember()>
     Public Property MinimumProratedQuantity() As Decimal
         Get
@@ -178,6 +187,7 @@ Public Property ShortDescription As String
             m_MinimumProratedQuantity = Value
         End Set
     End Property
+    Private m_CanSubstituteForMilk As Boolean
     <DataMember()>
     Public Property CanSubstituteForMilk() As Boolean
         Get
@@ -187,6 +197,7 @@ Public Property ShortDescription As String
             m_CanSubstituteForMilk = Value
         End Set
     End Property
+    Private m_CanSubstituteForEgg As Boolean
     <DataMember()>
     Public Property CanSubstituteForEgg() As Boolean
         Get
@@ -196,6 +207,7 @@ Public Property ShortDescription As String
             m_CanSubstituteForEgg = Value
         End Set
     End Property
+    Private m_CanSubstituteForCash As Boolean
     <DataMember()>
     Public Property CanSubstituteForCash() As Boolean
         Get
@@ -205,6 +217,7 @@ Public Property ShortDescription As String
             m_CanSubstituteForCash = Value
         End Set
     End Property
+    Private m_CanSubstituteForBabyFood As Boolean
     <DataMember()>
     Public Property CanSubstituteForBabyFood() As Boolean
         Get
@@ -214,6 +227,7 @@ Public Property ShortDescription As String
             m_CanSubstituteForBabyFood = Value
         End Set
     End Property
+    Private m_MilkSubstitutionRate As Decimal
     <DataMember()>
     Public Property MilkSubstitutionRate() As Decimal
         Get
@@ -223,6 +237,7 @@ Public Property ShortDescription As String
             m_MilkSubstitutionRate = Value
         End Set
     End Property
+    Private m_EggSubstitutionRate As Decimal
     <DataMember()>
     Public Property EggSubstitutionRate() As Decimal
         Get
@@ -232,6 +247,7 @@ Public Property ShortDescription As String
             m_EggSubstitutionRate = Value
         End Set
     End Property
+    Private m_CashSubstitutionRate As Decimal
     <DataMember()>
     Public Property CashSubstitutionRate() As Decimal
         Get
@@ -241,6 +257,7 @@ Public Property ShortDescription As String
             m_CashSubstitutionRate = Value
         End Set
     End Property
+    Private m_BabyFoodSubstitutionRate As Decimal
     <DataMember()>
     Public Property BabyFoodSubstitutionRate() As Decimal
         Get
@@ -250,6 +267,7 @@ Public Property ShortDescription As String
             m_BabyFoodSubstitutionRate = Value
         End Set
     End Property
+    Private m_CanRoundUp As Boolean
     <DataMember()>
     Public Property CanRoundUp() As Boolean
         Get
@@ -261,6 +279,7 @@ Public Property ShortDescription As String
     End Property
 
 
+    Private m_IsExcessFrontLoaded As Boolean
     <DataMember()>
     Public Property IsExcessFrontLoaded As Boolean
         Get
@@ -270,6 +289,7 @@ Public Property ShortDescription As String
             m_IsExcessFrontLoaded = value
         End Set
     End Property
+    Private m_ExcludeFromFamilyAggregation As Boolean
     <DataMember()>
     Public Property ExcludeFromFamilyAggregation As Boolean
         Get
@@ -280,6 +300,7 @@ Public Property ShortDescription As String
         End Set
     End Property
 
+    Private m_UnitOfMeasure As Tormevo.Model.Lookup.UnitOfMeasure
     <DataMember()>
     Public Property UnitOfMeasure As Tormevo.Model.Lookup.UnitOfMeasure
         Get
@@ -301,6 +322,7 @@ Public Property ShortDescription As String
             End If
         End Set
     End Property
+    Private m_ctUnitOfMeasureID As Integer?
     <DataMember()>
     Public Property ctUnitOfMeasureID As Integer?
         Get
@@ -310,6 +332,7 @@ Public Property ShortDescription As String
             m_ctUnitOfMeasureID = value
         End Set
     End Property
+    Private m_ProrationTypeID As Integer?
     <DataMember()>
     Public Property ProrationTypeID As Integer?
         Get
@@ -319,6 +342,7 @@ Public Property ShortDescription As String
             m_ProrationTypeID = value
         End Set
     End Property
+    Private m_DisplayOrder As Integer?
     <DataMember()>
     Public Property DisplayOrder As Integer?
         Get
@@ -366,6 +390,7 @@ Public Property ShortDescription As String
         End Get
     End Property
 
+    Private m_CanAlter As Boolean
     <DataMember()>
     Public Overridable Property CanAlter() As Boolean
         Get
@@ -375,6 +400,7 @@ Public Property ShortDescription As String
             m_CanAlter = Value
         End Set
     End Property
+    Private m_AlternateSubcategory As Integer?
     <DataMember()>
     Public Overridable Property AlternateSubcategory() As Integer?
         Get
@@ -384,6 +410,7 @@ Public Property ShortDescription As String
             m_AlternateSubcategory = Value
         End Set
     End Property
+    Private m_CanChooseOptional As Boolean
     <DataMember()>
     Public Overridable Property CanChooseOptional() As Boolean
         Get
@@ -393,6 +420,7 @@ Public Property ShortDescription As String
             m_CanChooseOptional = Value
         End Set
     End Property
+    Private m_ChooseOptionalSubcategory As Integer?
     <DataMember()>
     Public Overridable Property ChooseOptionalSubcategory() As Integer?
         Get
@@ -403,6 +431,7 @@ Public Property ShortDescription As String
         End Set
     End Property
 
+    Private m_DescriptionWithAlternateFoodSubcategory As String
     Public ReadOnly Property DescriptionWithAlternateFoodSubcategory As String
         Get
             ' Built once per instance. Later changes to Description, CanAlter or
@@ -422,6 +451,7 @@ Public Property ShortDescription As String
         End Get
     End Property
 
+    Private m_DescriptionWithOptionalFoodSubcategory As String
     Public ReadOnly Property DescriptionWithOptionalFoodSubcategory As String
         Get
             ' Built once per instance, like the alternate description.
@@ -441,6 +471,7 @@ Public Property ShortDescription As String
     'the idea with this will be that to use mod, expire dates must be configured to make
     'sure that overlapping start/end/timeframes are incompatible.
 
+    Private m_IsActive As Boolean?
     Public ReadOnly Property IsActiveNow As Boolean
         Get
 
@@ -975,6 +1006,12 @@ Public Property ShortDescription As String
 
         End Get
     End Property
+
+    ''' <summary>
+    ''' Formula is counted in whole cans (see GetQuantityStringbyCategoryCode).
+    ''' </summary>
+    Public ReadOnly Property FormulaUnitOfMeasure As String = "Can"
+    Public ReadOnly Property FormulaUnitOfMeasureForPrirerelCatSubcatFile As String = "Cans"
 
     Public ReadOnly Property GetUnitOfMeasureByCategoryCode() As String
         Get

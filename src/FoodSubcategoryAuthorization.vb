@@ -6,6 +6,7 @@ Partial Public Class FoodSubcategoryAuthorization
     Inherits ModelBase
 
 #Region " Properties "
+    Private _FoodSubcategoryID As Integer
     <DataMember()> Public Property FoodSubcategoryID() As Integer
         Get
             Return _FoodSubcategoryID
@@ -15,6 +16,7 @@ Partial Public Class FoodSubcategoryAuthorization
         End Set
     End Property
 
+    Private _StartDate As Date
     <DataMember()> Public Property StartDate() As Date
         Get
             Return _StartDate
@@ -24,6 +26,7 @@ Partial Public Class FoodSubcategoryAuthorization
         End Set
     End Property
 
+    Private _EndDate As Date?
     <DataMember()> Public Property EndDate() As Date?
         Get
             Return _EndDate
@@ -33,6 +36,7 @@ Partial Public Class FoodSubcategoryAuthorization
         End Set
     End Property
 
+    Private _ReconstitutedFluidOunces As Decimal?
     <DataMember()> Public Property ReconstitutedFluidOunces() As Decimal?
         Get
             Return _ReconstitutedFluidOunces

@@ -12,6 +12,7 @@ Partial Public Class FoodSubcategoryProduct
     <DataMember()>
     Public Property ProductID As Integer
 
+    Private m_FoodSubcategory As FoodSubcategory
     Public Property FoodSubcategory As FoodSubcategory
     Get
         ' ID 0 means no subcategory and skips the data service call. A loaded subcategory is
@@ -31,6 +32,7 @@ Partial Public Class FoodSubcategoryProduct
         End Set
     End Property
 
+    Private m_Product As Product
     Public Property Product As Product
     Get
         ' As with FoodSubcategory, ID 0 skips the inventory lookup and the first result is cached.

@@ -31,6 +31,7 @@ Partial Public MustInherit Class ForecastComponentBaseClass
     End Property
 
 
+    Private m_ForecastComponent As ForecastComponent
     <DataMember()>
     Public Overridable Property ForecastComponent As ForecastComponent
         Get
@@ -43,6 +44,22 @@ Partial Public MustInherit Class ForecastComponentBaseClass
             m_ForecastComponent = value
         End Set
     End Property
+
+#End Region
+
+#Region " Adjustments "
+
+    ''' <summary>
+    ''' The factor by which this component changes the food cost of the given month (1 leaves it
+    ''' unchanged). ForecastModel multiplies the factors of all its components.
+    ''' </summary>
+    Public MustOverride Function AdjustmentToFoodCost(ByVal stateAgencyID As Integer, ByVal ParticipationMonthID As Integer, ByVal StartParticipationMonthID As Integer, Optional ByVal WicCategory As Byte? = Nothing, Optional ByVal FoodCategory As FoodCategory = Nothing) As Decimal
+
+    ''' <summary>
+    ''' The factor by which this component changes participation in the given month (1 leaves it
+    ''' unchanged).
+    ''' </summary>
+    Public MustOverride Function AdjustmentToParticipation(ByVal stateAgencyID As Integer, ByVal ParticipationMonthID As Integer, ByVal StartParticipationMonthID As Integer, Optional ByVal WicCategory As Byte? = Nothing) As Decimal
 
 #End Region
 

@@ -13,6 +13,7 @@ Partial Public Class ForecastComponentFoodCostInflation
     <DataMember()>
     Public Property DurationInMonths As Integer?
 
+    Dim m_ForecastComponentFoodCategoryInflations As List(Of ForecastComponentFoodCategoryInflation)
     <DataMember()>
     Public Property ForecastComponentFoodCategoryInflations As List(Of ForecastComponentFoodCategoryInflation)
         Get

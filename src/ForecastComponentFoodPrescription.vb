@@ -13,6 +13,7 @@ Partial Public Class ForecastComponentFoodPrescription
     <DataMember()>
     Public Property ForecastComponentFoodBasketID As Integer
 
+    Private m_FoodClassificationID As Integer
     ''' <summary>
     ''' Required Unique Identifier for food classification dimension
     ''' </summary>
@@ -31,6 +32,7 @@ Partial Public Class ForecastComponentFoodPrescription
         End Set
     End Property
 
+    Private m_FoodClassification As FoodClassification
     ''' <summary>
     ''' Food classification for given food prescription set, loaded by the Food Classification ID. Referenced From Each Food Prescription
     ''' </summary>

@@ -25,6 +25,7 @@ Partial Public Class ForecastModel
     ''' <remarks></remarks>
     Private m_IsProjected As Boolean = False
 
+    Private _StateAgencyID As Integer
     <DataMember()>
     Public Property StateAgencyID() As Integer
         Get
@@ -35,6 +36,7 @@ Partial Public Class ForecastModel
         End Set
     End Property
 
+    Private _Name As String
     <DataMember()>
     Public Property Name() As String
         Get
@@ -45,6 +47,7 @@ Partial Public Class ForecastModel
         End Set
     End Property
 
+    Private _ForecastComponentFoodCostInflationID As Nullable(Of Integer)
     <DataMember()>
     Public Property ForecastComponentFoodCostInflationID() As Nullable(Of Integer)
         Get
@@ -55,6 +58,7 @@ Partial Public Class ForecastModel
         End Set
     End Property
 
+    Private _ForecastComponentFoodCostSeasonalityID As Nullable(Of Integer)
     ''' <summary>
     ''' This is review for unused 798 and debug code
     ''' </summary>
@@ -69,6 +73,7 @@ Partial Public Class ForecastModel
         End Set
     End Property
 
+    Private _ForecastComponentFoodBasketID As Nullable(Of Integer)
     <DataMember()>
     Public Property ForecastComponentFoodBasketID() As Nullable(Of Integer)
         Get
@@ -79,6 +84,7 @@ Partial Public Class ForecastModel
         End Set
     End Property
 
+    Private _ForecastComponentParticipationTrendByMonthID As Nullable(Of Integer)
     <DataMember()>
     Public Property ForecastComponentParticipationTrendByMonthID() As Nullable(Of Integer)
         Get
@@ -89,6 +95,7 @@ Partial Public Class ForecastModel
         End Set
     End Property
 
+    Private _ForecastComponentParticipationGrowthID As Nullable(Of Integer)
     <DataMember()>
     Public Property ForecastComponentParticipationGrowthID() As Nullable(Of Integer)
         Get
@@ -99,6 +106,7 @@ Partial Public Class ForecastModel
         End Set
     End Property
 
+    Private _ForecastComponentWaitListID As Nullable(Of Integer)
     <DataMember()>
     Public Property ForecastComponentWaitListID() As Nullable(Of Integer)
         Get
@@ -109,6 +117,7 @@ Partial Public Class ForecastModel
         End Set
     End Property
 
+    Private _ForecastComponentRebateContractChangeID As Nullable(Of Integer)
     <DataMember()>
     Public Property ForecastComponentRebateContractChangeID() As Nullable(Of Integer)
         Get
@@ -119,6 +128,7 @@ Partial Public Class ForecastModel
         End Set
     End Property
 
+    Private _Is798Model As Boolean
     <DataMember()>
     Public Property Is798Model() As Boolean
         Get
@@ -129,6 +139,7 @@ Partial Public Class ForecastModel
         End Set
     End Property
 
+    Private _CommentThreadID As Nullable(Of Integer)
     <DataMember()>
     Public Property CommentThreadID As Nullable(Of Integer)
         Get
@@ -266,7 +277,7 @@ Partial Public Class ForecastModel
             ' Zero counts as not loaded, so a zero award is fetched again on every read. The fund
             ' is chosen by today's date.
             If m_FederalFunding = 0 Then
-                Dim FundID As Integer = Fund.GetFundIDByExpenseRevenueCategory(ExpenseRevenueCategoryEnum.FederalAward, TormevoDate.Today.Date)
+                Dim FundID As Integer = Fund.GetFundIDByExpenseRevenueCategory(Lookup.ExpenseRevenueCategory.Category.FederalAward, TormevoDate.Today.Date)
                 m_FederalFunding = GrantAllocation.GetFundAmountByFiscalYear(StateAgencyID, FundID, CurrentFederalFiscalYear.ID)
             End If
             Return m_FederalFunding
@@ -444,6 +455,7 @@ Partial Public Class ForecastModel
         Return 0
     End Function
 
+    Private m_FiscalYearMonthEndCloses As IList(Of MonthEndClose)
     Public Function GetMonthlyProjections(ByVal StartDate As DateTime, ByVal EndDate As DateTime) As IList(Of Projection)
         Dim WICCategoryMonthlyTotals As IList(Of MonthlyTotalWICCategory)
         Dim MonthEndCloseStartingPoint As MonthEndClose
@@ -464,6 +476,8 @@ Partial Public Class ForecastModel
         End If
     End Function
 
+    Private m_MonthEndCloseStartingPoint As MonthEndClose
+    Private m_WICCategoryMonthlyTotalsStartingPoint As IList(Of MonthlyTotalWICCategory)
     'Note - Currently it is assumed that we always project current federal year.ie. RunProjection() will run projection for Current Federal Year
     Public Sub RunProjection()
         ' The flag is set before the starting points are checked. When no starting point exists it

@@ -11,6 +11,10 @@ Partial Public Class FormulaCalculation
     Dim m_NumberOfMonths As Integer
     Dim m_FormulaGivenAmount As FormulaGivenAmountEnum
     Dim m_AgeInMonths As Integer
+    Dim m_ForGivenAgeCategory As Tormevo.Model.Lookup.FoodAgeCategory
+    Dim m_Infant As Child
+    Dim m_FoodSubCategory As FoodSubcategory
+    Dim m_Certification As Certification
 #End Region
 
     Public Sub New(Infant As Child, InfantsCertification As Certification, FoodSubCategory As FoodSubcategory, PrescribedQuantity As Decimal, FormulaGivenAmount As FormulaGivenAmountEnum, AgeInMonths As Integer)

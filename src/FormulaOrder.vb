@@ -51,6 +51,6 @@ Public Class FormulaOrder
     ''' ID only after this call.
     ''' </summary>
     Public Sub AddOrUpdate()
-        Me.ID = Services.DataServicesFactory.GetFoodDataService().AddOrUpdateFormulaorder(Me)
+        Me.ID = DataServicesFactory.GetFoodDataService().AddOrUpdateFormulaorder(Me)
     End Sub
 End Class

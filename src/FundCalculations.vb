@@ -21,6 +21,7 @@ Partial Public Class ProjectionDetail
     End Sub
 
 #Region "WIC Category Adjustments"
+    Private m_WICCategoryMonthlyTotals As IList(Of MonthlyTotalWICCategory)
     ''' <summary>
     ''' The getter never returns Nothing: assigning Nothing is replaced by a new empty list on
     ''' the next read.
@@ -150,6 +151,8 @@ End Class
 
 Partial Public Class Projection
 
+    Private m_MonthlyTotal As MonthEndClose
+    Private m_WICCategoryMonthlyTotals As IList(Of MonthlyTotalWICCategory)
     Public Sub New(ByVal ParticipationMonth As ParticipationMonth,
                    ByVal MonthlyTotal As MonthEndClose,
                    ByVal WICCategoryMonthlyTotals As IList(Of MonthlyTotalWICCategory),
@@ -181,6 +184,7 @@ Partial Public Class Projection
 
     Private m_FederalFunding As Decimal
 
+    Private m_ParticipationMonth As ParticipationMonth
     Public ReadOnly Property ParticipationMonth() As ParticipationMonth
         Get
             Return m_ParticipationMonth

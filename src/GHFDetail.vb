@@ -7,6 +7,7 @@ Partial Public Class VendorMinimumInventoryDetail
         MyBase.new()
     End Sub
 
+    Private m_FoodSubcategory As FoodSubcategory
     ''' <summary>
     ''' Serializing this member calls the getter, so a nonzero ID with no cached object triggers a
     ''' food data service lookup.
@@ -32,6 +33,7 @@ Partial Public Class VendorMinimumInventoryDetail
         End Set
     End Property
 
+    Private m_FoodSubcategoryID As Integer
     <DataMember()>
     Public Property FoodSubCategoryID As Integer
         Get
@@ -42,6 +44,7 @@ Partial Public Class VendorMinimumInventoryDetail
         End Set
     End Property
 
+    Private m_Quantity As Integer
     <DataMember()>
     Public Property Quantity As Integer
         Get
@@ -52,6 +55,7 @@ Partial Public Class VendorMinimumInventoryDetail
         End Set
     End Property
 
+    Private m_IsCategoryMinimum As Boolean
     <DataMember()>
     Public Property IsCategoryMinimum As Boolean
         Get
@@ -62,6 +66,7 @@ Partial Public Class VendorMinimumInventoryDetail
         End Set
     End Property
 
+    Private m_IsVariety As Boolean
     <DataMember()>
     Public Property IsVariety As Boolean
         Get
@@ -72,6 +77,7 @@ Partial Public Class VendorMinimumInventoryDetail
         End Set
     End Property
 
+    Private m_VarietyComment As String
     <DataMember()>
     Public Property VarietyComment As String
         Get
@@ -82,6 +88,7 @@ Partial Public Class VendorMinimumInventoryDetail
         End Set
     End Property
 
+    Private m_VendorMinimumInventoryID As Integer
     <DataMember()>
     Public Property VendorMinimumInventoryID As Integer
         Get
@@ -92,6 +99,7 @@ Partial Public Class VendorMinimumInventoryDetail
         End Set
     End Property
 
+    Private m_AvailableonPriceSurvey As Boolean
     <DataMember()>
     Public Property AvailableonPriceSurvey As Boolean
         Get
@@ -102,6 +110,7 @@ Partial Public Class VendorMinimumInventoryDetail
         End Set
     End Property
 
+    Private m_RequiredOnPriceSurvey As Boolean
     <DataMember()>
     Public Property RequiredOnPriceSurvey As Boolean
         Get
@@ -118,6 +127,7 @@ Partial Public Class VendorMinimumInventoryDetail
     <DataMember()>
     Public Property AlternateUnitOfMeasureID As Integer?
 
+    Private m_CalculateNTEByPackageType As Boolean
     <DataMember()>
     Public Property CalculateNTEByPackageType As Boolean
         Get
@@ -127,6 +137,7 @@ Partial Public Class VendorMinimumInventoryDetail
             m_CalculateNTEByPackageType = value
         End Set
     End Property
+    Private m_MinimumStockingRequirementlkPackageTypeID As Integer?
     <DataMember()>
     Public Property MinimumStockingRequirementlkPackageTypeID As Integer?
         Get
@@ -136,6 +147,7 @@ Partial Public Class VendorMinimumInventoryDetail
             m_MinimumStockingRequirementlkPackageTypeID = value
         End Set
     End Property
+    Private m_InventorylkPackageTypeID As Integer?
     <DataMember()>
     Public Property InventorylkPackageTypeID As Integer?
         Get
@@ -146,6 +158,7 @@ Partial Public Class VendorMinimumInventoryDetail
         End Set
     End Property
 
+    Private m_UPCID As Integer?
     <DataMember()>
     Public Property UPCID As Integer?
         Get
@@ -156,6 +169,7 @@ Partial Public Class VendorMinimumInventoryDetail
         End Set
     End Property
 
+    Private m_SurveyCtMinimumInventoryDefinitionTypeID As Integer?
     <DataMember()>
     Public Property SurveyCtMinimumInventoryDefinitionTypeID As Integer?
         Get
@@ -166,6 +180,7 @@ Partial Public Class VendorMinimumInventoryDetail
         End Set
     End Property
 
+    Private m_InventoryCtMinimumInventoryDefinitionTypeID As Integer?
     <DataMember()>
     Public Property InventoryCtMinimumInventoryDefinitionTypeID As Integer?
         Get

@@ -62,11 +62,7 @@ Public Class GeographicArea
 
     Public Shared Function InsertOrUpdateGeographicArea(GeographicArea As GeographicArea) As GeographicArea
 
-        ' Only an area with a positive ID goes to the data service. Any other area is returned
-        ' exactly as passed in.
-        If GeographicArea.ID > 0 Then
-            GeographicArea = DataServicesFactory.GetVendorDataservice().InsertOrUpdateGeographicArea(GeographicArea)
-        End If
+        GeographicArea = DataServicesFactory.GetVendorDataservice().InsertOrUpdateGeographicArea(GeographicArea)
 
 
         Return GeographicArea
@@ -105,7 +101,6 @@ Public Class GeographicArea
     End Function
     Public Function Save() As GeographicArea
 
-        ' Unlike InsertOrUpdateGeographicArea, this sends the area whatever its ID.
         Return DataServicesFactory.GetVendorDataservice().InsertOrUpdateGeographicArea(Me)
 
     End Function

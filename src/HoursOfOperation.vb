@@ -74,11 +74,10 @@ Public Class HoursOfOperation
         End Get
 
         Set
-            ' This setter only stores the reference. It does not change VendorOperationID or
-            ' either HoursOfOperations list.
             If Not Object.ReferenceEquals(_VendorOperation, value) Then
                 Dim previousValue As VendorOperation = _VendorOperation
                 _VendorOperation = value
+                FixupVendorOperation(previousValue)
             End If
         End Set
     End Property

@@ -452,4 +452,486 @@ Public Interface IAppointmentDataService
     Function ProcessTelehealthPortalDataCleanup() As Boolean
 
 
+    <OperationContract()>
+    Function AddOrUpdateAppointments(Appointments As List(Of Appointment), MarkAppointmentSlotsAsAvailable As Boolean, MarkAssetSlotsAsAvailable As Boolean) As List(Of Integer)
+
+    <OperationContract()>
+    Function AddOrUpdateAppointmentSlotTemplate(ByRef AppointmentSlotTemplate As AppointmentSlotTemplate) As Integer
+
+    <OperationContract()>
+    Function AddOrUpdateAssetTemplate(AssetTemplate As AssetTemplate, ByRef NewSlotIDs As List(Of Integer)) As Integer
+
+    <OperationContract()>
+    Function AddOrUpdateClinicDefaultHoursOfOperation(TimeSlots As List(Of ClinicDefaultHoursOfOperation), ByRef TimeSlotIDs As List(Of Integer)) As Boolean
+
+    <OperationContract()>
+    Function AddOrUpdateClinicDefaultWorkingDay(ClinicDefaultWorkingDay As ClinicDefaultWorkingDay) As Integer
+
+    <OperationContract()>
+    Function AddOrUpdateClinicHolidays(ClinicID As Integer, Holidays As List(Of Holiday), ByRef HolidayIDs As List(Of Integer)) As Boolean
+
+    <OperationContract()>
+    Function AddOrUpdateClinicHoursTemplate(ClinicHoursTemplate As ClinicHoursTemplate, ByRef TimeSlotIDs As List(Of Integer)) As Integer
+
+    <OperationContract()>
+    Function AddOrUpdateCommunicationTemplate(_CommunicationTemplate As CommunicationTemplate, _CommunicationTemplateContent As CommunicationTemplateContent) As Integer
+
+    <OperationContract()>
+    Function AddOrUpdateCommunicationType(CommunicationType As CommunicationType) As Integer
+
+    <OperationContract()>
+    Function AddOrUpdateMasterCalendarSlot(Slot As MasterCalendarSlot, MasterCalendarData As MasterCalendarDay) As Boolean
+
+    <OperationContract()>
+    Function AddOrUpdateNutritionEducationClassTemplate(ByRef NutritionEducationClassTemplate As NutritionEducationClassTemplate) As Integer
+
+    <OperationContract()>
+    Function AddOrUpdateNutritionEducationToCommunicationQueue(_ClassAttendeesToBeScheduled As List(Of NutritionEducationClassAttendee)) As Boolean
+
+    <OperationContract()>
+    Function AddOrUpdatePendingLists(PendingLists As List(Of PendingList)) As List(Of Integer)
+
+    <OperationContract()>
+    Function AddOrUpdateStaffEvent(StaffEvent As StaffEvent, ByRef StaffEventAssetIDs As List(Of Integer), ByRef StaffEventStaffIDs As List(Of Integer), ByRef StaffEventToRoleIDs As List(Of Integer)) As Integer
+
+    <OperationContract()>
+    Function AddOrUpdateStaffEventScannedDocument(ScannedDocument As StaffEventToScannedDocument) As Integer
+
+    <OperationContract()>
+    Function AddOrUpdateToCommunicationQueue(CommunicationQueue As CommunicationQueue) As Boolean
+
+    <OperationContract()>
+    Function AddOrUpdateToCommunicationQueueResults(CommunicationQueue As CommunicationQueue, _flowdoc As String) As Boolean
+
+    <OperationContract()>
+    Function AddOrUpdateToPendingList(PendingList As PendingList) As Integer
+
+    <OperationContract()>
+    Function AddOrUpdateTrainingEvent(StaffEvent As StaffEvent, StaffEventStaffs As List(Of StaffEventStaff), StaffEventToVendors As List(Of StaffEventToVendor), StaffEventToVendorRepresentatives As List(Of StaffEventToVendorRepresentative), StaffEventAssets As List(Of StaffEventAsset)) As StaffEvent
+
+    <OperationContract()>
+    Function AddOrUpdateVendorTrainingEventHistories(VendorTrainingEventHistories As List(Of VendorTrainingEventHistory)) As List(Of VendorTrainingEventHistory)
+
+    <OperationContract()>
+    Function CheckCanChangeAssetEndDate(LocationID As Integer, LocationContext As LocationContext, AssetID As Integer, NewEndDate As DateTime) As List(Of AssetEndDateConflictDetails)
+
+    <OperationContract()>
+    Function CheckCanChangeAssetStartDate(LocationID As Integer, LocationContext As LocationContext, AssetID As Integer, NewStartDate As DateTime) As List(Of AssetEndDateConflictDetails)
+
+    <OperationContract()>
+    Sub CheckInWalkInAppointments(Appointments As List(Of Appointment))
+
+    <OperationContract()>
+    Function DefaultNutritionalEducationClassSearch(Filter As AppointmentSearchCriteriaBase) As List(Of NutritionEducationClass)
+
+    <OperationContract()>
+    Function DefaultStaffEventSearch(Filter As AppointmentSearchCriteriaBase) As List(Of StaffEvent)
+
+    <OperationContract()>
+    Function DeleteCommunicationQueue(CommunicationQueue As CommunicationQueue) As Boolean
+
+    <OperationContract()>
+    Function DeleteCommunicationType(CommunicationType As CommunicationType) As Boolean
+
+    <OperationContract()>
+    Function DeletePendingList(PendingLists As List(Of PendingList)) As Boolean
+
+    <OperationContract()>
+    Function FindAppointmentAvailability(Criteria As AppointmentAvailabilitySearchCriteria, NoOfAvailableAppointmentsToBeReturned As Integer, ResultsSetIndex As Integer) As List(Of Appointment)
+
+    <OperationContract()>
+    Function FindFutureDuplicateAppointments(StartDate As DateTime, EndDate As DateTime, FamilyID As Integer, IndividualAppointmentFilter As Dictionary(Of Integer, List(Of String))) As List(Of Appointment)
+
+    <OperationContract()>
+    Function FindFutureFamilyAppointments(StartDate As DateTime, EndDate As DateTime, FamilyIDs As List(Of Integer)) As List(Of Appointment)
+
+    <OperationContract()>
+    Function FindNthAppointmentAvailability(Criteria As AppointmentAvailabilitySearchCriteria, NthAvailabilityOption As Integer) As List(Of Appointment)
+
+    <OperationContract()>
+    Function GetActiveAppointmentTypes(ClinicID As Integer) As List(Of AppointmentType)
+
+    <OperationContract()>
+    Function GetAllAppointmentTypes(ClinicID As Integer) As List(Of AppointmentType)
+
+    <OperationContract()>
+    Function GetAllAssets() As List(Of Asset)
+
+    <OperationContract()>
+    Function GetAllAssetsByLocationID(LocationID As Integer, LocationContext As LocationContext) As List(Of Asset)
+
+    <OperationContract()>
+    Function GetAllAssetTemplateTimeSlotsByTemplateID(TemplateID As Integer) As List(Of AssetTemplateTimeSlot)
+
+    <OperationContract()>
+    Function GetAllClinicHolidays(ClinicID As Integer) As List(Of Holiday)
+
+    <OperationContract()>
+    Function GetAllCommunicationFunctionalAreas() As List(Of CommunicationFunctionalArea)
+
+    <OperationContract()>
+    Function GetAllCommunicationFunctionalAreasByFunctionalAreaID(_CommunicationFunctionalAreaID As Integer) As CommunicationFunctionalArea
+
+    <OperationContract()>
+    Function GetAllCommunicationQueue(ClinicID As Integer) As List(Of CommunicationQueue)
+
+    <OperationContract()>
+    Function GetAllCommunicationQueueFiltered(ClinicID As Integer, Filter As CommunicationQueueFilter) As List(Of CommunicationQueue)
+
+    <OperationContract()>
+    Function GetAllCommunicationQueueforLocalAgency(LocalAgencyID As Integer) As List(Of CommunicationQueue)
+
+    <OperationContract()>
+    Function GetAllCommunicationQueueforStateAgency(StateAgencyID As Integer) As List(Of CommunicationQueue)
+
+    <OperationContract()>
+    Function GetAllCommunicationTemplateFields() As List(Of CommunicationTemplateFields)
+
+    <OperationContract()>
+    Function GetAllctNavModule() As List(Of ctNavModule)
+
+    <OperationContract()>
+    Function GetAllctReportCategory() As List(Of ctReportCategory)
+
+    <OperationContract()>
+    Function GetAllLocalAgencyHolidays(LocalAgencyID As Integer) As List(Of Holiday)
+
+    <OperationContract()>
+    Function GetAllStateHolidays(StateID As Integer) As List(Of Holiday)
+
+    <OperationContract()>
+    Function GetAllWICStaff() As List(Of WICStaff)
+
+    <OperationContract()>
+    Function GetAppointmentByID(AppointmentID As Integer) As Appointment
+
+    <OperationContract()>
+    Function GetAppointmentsForExport(AptExportType As Integer, ClinicID As Integer, StaffID As Integer?, DateStart As Date, DateEnd As Date) As List(Of AppointmentICSExport)
+
+    <OperationContract()>
+    Function GetAppointmentSlotTemplate(AppointmentSlotTemplateID As Integer) As AppointmentSlotTemplate
+
+    <OperationContract()>
+    Function GetAppointmentSlotTemplateTimeSlotAppointmentTypes(AppointmentSlotTemplateTimeSlotID As Integer) As List(Of AppointmentType)
+
+    <OperationContract()>
+    Function GetAppointmentSlotTemplateTimeSlotLanguages(AppointmentSlotTemplateTimeSlotID As Integer) As List(Of AppointmentSlotTemplateTimeSlotLanguage)
+
+    <OperationContract()>
+    Function GetAppointmentSlotTemplateTimeSlots(AppointmentSlotTemplateID As Integer) As List(Of AppointmentSlotTemplateTimeSlot)
+
+    <OperationContract()>
+    Function GetAppointmentTemplateImport(SourceClinicID As Integer, DestinationClinicID As Integer) As List(Of AppointmentTemplateImport)
+
+    <OperationContract()>
+    Function GetAppointmentTimeFrameList() As List(Of ctApptRequestedTimeFrame)
+
+    <OperationContract()>
+    Function GetAppointmentTiming(AppointmentID As Integer) As AppointmentTiming
+
+    <OperationContract()>
+    Function GetAppointmentTypeByID(AppointmentTypeID As Integer) As AppointmentType
+
+    <OperationContract()>
+    Function GetAppointmentTypes(ClinicID As Integer, Name As String) As List(Of AppointmentType)
+
+    <OperationContract()>
+    Function GetAppUserCalendarCriteria(AppUser As AppUser, ClinicID As Integer) As AppUserCalendarCriteria
+
+    <OperationContract()>
+    Function GetAssetByID(AssetID As Integer) As Asset
+
+    <OperationContract()>
+    Function GetAssetsAvailabilityData(Filter As AppointmentSearchCriteriaBase) As List(Of MasterCalendarDay)
+
+    <OperationContract()>
+    Function GetAssetTemplateByID(AssetTemplateID As Integer) As AssetTemplate
+
+    <OperationContract()>
+    Function GetCancelTelehealthAppointmentRequestList(ClinicIDs As List(Of Integer)) As List(Of TelehealthApptCancel)
+
+    <OperationContract()>
+    Function GetClinicDefaultWorkingDay(ClinicID As Integer) As ClinicDefaultWorkingDay
+
+    <OperationContract()>
+    Function GetClinicHolidaysByYear(ClinicID As Integer, Year As Integer) As List(Of Holiday)
+
+    <OperationContract()>
+    Function GetClinicHoursOfOperation(ClinicID As Integer, StartDate As Date, EndDate As Date) As List(Of ClinicHoursOfOperation)
+
+    <OperationContract()>
+    Function GetClinicHoursTemplateByID(ClinicHoursTemplateID As Integer) As ClinicHoursTemplate
+
+    <OperationContract()>
+    Function GetClinicHoursTemplateTimeSlotsByTemplateID(TemplateID As Integer) As List(Of ClinicHoursTemplateTimeSlot)
+
+    <OperationContract()>
+    Function GetClinicOperatingHours(SearchCriteria As AppointmentSearchCriteriaBase) As List(Of ClinicHoursOfOperation)
+
+    <OperationContract()>
+    Function GetClinicOperatingHoursForSelectedDays(ClinicID As Integer, CalendarDays As List(Of DateTime)) As List(Of ClinicHoursOfOperation)
+
+    <OperationContract()>
+    Function GetClinicPhoneByClinicID(ClinicID As Integer) As Phone
+
+    <OperationContract()>
+    Function GetCommunicationFunctionalAreaToCommunicationTemplateFieldsByFunctionalAreaID(_FunctionalAreaID As Integer) As List(Of CommunicationFunctionalAreaToCommunicationTemplateFields)
+
+    <OperationContract()>
+    Function GetCommunicationQueueByID(_CommunicationQueueID As Integer) As CommunicationQueue
+
+    <OperationContract()>
+    Function GetCommunicationResultByID(_CommunicationResultID As Integer) As CommunicationResults
+
+    <OperationContract()>
+    Function GetCommunicationResultsByFamilyID(_FamilyID As Integer) As List(Of CommunicationResults)
+
+    <OperationContract()>
+    Function GetCommunicationTemplateByAppPermissionCode(AppPermissionCode As Integer) As CommunicationTemplate
+
+    <OperationContract()>
+    Function GetCommunicationTemplateByID(_CommunicationTemplateID As Integer) As CommunicationTemplate
+
+    <OperationContract()>
+    Function GetCommunicationTemplateContentByLanguageID(_lkLanguageReadID As Integer, _CommunicationTemplateID As Integer) As CommunicationTemplateContent
+
+    <OperationContract()>
+    Function GetCommunicationTemplateContentList(_CommunicationTemplateID As Integer) As List(Of CommunicationTemplateContent)
+
+    <OperationContract()>
+    Function GetCommunicationTemplateFieldHeaders() As List(Of CommunicationTemplateFieldHeader)
+
+    <OperationContract()>
+    Function GetCommunicationTemplateFields() As List(Of CommunicationTemplateFields)
+
+    <OperationContract()>
+    Function GetCommunicationTemplatesByAppPermissionCode(AppPermissionCode As Integer) As List(Of CommunicationTemplate)
+
+    <OperationContract()>
+    Function GetCommunicationTemplatesByCommunicationType(CommunicationTypeID As Integer) As List(Of CommunicationTemplate)
+
+    <OperationContract()>
+    Function GetCommunicationTemplatesByLocationContext(CommunicationTypeID As Integer, SelectedLocation As LocationContext) As List(Of CommunicationTemplate)
+
+    <OperationContract()>
+    Function GetCommunicationTemplatesByTemplateEnumID(_TemplateEnumID As Integer, CommunicationTypeID As Integer) As List(Of CommunicationTemplate)
+
+    <OperationContract()>
+    Function GetCommunicationTemplatesForClinicByCommunicationType(CommunicationTypeID As Integer, ClinicID As Integer) As List(Of CommunicationTemplate)
+
+    <OperationContract()>
+    Function GetCommunicationTemplatesForLocalAgencyByCommunicationType(CommunicationTypeID As Integer, LocalAgencyID As Integer, ClinicID As Integer) As List(Of CommunicationTemplate)
+
+    <OperationContract()>
+    Function GetCommunicationTemplatesForStateAgencyByCommunicationType(CommunicationTypeID As Integer, StateAgencyID As Integer, LocalAgencyID As Integer, ClinicID As Integer) As List(Of CommunicationTemplate)
+
+    <OperationContract()>
+    Function GetCommunicationTypeByAppointmentTypeID(AppointmentTypeID As Integer) As CommunicationType
+
+    <OperationContract()>
+    Function GetCommunicationTypeByClinicID(ClinicID As Integer) As List(Of CommunicationType)
+
+    <OperationContract()>
+    Function GetCommunicationTypeByID(CommunicationTypeID As Integer) As CommunicationType
+
+    <OperationContract()>
+    Function GetCommunicationTypeByLocalAgencyID(LocalAgencyID As Integer) As List(Of CommunicationType)
+
+    <OperationContract()>
+    Function GetCommunicationTypeByStateAgencyID(StateAgencyID As Integer) As List(Of CommunicationType)
+
+    <OperationContract()>
+    Function GetConflictingMasterCalendarSlots(Slot As MasterCalendarSlot, MasterCalendarData As MasterCalendarDay) As List(Of MasterCalendarSlot)
+
+    <OperationContract()>
+    Function GetctCommunicationTemplateTypes() As List(Of ctCommunicationTemplateTypes)
+
+    <OperationContract()>
+    Function GetDailyAppointmentSchedule(ClinicID As Integer, ScheduleDate As Date) As List(Of Appointment)
+
+    <OperationContract()>
+    Function GetDefaultAppointmentData(Filter As AppointmentSearchCriteriaBase) As List(Of MasterCalendarDay)
+
+    <OperationContract()>
+    Function GetDefaultAppointmentDataWithoutScheduledAppointments(Filter As AppointmentSearchCriteriaBase) As List(Of MasterCalendarDay)
+
+    <OperationContract()>
+    Function GetDefaultClinicWorkingHours(ClinicID As Integer) As List(Of ClinicDefaultHoursOfOperation)
+
+    <OperationContract()>
+    Function GetFirstAvailabilityForRescheduleAppointmentsInMass(ClinicID As Integer, SelectedDate As DateTime, UseSameWICStaff As Boolean, AppointmentIDs As List(Of Integer), ByRef RescheduleAppointmentPrintFields As List(Of RescheduleParticipantAppointmentDetail)) As List(Of Tuple(Of Appointment, Appointment))
+
+    <OperationContract()>
+    Function GetFTEAssignedWICStaffByClinicID(ClinicID As Integer) As List(Of WICStaff)
+
+    <OperationContract()>
+    Function GetFutureOpenVendorTrainingEvents(VendorIDs As List(Of Integer), StatusIDs As List(Of Integer), IsOpenEvent As Boolean) As List(Of StaffEvent)
+
+    <OperationContract()>
+    Function GetGenericStaffRoleByID(GenericStaffRoleID As Integer) As GenericStaffRole
+
+    <OperationContract()>
+    Function GetGenericStaffRolesByClinicID(ClinicID As Integer) As List(Of GenericStaffRole)
+
+    <OperationContract()>
+    Function GetLocalAgencyHolidaysByYear(ClinicID As Integer, Year As Integer) As List(Of Holiday)
+
+    <OperationContract()>
+    Function GetMasterCalendarDayAssetbyID(MasterCalendarDayAssetID As Integer) As MasterCalendarDayAsset
+
+    <OperationContract()>
+    Function GetMasterCalendarDayAssetsForSelectedDates(ClinicID As Integer, SelectedDates As List(Of Date)) As List(Of Tuple(Of Date, List(Of MasterCalendarDayAsset)))
+
+    <OperationContract()>
+    Function GetMasterCalendarDayAssetsForSelectedDatesByAssetID(ClinicID As Integer, SelectedDates As List(Of Date), AssetID As Integer) As List(Of Tuple(Of Date, List(Of MasterCalendarDayAsset)))
+
+    <OperationContract()>
+    Function GetMasterCalendarDayByID(MasterCalendarDayID As Integer) As MasterCalendarDay
+
+    <OperationContract()>
+    Function GetMasterCalendarDayClinicHoursForSelectedDates(ClinicID As Integer, SelectedDates As List(Of Date)) As List(Of Tuple(Of Date, List(Of MasterCalendarDayClinicHour)))
+
+    <OperationContract()>
+    Function GetMasterCalendarSlotByID(SlotID As Integer) As MasterCalendarSlot
+
+    <OperationContract()>
+    Function GetMasterCalendarSlotIDForNewAppointment(Appointment As Appointment) As Integer
+
+    <OperationContract()>
+    Function GetMasterCalendarSlots(SlotIDs As List(Of Integer)) As List(Of MasterCalendarSlot)
+
+    <OperationContract()>
+    Function GetMasterCalendarSlotsForSelectedDates(ClinicID As Integer, SelectedDates As List(Of Date)) As List(Of Tuple(Of Date, List(Of MasterCalendarSlot)))
+
+    <OperationContract()>
+    Function GetNewTelehealthAppointmentRequestList(ClinicIDs As List(Of Integer)) As List(Of TelehealthApptRequest)
+
+    <OperationContract()>
+    Function GetNutritionEducationClass(NutritionEducationClassID As Integer) As NutritionEducationClass
+
+    <OperationContract()>
+    Function GetNutritionEducationClassByClassID(_ClassID As Integer) As NutritionEducationClass
+
+    <OperationContract()>
+    Function GetNutritionEducationClassTemplateByID(NutritionEducationClassTemplateID As Integer) As NutritionEducationClassTemplate
+
+    <OperationContract()>
+    Function GetNutritionEducationTopicsByClassTypeID(_TopicID As Integer) As NutritionEducationTopic
+
+    <OperationContract()>
+    Function GetPastAppointments(Criteria As PastAppointmentSearchCriteria) As List(Of Appointment)
+
+    <OperationContract()>
+    Function GetPastNutritionEducationClasses(Criteria As PastNutritionEducationClassSearchCriteria) As List(Of NutritionEducationClass)
+
+    <OperationContract()>
+    Function GetPastVendorTrainingEventsByVendorID(VendorID As Integer) As List(Of StaffEvent)
+
+    <OperationContract()>
+    Function GetPendingList(ClinicID As Integer) As List(Of PendingList)
+
+    <OperationContract()>
+    Function GetPendingListByAppointmentID(AppointmentID As Integer) As PendingList
+
+    <OperationContract()>
+    Function GetRescheduleTelehealthAppointmentRequestList(ClinicIDs As List(Of Integer)) As List(Of TelehealthApptRequest)
+
+    <OperationContract()>
+    Function GetScheduledAppointmentsForIndividuals(IndividualIDs As List(Of Integer)) As List(Of Appointment)
+
+    <OperationContract()>
+    Function GetScheduledNutritionEducationClassForIndividuals(IndividualIDs As List(Of Integer)) As List(Of NutritionEducationClass)
+
+    <OperationContract()>
+    Function GetStaffEventByID(StaffEventID As Integer) As StaffEvent
+
+    <OperationContract()>
+    Function GetStateHolidaysByYear(StateID As Integer, Year As Integer) As List(Of Holiday)
+
+    <OperationContract()>
+    Function GetSubTypeAppointmentTypes(ClinicID As Integer) As List(Of AppointmentType)
+
+    <OperationContract()>
+    Function GetTelehealthAppointmentTypes() As List(Of ctApptType)
+
+    <OperationContract()>
+    Function GetTemplateApplieds(ClinicID As Integer) As List(Of TemplateApplied)
+
+    <OperationContract()>
+    Function GetTemplatesImported(ClinicID As Integer) As List(Of AppointmentTemplateImport)
+
+    <OperationContract()>
+    Function GetTrainingEvent(StaffEventID As Integer) As StaffEvent
+
+    <OperationContract()>
+    Function GetTrainingEventWithData(StaffEventID As Integer, ByRef Vendors As List(Of Vendor), ByRef VendorRepresentatives As List(Of VendorRepresentative), ByRef StaffEventToVendors As List(Of StaffEventToVendor), ByRef StaffEventToVendorRepresentatives As List(Of StaffEventToVendorRepresentative), ByRef StaffEventStaffs As List(Of StaffEventStaff)) As StaffEvent
+
+    <OperationContract()>
+    Function GetVendorTrainingEventHistoryForEvent(StaffEventID As Integer) As List(Of VendorTrainingEventHistory)
+
+    <OperationContract()>
+    Function GetWICStaffByID(WICStaffID As Integer) As WICStaff
+
+    <OperationContract()>
+    Function GetWICStaffsByClinicID(ClinicID As Integer) As List(Of WICStaff)
+
+    <OperationContract()>
+    Function InsertOrUpdateStaffEventVendorRepresentatives(StaffEventID As Integer, VendorID As Integer, ctEventTypeID As Integer, VendorRepresentatives As List(Of VendorRepresentative)) As StaffEvent
+
+    <OperationContract()>
+    Function InsertOrUpdateVendorTrainingEventHistory(VendorTrainingEventHistory As VendorTrainingEventHistory) As Integer
+
+    <OperationContract()>
+    Function ManageCommunicationQueueMailMerge(CommunicationQueue As CommunicationQueue, CommunicationTemplate As CommunicationTemplate) As String
+
+    <OperationContract()>
+    Function NutritionEducationClassTotalAttendanceByClinicIDList(StartDate As DateTime, EndDate As DateTime, ClinicIDs As List(Of Integer)) As List(Of NutritionEducationClassAttendee)
+
+    <OperationContract()>
+    Function SaveAssetDetails(Asset As Asset) As Integer
+
+    <OperationContract()>
+    Function SaveOrUpdateAppointmentType(AppointmentType As AppointmentType) As AppointmentType
+
+    <OperationContract()>
+    Function SaveOrUpdateNutritionEducationClassAttendee(NutritionEducationClassAttendees As List(Of NutritionEducationClassAttendee)) As Boolean
+
+    <OperationContract()>
+    Function SavePendingListOutofOrderSelection(PendingList As PendingList) As Boolean
+
+    <OperationContract()>
+    Function ScheduledAppointmentSearch(Criteria As ScheduledAppointmentSearchCriteria) As List(Of Appointment)
+
+    <OperationContract()>
+    Function ScheduledAppointmentSearchWithFamilyMemberDetails(SearchCriteria As ScheduledAppointmentSearchCriteria) As List(Of Appointment)
+
+    <OperationContract()>
+    Function SearchAppointmentsForAvailability(Filter As AppointmentAvailabilitySearchCriteria) As List(Of MasterCalendarDay)
+
+    <OperationContract()>
+    Function SearchNutritionEducationClassAvailability(Filter As NutritionEducationClassSearchCriteria) As List(Of NutritionEducationClass)
+
+    <OperationContract()>
+    Function SearchOnlineNutritionEducationClassAvailability(Filter As NutritionEducationClassSearchCriteria, _FamilyID As Integer) As List(Of NutritionEducationClass)
+
+    <OperationContract()>
+    Function SendAppointmentChangeToPhalcon(UserName As String, AppointmentIDs As List(Of Integer), Appointments As List(Of Appointment)) As Boolean
+
+    <OperationContract()>
+    Function SendEmailCommunication(_flowdocument As String, _emailaddress As String, _fromemailaddress As String, _subject As String, _attachments As List(Of AttachmentsList)) As Boolean
+
+    <OperationContract()>
+    Function StaffEventSearchByLocation(Criteria As ScheduledStaffEventSearchCriteria) As List(Of StaffEvent)
+
+    <OperationContract()>
+    Function StaffTrainingAppointmentSearch(Criteria As ScheduledStaffTrainingEventSearchCriteria) As List(Of StaffEvent)
+
+    <OperationContract()>
+    Function UpdateNutritionEducationClass(NutritionEducationClassID As Integer, ctNutritionEducationClassModeID As Integer) As NutritionEducationClass
+
+    <OperationContract()>
+    Function VendorTrainingAppointmentSearch(Criteria As ScheduledVendorTrainingEventSearchCriteria) As List(Of StaffEvent)
+
+    <OperationContract()>
+    Function GetCurrentYearClinicHoursOfOperation(ClinicID As Integer) As List(Of ClinicHoursOfOperation)
 End Interface

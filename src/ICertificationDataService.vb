@@ -510,4 +510,469 @@ Public Interface ICertificationDataService
     <OperationContract>
     Function UpdateDataItem(ByVal Request As UpdateDataItemRequest) As UpdateDataItemResponse
 
+    <OperationContract()>
+    Function GetCertificationByID(ByVal CertificationID As Integer) As Certification
+
+    <OperationContract()>
+    Function GetAllPreviousCertificationsForIndividual(ByVal IndividualID As Integer) As List(Of Certification)
+
+    <OperationContract()>
+    Function GetActiveCertification(ByVal IndividualID As Integer) As Certification
+
+    <OperationContract()>
+    Function GetActiveCertificationDetails(ByVal IndividualID As Integer) As CertificationDetail
+
+    <OperationContract()>
+    Function GetRecentCertification(ByVal IndividualID As Integer) As Certification
+
+    <OperationContract()>
+    Function GetRecentCertificationDetails(ByVal IndividualID As Integer) As CertificationDetail
+
+    <OperationContract()>
+    Function GetCertificationDetailsListForIndividual(ByVal IndividualID As Integer) As List(Of CertificationDetail)
+
+    <OperationContract()>
+    Function AddOrUpdateCertificationTermination(ByVal CertificationTermination As CertificationTermination) As Integer
+
+    <OperationContract()>
+    Function GetApplication(ByVal IndividualID As Integer) As Application
+
+    <OperationContract()>
+    Function GetApplications(ByVal IndividualID As Integer) As List(Of Application)
+
+    <OperationContract()>
+    Function SaveApplication(ByVal Application As Application) As Integer
+
+    <OperationContract()>
+    Function UpdateApplicationWithWICCategoryChangeProcess(ByVal Application As Application) As Boolean
+
+    <OperationContract()>
+    Function StartNewApplicationForChild(ByVal NewApplication As Application, ByVal Individual As Individual, ByVal Family As Family) As Application
+
+    <OperationContract()>
+    Function StartNewApplicationForWoman(ByVal NewApplication As Application, ByVal Woman As Woman, ByVal WicCategoryID As Integer, ByVal Family As Family) As Application
+
+    <OperationContract()>
+    Function GetIndividualDetailedCarePlan(ByVal Individual As Individual) As String
+
+    <OperationContract()>
+    Function GetIndividualByBioChemicalContactID(ByVal BioChemicalContactID As Integer) As Individual
+
+    <OperationContract()>
+    Function GetIndividualScannedDocuments(ByVal FamilyID As Integer, ByVal IndividualID As Integer, ByVal IsWoman As Boolean) As List(Of IndividualScannedDocument)
+
+    <OperationContract()>
+    Function GetDietaryAgeCategory(ByVal DateOfBirth As Date) As Lookup.DietaryAgeCategory
+
+    <OperationContract()>
+    Function GetAssessmentQuestions(Optional ByVal WicCategory As WicCategory? = Nothing, Optional ByVal DietaryAgeCategoryID As Integer? = Nothing,
+                                    Optional ByVal QuestionTypeID As Integer? = Nothing) As List(Of AssessmentQuestion)
+
+    <OperationContract()>
+    Function GetAllActiveAssessmentQuestions() As List(Of AssessmentQuestion)
+
+    <OperationContract()>
+    Function GetAllAssessmentQuestions() As List(Of AssessmentQuestion)
+
+    <OperationContract()>
+    Function GetAllAssessmentQuestionAnswers() As List(Of AssessmentQuestionAnswer)
+
+    <OperationContract()>
+    Function GetAllAssessementQuestionModule(ByVal IsVendorAssessment As Boolean) As List(Of AssessmentQuestionModel)
+
+    <OperationContract()>
+    Function AddOrUpdateAssessmentQuestion(ByVal AssessmentQuestion As AssessmentQuestion) As Integer
+
+    <OperationContract()>
+    Function AddOrUpdateAssessmentQuestionAnswer(ByVal AssessmentQuestionAnswer As AssessmentQuestionAnswer) As Integer
+
+    <OperationContract()>
+    Function AddOrUpdateAssessmentQuestions(ByVal AssessmentQuestions As List(Of AssessmentQuestion), ByVal AssessmentQuestionAnswers As List(Of AssessmentQuestionAnswer)) As Boolean
+
+    <OperationContract()>
+    Function AddOrUpdateAllAssessmentQuestions(ByVal AssessmentQuestionModels As List(Of AssessmentQuestionModel)) As Boolean
+
+    <OperationContract()>
+    Function GetAssessmentAnswers() As List(Of AssessmentAnswer)
+
+    <OperationContract()>
+    Function AddOrUpdateAssessmentAnswers(ByVal AssessmentAnswers As List(Of AssessmentAnswer)) As Boolean
+
+    ''' <summary>
+    ''' The two ID lists are ByRef: the service fills them with the IDs of the saved scanned
+    ''' documents and inappropriate nutrition practices, in the order of the contact's lists.
+    ''' </summary>
+    <OperationContract()>
+    Function AddOrUpdateDietaryContact(ByVal DietaryContact As DietaryContact, ByVal ApplicationID As Integer,
+                                       ByRef ScannedDocumentIDs As List(Of Integer), ByRef InappropriateNutritionPracticeIDs As List(Of Integer)) As Integer
+
+    <OperationContract()>
+    Function AddOrUpdateDietaryContactWithAssessmentAnswers(ByVal DietaryContact As DietaryContact, ByVal AssessmentAnswers As List(Of AssessmentAnswer),
+                                                            ByVal RemovedAssessmentAnswerIDs As List(Of Integer), ByVal ApplicationID As Integer,
+                                                            ByRef ScannedDocumentIDs As List(Of Integer), ByRef InappropriateNutritionPracticeIDs As List(Of Integer)) As Integer
+
+    <OperationContract()>
+    Function GetDietaryContactHistory(ByVal IndividualID As Integer) As List(Of DietaryContact)
+
+    <OperationContract()>
+    Function AddOrUpdateFamilyAssessmentContact(ByVal FamilyAssessmentContact As FamilyAssessmentContact) As Integer
+
+    <OperationContract()>
+    Function AddOrUpdateFamilyAssessmentContactWithAssessmentAnswers(ByVal FamilyAssessmentContact As FamilyAssessmentContact, ByVal AssessmentAnswers As List(Of AssessmentAnswer),
+                                                                     ByVal RemovedAssessmentAnswerIDs As List(Of Integer)) As Integer
+
+    <OperationContract()>
+    Function GetFamilyAssessmentContactByFamilyID(ByVal FamilyID As Integer) As FamilyAssessmentContact
+
+    <OperationContract()>
+    Function GetFamilyAssessmentContactHistory(ByVal FamilyID As Integer) As List(Of FamilyAssessmentContact)
+
+    <OperationContract()>
+    Function GetFamilyAssessmentContactsByDateRangeAndClinicIDList(ByVal StartDate As DateTime, ByVal EndDate As DateTime, ByVal ClinicIDs As List(Of Integer)) As List(Of FamilyAssessmentContact)
+
+    ''' <summary>
+    ''' The ID lists are ByRef: the service fills them with the IDs of the saved income details,
+    ''' adjunct details and scanned documents, in the order of the contact's lists.
+    ''' </summary>
+    <OperationContract()>
+    Function AddOrUpdateIncomeContact(ByVal IncomeContact As IncomeContact, ByVal FamilyID As Integer, ByRef IncomeDetailIDs As List(Of Integer),
+                                      ByRef AdjunctDetailIDs As List(Of Integer), ByRef ScannedDocumentIDs As List(Of Integer)) As Integer
+
+    <OperationContract()>
+    Function GetIncomeContactByID(ByVal IncomeContactID As Integer) As IncomeContact
+
+    <OperationContract()>
+    Function GetIncomeContactByFamily(ByVal FamilyID As Integer) As IncomeContact
+
+    <OperationContract()>
+    Function GetFosterIncomeContact(ByVal IndividualID As Integer) As IncomeContact
+
+    <OperationContract()>
+    Function GetIncomeDetails(ByVal IncomeContactID As Integer) As List(Of IncomeDetail)
+
+    <OperationContract()>
+    Function GetAdjunctDetails(ByVal IncomeContactID As Integer) As List(Of AdjunctDetail)
+
+    <OperationContract()>
+    Function GetAdjunctDetailsForAllIndividualsInFamily(ByVal FamilyID As Integer) As List(Of AdjunctDetail)
+
+    ''' <summary>
+    ''' Both lists are ByRef and come back filled with the contact's income and adjunct details.
+    ''' </summary>
+    <OperationContract()>
+    Sub GetIncomeContactAllDetailsByID(ByVal IncomeContactID As Integer, ByRef IncomeDetails As List(Of IncomeDetail), ByRef AdjunctDetails As List(Of AdjunctDetail))
+
+    <OperationContract()>
+    Function GetAdjunctPrograms() As List(Of AdjunctProgram)
+
+    <OperationContract()>
+    Function GetAdjunctProgramByID(ByVal AdjunctProgramID As Integer) As AdjunctProgram
+
+    <OperationContract()>
+    Function GetCurrentIncomeEligibilities() As List(Of IncomeEligibilityAmount)
+
+    <OperationContract()>
+    Function GetSelfDeclaredIncomeRanges() As List(Of SelfDeclaredIncomeRange)
+
+    ''' <summary>
+    ''' The risk contact detail ID lists are ByRef: the service fills them with the IDs of the
+    ''' details it added and removed.
+    ''' </summary>
+    <OperationContract()>
+    Function AddOrUpdateRiskContact(ByVal RiskContact As RiskContact, ByVal IndividualID As Integer, ByRef AddedRiskContactDetailIDs As List(Of Integer),
+                                    ByRef RemovedRiskContactDetailIDs As List(Of Integer)) As Integer
+
+    <OperationContract()>
+    Function GetRiskContactByID(ByVal RiskContactID As Integer) As RiskContact
+
+    <OperationContract()>
+    Function GetAllRiskContacts(ByVal IndividualID As Integer) As List(Of RiskContact)
+
+    <OperationContract()>
+    Function GetRiskContactHistory(ByVal IndividualID As Integer) As List(Of Tuple(Of RiskContact, Date, Date, Integer))
+
+    <OperationContract()>
+    Function GetAssignedRiskContactDetails(ByVal IndividualID As Integer) As List(Of RiskContactDetail)
+
+    <OperationContract()>
+    Function GetRiskFactorAssignmentTypes() As List(Of Lookup.RiskFactorAssignmentType)
+
+    <OperationContract()>
+    Function GetRiskFactorDefaults() As List(Of RiskFactorDefault)
+
+    <OperationContract()>
+    Function GetRiskThresholds() As List(Of RiskThreshold)
+
+    <OperationContract()>
+    Function GetRiskAgeCategories() As List(Of Lookup.RiskAgeCategory)
+
+    <OperationContract()>
+    Function GetFoodAgeCategories() As List(Of Lookup.FoodAgeCategory)
+
+    <OperationContract()>
+    Function GetOperators() As List(Of Lookup.[Operator])
+
+    <OperationContract()>
+    Function GetOrderedWICCategory() As List(Of Lookup.WICCategory)
+
+    <OperationContract()>
+    Function GetAltitudeBloodWorkAdjustments() As List(Of Lookup.AltitudeBloodWorkAdjustment)
+
+    ''' <summary>
+    ''' The scanned document ID list is ByRef, here and in the other AddOrUpdate contact
+    ''' operations: the service fills it with the IDs of the saved documents, in order.
+    ''' </summary>
+    <OperationContract()>
+    Function AddOrUpdateBloodworkContact(ByVal BloodworkContact As BloodworkContact, ByVal IndividualID As Integer, ByRef ScannedDocumentIDs As List(Of Integer)) As Integer
+
+    <OperationContract()>
+    Function GetAllBloodworkContacts(ByVal IndividualID As Integer) As List(Of BloodworkContact)
+
+    <OperationContract()>
+    Function GetPreviousBloodworkContacts(ByVal IndividualID As Integer, ByVal CollectedDate As Date) As List(Of BloodworkContact)
+
+    <OperationContract()>
+    Function GetBloodworkContacts(ByVal IndividualID As Integer, ByVal FromDate As Date?, ByVal ToDate As Date) As List(Of BloodworkContact)
+
+    <OperationContract()>
+    Function AddOrUpdateLeadTestContact(ByVal LeadTestContact As LeadTestContact, ByVal IndividualID As Integer, ByRef ScannedDocumentIDs As List(Of Integer)) As Integer
+
+    <OperationContract()>
+    Function GetAllLeadTestContacts(ByVal IndividualID As Integer) As List(Of LeadTestContact)
+
+    <OperationContract()>
+    Function AddOrUpdateImmunizationContact(ByVal ImmunizationContact As ImmunizationContact, ByVal IndividualID As Integer, ByVal ApplicationID As Integer,
+                                            ByRef ScannedDocumentIDs As List(Of Integer)) As Integer
+
+    <OperationContract()>
+    Function GetImmunizationContact(ByVal IndividualID As Integer, ByVal ImmunizationContactID As Integer) As ImmunizationContact
+
+    <OperationContract()>
+    Function GetImmunizationContactByID(ByVal ImmunizationContactID As Integer) As ImmunizationContact
+
+    <OperationContract()>
+    Function CheckImmunizationStatus(ByVal Individual As Individual, ByVal LoggedInUser As String, ByVal ClinicID As Integer) As Tuple(Of String, String)
+
+    ''' <summary>
+    ''' ErrorMessage is ByRef: the service's message comes back in the reply.
+    ''' </summary>
+    <OperationContract()>
+    Function GetImmunizationHistory(ByVal Individual As Individual, ByVal LoggedInUser As String, ByVal ClinicID As Integer, ByRef ErrorMessage As String) As List(Of ImmunizationHistoryItem)
+
+    <OperationContract()>
+    Function AddOrUpdateAnthropometricContact(ByVal ChildID As Integer, ByVal Contact As ChildAnthropometricContact, ByRef ScannedDocumentIDs As List(Of Integer)) As Integer
+
+    <OperationContract()>
+    Function AddOrUpdateWomanAnthropometricContact(ByVal WomanAnthropometricContact As WomanAnthropometricContact, ByRef ScannedDocumentIDs As List(Of Integer)) As Integer
+
+    <OperationContract()>
+    Function AddOrUpdateSocialContact(ByVal ChildSocialContact As ChildSocialContact, ByVal ChildID As Integer, ByRef ScannedDocumentIDs As List(Of Integer)) As Integer
+
+    <OperationContract()>
+    Function GetChildSocialContactHistory(ByVal IndividualID As Integer) As List(Of ChildSocialContact)
+
+    <OperationContract()>
+    Function AddOrUpdateWomanSocialContact(ByVal WomanSocialContact As WomanSocialContact, ByVal WomanID As Integer, ByRef ScannedDocumentIDs As List(Of Integer)) As Integer
+
+    <OperationContract()>
+    Function GetWomanSocialContactHistory(ByVal IndividualID As Integer) As List(Of WomanSocialContact)
+
+    <OperationContract()>
+    Function AddOrUpdateBreastfeedingContact(ByVal BreastFeedingContact As BreastFeedingContact) As Integer
+
+    <OperationContract()>
+    Function GetBreastfeedingContact(ByVal BreastFeedingContactID As Integer) As BreastFeedingContact
+
+    <OperationContract()>
+    Function GetBreastfeedingContactForChild(ByVal ChildID As Integer) As BreastFeedingContact
+
+    <OperationContract()>
+    Function GetBreastfeedingContactForWoman(ByVal WomanID As Integer) As BreastFeedingContact
+
+    <OperationContract()>
+    Function GetBreastfeedingContactsByIndividual(ByVal IndividualID As Integer, ByVal IsWoman As Boolean) As List(Of BreastFeedingContact)
+
+    <OperationContract()>
+    Function GetBreastfeedingContactByIndividualAndDate(ByVal IndividualID As Integer, ByVal ContactDate As DateTime, ByVal LinkedChildID As Integer) As BreastFeedingContact
+
+    <OperationContract()>
+    Function GetLatestBreastfeedingContactByIndividual(ByVal IndividualID As Integer, ByVal LinkedChildID As Integer) As BreastFeedingContact
+
+    <OperationContract()>
+    Function GetBreastfeedingContactComplications(ByVal BreastFeedingContactID As Integer) As List(Of BreastFeedingContactComplication)
+
+    <OperationContract()>
+    Function AddBreastfeedingContactComplication(ByVal BreastFeedingContactID As Integer, ByVal BreastFeedingComplicationID As Integer) As BreastFeedingContactComplication
+
+    <OperationContract()>
+    Function GetEDDHistory(ByVal PregnancyID As Integer) As List(Of EDDHistory)
+
+    <OperationContract()>
+    Function GetPregnancyByPregnancyID(ByVal PregnancyID As Integer) As Pregnancy
+
+    <OperationContract()>
+    Function GetPregnancyByWomanIdAndMeasurementDate(ByVal WomanID As Integer, ByVal MeasurementDate As DateTime) As Pregnancy
+
+    <OperationContract()>
+    Function CreatePregnancyOutcome(ByVal PregnancyBirthResultID As Integer, ByVal ChildID As Integer) As PregnancyOutcome
+
+    <OperationContract()>
+    Function SavePregnancyOutcome(ByVal PregnancyOutcome As PregnancyOutcome) As Integer
+
+    <OperationContract()>
+    Sub UpdatePregnancyOutcome(ByVal PregnancyOutcome As PregnancyOutcome)
+
+    <OperationContract()>
+    Function GetPregnancyOutcomeByID(ByVal PregnancyOutcomeID As Integer) As PregnancyOutcome
+
+    <OperationContract()>
+    Function GetPregnancyOutcomesByPregnancyID(ByVal PregnancyID As Integer) As List(Of PregnancyOutcome)
+
+    <OperationContract()>
+    Function GetPregnancyOutcomeForLinkedChildrenIDsLessThanOneYearOld(ByVal FamilyID As Integer) As List(Of PregnancyOutcome)
+
+    <OperationContract()>
+    Function GetLinkedChildrenByFamilyID(ByVal FamilyID As Integer) As List(Of Individual)
+
+    <OperationContract()>
+    Function GetChild(ByVal PregnancyOutcomeID As Integer) As Child
+
+    <OperationContract()>
+    Function GetChildScannedDocuments(ByVal ChildID As Integer) As List(Of ChildScannedDocument)
+
+    <OperationContract()>
+    Function SaveorUpdateSignature(ByVal Signature As Signature) As Signature
+
+    <OperationContract()>
+    Function GetSignaturebyId(ByVal SignatureID As Integer) As Signature
+
+    <OperationContract()>
+    Function GetAllSignaturesForCertification(ByVal CertificationID As Integer) As List(Of Signature)
+
+    <OperationContract()>
+    Function SaveorUpdateCertificationSignature(ByVal CertificationSignature As CertificationSignature) As CertificationSignature
+
+    <OperationContract()>
+    Function GetCertificationSignaturebyId(ByVal CertificationSignatureID As Integer) As CertificationSignature
+
+    <OperationContract()>
+    Function GetCertificationSignaturebyfamilyId(ByVal FamilyID As Integer) As CertificationSignature
+
+    <OperationContract()>
+    Function SaveWaitList(ByVal WaitList As WaitList) As Integer
+
+    <OperationContract()>
+    Function GetWaitListByID(ByVal WaitListID As Integer) As WaitList
+
+    <OperationContract()>
+    Function GetWaitListWithExtendedProperties(ByVal ClinicID As Integer, ByVal FirstName As String, ByVal LastName As String, ByVal WaitListStatus As WaitListStatus?) As List(Of WaitList)
+
+    <OperationContract()>
+    Function SaveOrUpdateWaitListCriteria(ByVal WaitListCriteria As WaitListCriteria) As Integer
+
+    <OperationContract()>
+    Function GetWaitListCriteriaByID(ByVal WaitListCriteriaID As Integer) As WaitListCriteria
+
+    <OperationContract()>
+    Function GetWaitListCriterias(ByVal IncludeActive As Boolean) As List(Of WaitListCriteria)
+
+    <OperationContract()>
+    Function SaveOrUpdateWaitListCriteriaSetting(ByVal WaitListCriteriaSetting As WaitListCriteriaSetting) As Integer
+
+    <OperationContract()>
+    Function GetWaitListCriteriaSettingByID(ByVal WaitListCriteriaSettingID As Integer) As WaitListCriteriaSetting
+
+    <OperationContract()>
+    Function GetCurrentWaitListCriteriaSetting() As WaitListCriteriaSetting
+
+    <OperationContract()>
+    Function CallListSave(ByVal CallList As CallList) As Integer
+
+    <OperationContract()>
+    Function GetCallListByID(ByVal CallListID As Integer) As CallList
+
+    <OperationContract()>
+    Function GetCallListWithExtendedProperties(ByVal ClinicID As Integer, ByVal FirstName As String, ByVal LastName As String, ByVal CallListStatus As WaitListStatus?) As List(Of CallList)
+
+    <OperationContract()>
+    Function SaveOrUpdateCallListCriteria(ByVal CallListCriteria As CallListCriteria) As Integer
+
+    <OperationContract()>
+    Function GetCallListCriterias(ByVal IncludeActive As Boolean) As List(Of CallListCriteria)
+
+    <OperationContract()>
+    Function GetHCToAgeStatistics() As List(Of HCToAge)
+
+    <OperationContract()>
+    Function GetBMIToAgeStatistics() As List(Of BMIToAge)
+
+    <OperationContract()>
+    Function GetLengthToAgeStatistics() As List(Of LengthToAge)
+
+    <OperationContract()>
+    Function GetStatureToAgeStatistics() As List(Of StatureToAge)
+
+    <OperationContract()>
+    Function GetWeightToAgeStatistics() As List(Of WeightToAge)
+
+    <OperationContract()>
+    Function GetWeightToGestationStatistics() As List(Of WeightToGestation)
+
+    <OperationContract()>
+    Function GetWeightToLengthStatistics() As List(Of WeightToLength)
+
+    <OperationContract()>
+    Function GetWeightToStatureStatistics() As List(Of WeightToStature)
+
+    <OperationContract()>
+    Function GetWHOWeightToAgeStatistics() As List(Of WHOWeightToAge)
+
+    <OperationContract()>
+    Function GetWHOLengthToAgeStatistics() As List(Of WHOLengthToAge)
+
+    <OperationContract()>
+    Function GetWHOHCToAgeStatistics() As List(Of WHOHCToAge)
+
+    <OperationContract()>
+    Function GetWHOWeightToLengthStatistics() As List(Of WHOWeightToLength)
+
+    <OperationContract()>
+    Function GetDietaryContact(ByVal DietaryContactID As Integer) As DietaryContact
+
+    <OperationContract()>
+    Function GetChildSocialContact(ByVal SocialContactID As Integer) As ChildSocialContact
+
+    <OperationContract()>
+    Function GetWomanSocialContact(ByVal SocialContactID As Integer) As WomanSocialContact
+
+    <OperationContract()>
+    Function GetChildAnthropometricContact(ByVal AnthroContactID As Integer) As ChildAnthropometricContact
+
+    <OperationContract()>
+    Function GetWomanAnthropometricContact(ByVal AnthroContactID As Integer) As WomanAnthropometricContact
+
+    <OperationContract()>
+    Function GetBloodworkContactByID(ByVal BloodworkContactID As Integer) As BloodworkContact
+
+    <OperationContract()>
+    Function GetLeadTestContactByID(ByVal LeadTestContactID As Integer) As LeadTestContact
+
+    <OperationContract()>
+    Function GetFamilyAssessmentContact(ByVal FamilyAssessmentContactID As Integer) As FamilyAssessmentContact
+
+    <OperationContract()>
+    Function GetWICElementRangeValidations() As List(Of WICElementRangeValidation)
+
+    <OperationContract()>
+    Function GetWICElementThresholds() As List(Of WICElementThreshold)
+
+    <OperationContract()>
+    Function GetRiskFactors() As List(Of RiskFactor)
+
+    <OperationContract()>
+    Function GetRiskCodes() As List(Of RiskCode)
+
+    <OperationContract()>
+    Function GetAnemiaCutOffs() As List(Of Lookup.AnemiaCutOff)
+
 End Interface

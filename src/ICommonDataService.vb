@@ -248,4 +248,326 @@ Public Interface ICommonDataService
     <OperationContract()>
     Function IsServerAvailable(ByVal pServerName As String, ByVal pServerPort As Integer, Optional ByVal pTimeOut As Integer = 1500) As Boolean
 
+    <OperationContract()>
+    Function AddMaximumQuantityPerFI(ByVal maximumQuantity As Decimal) As Lookup.MaximumQuantityPerFI
+
+    <OperationContract()>
+    Function SaveOrUpdateMaximumQuantityPerFI(ByVal maximumQuantityPerFI As Lookup.MaximumQuantityPerFI) As Integer
+
+    <OperationContract()>
+    Function GetBatchGroup(ByVal restartableProcID As Integer) As Lookup.BatchGroup
+
+    <OperationContract()>
+    Function AddOrUpdateBatchGroup(ByVal batchGroup As Lookup.BatchGroup) As Integer
+
+    <OperationContract()>
+    Function GetPrintLabelTypes() As List(Of Lookup.PrintLabelType)
+
+    <OperationContract()>
+    Function GetSurveyDistribtuionSystems() As List(Of Lookup.SurveyDistributionSystem)
+
+    <OperationContract()>
+    Function GetTipReportColumns(ByVal isActiveOnly As Boolean, ByVal tipReportColumnIDs As List(Of Integer)) As List(Of Lookup.TipReportColumn)
+
+    <OperationContract()>
+    Function GetTipReportColumnCalculations(ByVal isActiveOnly As Boolean, ByVal tipReportColumnCalculationIDs As List(Of Integer)) As List(Of Lookup.TipReportColumnCalculation)
+
+    <OperationContract()>
+    Function GetConfiguration() As Configuration
+
+    <OperationContract()>
+    Function GetClinicConfiguration(ByVal clinicID As Integer) As ClinicConfiguration
+
+    <OperationContract()>
+    Function GetFoodListForConfiguration(ByVal typeID As Integer) As List(Of Food)
+
+    <OperationContract()>
+    Function GetFoodListForMerging(ByVal typeID As Integer, ByVal asOfDate As Date) As List(Of Food)
+
+    <OperationContract()>
+    Function GetStateAgencies() As List(Of StateAgency)
+
+    <OperationContract()>
+    Function GetAllStateAgencyLocalAgencyClinicNamesAndAlternateIds() As Tuple(Of List(Of StateAgency), List(Of LocalAgency), List(Of Clinic))
+
+    <OperationContract()>
+    Function GetLocalAgencies() As List(Of LocalAgency)
+
+    <OperationContract()>
+    Function GetLocalAgencyByID(ByVal localAgencyID As Integer) As LocalAgency
+
+    <OperationContract()>
+    Function GetLocalAgencybyFinanceBillingCode(ByVal billingCode As String) As LocalAgency
+
+    <OperationContract()>
+    Function GetAllClinics() As List(Of Clinic)
+
+    <OperationContract()>
+    Function GetClinicByID(ByVal clinicID As Integer) As Clinic
+
+    <OperationContract()>
+    Function GetClinicsForAgency(ByVal localAgencyID As Integer) As List(Of Clinic)
+
+    <OperationContract()>
+    Function GetAllCounties() As List(Of County)
+
+    <OperationContract()>
+    Function GetAllCountiesFilterByStateID(ByVal stateIDs As List(Of Integer)) As List(Of County)
+
+    <OperationContract()>
+    Function GetCountyByFipsCode(ByVal fipsCode As String) As County
+
+    <OperationContract()>
+    Function GetAllZipcodes() As List(Of ZipCode)
+
+    <OperationContract()>
+    Function GetAllZipCodesByStateIDs(ByVal stateIDs As List(Of Integer)) As List(Of ZipCode)
+
+    <OperationContract()>
+    Function GetStateZipcodes(ByVal stateID As Integer) As List(Of ZipCode)
+
+    <OperationContract()>
+    Function GetZipcodesByCounty(ByVal countyID As Integer) As List(Of ZipCode)
+
+    <OperationContract()>
+    Function GetZipCodeByCode(ByVal zipCode As String) As ZipCode
+
+    <OperationContract()>
+    Function GetZipCodeData(ByVal zipCode As String) As ZipCode
+
+    <OperationContract()>
+    Function GetAlertsforFamily(ByVal familyID As Integer, ByVal alertStatus As AlertStatus) As List(Of AlertFamily)
+
+    <OperationContract()>
+    Function SaveAlertFamily(ByVal alertFamily As AlertFamily) As AlertFamily
+
+    <OperationContract()>
+    Function UpdateAlertFamily(ByVal alertFamily As AlertFamily) As AlertFamily
+
+    <OperationContract()>
+    Function GetAlertsforVendor(ByVal vendorID As Integer, ByVal alertStatus As AlertStatus) As List(Of AlertVendor)
+
+    <OperationContract()>
+    Function SaveAlertVendor(ByVal alertVendor As AlertVendor) As AlertVendor
+
+    <OperationContract()>
+    Function UpdateAlertVendor(ByVal alertVendor As AlertVendor) As AlertVendor
+
+    <OperationContract()>
+    Function GetAllAutomatedProcessingTasks() As List(Of AutomatedProcessingTask)
+
+    <OperationContract()>
+    Function GetAutomatedTaskBySystemprocessID(ByVal systemProcessID As Integer) As AutomatedProcessingTask
+
+    <OperationContract()>
+    Function GetAutomatedTaskByBatchGroupID(ByVal batchGroupID As Integer) As AutomatedProcessingTask
+
+    <OperationContract()>
+    Function SaveAutomatedProcessingSchedule(ByVal automatedProcessingTask As AutomatedProcessingTask) As Integer
+
+    <OperationContract()>
+    Function AddOrUpdateCommentThread(ByVal commentThread As CommentThread) As Integer
+
+    ''' <summary>
+    ''' commentIDs and commentTrackingIDs are ByRef: the service sends back the IDs and tracking
+    ''' IDs of the saved comments, in the order of comments.
+    ''' </summary>
+    <OperationContract()>
+    Function AddOrUpdateComments(ByVal commentThreadID As Integer, ByVal comments As List(Of Comment), ByRef commentIDs As List(Of Integer), ByRef commentTrackingIDs As List(Of String)) As Boolean
+
+    <OperationContract()>
+    Function GetComments(ByVal commentThreadID As Integer) As List(Of Comment)
+
+    <OperationContract()>
+    Function GetParticipantComments(ByVal familyID As Integer, ByVal individualID As Integer, ByVal isFosterChild As Boolean, ByVal isIndividualChild As Boolean, ByVal commentType As ParticipantCommentType) As Dictionary(Of ParticipantCommentType, List(Of CommentThread))
+
+    <OperationContract()>
+    Function SendIndividualDataToPhalcon(ByVal userName As String, ByVal individuals As List(Of Individual), ByVal clinicID As Integer, ByVal individualPhalconIDAssociation As Dictionary(Of String, String), ByVal individualChrNumberAssociation As Dictionary(Of String, String)) As Boolean
+
+    <OperationContract()>
+    Function OperationsCommunicationMailMerge(ByVal communicationQueue As CommunicationQueue, ByVal communicationTemplate As CommunicationTemplate) As String
+
+    <OperationContract()>
+    Function GetFtpConfig(ByVal ftpConfigTypeID As Integer) As FtpConfig
+
+    <OperationContract()>
+    Function InsertOrUpdateFtpConfig(ByVal ftpConfig As FtpConfig) As Integer
+
+    <OperationContract()>
+    Function GetImmunizationMessage(ByVal id As Integer) As ImmunizationMessage
+
+    <OperationContract()>
+    Function GetImmunizationMessages(ByVal individualID As Integer) As List(Of ImmunizationMessage)
+
+    <OperationContract()>
+    Function GetAllNews(ByVal stateID As Integer, ByVal localAgencyID As Integer, ByVal clinicID As Integer) As List(Of News)
+
+    <OperationContract()>
+    Function GetAllUnExpiredNews(ByVal stateID As Integer, ByVal localAgencyID As Integer, ByVal clinicID As Integer) As List(Of News)
+
+    <OperationContract()>
+    Function GetDashboardNewsList(ByVal stateID As Integer, ByVal localAgencyID As Integer, ByVal clinicID As Integer) As List(Of News)
+
+    <OperationContract()>
+    Function GetNewsbyId(ByVal newsID As Integer) As News
+
+    <OperationContract()>
+    Function SaveorUpdateNews(ByVal news As News) As News
+
+    <OperationContract()>
+    Function GetAllReports() As List(Of Reports)
+
+    <OperationContract()>
+    Function GetAllServerReports() As List(Of Reports)
+
+    <OperationContract()>
+    Function GetAllReportTypes() As List(Of ReportType)
+
+    <OperationContract()>
+    Function GetReportByReportID(ByVal reportID As Integer) As Reports
+
+    <OperationContract()>
+    Function GetReportByRDD(ByVal rdd As String) As Reports
+
+    <OperationContract()>
+    Function GetReportByReportName(ByVal reportName As String) As Reports
+
+    <OperationContract()>
+    Function AddOrUpdateReports(ByVal reports As List(Of Reports)) As Boolean
+
+    <OperationContract()>
+    Function GetReminderTask(ByVal criteria As ReminderAlertTaskCriteria) As ReminderAlertTask
+
+    <OperationContract()>
+    Function AddOrUpdateReminderAlertTask(ByVal reminderTask As ReminderAlertTask) As Integer
+
+    <OperationContract()>
+    Function GetTaskType(ByVal taskTypeID As Integer) As WICTaskType
+
+    <OperationContract()>
+    Function GetAllTaskType() As List(Of WICTaskType)
+
+    <OperationContract()>
+    Function AddOrUpdateWICTask(ByVal task As WICTask) As WICTask
+
+    <OperationContract()>
+    Function AddOrUpdateVendorWICTask(ByVal task As WICTask) As WICTask
+
+    <OperationContract()>
+    Function CreateNewVendorTask(ByVal task As WICTask) As WICTask
+
+    <OperationContract()>
+    Sub UpdateVendorTask(ByVal vendorTasks As List(Of WICTask))
+
+    <OperationContract()>
+    Sub ClearTask(ByVal task As WICTask)
+
+    <OperationContract()>
+    Function GetTasksVisibleToUserByID(ByVal userID As Integer) As List(Of WICTask)
+
+    <OperationContract()>
+    Function GetWICTasksByTaskType(ByVal taskTypeID As Integer, ByVal appPermissionAccessLevels As List(Of AppRoleAppPermissionAccessLevel)) As List(Of WICTask)
+
+    <OperationContract()>
+    Function GetWICTasksByStatus(ByVal statusID As Integer, ByVal appPermissionAccessLevels As List(Of AppRoleAppPermissionAccessLevel)) As List(Of WICTask)
+
+    <OperationContract()>
+    Function GetAllLocalAgenciesMonitoring() As List(Of LocalAgencyMonitoring)
+
+    <OperationContract()>
+    Function GetLocalAgencyMonitoringByFFY(ByVal ffy As Integer) As List(Of LocalAgencyMonitoring)
+
+    <OperationContract()>
+    Function AddOrUpdateLocalAgencyMonitoring(ByVal localAgencyMonitoring As LocalAgencyMonitoring) As Integer
+
+    <OperationContract()>
+    Function GetLocalAgencySWOTByLocalAgencyMonitoringID(ByVal localAgencyMonitoringID As Integer) As LocalAgencyMonitoringSWOT
+
+    <OperationContract()>
+    Function AddOrUpdateLocalAgencyMonitoringSWOT(ByVal localAgencyMonitoringSWOT As LocalAgencyMonitoringSWOT) As Integer
+
+    <OperationContract()>
+    Function GetAllMonitoringFunctionalAreas() As List(Of MonitoringFunctionalArea)
+
+    <OperationContract()>
+    Function AddOrUpdateMonitoringFunctionalArea(ByVal functionalArea As MonitoringFunctionalArea, ByVal clinicMonitoringTasks As List(Of ClinicMonitoringTask)) As Integer
+
+    <OperationContract()>
+    Function GetAllClinicMonitoringTasks() As List(Of ClinicMonitoringTask)
+
+    <OperationContract()>
+    Function GetAllClinicMonitoringTasksByMonitoringFunctionalAreaID(ByVal monitoringFunctionalAreaID As Integer) As List(Of ClinicMonitoringTask)
+
+    <OperationContract()>
+    Function GetClinicTaskListByFunctionalArea(ByVal functionalAreaID As Integer) As List(Of ClinicMonitoringTask)
+
+    <OperationContract()>
+    Function GetAllClinicMonitoring() As List(Of ClinicMonitoring)
+
+    <OperationContract()>
+    Function GetClinicMonitoringByID(ByVal clinicMonitoringID As Integer) As ClinicMonitoring
+
+    <OperationContract()>
+    Function GetClinicMonitoringByClinicID(ByVal clinicID As Integer) As List(Of ClinicMonitoring)
+
+    <OperationContract()>
+    Function GetClinicMonitoringByLocalAgencyID(ByVal localAgencyID As Integer) As List(Of ClinicMonitoring)
+
+    <OperationContract()>
+    Function GetClinicMonitoringByLocalAgencyMonitoringID(ByVal localAgencyMonitoringID As Integer) As List(Of ClinicMonitoring)
+
+    <OperationContract()>
+    Function AddOrUpdateClinicMonitoring(ByVal clinicMonitoring As ClinicMonitoring) As Integer
+
+    <OperationContract()>
+    Function GetClinicMonitoringToStaff(ByVal clinicMonitoringID As Integer) As List(Of ClinicMonitoringToStaff)
+
+    <OperationContract()>
+    Function AddOrUpdateClinicMonitoringToStaff(ByVal clinicMonitoringToStaff As ClinicMonitoringToStaff) As Integer
+
+    <OperationContract()>
+    Function GetClinicMonitoringContactToStaff(ByVal clinicMonitoringID As Integer) As List(Of ClinicMonitoringContactToStaff)
+
+    <OperationContract()>
+    Function AddOrUpdateClinicMonitoringContactToStaff(ByVal clinicMonitoringContactToStaff As ClinicMonitoringContactToStaff) As Integer
+
+    <OperationContract()>
+    Function GetAllMonitoringFunctionalAreasByClinicMonitoringID(ByVal clinicMonitoringID As Integer) As List(Of ClinicMonitoringToMonitoringFunctionalArea)
+
+    <OperationContract()>
+    Function GetClinicMonitoringToMonitoringFunctionalAreaByClinicMonitoringID(ByVal clinicMonitoringID As Integer) As List(Of ClinicMonitoringToMonitoringFunctionalArea)
+
+    <OperationContract()>
+    Function GetClinicMonitoringToMonitoringFunctionalAreaByFunctionalAreaID(ByVal monitoringFunctionalAreaID As Integer) As ClinicMonitoringToMonitoringFunctionalArea
+
+    <OperationContract()>
+    Function GetClinicMonitoringToMonitoringFunctionalAreaByFunctionalAreaIDAndCLinicMonitoringID(ByVal monitoringFunctionalAreaID As Integer, ByVal clinicMonitoringID As Integer) As ClinicMonitoringToMonitoringFunctionalArea
+
+    <OperationContract()>
+    Function AddOrUpdateClinicMonitoringToMonitoringFunctionalArea(ByVal clinicMonitoringToMonitoringFunctionalArea As ClinicMonitoringToMonitoringFunctionalArea) As Integer
+
+    <OperationContract()>
+    Function GetAllClinicMonitoringTasksByClinicMonitoringToMonitoringFunctionalAreaID(ByVal clinicMonitoringToMonitoringFunctionalAreaID As Integer) As List(Of ClinicMonitoringToMonitoringFunctionalAreaToClinicMonitoringTask)
+
+    <OperationContract()>
+    Function GetAllClinicMonitoringTaskFollowUpsForClinicMonitoringTask(ByVal clinicMonitoringToMonitoringFunctionalAreaID As Integer, ByVal clinicMonitoringTaskID As Integer) As List(Of ClinicMonitoringToMonitoringFunctionalAreaToClinicMonitoringTask)
+
+    <OperationContract()>
+    Function GetClinicMonitoringToMonitoringFunctionalAreaToClinicMonitoringTasksByClinicMonitoringToMonitoringFunctionalAreaID(ByVal clinicMonitoringToMonitoringFunctionalAreaID As Integer) As List(Of ClinicMonitoringToMonitoringFunctionalAreaToClinicMonitoringTask)
+
+    <OperationContract()>
+    Function GetClinicMonitoringToMonitoringFunctionalAreaToClinicMonitoringTasksByID(ByVal id As Integer) As ClinicMonitoringToMonitoringFunctionalAreaToClinicMonitoringTask
+
+    <OperationContract()>
+    Function AddOrUpdateClinicMonitoringToMonitoringFunctionalAreaToClinicMonitoringTask(ByVal clinicMonitoringTask As ClinicMonitoringToMonitoringFunctionalAreaToClinicMonitoringTask) As Integer
+
+    <OperationContract()>
+    Function RemoveClinicMonitoringFunctionalAreaTasks(ByVal clinicMonitoringTaskList As List(Of ClinicMonitoringToMonitoringFunctionalAreaToClinicMonitoringTask)) As Boolean
+
+    <OperationContract()>
+    Function GetClinicMonitoringToScannedDocumentByClinicMonitoringID(ByVal clinicMonitoringID As Integer) As List(Of ClinicMonitoringToScannedDocument)
+
+    <OperationContract()>
+    Sub SaveClinicMonitoringScannedFileInformation(ByVal scannedDocument As ClinicMonitoringToScannedDocument)
+
 End Interface

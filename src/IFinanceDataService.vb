@@ -484,4 +484,661 @@ Function ProcessAidtoCountiesFile() As Boolean
 
 #End Region
 
+    <OperationContract()>
+    Function AddOrUpdateAlgorithm(ByVal Algorithm As Algorithm) As Integer
+
+    <OperationContract()>
+    Function GetAlgorithmsByAlgorithmDomainID(ByVal domainID As Lookup.AlgorithmDomain.Domain) As List(Of Algorithm)
+
+    <OperationContract()>
+    Function GetAlgorithmByID(ByVal algorithmID As Integer) As Algorithm
+
+    <OperationContract()>
+    Function GetAllBankTransfersBasedOnDates(ByVal StartingDate As Date?, ByVal EndingDate As Date?) As List(Of BankTransfer)
+
+    <OperationContract()>
+    Function GetAllFMBankTransfersBasedOnDates(ByVal StartingDate As Date?, ByVal EndingDate As Date?) As List(Of FarmersMarketBankTransfer)
+
+    <OperationContract()>
+    Sub SaveBankTransfer(ByVal bankTransfers As List(Of BankTransfer))
+
+    <OperationContract()>
+    Sub SaveFMBankTransfer(ByVal bankTransfers As List(Of FarmersMarketBankTransfer))
+
+    <OperationContract()>
+    Sub SaveCaseloadClinicList(ByVal caseloads As List(Of CaseloadClinic))
+
+    <OperationContract()>
+    Sub SaveCaseloadClinicAndLocalAgency(ByVal caseloads As List(Of CaseloadClinic))
+
+    <OperationContract()>
+    Function GetClinicCaseloadByStateWithPriorYearData(ByVal stateAgencyID As Integer, ByVal fiscalYearID As Integer, ByVal TrialAllocationName As String) As List(Of CaseloadClinic)
+
+    <OperationContract()>
+    Function GetClinicCaseloadWithPriorYearData(ByVal localAgencyID As Integer, ByVal fiscalYearID As Integer, ByVal TrialAllocationName As String) As List(Of CaseloadClinic)
+
+    <OperationContract()>
+    Function GetLocalAgencyCaseloadWithPriorYearData(ByVal stateAgencyID As Integer, ByVal fiscalYearID As Integer, ByVal TrialAllocationname As String) As List(Of CaseloadLocalAgency)
+
+    <OperationContract()>
+    Function GetLocalAgenciesCaseloadByStateAgencyID(ByVal stateAgencyID As Integer, ByVal fiscalYearID As Integer) As List(Of CaseloadLocalAgency)
+
+    <OperationContract()>
+    Sub SaveCaseloadLocalAgencyList(ByVal caseloads As List(Of CaseloadLocalAgency))
+
+    <OperationContract()>
+    Function GetCaseloadStateAgency(ByVal StateAgencyID As Integer, ByVal FiscalYearID As Integer) As CaseloadStateAgency
+
+    <OperationContract()>
+    Sub SaveCaseloadStateAgency(ByVal Caseload As CaseloadStateAgency)
+
+    <OperationContract()>
+    Function GetAllTrialAllocations(ByVal StateAgencyID As Integer) As List(Of CaseloadTrialAllocation)
+
+    <OperationContract()>
+    Sub SaveCaseloadTrialClinicList(ByVal caseloads As List(Of CaseloadTrialClinic))
+
+    <OperationContract()>
+    Sub SaveCaseloadTrialLocalAgencyList(ByVal caseloads As List(Of CaseloadTrialLocalAgency))
+
+    <OperationContract()>
+    Function GetCaseloadTrialStateAgency(ByVal StateAgencyID As Integer, ByVal FiscalYearID As Integer, ByVal TrialAllocationName As String) As CaseloadTrialStateAgency
+
+    <OperationContract()>
+    Sub SaveCaseloadTrialStateAgency(ByVal Caseload As CaseloadTrialStateAgency)
+
+    <OperationContract()>
+    Function FinanceCommunicationMailMerge(ByVal CommunicationQueue As CommunicationQueue, ByVal CommunicationTemplate As CommunicationTemplate) As String
+
+    <OperationContract()>
+    Function GetCommunicationTypeByCommunicationTemplateType(ByVal CommunicationTemplateType As String, ByVal CommunicationTypeName As String) As CommunicationTemplate
+
+    <OperationContract()>
+    Function GetEBCICalculationResult(ByVal StartDate As Date, ByVal EndDate As Date, ByVal StateAgencyID As Integer, ByVal ParticipationMonthID As Integer) As EBCICalculationResult
+
+    <OperationContract()>
+    Function GetEBTEBCICalculationResult(ByVal StartDate As Date, ByVal EndDate As Date, ByVal StateAgencyID As Integer, ByVal ParticipationMonthID As Integer) As EBCICalculationResult
+
+    <OperationContract()>
+    Function SaveFNS798ReportWithFile(ByVal FNS798Report As FNS798Report, ByVal fileContents As List(Of Byte), ByRef rtnPath As String) As Integer
+
+    <OperationContract()>
+    Function SaveFNS798Report(ByVal FNS798Report As FNS798Report) As Integer
+
+    <OperationContract()>
+    Function RetriveFNS798ReportbyID(ByVal ID As Integer) As FNS798Report
+
+    <OperationContract()>
+    Function GetFNS798ReportByParticipationMonthID(ByVal ParticipationMonthID As Integer, ByVal StateAgencyID As Integer) As List(Of FNS798Report)
+
+    <OperationContract()>
+    Function GetGrantAmountforFoodandNSA(ByVal ParticipationMonth As ParticipationMonth, ByVal StateAgencyID As Integer) As List(Of Decimal)
+
+    <OperationContract()>
+    Function GenerateReport(ByVal stateagencyID As Integer, ByVal ParticipationMonth As ParticipationMonth) As DataSet
+
+    <OperationContract()>
+    Function GetFiscalYearByID(ByVal FiscalYearID As Integer) As FiscalYear
+
+    <OperationContract()>
+    Function GetExternalFactorByID(ByVal ID As Integer) As ExternalFactor
+
+    <OperationContract()>
+    Function SaveExternalFactor(ByVal ExternalFactor As ExternalFactor) As Integer
+
+    <OperationContract()>
+    Function GetExternalFactorCorrelationByID(ByVal ID As Integer) As ExternalFactorCorrelation
+
+    <OperationContract()>
+    Function SaveExternalFactorCorrelation(ByVal ExternalFactorCorrelation As ExternalFactorCorrelation) As Integer
+
+    <OperationContract()>
+    Function GetFederalFiscalYears() As List(Of FiscalYear)
+
+    <OperationContract()>
+    Function GetStateFiscalYears() As List(Of FiscalYear)
+
+    <OperationContract()>
+    Function GetAllFiscalYears() As List(Of FiscalYear)
+
+    <OperationContract()>
+    Function GetFiscalYear(ByVal year As Integer, ByVal YearType As YearTypeEnum) As FiscalYear
+
+    <OperationContract()>
+    Function GetCurrentFiscalYear(ByVal YearType As YearTypeEnum) As FiscalYear
+
+    <OperationContract()>
+    Function SaveOrUpdateFiscalYear(ByVal fiscalyear As FiscalYear) As FiscalYear
+
+    <OperationContract()>
+    Function GetPriorFiscalYear(ByVal Currentyear As Integer, ByVal yeartype As YearTypeEnum) As FiscalYear
+
+    <OperationContract()>
+    Function GetLastFiscalYearClosed() As FiscalYear
+
+    <OperationContract()>
+    Function GetFiscalYearByDate(ByVal dateInYear As Date, ByVal yearType As YearTypeEnum) As FiscalYear
+
+    <OperationContract()>
+    Function GetFiscalYearByParticipationMonth(ByVal ParticipationMonthID As Integer, ByVal YearType As YearTypeEnum) As FiscalYear
+
+    <OperationContract()>
+    Function GetNextFiscalYear(ByVal Currentyear As Integer, ByVal yeartype As YearTypeEnum) As FiscalYear
+
+    <OperationContract()>
+    Function GetLastFiscalYear(ByVal yearType As YearTypeEnum) As FiscalYear
+
+    <OperationContract()>
+    Function GetForeCastComponentsbytypeId(ByVal ForecastComponentTypeID As Lookup.ForecastComponentTypeEnum) As List(Of ForecastComponent)
+
+    <OperationContract()>
+    Function GetAllForecastComponents() As List(Of ForecastComponent)
+
+    <OperationContract()>
+    Function GetForecastComponentbyId(ByVal forecastComponentId As Integer) As ForecastComponent
+
+    <OperationContract()>
+    Function GetForecastComponentExternalFactors() As List(Of ForecastComponentExternalFactor)
+
+    <OperationContract()>
+    Function SaveorUpdateForecastComponentFoodBasket(ByVal ForecastComponentFoodBasket As ForecastComponentFoodBasket) As Integer
+
+    <OperationContract()>
+    Function GetAllFoodBasketForecastComponents() As List(Of ForecastComponentFoodBasket)
+
+    <OperationContract()>
+    Function GetForecastComponentFoodBasketbyID(ByVal forecastcomponentFoodBasketId As Integer) As ForecastComponentFoodBasket
+
+    <OperationContract()>
+    Function GetForecastComponentFoodCategoryInflationsByFoodCostInflationID(ByVal foodCostInflationID As Integer) As List(Of ForecastComponentFoodCategoryInflation)
+
+    <OperationContract()>
+    Function SaveorUpdateForecastComponentFoodCategoryInflation(ByVal forecastComponentFoodCategoryInflation As ForecastComponentFoodCategoryInflation) As Integer
+
+    <OperationContract()>
+    Function SaveorUpdateForecastComponentFoodCostInflation(ByVal ForecastComponentFoodCostInflation As ForecastComponentFoodCostInflation) As ForecastComponentFoodCostInflation
+
+    <OperationContract()>
+    Function GetAllFoodCostInflationForecastComponents() As List(Of ForecastComponentFoodCostInflation)
+
+    <OperationContract()>
+    Function SaveorUpdateForecastComponentFoodPrescription(ByVal ForecastComponentFoodPrescription As ForecastComponentFoodPrescription) As Integer
+
+    <OperationContract()>
+    Function GetForecastComponentFoodPrescriptionDetailsByForecastComponentFoodPrescriptionID(ByVal foodPrescriptionComponentID As Integer) As List(Of ForecastComponentFoodPrescriptionDetail)
+
+    <OperationContract()>
+    Function GetForecastComponentFoodPrescriptionsByFoodBasketID(ByVal foodBasketComponentID As Integer, ByVal stateAgencyID As Integer) As List(Of ForecastComponentFoodPrescription)
+
+    <OperationContract()>
+    Function GetForecastComponentFoodPrescriptionDefault(ByVal stateAgencyID As Integer) As List(Of ForecastComponentFoodPrescription)
+
+    <OperationContract()>
+    Sub SaveorUpdateForecastComponentFoodPrescriptionList(ByVal forecastComponentFoodPrescriptionList As List(Of ForecastComponentFoodPrescription))
+
+    <OperationContract()>
+    Function SaveorUpdateForecastComponentFoodPrescriptiondetail(ByVal ForecastComponentFoodPrescriptionDetail As ForecastComponentFoodPrescriptionDetail) As Integer
+
+    <OperationContract()>
+    Sub SaveForecastComponentFoodPrescriptionDetailList(ByVal details As List(Of ForecastComponentFoodPrescriptionDetail))
+
+    <OperationContract()>
+    Function AddOrUpdateForecastComponentParticipationGrowth(ByVal ForecastComponentParticipationGrowth As ForecastComponentParticipationGrowth, ByRef ForecastComponentID As Integer, ByRef ForecastComponentParticipationGrowthDetailIDs As List(Of Integer)) As Integer
+
+    <OperationContract()>
+    Function GetAllParticipationGrowthForecastComponents() As List(Of ForecastComponentParticipationGrowth)
+
+    <OperationContract()>
+    Function SaveorUpdateForecastComponentParticipationTrendByMonth(ByVal ForecastComponentParticipationTrendByMonth As ForecastComponentParticipationTrendByMonth) As ForecastComponentParticipationTrendByMonth
+
+    <OperationContract()>
+    Function GetAllParticipationTrendByMonthForecastComponents() As List(Of ForecastComponentParticipationTrendByMonth)
+
+    <OperationContract()>
+    Function SaveorUpdateForecastComponentRebateContractChange(ByVal ForecastComponentRebateContractChange As ForecastComponentRebateContractChange) As ForecastComponentRebateContractChange
+
+    <OperationContract()>
+    Function GetForecastCompenentRebateContractChangeByID(ByVal ID As Integer) As ForecastComponentRebateContractChange
+
+    <OperationContract()>
+    Function GetAllRebateContractChangeForecastComponents() As List(Of ForecastComponentRebateContractChange)
+
+    <OperationContract()>
+    Function SaveorUpdateForecastComponentSeasonalityFoodCost(ByVal ForecastComponentSeasonalityFoodCost As ForecastComponentSeasonalityFoodCost) As ForecastComponentSeasonalityFoodCost
+
+    <OperationContract()>
+    Function GetForecastComponentSeasonalityFoodCostList() As List(Of ForecastComponentSeasonalityFoodCost)
+
+    <OperationContract()>
+    Function SaveorUpdateForecastComponentWaitList(ByVal ForecastComponentWaitList As ForecastComponentWaitList) As Integer
+
+    <OperationContract()>
+    Function GetAllWaitListForecastComponents() As List(Of ForecastComponentWaitList)
+
+    <OperationContract()>
+    Function GetForecastModelByID(ByVal forecastModelID As Integer) As ForecastModel
+
+    <OperationContract()>
+    Function GetAllForecastModels(ByVal stateAgencyID As Integer) As List(Of ForecastModel)
+
+    <OperationContract()>
+    Function Get798ForecastModel(ByVal stateAgencyID As Integer) As ForecastModel
+
+    <OperationContract()>
+    Function AddOrUpdateForecastModel(ByVal ForecastModel As ForecastModel, ByRef IDs As List(Of Integer), ByRef CreatedByUser As AppUser, ByRef LastModifiedByUser As AppUser) As Integer
+
+    <OperationContract()>
+    Function InsertOrUpdateFormulaSupplierToFtpConfig(ByVal FtpConfig As FtpConfig, ByVal FormulaSupplierID As Integer) As FormulaSupplierToFtpConfig
+
+    <OperationContract()>
+    Function GetFtpConfigByFormulaSupplierID(ByVal FormulaSupplierID As Integer) As FtpConfig
+
+    <OperationContract()>
+    Function GetAllFunds() As List(Of Fund)
+
+    <OperationContract()>
+    Function GetFundByID(ByVal FundID As Integer) As Fund
+
+    <OperationContract()>
+    Function SaveorUpdateFund(ByVal fund As Fund) As Fund
+
+    <OperationContract()>
+    Function GetFundByLevelInfoID(ByVal LevelInfoID As Integer) As Fund
+
+    <OperationContract()>
+    Function GetFundsExclude() As List(Of Fund)
+
+    <OperationContract()>
+    Function AddOrUpdateFundAllocation(ByVal FundAllocation As FundAllocation, ByRef fundAllocationDetailIDs As List(Of Integer)) As Integer
+
+    <OperationContract()>
+    Function FundAllocationSaveClinics(ByVal FundAllocation As FundAllocation, ByRef fundAllocationDetailClinicsIDs As List(Of Integer)) As Integer
+
+    <OperationContract()>
+    Function GetLastThreeYearsFundAllocations(ByVal FundID As Integer, ByVal FiscalYearID As Integer) As List(Of FundAllocation)
+
+    <OperationContract()>
+    Function GetFundAllocationLatestVersion(ByVal fundID As Integer, ByVal fiscalYearID As Integer) As FundAllocation
+
+    <OperationContract()>
+    Function GetFundAllocationLastestVersionAllAgencies(ByVal fundID As Integer, ByVal fiscalYearID As Integer) As FundAllocation
+
+    <OperationContract()>
+    Function GetFundAllocationLatestVersionAllClinics(ByVal localAgencyID As Integer, ByVal fundID As Integer, ByVal fiscalYearID As Integer) As FundAllocation
+
+    <OperationContract()>
+    Function GetFundAllocationLatestVersionAllClinicsByState(ByVal fundID As Integer, ByVal fiscalYearID As Integer) As FundAllocation
+
+    <OperationContract()>
+    Function SaveFundBudget(ByVal FundBudget As FundBudget) As Integer
+
+    <OperationContract()>
+    Function GetFundBudget(ByVal fundBudgetID As Integer) As FundBudget
+
+    <OperationContract()>
+    Function GetFundBudgetVersions(ByVal stateAgencyID As Integer, ByVal fundID As Integer, ByVal fiscalYearID As Integer) As List(Of FundBudget)
+
+    <OperationContract()>
+    Function GetLatestFundBudgetAmounts(ByVal stateAgencyID As Integer, ByVal localAgencyID As Integer?, ByVal fundID As Integer, ByVal fiscalYearID As Integer, ByVal asOfDate As Date) As Dictionary(Of Lookup.ExpenseRevenueCategory.Category, Decimal)
+
+    <OperationContract()>
+    Sub SaveFundConversionScannedFileInformation(ByVal ScannedDocument As FundConversionToScannedDocument)
+
+    <OperationContract()>
+    Function SaveFundConversion(ByVal fundconversion As FundConversion) As FundConversion
+
+    <OperationContract()>
+    Function GetFundConversionByFiscalYearAndStateAgency(ByVal fiscalYearID As Integer, ByVal StateAgencyID As Integer) As List(Of FundConversion)
+
+    <OperationContract()>
+    Function CalculateAGPForTYPEIIConversion(ByVal fiscalYear As FiscalYear, ByVal stateAgencyID As Integer) As Decimal
+
+    <OperationContract()>
+    Function GetFundConversionByID(ByVal ID As Integer) As FundConversion
+
+    <OperationContract()>
+    Function GetFundConversionScannedDocuments(ByVal ID As Integer) As List(Of FundConversionToScannedDocument)
+
+    <OperationContract()>
+    Function GetFundYearsEndClose() As List(Of FundYearEndClose)
+
+    <OperationContract()>
+    Function GetFundsAvailableForFiscalYear(ByVal FiscalYearID As Integer) As List(Of Fund)
+
+    <OperationContract()>
+    Function GetFundYearsEndCloseByFundID(ByVal FundID As Integer) As List(Of FundYearEndClose)
+
+    <OperationContract()>
+    Function SaveOrUpdateFundYearEndClose(ByVal FundYearEndClose As FundYearEndClose) As Integer
+
+    <OperationContract()>
+    Function CreateGrant(ByVal Grant As Grant, ByRef GrantAllocationIDs As List(Of Integer), ByRef GAD_IDs As List(Of Integer), ByRef LOC_IDs As List(Of Integer)) As Integer
+
+    <OperationContract()>
+    Sub UpdateGrant(ByVal Grant As Grant, ByRef GrantAllocationIDs As List(Of Integer), ByRef GAD_IDs As List(Of Integer), ByRef LOC_IDs As List(Of Integer))
+
+    <OperationContract()>
+    Function GetAllGrants(ByVal GrantTypeID As Integer, ByVal FederalFiscalYear As Integer) As List(Of Grant)
+
+    <OperationContract()>
+    Function GetGrantsByFundIDAndFiscalYear(ByVal FundID As Integer, ByVal fiscalYearID As Integer) As List(Of Grant)
+
+    <OperationContract()>
+    Function DoMatchingStateFMAdminFundsExist(ByVal grantAllocations As List(Of GrantAllocation), ByVal stateAgencyID As Integer) As Boolean
+
+    <OperationContract()>
+    Function AddorUpdateLevel2(ByVal level2 As Level2) As Level2
+
+    <OperationContract()>
+    Function AddorUpdateLevel1(ByVal level1 As Level1) As Level1
+
+    <OperationContract()>
+    Function AddorUpdateLevel4(ByVal level4 As Level4) As Level4
+
+    <OperationContract()>
+    Function AddorUpdateLevel3(ByVal level3 As Level3) As Level3
+
+    <OperationContract()>
+    Function GetFirstLevelDescription(ByVal IsExpense As Boolean) As LevelDescription
+
+    <OperationContract()>
+    Function AddorUpdateLevelDescription(ByVal levelDescription As LevelDescription) As LevelDescription
+
+    <OperationContract()>
+    Function AddorUpdateLevelInfo(ByVal levelInfo As LevelInfo) As LevelInfo
+
+    <OperationContract()>
+    Function GetLevelInfosbyLevelID(ByVal level As LevelInfoLevels, ByVal levelid As Integer, ByVal fiscalYearID As Integer) As List(Of LevelInfo)
+
+    <OperationContract()>
+    Function GetPreviousStateFiscalYears() As List(Of FiscalYear)
+
+    <OperationContract()>
+    Function GetLevelInfosbyFiscalYearId(ByVal fiscalYearId As Integer) As List(Of LevelInfo)
+
+    <OperationContract()>
+    Function GetRevenueLevelInfobyFiscalYear(ByVal fiscalYearId As Integer) As List(Of LevelInfo)
+
+    <OperationContract()>
+    Function GetExpenseLevelInfobyFiscalYear(ByVal fiscalYearId As Integer) As List(Of LevelInfo)
+
+    <OperationContract()>
+    Function GetLevelInfoByID(ByVal LevelInfoID As Integer) As LevelInfo
+
+    <OperationContract()>
+    Function GetLevelInfoByExpenseRevenueCategoryandFiscalyear(ByVal fiscalYearID As Integer, ByVal expenseRevenueCategoryID As Integer) As LevelInfo
+
+    <OperationContract()>
+    Function GetOutsourcedAgencyLevelInfos(ByVal fiscalYearID As Integer) As List(Of LevelInfo)
+
+    <OperationContract()>
+    Function GetMedicaidBillingDetailByID(ByVal medicaidBillingDetailID As Integer) As MedicaidBillingDetail
+
+    <OperationContract()>
+    Function GetMedicaidBillingDetailsUnresolved() As List(Of MedicaidBillingDetail)
+
+    <OperationContract()>
+    Function GetMedicaidBillingDetailsByFileID(ByVal medicaidBillingFileID As Integer) As List(Of MedicaidBillingDetail)
+
+    <OperationContract()>
+    Function GetMedicaidBillingDetailsByStatus(ByVal status As Lookup.MedicaidBillingDetailStatus.Status) As List(Of MedicaidBillingDetail)
+
+    <OperationContract()>
+    Function GetMedicaidBillingDetailsByFilter(ByVal statuses As List(Of Lookup.MedicaidBillingDetailStatus.Status), ByVal billingFileID As Integer?, ByVal individualID As Integer?, ByVal responseCode As Integer?) As List(Of MedicaidBillingDetail)
+
+    <OperationContract()>
+    Sub SaveMedicadBillingDetailStatuses(ByVal updatedStatuses As Dictionary(Of Integer, Lookup.MedicaidBillingDetailStatus.Status))
+
+    <OperationContract()>
+    Sub SaveMedicaidBillingDetails(ByVal details As List(Of MedicaidBillingDetail))
+
+    <OperationContract()>
+    Function GetMedicaidBillingDetailsPage(ByVal startRecord As Integer, ByVal recordCount As Integer, ByVal sortFields As List(Of SortDescription), ByVal filter As MedicaidBillingDetailFilter) As List(Of MedicaidBillingDetail)
+
+    <OperationContract()>
+    Function SaveMedicaidBillingFile(ByVal MedicaidBillingFile As MedicaidBillingFile) As Integer
+
+    <OperationContract()>
+    Function GetMedicaidBillingFileByID(ByVal medicaidBillingFileID As Integer) As MedicaidBillingFile
+
+    <OperationContract()>
+    Function GetMedicaidBillingFilesInDateRange(ByVal startDate As Date, ByVal endDate As Date) As List(Of MedicaidBillingFile)
+
+    <OperationContract()>
+    Function GetMedicaidBillingFilesFiltered(ByVal filter As MedicaidBillingFileFilter) As List(Of MedicaidBillingFile)
+
+    <OperationContract()>
+    Function GetLastClosedMonth(ByVal StateAgencyID As Integer) As MonthEndClose
+
+    <OperationContract()>
+    Function GetLastClosedMonthBeforeGivenMonth(ByVal stateAgencyID As Integer, ByVal participationMonthID As Integer) As MonthEndClose
+
+    <OperationContract()>
+    Function GetAllClosedMonths(ByVal StateAgencyID As Integer) As List(Of MonthEndClose)
+
+    <OperationContract()>
+    Function GetMonthClosed(ByVal ParticipationMonthID As Integer, ByVal StateAgencyID As Integer) As MonthEndClose
+
+    <OperationContract()>
+    Function GetMonthEndClosesInRangeByStateAgency(ByVal StartDate As Date, ByVal EndDate As Date, ByVal StateAgencyID As Integer) As List(Of MonthEndClose)
+
+    <OperationContract()>
+    Function GetMonthEndClosesInRange(ByVal stateAgencyID As Integer, ByVal StartDate As Date, ByVal EndDate As Date) As List(Of MonthEndClose)
+
+    <OperationContract()>
+    Function GetMonthEndClosesInRangeByParticipationMonth(ByVal StateAgencyID As Integer, ByVal StartParticipationMonthID As Integer, ByVal EndParticipationMonthID As Integer) As List(Of MonthEndClose)
+
+    <OperationContract()>
+    Function GetMonthEndCloseByParticipationMonth(ByVal stateAgencyID As Integer, ByVal participationMonthID As Integer) As MonthEndClose
+
+    <OperationContract()>
+    Function SaveMonthEndClose(ByVal MonthEndClose As MonthEndClose) As Integer
+
+    <OperationContract()>
+    Function UpdateMonthEndClose(ByVal MonthEndClose As MonthEndClose) As Boolean
+
+    <OperationContract()>
+    Function GetMonthEndCloseClinicListInRangeByParticipationMonth(ByVal ClinicID As Integer, ByVal StartParticipationMonthID As Integer, ByVal EndParticipationMonthID As Integer) As List(Of MonthEndCloseClinic)
+
+    <OperationContract()>
+    Function GetMonthEndCloseClinicListInRangeByParticipationMonthAndLocalAgency(ByVal LocalAgencyID As Integer, ByVal StartParticipationMonthID As Integer, ByVal EndParticipationMonthID As Integer) As List(Of MonthEndCloseClinic)
+
+    <OperationContract()>
+    Function GetLatestObligationEbtRedemptionPercentageByDate(ByVal calculationDate As Date) As List(Of ObligationEbtRedemptionPercentage)
+
+    <OperationContract()>
+    Function GetObligationRedemptionPercentagesbyCalculationDate(ByVal calculationDate As Date) As List(Of ObligationRedemptionPercentage)
+
+    <OperationContract()>
+    Function AddorUpdateObligationRedemptionPercentage(ByVal obligationRedemptionPercentage As ObligationRedemptionPercentage) As Integer
+
+    <OperationContract()>
+    Function GetLatestObligationRedemptionPercentageByDate(ByVal calculationDate As Date) As List(Of ObligationRedemptionPercentage)
+
+    <OperationContract()>
+    Function SaveOrUpdatePotentialEligible(ByVal PotentialEligible As PotentialEligible, ByVal deleteDetailIDs As List(Of Integer)) As Integer
+
+    <OperationContract()>
+    Function SearchPotentialEligibleData(ByVal PotentialEligibleTypeID As Integer, ByVal StartDate As Date?, ByVal EndDate As Date?) As List(Of PotentialEligible)
+
+    <OperationContract()>
+    Function SavePotentialEligibleDetails(ByVal details As List(Of PotentialEligibleDetail)) As List(Of Integer)
+
+    <OperationContract()>
+    Function GetPotentialEligibleDetailsPage(ByVal startRecord As Integer, ByVal recordCount As Integer, ByVal sortFields As List(Of SortDescription), ByVal filter As PotentialEligibleDetailFilter) As List(Of PotentialEligibleDetail)
+
+    <OperationContract()>
+    Function GetPotentialEligibleDetails(ByVal PotentialEligibleID As Integer) As List(Of PotentialEligibleDetail)
+
+    <OperationContract()>
+    Function SaveOrUpdateRebateInvoice(ByVal RebateInvoice As RebateInvoice, ByVal LastInvoiceDate As Date?, ByVal IsEBT As Boolean) As RebateInvoice
+
+    <OperationContract()>
+    Function GetAllRebateInvoices() As List(Of RebateInvoice)
+
+    <OperationContract()>
+    Function GetLatestRebateInvoiceByFormulaSupplierID(ByVal formulaSupplierID As Integer, ByVal ContractId As String, ByVal OnlyIncludeInvoicesGreaterThan0UsedInMidMonth As Boolean, ByVal IsEBT As Boolean) As RebateInvoice
+
+    <OperationContract()>
+    Function MidMonthRISForFormulaSupplier(ByVal stateagencyid As Integer, ByVal LastRedemptionDate As Date, ByVal FormulaSupplierID As Integer, ByVal ContractId As String) As List(Of RebateInvoice)
+
+    <OperationContract()>
+    Function GetRebateInvoiceAdjustmentByRebateInvoiceID(ByVal RebateInvoiceID As Integer) As RebateInvoiceAdjustment
+
+    <OperationContract()>
+    Sub SaveRebateInvoiceAdjustment(ByVal rebateInvoiceAdjustment As RebateInvoiceAdjustment)
+
+    <OperationContract()>
+    Function GetRebateInvoicePurchaseDetailsThatIsAlreadySaved(ByVal RebateInvoiceID As Integer) As List(Of RebateInvoicePurchaseDetail)
+
+    <OperationContract()>
+    Function GetRebateInvoicePurchaseDetail(ByVal LastInvoiceDate As Date?, ByVal redemptiondate As Date, ByVal FormulaSupplierID As Integer, ByVal IsEBTEnabled As Boolean, ByVal ContractId As String) As List(Of RebateInvoicePurchaseDetail)
+
+    <OperationContract()>
+    Function Upload798Report(ByVal MonthEndCloses As List(Of MonthEndClose), ByVal MonthEndCloseClinics As List(Of List(Of MonthEndCloseClinic)), ByVal MonthlyTotalWICCategories As List(Of List(Of MonthlyTotalWICCategory))) As Boolean
+
+    <OperationContract()>
+    Function GetSanctionPage(ByVal startRecord As Integer, ByVal recordCount As Integer, ByVal sortFields As List(Of SortDescription), ByVal filter As SanctionFilter) As List(Of Sanction)
+
+    <OperationContract()>
+    Function SaveSanctionTransaction(ByVal transaction As SanctionToPayment) As Integer
+
+    <OperationContract()>
+    Function SaveSanctionScannedDocuments(ByVal documents As List(Of SanctionScannedDocument)) As List(Of Integer)
+
+    <OperationContract()>
+    Function GetSanctionScannedDocuments(ByVal ID As Integer) As List(Of SanctionScannedDocument)
+
+    <OperationContract()>
+    Function GetStateAccountingExpenseReportDetailsByReportID(ByVal reportID As Integer) As List(Of StateAccountingExpenseReportDetail)
+
+    <OperationContract()>
+    Function GetTransactionsByDate(ByVal TransactionCategory As Integer, ByVal AgencyType As Integer, ByVal AgencyID As Integer, ByVal startDate As Date, ByVal endDate As Date) As List(Of StateAccountingPreTransaction)
+
+    <OperationContract()>
+    Function GetTransactionsByStartDate(ByVal firstDate As Date, ByVal lastDate As Date) As List(Of StateAccountingPreTransaction)
+
+    <OperationContract()>
+    Function GetTransactionsByID(ByVal ID As Integer) As StateAccountingPreTransaction
+
+    <OperationContract()>
+    Function SaveOrUpdateStateAccountingPreTransaction(ByVal StateAccountingPreTransaction As StateAccountingPreTransaction) As Integer
+
+    <OperationContract()>
+    Function SaveorUpdateStateAccountingTransaction(ByVal StateAccountingTransaction As StateAccountingTransaction) As Integer
+
+    <OperationContract()>
+    Function GetExpenditureDetailsByLevelinfoes(ByVal stateAgencyID As Integer, ByVal fundID As Integer, ByVal startDate As Date, ByVal endDate As Date) As List(Of StateAccountingTransaction)
+
+    <OperationContract()>
+    Function GetStateAccountingTransactionByID(ByVal ID As Integer) As StateAccountingTransaction
+
+    <OperationContract()>
+    Function GetStateAccountingTransactionByAccountingString(ByVal AccountingString As String) As List(Of StateAccountingTransaction)
+
+    <OperationContract()>
+    Function SearchUnallocatedTransactions(ByVal AccountingPreTransactionCategory As Integer, ByVal FromDate As Date?, ByVal ToDate As Date?, ByVal TransactionAmount As Decimal) As List(Of StateAccountingUnallocatedTransaction)
+
+    <OperationContract()>
+    Function DeleteUnallocatedTransacions(ByVal SelectedUnallocatedTransactions As List(Of StateAccountingUnallocatedTransaction)) As Boolean
+
+    <OperationContract()>
+    Function SearchAllUnallocatedTransactions(ByVal AccountingPreTransactionCategory As Integer, ByVal FromDate As Date?, ByVal ToDate As Date?, ByVal TransactionAmount As Decimal) As List(Of StateAccountingUnallocatedTransaction)
+
+    <OperationContract()>
+    Function GetUnallocatedTransactionsByFiscalYear(ByVal UnallocatedTransactionCategory As Integer, ByVal FiscalYear As FiscalYear) As List(Of StateAccountingUnallocatedTransaction)
+
+    <OperationContract()>
+    Function SaveorUpdateStateAccountingUnallocatedTransaction(ByVal StateAccountingUnallocatedTransaction As StateAccountingUnallocatedTransaction) As Integer
+
+    <OperationContract()>
+    Function GetNetRemainingBalance(ByVal fiscalyear As FiscalYear, ByVal StateAgencyID As Integer, ByVal fundID As Integer) As Decimal
+
+    <OperationContract()>
+    Function SaveBackSpend(ByVal backspend As SpendForwardOrBackSpendHelperClass) As Integer
+
+    <OperationContract()>
+    Function SaveForwardSpend(ByVal spendforward As SpendForwardOrBackSpendHelperClass) As List(Of Integer)
+
+    <OperationContract()>
+    Function GetYearEndConversionforBackSpend(ByVal fiscalyear As FiscalYear, ByVal fundID As Integer) As StateAccountingYearEndConversion
+
+    <OperationContract()>
+    Function GetNSAForwardSpendAmountByFY(ByVal fiscalyear As FiscalYear) As Decimal
+
+    <OperationContract()>
+    Function GetFoodandNSABackSpendAmountByFY(ByVal fiscalyear As FiscalYear) As Dictionary(Of String, Decimal)
+
+    <OperationContract()>
+    Function GetStateAccountingYearEndConversionByID(ByVal ID As Integer) As StateAccountingYearEndConversion
+
+    <OperationContract()>
+    Function GetForwardSpendByFiscalYearID(ByVal fiscalYearID As Integer) As List(Of StateAccountingYearEndConversion)
+
+    <OperationContract()>
+    Sub UpdateStateAccYearEndConversion(ByVal yearEndConversion As StateAccountingYearEndConversion)
+
+    <OperationContract()>
+    Function GetYearEndConversionToScannedDocuments(ByVal ID As Integer) As List(Of YearEndConversionToScannedDocument)
+
+    <OperationContract()>
+    Sub SaveYearEndConversionScannedFileInformation(ByVal ScannedDocument As YearEndConversionToScannedDocument)
+
+    <OperationContract()>
+    Function SaveOrUpdateStateAgencyInvoice(ByVal StateAgencyInvoice As StateAgencyInvoice) As Integer
+
+    <OperationContract()>
+    Function GetLastStateAgencyInvoiceTransaction(ByVal IsEBT As Boolean) As StateAgencyInvoice
+
+    <OperationContract()>
+    Function SaveOrUpdateStateAgencyInvoiceAdjustment(ByVal StateAgencyInvoiceAdjustment As StateAgencyInvoiceAdjustment) As Integer
+
+    <OperationContract()>
+    Function SaveOrUpdateStateAgencyInvoiceSetting(ByVal StateAgencyInvoiceSetting As StateAgencyInvoiceSetting) As Integer
+
+    <OperationContract()>
+    Function GetClosedFiscalYear(ByVal ParticipationMonthID As Integer) As FiscalYear
+
+    <OperationContract()>
+    Function GetYearEndClose(ByVal ParticipationMonthID As Integer) As YearEndClose
+
+    <OperationContract()>
+    Function GetYearEndClosesInRangeByStateAgency(ByVal StartDate As Date, ByVal EndDate As Date, ByVal StateAgencyID As Integer) As List(Of YearEndClose)
+
+    <OperationContract()>
+    Function GetYearEndCloseByFiscalYear(ByVal FiscalYearID As Integer) As YearEndClose
+
+    <OperationContract()>
+    Function SaveorUpdateYearEndClose(ByVal YearEndClose As YearEndClose, ByVal LoggedInUserID As Integer) As Integer
+
+    <OperationContract()>
+    Function SaveStateAccountingExpenseReport(ByVal StateAccountingExpenseReport As StateAccountingExpenseReport) As StateAccountingExpenseReport
+
+    <OperationContract()>
+    Function GetStateAccountingExpenseReportByID(ByVal reportID As Integer) As StateAccountingExpenseReport
+
+    <OperationContract()>
+    Function GetAllStateAccountingExpenseReportsNoDetails() As List(Of StateAccountingExpenseReport)
+
+    <OperationContract()>
+    Function GetAllStateAccountingExpenseReportsByLocalAgencyNoDetails(ByVal localAgencyID As Integer) As List(Of StateAccountingExpenseReport)
+
+    <OperationContract()>
+    Function GetStateAccountingExpenseReportScannedDocuments(ByVal reportID As Integer) As List(Of StateAccountingExpenseReportToScannedDocument)
+
+    <OperationContract()>
+    Function SaveorUpdateStateAccountingAllocatedTransaction(ByVal StateAccountingAllocatedTransaction As StateAccountingAllocatedTransaction) As Integer
+
+    <OperationContract()>
+    Function GetAllLevel1() As List(Of Level1)
+
+    <OperationContract()>
+    Function GetAllLevel2() As List(Of Level2)
+
+    <OperationContract()>
+    Function GetAllLevel3() As List(Of Level3)
+
+    <OperationContract()>
+    Function GetAllLevel4() As List(Of Level4)
+
 End Interface

@@ -696,4 +696,802 @@ Public Interface IFoodDataService
     <OperationContract>
     Function SearchForIndividualToFoodInstruments(ByVal filter As FoodInstrumentSearchFilter) As List(Of IndividualToFoodInstrumentSearchResult)
 
+    <OperationContract>
+    Sub AddFoodPurchaseSize(ByVal FoodPurchaseSize As FoodPurchaseSize, ByVal FoodSubcategoryID As Integer)
+
+    <OperationContract>
+    Sub AddMedicaidVerification(ByVal verification As MedicaidVerification)
+
+    <OperationContract>
+    Function AddOrGetFoodDistributionRuleMaximumQuantityPerFI(ByVal FoodDistributionRuleID As Integer, ByVal MaximumQuantityPerFIID As Integer?) As FoodDistributionRuleMaximumQuantityPerFI
+
+    <OperationContract>
+    Function AddOrUpdateEBTBenefitActivityFile(ByVal EBTBenefitActivityFile As EBTBenefitActivityFile) As EBTBenefitActivityFile
+
+    <OperationContract>
+    Function AddOrUpdateEBTVoid(ByVal EBTVoid As EBTVoid, ByRef EBTVoidDetailIDs As List(Of Integer)) As Integer
+
+    <OperationContract>
+    Function AddOrUpdateFarmersMarketFoodInstrument(ByVal FarmersMarketFoodInstrument As FarmersMarketFoodInstrument, ByRef ID As Integer, ByRef SerialNumber As Decimal, ByRef FarmersMarketFoodInstrumentParticipationIDs As List(Of Integer), ByRef FarmersMarketParticipationIDs As List(Of Integer)) As Boolean
+
+    <OperationContract>
+    Function AddOrUpdateFood(ByVal Food As Food, ByVal FoodClassificationID As Integer, ByVal FoodSubcategoryID As Integer) As Integer
+
+    <OperationContract>
+    Function AddOrUpdateFoodCategory(ByVal FoodCategory As FoodCategory) As Integer
+
+    <OperationContract>
+    Function AddOrUpdateFoodClassification(ByVal FoodClassification As FoodClassification) As Integer
+
+    <OperationContract>
+    Function AddOrUpdateFoodDistributionRuleMaximumQuantityPerFI(ByVal FoodDistributionRuleMaximumQuantityPerFI As FoodDistributionRuleMaximumQuantityPerFI) As Integer
+
+    <OperationContract>
+    Sub AddOrUpdateFoodInstrumentByServerID(ByVal ServerID As Integer, ByVal FoodInstrument As FoodInstrument, ByRef ID As Integer, ByRef SerialNumber As Decimal, ByRef FoodInstrumentParticipationIDList As List(Of Integer), ByRef ParticipationIDList As List(Of Integer), ByRef FoodInstrumentDetailIDList As List(Of Integer))
+
+    <OperationContract>
+    Function AddOrUpdateFoodSubcategory(ByVal FoodSubcategory As FoodSubcategory, ByVal FoodCategoryID As Integer) As Integer
+
+    <OperationContract>
+    Function AddOrUpdateFoodSubcategoryProduct(ByVal FoodSubcategoryProduct As FoodSubcategoryProduct) As Integer
+
+    <OperationContract>
+    Function AddOrUpdateFormulaInventoryFoodInstrument(ByVal FormulaInventoryFoodInstrument As FormulaInventoryFoodInstrument) As Integer
+
+    <OperationContract>
+    Function AddOrUpdateFormulaorder(ByVal FormulaOrder As FormulaOrder) As Integer
+
+    <OperationContract>
+    Function AddOrUpdateMedicalDocumentation(ByVal MedicalDocumentation As MedicalDocumentation, ByRef MedicalDocumentationDetailIDs As List(Of Integer)) As Integer
+
+    <OperationContract>
+    Function AddOrUpdateMedicalDocumentationDetails(ByVal MedicalDocumentationDetails As List(Of MedicalDocumentationDetail)) As Integer
+
+    <OperationContract>
+    Function AddOrUpdateNteUpcRules(ByVal rules As List(Of NTEFoodCatSubcatUPCRule)) As List(Of Integer)
+
+    <OperationContract>
+    Sub AddOrUpdatePricingTiers(ByVal tiers As List(Of FoodSubcategoryPricingTier))
+
+    <OperationContract>
+    Function AddOrUpdateProrationType(ByVal ProrationType As ProrationType) As Integer
+
+    <OperationContract>
+    Function AddOrUpdateStateEligibility(ByVal StateRules As FarmersMarketStateEligibility) As Integer
+
+    <OperationContract>
+    Function AddOrUpdateUpc(ByVal Upc As UPC) As Integer
+
+    <OperationContract>
+    Function AddOrUpdateUpcAuthorization(ByVal Authorization As UpcAuthorization, ByVal UpcID As Integer) As Integer
+
+    <OperationContract>
+    Function AddOrUpdateUpcNutritionAssessmentAnswer(ByVal NutritionAssessmentAnswer As UpcNutritionAssessmentAnswer, ByVal UpcID As Integer) As Integer
+
+    <OperationContract>
+    Function AddOrUpdateUpcNutritionAssessmentAnswers(ByVal NutritionAssessmentAnswers As IList(Of UpcNutritionAssessmentAnswer), ByVal UpcIDs As List(Of Integer)) As List(Of Integer)
+
+    <OperationContract>
+    Function AddOrUpdateUpcNutritionAssessmentQuestion(ByVal NutritionAssessmentQuestion As UpcNutritionAssessmentQuestion, ByVal FoodCategoryID As Integer) As Integer
+
+    <OperationContract>
+    Function AddOrUpdateUpcNutritionAssessmentQuestions(ByVal NutritionAssessmentQuestions As IList(Of UpcNutritionAssessmentQuestion), ByVal FoodCategoryIDs As List(Of Integer)) As List(Of Integer)
+
+    <OperationContract>
+    Function AddOrUpdateUpcWholesalePrice(ByVal WholesalePrice As UpcWholesalePrice, ByVal UpcID As Integer) As Integer
+
+    <OperationContract>
+    Function AddReturnedFormula(ByVal ReturnedFormula As ReturnedFormula, ByVal MidMonthIssuedFormula As MidMonthIssuedFormula) As Integer
+
+    <OperationContract>
+    Function AddorUpdateFoodInstrumentForcePay(ByVal FoodInstrumentForcePay As FoodInstrumentForcePay) As Integer
+
+    <OperationContract>
+    Function AddorUpdateFoodList(ByVal FoodList As List(Of Food)) As List(Of Integer)
+
+    <OperationContract>
+    Function DeleteDSFMParticipationstoFMFIs(ByVal DsFMPartToFMFIs As List(Of DelayedSignatureFMFoodInstrumentFMParticipation)) As Boolean
+
+    <OperationContract>
+    Function DeleteEBTRedemptionOverride(ByVal EBTRedemptionOverrideItem As EBTRedemptionOverride) As Boolean
+
+    <OperationContract>
+    Function DeleteFMFoodinstruments(ByVal FIs As List(Of FarmersMarketFoodInstrument)) As Boolean
+
+    <OperationContract>
+    Function DeleteFoodInstrumentDetailsList(ByVal FoodInstrumentDetailsList As List(Of FoodInstrumentDetail)) As Boolean
+
+    <OperationContract>
+    Sub DeleteFoodPurchaseSize(ByVal FoodPurchaseSize As FoodPurchaseSize)
+
+    <OperationContract>
+    Sub DeleteNteUpcRule(ByVal rule As NTEFoodCatSubcatUPCRule)
+
+    <OperationContract>
+    Sub DeleteNteUpcRules(ByVal rules As List(Of NTEFoodCatSubcatUPCRule))
+
+    <OperationContract>
+    Function DeletePricingTier(ByVal PricingTier As FoodSubcategoryPricingTier) As Boolean
+
+    <OperationContract>
+    Function DetermineIfClinicIsInAFarmersMarketSeason(ByVal ClinicID As Integer) As FarmersMarketSeason
+
+    <OperationContract>
+    Function FindUpcs(ByVal filter As UpcSearchFilter) As List(Of UPC)
+
+    <OperationContract>
+    Function FoodCommunicationMailMerge(ByVal CommunicationQueue As CommunicationQueue, ByVal CommunicationTemplate As CommunicationTemplate) As String
+
+    <OperationContract>
+    Function GenerateFoodInstrumentForComplianceBuyByServerID(ByVal ServerID As Integer, ByVal FoodInstruments As List(Of FoodInstrument), ByVal IsEBTEnabled As Boolean) As String
+
+    <OperationContract>
+    Function GetActiveMedicalDocumentations(ByVal IndividualID As Integer, ByVal AsOfDate As Date) As List(Of MedicalDocumentation)
+
+    <OperationContract>
+    Function GetAllDelayedSignatureFarmersMarketFoodInstruments(ByVal ClinicID As Integer) As List(Of FarmersMarketFoodInstrument)
+
+    <OperationContract>
+    Function GetAllDelayedSignatureFoodInstruments(ByVal ClinicID As Integer) As List(Of FoodInstrument)
+
+    <OperationContract>
+    Function GetAllEBTACHPaymentsRequest() As List(Of EBTACHPaymentRequest)
+
+    <OperationContract>
+    Function GetAllEBTActivityHistoryforFamily(ByVal FamilyID As Integer, ByVal IndividualID As Integer) As List(Of EBTActivityHistory)
+
+    <OperationContract>
+    Function GetAllEBTTransactionDetailsForClinicView(ByVal StartDate As DateTime?, ByVal EndDate As DateTime?, ByVal ClinicID As Integer) As List(Of JournalTransactionHistory)
+
+    <OperationContract>
+    Function GetAllEBTTransactionDetailsForVendorView(ByVal Criteria As EBTTransactionByVendorSearchCriteria) As List(Of JournalTransactionHistory)
+
+    <OperationContract>
+    Function GetAllFIVoidReasons() As List(Of Lookup.FIVoidReason)
+
+    <OperationContract>
+    Function GetAllFarmersMarketCategoriesEligibility() As List(Of FarmersMarketCategoryEligibility)
+
+    <OperationContract>
+    Function GetAllFarmersMarketCategoryEligibilitiesForCurrentYear(ByVal ClinicID As Integer) As List(Of FarmersMarketCategoryEligibility)
+
+    <OperationContract>
+    Function GetAllFarmersMarketFoodInstrumentsBySearchCriteria(ByVal FamilyID As Integer, ByVal SerialNumber As Long, ByVal StartingSerialNumber As Long, ByVal EndingSerialNumber As Long, ByVal StartingPrintedDate As Date?, ByVal EndingPrintedDate As Date?, ByVal CurrentFamilyID As String) As List(Of FarmersMarketFoodInstrument)
+
+    <OperationContract>
+    Function GetAllFarmersMarketRedemptionPeriods() As List(Of FarmersMarketRedemptionPeriod)
+
+    <OperationContract>
+    Function GetAllFarmersMarketSeasons() As List(Of FarmersMarketSeason)
+
+    <OperationContract>
+    Function GetAllFoodCategories() As List(Of FoodCategory)
+
+    <OperationContract>
+    Function GetAllFoodClassifications() As List(Of FoodClassification)
+
+    <OperationContract>
+    Function GetAllFoodInstrumentParticipantsForCurrentMonth(ByVal FoodInstrumentIDs As List(Of Integer)) As List(Of Individual)
+
+    <OperationContract>
+    Function GetAllFoodInstrumentsBySearchCriteria(ByVal FamilyID As Integer, ByVal SerialNumber As Integer?, ByVal StartingSerialNumber As Integer?, ByVal EndingSerialNumber As Integer?, ByVal StartingPrintedDate As DateTime?, ByVal EndingPrintedDate As DateTime?) As List(Of FoodInstrument)
+
+    <OperationContract>
+    Function GetAllFoodManufacturers() As List(Of Manufacturer)
+
+    <OperationContract>
+    Function GetAllFoodSubcategories() As List(Of FoodSubcategory)
+
+    <OperationContract>
+    Function GetAllIndividualsFoodInstrumentIssuancesByCertificationDateRangeAndClinicIDList(ByVal StartDate As Date, ByVal EndDate As Date, ByVal ClinicIDs As List(Of Integer)) As List(Of Tuple(Of Certification, List(Of Tuple(Of FoodInstrument, Signature))))
+
+    <OperationContract>
+    Function GetAllMedicalDocumentations(ByVal IndividualID As Integer) As List(Of MedicalDocumentation)
+
+    <OperationContract>
+    Function GetAllMonthlyTotalsByMonth(ByVal StateAgencyID As Integer) As Dictionary(Of Date, MonthEndClose)
+
+    <OperationContract>
+    Function GetAllPricingTiers(ByVal IncludeDefaults As Boolean) As List(Of FoodSubcategoryPricingTier)
+
+    <OperationContract>
+    Function GetAllRebateContracts(ByVal ManufacturerID As Integer?, ByVal StartDate As Date?, ByVal EndDate As Date?, ByVal IsForForecastModeling As Boolean) As List(Of RebateContract)
+
+    <OperationContract>
+    Function GetAllUpcNutritionAssessmentQuestions() As List(Of UpcNutritionAssessmentQuestion)
+
+    <OperationContract>
+    Function GetAllUpcsNotCashValue() As List(Of UPC)
+
+    <OperationContract>
+    Function GetAllUpcsWithAuthorization() As List(Of UPC)
+
+    <OperationContract>
+    Function GetAlternatingQuantitiesByFoodClassificationID(ByVal FoodClassificationID As Integer) As List(Of FoodAlternatingQuantity)
+
+    <OperationContract>
+    Function GetAvailableMonthsforCurrentYear() As List(Of ParticipationMonth)
+
+    <OperationContract>
+    Function GetCheckImage(ByVal FoodInstrument As FoodInstrument) As Tuple(Of Byte(), Byte())
+
+    <OperationContract>
+    Function GetCurrentFarmersMarketFoodInstrumentParticipations(ByVal FamilyID As Integer) As List(Of FarmersMarketParticipation)
+
+    <OperationContract>
+    Function GetCurrentFoodInstrumentParticipations(ByVal FamilyID As Integer) As List(Of Participation)
+
+    <OperationContract>
+    Function GetCurrentMonthFoodInstrumentsByFamilyId(ByVal FamilyID As Integer, ByVal IndividualID As Integer) As List(Of FoodInstrument)
+
+    <OperationContract>
+    Function GetCurrentMonthFoodInstrumentsByFosterIndividualID(ByVal IndividualID As Integer) As List(Of FoodInstrument)
+
+    <OperationContract>
+    Function GetCurrentMonthVoidedDetails(ByVal FamilyID As Integer, ByVal IndividualID As Integer) As List(Of EBTVoidDetail)
+
+    <OperationContract>
+    Function GetCurrentParticipationMonth() As ParticipationMonth
+
+    <OperationContract>
+    Function GetCurrentParticipationMonthFoodPrescriptions(ByVal IndividualIDList As List(Of Integer)) As List(Of FoodPrescription)
+
+    <OperationContract>
+    Function GetDealyedSignatureFoodInstrumentsbyFamilyId(ByVal FamilyID As Integer, ByVal ClinicID As Integer) As List(Of FoodInstrument)
+
+    <OperationContract>
+    Function GetDelayedSignatureFarmersMarketFoodInstrumentParticipationsByClinicID(ByVal ClinicID As Integer) As List(Of DelayedSignatureFMFoodInstrumentFMParticipation)
+
+    <OperationContract>
+    Function GetDelayedSignatureFarmersMarketFoodInstrumentParticipationsByFICreationStatusID(ByVal FamilyID As Integer, ByVal FICreationStatusID As Integer) As List(Of DelayedSignatureFMFoodInstrumentFMParticipation)
+
+    <OperationContract>
+    Function GetDelayedSignatureFarmersMarketFoodInstrumentParticipationsByFamilyID(ByVal FamilyID As Integer) As List(Of DelayedSignatureFMFoodInstrumentFMParticipation)
+
+    <OperationContract>
+    Function GetDelayedSignatureFarmersMarketFoodInstrumentParticipationsByIndividualID(ByVal IndividualID As Integer) As List(Of DelayedSignatureFMFoodInstrumentFMParticipation)
+
+    <OperationContract>
+    Function GetDelayedSignatureFoodInstrumentParticipationsByClinicID(ByVal ClinicID As Integer) As List(Of DelayedSignatureFoodInstrumentParticipation)
+
+    <OperationContract>
+    Function GetDelayedSignatureFoodInstrumentParticipationsByFICreationStatusID(ByVal FamilyID As Integer, ByVal FICreationStatusID As Integer, ByVal ClinicID As Integer) As List(Of DelayedSignatureFoodInstrumentParticipation)
+
+    <OperationContract>
+    Function GetDelayedSignatureFoodInstrumentParticipationsByFIIDList(ByVal FoodInstrumentIDList As List(Of Integer)) As List(Of DelayedSignatureFoodInstrumentParticipation)
+
+    <OperationContract>
+    Function GetDelayedSignatureFoodInstrumentParticipationsByFamilyID(ByVal FamilyID As Integer) As List(Of DelayedSignatureFoodInstrumentParticipation)
+
+    <OperationContract>
+    Function GetDelayedSignatureFoodInstrumentParticipationsByIndividualID(ByVal IndividualID As Integer) As List(Of DelayedSignatureFoodInstrumentParticipation)
+
+    <OperationContract>
+    Function GetDelayedSignatureFoodInstrumenttoParticipationsbyFoodInstrumentId(ByVal FoodInstrumentID As Integer) As List(Of DelayedSignatureFoodInstrumentParticipation)
+
+    <OperationContract>
+    Sub GetEBTBenefitActivityDetails(ByRef FoodBenefitsIssued As List(Of CatHelper), ByRef FoodBenefitsVoided As List(Of CatHelper), ByVal ParticipationMonth As ParticipationMonth, ByVal StateAgencyID As Integer)
+
+    <OperationContract>
+    Function GetEBTBenefitActivitybyId(ByVal ID As Integer) As EBTBenefitActivity
+
+    <OperationContract>
+    Sub GetEBTBenefitDetails(ByRef BenefitsIssued As List(Of CatHelper), ByRef BenefitsVoided As List(Of CatHelper), ByRef BenefitsRedeemed As List(Of CatHelper), ByVal ParticipationMonth As ParticipationMonth, ByVal StateAgencyID As Integer)
+
+    <OperationContract>
+    Function GetEBTBenefitReconciliationExceptionsbyDateandOutcome(ByVal StartDate As DateTime, ByVal EndDate As DateTime, ByVal IncludeOutcomes As Boolean) As List(Of EBTBenefitReconciliationException)
+
+    <OperationContract>
+    Function GetEBTCurrentMonthAggregatedBenefitBalanceFoodInstrument(ByVal FamilyID As Integer, ByVal FamilyWICID As String) As FoodInstrument
+
+    <OperationContract>
+    Function GetEBTFamilyAggregatedBenefitBalanceFIList(ByVal FamilyID As Integer, ByVal FamilyWICID As String) As List(Of FoodInstrument)
+
+    <OperationContract>
+    Function GetEBTRedemptionDiscrepancies(ByVal IncludeDismissed As Boolean, ByVal TakeThisMany As Integer, ByVal SkipThisMany As Integer, ByVal SortFields As List(Of SortDescription), ByVal Filter As EBTRedemptionDiscrepancySearchObject) As List(Of EBTRedemptionDiscrepancySearchObject)
+
+    <OperationContract>
+    Function GetEBTRedemptionDiscrepancyCount(ByVal IncludeDismissed As Boolean, ByVal Filter As EBTRedemptionDiscrepancySearchObject) As Integer
+
+    <OperationContract>
+    Function GetEBTRedemptionTransactionByID(ByVal EBTRedemptionTransactionID As Integer) As EBTRedemptionTransaction
+
+    <OperationContract>
+    Function GetEBTRedemptionTransactionDetail(ByVal EBTRedemptionTransactionDetailID As Integer) As EBTRedemptionTransactionDetail
+
+    <OperationContract>
+    Function GetEBTRedemptionTransactionDetails(ByVal EBTTransactionID As Integer) As Tuple(Of EBTRedemptionTransaction, Tuple(Of String, String, String))
+
+    <OperationContract>
+    Function GetEBTTransactionDetailsByPaidDate(ByVal StartDate As DateTime?, ByVal EndDate As DateTime) As List(Of EBTRedemptionTransactionDetail)
+
+    <OperationContract>
+    Function GetEBTVoidTransactionbyId(ByVal ID As Integer) As EBTVoidTransaction
+
+    <OperationContract>
+    Function GetEBTVoidbyId(ByVal ID As Integer) As EBTVoid
+
+    <OperationContract>
+    Function GetFISearchResultPage(ByVal StartRecord As Integer, ByVal RecordCount As Integer, ByVal SortFields As List(Of SortDescription), ByVal Filter As FISearchFilter) As List(Of FoodInstrumentSearchHelperClass)
+
+    <OperationContract>
+    Function GetFarmersMarketAgeCategory(ByVal FarmersMarketAgeCategoryID As Integer) As Lookup.FarmersMarketAgeCategory
+
+    <OperationContract>
+    Function GetFarmersMarketCategoryEligibilities(ByVal StateEligibilityID As Integer) As List(Of FarmersMarketCategoryEligibility)
+
+    <OperationContract>
+    Function GetFarmersMarketEBANumber(ByVal ID As Integer?, ByVal FamilyID As Integer?, ByVal IndividualID As Integer?, ByVal FMNPAccountNumber As String) As List(Of FarmersMarketEBANumber)
+
+    <OperationContract>
+    Function GetFarmersMarketEBTRedemptionTransaction(ByVal IndividualID As Integer, ByVal FamilyID As Integer, ByVal StartDate As Date, ByVal EndDate As Date) As List(Of FarmersMarketEBTRedemptionTransaction)
+
+    <OperationContract>
+    Function GetFarmersMarketEBTRedemptionTransactionByEBAID(ByVal EBANumber As Integer) As List(Of FarmersMarketEBTRedemptionTransaction)
+
+    <OperationContract>
+    Function GetFarmersMarketEBTRedemptionTransactionByFoodInstrumentID(ByVal FoodInstrumentID As Integer, ByVal FamilyID As Integer, ByVal IndividualID As Integer) As List(Of FarmersMarketEBTRedemptionTransaction)
+
+    <OperationContract>
+    Function GetFarmersMarketEBTRedemptionTransactionBySerialNumber(ByVal SerialNumber As Decimal) As List(Of FarmersMarketEBTRedemptionTransaction)
+
+    <OperationContract>
+    Function GetFarmersMarketFoodInstrumentBySerialNumber(ByVal SerialNumber As Decimal) As FarmersMarketFoodInstrument
+
+    <OperationContract>
+    Function GetFarmersMarketFoodInstrumentEBTBySerialNumber(ByVal SerialNumber As Decimal) As List(Of FarmersMarketFoodInstrument)
+
+    <OperationContract>
+    Function GetFarmersMarketFoodInstrumentVoid(ByVal FarmersMarketFoodInstrumentID As Integer) As FarmersMarketFoodInstrumentVoid
+
+    <OperationContract>
+    Function GetFarmersMarketFoodInstrumentsByFamily(ByVal FamilyID As Integer) As List(Of FarmersMarketFoodInstrument)
+
+    <OperationContract>
+    Function GetFarmersMarketFoodInstrumentsByIndividualID(ByVal IndividualID As Integer) As List(Of FarmersMarketFoodInstrument)
+
+    <OperationContract>
+    Function GetFarmersMarketFoodInstrumentsEBTByDateRange(ByVal FromDate As DateTime, ByVal ToDate As DateTime, ByVal CurrentFamilyID As String) As List(Of FarmersMarketFoodInstrument)
+
+    <OperationContract>
+    Function GetFarmersMarketFoodInstrumentsEBTByEBANumber(ByVal EBANumber As String, ByVal CurrentFamilyID As String) As List(Of FarmersMarketFoodInstrument)
+
+    <OperationContract>
+    Function GetFarmersMarketFoodInstrumentsEBTByFamilyID(ByVal FamilyID As String, ByVal CurrentFamilyID As String) As List(Of FarmersMarketFoodInstrument)
+
+    <OperationContract>
+    Function GetFarmersMarketFoodInstrumentsEBTByIndividualID(ByVal IndividualID As String, ByVal CurrentFamilyID As String) As List(Of FarmersMarketFoodInstrument)
+
+    <OperationContract>
+    Function GetFarmersMarketLocationEligibilities(ByVal StateEligibilityID As Integer) As List(Of FarmersMarketLocationEligibility)
+
+    <OperationContract>
+    Function GetFarmersMarketRedemptionPeriodsBySeasonID(ByVal SeasonID As Integer) As List(Of FarmersMarketRedemptionPeriod)
+
+    <OperationContract>
+    Function GetFarmersMarketSeason(ByVal SeasonID As Integer) As FarmersMarketSeason
+
+    <OperationContract>
+    Function GetFarmersMarketStateEligibility(ByVal FiscalYearID As Integer, ByVal StateAgencyID As Integer) As FarmersMarketStateEligibility
+
+    <OperationContract>
+    Function GetFarmersMarketStateEligibilityforCurrentYear() As FarmersMarketStateEligibility
+
+    <OperationContract>
+    Function GetFoodBenefitData(ByVal FamilyID As Integer) As List(Of FoodBenefitData)
+
+    <OperationContract>
+    Sub GetFoodBenefitDetails(ByRef BenefitsIssued As List(Of CatHelper), ByRef BenefitsVoided As List(Of CatHelper), ByRef BenefitsRedeemed As List(Of CatHelper), ByVal ParticipationMonth As ParticipationMonth, ByVal StateAgencyID As Integer)
+
+    <OperationContract>
+    Function GetFoodByFoodClassification(ByVal FoodClassificationID As Integer) As List(Of Food)
+
+    <OperationContract>
+    Function GetFoodByFoodSubcategory(ByVal FoodSubcategoryID As Integer) As List(Of Food)
+
+    <OperationContract>
+    Function GetFoodClassification(ByVal WicCategoryID As Integer, ByVal FoodAgeCategoryID As Integer, ByVal FormulaGivenAmountID As Integer, ByVal IsMotherOfMultiples As Boolean) As FoodClassification
+
+    <OperationContract>
+    Function GetFoodClassificationByID(ByVal FoodClassificationID As Integer) As FoodClassification
+
+    <OperationContract>
+    Function GetFoodClassifications(ByVal WicCategoryID As Integer, ByVal FormulaGivenAmountID As Integer, ByVal IsMotherOfMultiples As Boolean) As List(Of FoodClassification)
+
+    <OperationContract>
+    Function GetFoodInstrument(ByVal ID As Integer) As FoodInstrument
+
+    <OperationContract>
+    Function GetFoodInstrumentBySerialNumber(ByVal SerialNumber As Decimal) As FoodInstrument
+
+    <OperationContract>
+    Function GetFoodInstrumentDetailsCount(ByVal FoodInstrument As FoodInstrument) As Integer
+
+    <OperationContract>
+    Function GetFoodInstrumentDetailsForMultipleFoodInstruments(ByVal FoodInstrumentIDs As List(Of Integer)) As List(Of FoodInstrumentDetail)
+
+    <OperationContract>
+    Function GetFoodInstrumentDetailsList(ByVal FoodInstrumentID As Integer) As List(Of FoodInstrumentDetail)
+
+    <OperationContract>
+    Function GetFoodInstrumentIssuanceByDateRangeAndClinicIDList(ByVal StartDate As Date, ByVal EndDate As Date, ByVal ClinicIDs As List(Of Integer)) As List(Of FoodInstrument)
+
+    <OperationContract>
+    Function GetFoodInstrumentParticipationforCurrentMonthbyFamilyId(ByVal FamilyID As Integer) As List(Of Participation)
+
+    <OperationContract>
+    Function GetFoodInstrumentParticipationforCurrentMonthbyFoodInstrumentId(ByVal FoodInstrumentID As Integer) As List(Of Participation)
+
+    <OperationContract>
+    Function GetFoodInstrumentParticipationsByFoodInstrumentID(ByVal FoodInstrumentID As Integer) As List(Of FoodInstrumentParticipation)
+
+    <OperationContract>
+    Function GetFoodInstrumentVoid(ByVal FoodInstrumentID As Integer) As FoodInstrumentVoid
+
+    <OperationContract>
+    Function GetFoodInstrumentsByIds(ByVal FoodInstrumentIDs As List(Of Integer)) As List(Of FoodInstrument)
+
+    <OperationContract>
+    Function GetFoodInstrumentsBySerialNumberRangeandFICreationStatus(ByVal StartingSerialNumber As Decimal, ByVal EndingSerialNumber As Decimal, ByVal FICreationStatusID As Integer, ByVal ComplianceBuyOnly As Boolean?) As List(Of FoodInstrument)
+
+    <OperationContract>
+    Function GetFoodInstrumentsbyFamilyIDandFICreationStatus(ByVal FamilyID As Integer, ByVal FICreationStatusID As Integer) As List(Of FoodInstrument)
+
+    <OperationContract>
+    Function GetFoodManufacturer(ByVal ManufacturerID As Integer) As Manufacturer
+
+    <OperationContract>
+    Function GetFoodPrescription(ByVal IndividualID As Integer) As List(Of FoodPrescription)
+
+    <OperationContract>
+    Function GetFoodPrescriptionAggregatedByIndividual(ByVal IndividualIDs As List(Of Integer)) As List(Of FoodPrescriptionAggregation)
+
+    <OperationContract>
+    Function GetFoodPrescriptionByFDTU(ByVal IndividualID As Integer, ByVal AsOfThisDate As DateTime) As FoodPrescription
+
+    <OperationContract>
+    Function GetFoodPrescriptionDetailsForPrescription(ByVal FoodPrescriptionID As Integer) As List(Of FoodPrescriptionDetail)
+
+    <OperationContract>
+    Function GetFoodPrescriptionHistoryByIndividualID(ByVal IndividualID As Integer) As List(Of FoodPrescription)
+
+    <OperationContract>
+    Function GetFoodPrescriptionsByIndividualIDs(ByVal IndividualIDs As List(Of Integer), ByVal AsOfThisDate As DateTime) As List(Of FoodPrescription)
+
+    <OperationContract>
+    Function GetFoodPrescriptionsUsedForTheBenefitsIssued(ByVal IndividualIDs As List(Of Integer), ByVal AsOfThisDate As DateTime) As List(Of FoodPrescription)
+
+    <OperationContract>
+    Function GetFoodSubCatsAvailableOnPriceSurvey(ByVal PeerGroupID As Integer) As List(Of FoodSubcategory)
+
+    <OperationContract>
+    Function GetFoodSubcategory(ByVal FoodSubcategoryID As Integer) As FoodSubcategory
+
+    <OperationContract>
+    Function GetFoodSubcategoryToProductbyProductId(ByVal ProductID As Integer) As FoodSubcategoryProduct
+
+    <OperationContract>
+    Function GetFoodinstrumentTypeDetails(ByVal FoodInstrumentTypeID As Integer) As List(Of FoodInstrumentTypeDetail)
+
+    <OperationContract>
+    Function GetFormulaGivenAmountByID(ByVal FormulaGivenAmountID As Integer) As Lookup.FormulaGivenAmount
+
+    <OperationContract>
+    Function GetFormulaIssuancesByClinicIDList(ByVal Month As Integer, ByVal Year As Integer, ByVal ClinicIDs As List(Of Integer)) As List(Of Participation)
+
+    <OperationContract>
+    Function GetFosterChildCurrentMonthEBTAggregatedBenefitBalanceFoodInstrument(ByVal IndividualID As Integer, ByVal FamilyIdentifier As String) As FoodInstrument
+
+    <OperationContract>
+    Function GetFosterChildEBTAggregatedBenefitBalanceFIList(ByVal IndividualID As Integer, ByVal FamilyIdentifier As String) As List(Of FoodInstrument)
+
+    <OperationContract>
+    Function GetIndividualFoodPrescriptionsByFDTU(ByVal IndividualIDs As List(Of Integer), ByVal FDTUList As List(Of DateTime)) As List(Of Tuple(Of DateTime, FoodPrescription, List(Of FoodPrescriptionDetail)))
+
+    <OperationContract>
+    Function GetIndividualsFutureIssuanceStatus(ByVal IndividualID As Integer, ByVal FamilyIssuanceDay As Integer?, ByVal CertificationStartDate As Date, ByVal CertificationEndDate As Date?) As List(Of IndividualFutureIssuanceStatus)
+
+    <OperationContract>
+    Function GetIssuedFoodInstrumentParticipationsByFamilyID(ByVal FamilyID As Integer) As List(Of FoodInstrumentParticipation)
+
+    <OperationContract>
+    Function GetLatestUpcWholesalePrice(ByVal UpcID As Integer) As UpcWholesalePrice
+
+    <OperationContract>
+    Function GetManualFoodInsrumentsSearchResults(ByVal StartingSerialNumber As Decimal, ByVal EndingSerialNumber As Decimal) As List(Of FoodInstrument)
+
+    <OperationContract>
+    Function GetManualTemplate(ByVal ID As Integer) As ManualTemplate
+
+    <OperationContract>
+    Function GetManualTemplateTypes(ByVal TemplateType As ManualFoodInstrumentType) As List(Of ManualTemplate)
+
+    <OperationContract>
+    Function GetManulTemplateDetailsList(ByVal ManualTemplate As ManualTemplate) As List(Of ManualTemplateDetail)
+
+    <OperationContract>
+    Function GetMedicalDocumentation(ByVal ID As Integer) As MedicalDocumentation
+
+    <OperationContract>
+    Function GetMedicalDocumentationScannedDocuments(ByVal MedicalDocumentationID As Integer) As List(Of MedicalDocumentationScannedDocument)
+
+    <OperationContract>
+    Function GetMonthWicCategoryTotals(ByVal StateAgencyID As Integer, ByVal ParticipationMonthID As Integer) As List(Of MonthlyTotalWICCategory)
+
+    <OperationContract>
+    Function GetMonthlyTotalsbyYear(ByVal Year As Integer) As List(Of MonthEndClose)
+
+    <OperationContract>
+    Function GetMonthlyTotalsforthePastThreeYears() As List(Of MonthEndClose)
+
+    <OperationContract>
+    Function GetNTECycle(ByVal CycleID As Integer) As NTECycle
+
+    <OperationContract>
+    Function GetNTEPrices(ByVal EffectiveDate As Date, ByVal ExactEffectiveDate As Boolean) As List(Of NTEPrices)
+
+    <OperationContract>
+    Function GetNtePricesByUpcIDs(ByVal UpcIDs As List(Of Integer), ByVal PeerGroupID As Integer, ByVal EffectiveDate As Date) As List(Of NTEPrices)
+
+    <OperationContract>
+    Function GetNteRulesByUpcIDs(ByVal UpcIDs As List(Of Integer)) As Dictionary(Of Integer, NTEFoodCatSubcatUPCRule)
+
+    <OperationContract>
+    Function GetNteStats(ByVal UpcID As Integer, ByVal PeerGroupID As Integer, ByVal EffectiveDate As Date) As NTEStats
+
+    <OperationContract>
+    Function GetNteUpcCategoryRules() As List(Of NTEFoodCatSubcatUPCRule)
+
+    <OperationContract>
+    Function GetNteUpcDefaultRule() As NTEFoodCatSubcatUPCRule
+
+    <OperationContract>
+    Function GetNteUpcRulesByUpcID(ByVal UpcIDs As List(Of Integer)) As List(Of NTEFoodCatSubcatUPCRule)
+
+    <OperationContract>
+    Function GetNteUpcSubcategoryRules(ByVal CategoryID As Integer) As List(Of NTEFoodCatSubcatUPCRule)
+
+    <OperationContract>
+    Function GetParticipantsByClinicIDList(ByVal Month As Integer, ByVal Year As Integer, ByVal ClinicIDs As List(Of Integer)) As List(Of Individual)
+
+    <OperationContract>
+    Function GetParticipatedIndividualByFoodInstrumentID(ByVal FoodInstrumentID As Integer) As Individual
+
+    <OperationContract>
+    Function GetParticipationMonthsInRange(ByVal FromMonth As Integer, ByVal FromYear As Integer, ByVal ToMonth As Integer, ByVal ToYear As Integer) As List(Of ParticipationMonth)
+
+    <OperationContract>
+    Function GetParticipationsByFoodInstrumentIDList(ByVal FoodInstrumentIDList As List(Of Integer)) As List(Of Participation)
+
+    <OperationContract>
+    Function GetParticipationsByIndividualID(ByVal IndividualID As Integer) As List(Of Participation)
+
+    <OperationContract>
+    Function GetParticipationsbyFoodInstrumentId(ByVal FoodInstrumentID As Integer) As List(Of Participation)
+
+    <OperationContract>
+    Function GetPendingFoodInstrumentsList(ByVal SerialNumber As Decimal, ByVal PrintedDate As Date, ByVal StartingSerialNumber As Decimal, ByVal EndingSerialNumber As Decimal) As List(Of FoodInstrument)
+
+    <OperationContract>
+    Function GetPendingFoodInstrumentsListWithClinicID(ByVal SerialNumber As Decimal, ByVal PrintedDate As Date, ByVal StartingSerialNumber As Decimal, ByVal EndingSerialNumber As Decimal, ByVal ClinicID As Integer) As List(Of FoodInstrument)
+
+    <OperationContract>
+    Function GetPricingTierByID(ByVal PricingTierID As Integer) As FoodSubcategoryPricingTier
+
+    <OperationContract>
+    Function GetPricingTiersBySubcatID(ByVal FoodSubcategoryID As Integer) As List(Of FoodSubcategoryPricingTier)
+
+    <OperationContract>
+    Function GetProcessedNteResults() As List(Of NTEResult)
+
+    <OperationContract>
+    Function GetProductByFoodSubCategoryID(ByVal FoodSubcategoryID As Integer) As Product
+
+    <OperationContract>
+    Function GetProrationRule(ByVal NumberOfDays As Long) As ProrationRule
+
+    <OperationContract>
+    Function GetPurchaseSize(ByVal FoodSubcategoryID As Integer) As List(Of FoodPurchaseSize)
+
+    <OperationContract>
+    Function GetRebateContractScannedDocuments(ByVal RebateContractID As Integer) As List(Of RebateContractScannedDocument)
+
+    <OperationContract>
+    Function GetRebateContractThatWasEffective(ByVal FormulaSupplierID As Integer, ByVal ContractId As String, ByVal AsOfDate As Date) As RebateContract
+
+    <OperationContract>
+    Function GetRebateContractbyId(ByVal ID As Integer) As RebateContract
+
+    <OperationContract>
+    Function GetRecentMonthWICCategoryTotals(ByVal StateAgencyID As Integer) As List(Of MonthlyTotalWICCategory)
+
+    <OperationContract>
+    Function GetRecentOneYearMonthlyTotals() As List(Of MonthEndClose)
+
+    <OperationContract>
+    Function GetRecentOneYearWICCategoryMonthlyTotals(ByVal StateAgencyID As Integer) As List(Of MonthlyTotalWICCategory)
+
+    <OperationContract>
+    Function GetReturnedFormula(ByVal ReturnedFormulaID As Integer) As ReturnedFormula
+
+    <OperationContract>
+    Function GetStandardFoodPackageTypes() As List(Of ManualTemplate)
+
+    <OperationContract>
+    Function GetSubcatAuthorizations(ByVal FoodCategoryID As Integer) As List(Of FoodSubcategoryAuthorization)
+
+    <OperationContract>
+    Function GetTodayMedicaidVerification(ByVal IndividualID As Integer) As MedicaidVerification
+
+    <OperationContract>
+    Function GetUPCByCode(ByVal UpcCode As String) As UPC
+
+    <OperationContract>
+    Function GetUnprocessedNteResults() As List(Of NTEResult)
+
+    <OperationContract>
+    Function GetUpc(ByVal UpcID As Integer) As UPC
+
+    <OperationContract>
+    Function GetUpcAuthorization(ByVal UpcID As Integer) As UpcAuthorization
+
+    <OperationContract>
+    Function GetUpcAuthorizations(ByVal UpcID As Integer) As List(Of UpcAuthorization)
+
+    <OperationContract>
+    Function GetUpcNutritionAssessmentAnswers(ByVal UpcID As Integer) As List(Of UpcNutritionAssessmentAnswer)
+
+    <OperationContract>
+    Function GetUpcNutritionAssessmentQuestions(ByVal FoodCategoryID As Integer) As List(Of UpcNutritionAssessmentQuestion)
+
+    <OperationContract>
+    Function GetUpcsBySubcategoryID(ByVal FoodSubcategoryID As Integer, ByVal ExcludeGeneric As Boolean) As List(Of UPC)
+
+    <OperationContract>
+    Function GetWICCategoryMonthlyTotalsInRange(ByVal StateAgencyID As Integer, ByVal StartDate As Date, ByVal EndDate As Date) As List(Of MonthlyTotalWICCategory)
+
+    <OperationContract>
+    Function GetWICCategoryMonthlyTotalsInRangeByParticipationMonth(ByVal StateAgencyID As Integer, ByVal StartParticipationMonthID As Integer, ByVal EndParticipationMonthID As Integer) As List(Of MonthlyTotalWICCategory)
+
+    <OperationContract>
+    Function GetYearEndClosePage(ByVal StartRecord As Integer, ByVal RecordCount As Integer, ByVal Filter As YearEndCloseFilter) As List(Of ParticipationMonth)
+
+    <OperationContract>
+    Sub InsertDelayedSignatureFMParticipations(ByVal FMParticipations As List(Of DelayedSignatureFarmersMarketParticipation), ByRef InsertedDSFMParticipationIds As List(Of Integer), ByRef InsertedFMFIp2FMIDs As List(Of Integer))
+
+    <OperationContract>
+    Sub InsertDelayedSignatureParticipations(ByVal Participations As List(Of DelayedSignatureParticipation), ByRef DelayedSignatureParticipationIds As List(Of Integer), ByRef DelayedSignatureFoodInstrumentParticipationIds As List(Of Integer))
+
+    <OperationContract>
+    Function InsertFMParticipations(ByVal FMParticipations As List(Of FarmersMarketParticipation)) As List(Of Integer)
+
+    <OperationContract>
+    Function InsertFoodInstrumentParticipations(ByVal FoodInstrumentParticipationList As List(Of FoodInstrumentParticipation)) As List(Of Integer)
+
+    <OperationContract>
+    Function InsertParticipations(ByVal Participations As List(Of Participation)) As List(Of Integer)
+
+    <OperationContract>
+    Function IsInExistingMedicalDocumentation(ByVal IndividualID As Integer, ByVal PrescriptionDate As Date, ByVal FoodSubcategoryID As Integer) As ContainsSubcategory
+
+    <OperationContract>
+    Function IssueEBTFoodBenefitsByFamilyIdentifier(ByVal DisconnectedServerID As Integer, ByVal SelectedClinicID As Integer, ByVal FamilyIdentifier As String, ByVal FoodInstrument As FoodInstrument, ByVal FoodInstrumentType As FoodInstrumentTypeEnum) As FoodIssuanceReturnObject
+
+    <OperationContract>
+    Function IssueEBTFoodBenefitsForFosterChild(ByVal DisconnectedServerID As Integer, ByVal SelectedClinicID As Integer, ByVal ParticipantID As String, ByVal FoodInstrument As FoodInstrument, ByVal FoodInstrumentType As FoodInstrumentTypeEnum) As FoodIssuanceReturnObject
+
+    <OperationContract>
+    Function IssueFMEBTFoodBenefitsByFamilyIdentifier(ByVal DisconnectedServerID As Integer, ByVal SelectedClinicID As Integer, ByVal FamilyIdentifier As String, ByVal FMFoodInstrument As FarmersMarketFoodInstrument, ByVal FoodInstrumentType As FoodInstrumentTypeEnum) As FoodIssuanceReturnObject
+
+    <OperationContract>
+    Function IssueFoodInstrumentsByServerID(ByVal ServerID As Integer, ByVal FoodInstruments As IList(Of FoodInstrument), ByVal FamilyIssuanceDay As Integer, ByVal IsDisconnected As Boolean) As List(Of FoodInstrument)
+
+    <OperationContract>
+    Sub ProcessFarmersMarketFoodInstrumentsDelayedSignatures(ByVal FamilyID As Integer, ByVal FICreationStatusID As Integer, ByVal ProvidedDSFMParticipations As List(Of DelayedSignatureFarmersMarketParticipation), ByVal ProvidedFMParticipations As List(Of FarmersMarketParticipation), ByVal DsFMPartToFMFIs As List(Of DelayedSignatureFMFoodInstrumentFMParticipation))
+
+    <OperationContract>
+    Sub ProcessNormalFoodInstrumentsDelayedSignatures(ByVal FamilyID As Integer, ByVal CreationStatus As Lookup.FICreationStatusEnum, ByVal ProvidedDSParticipations As List(Of DelayedSignatureParticipation), ByVal ProvidedParticipations As List(Of Participation), ByVal DsPartToFI As List(Of DelayedSignatureFoodInstrumentParticipation))
+
+    <OperationContract>
+    Function ReplaceFoodInstrumentDetails(ByVal FoodInstrumentID As Integer, ByVal FoodInstrumentDetails As List(Of FoodInstrumentDetail), ByVal UpdatedFoodInstrumentDetails As List(Of FoodInstrumentDetail)) As FoodIssuanceReturnObject
+
+    <OperationContract>
+    Sub SaveAlternatingQuantityDefinition(ByVal FoodClassificationID As Integer, ByVal AlternatingQuantities As List(Of FoodAlternatingQuantity))
+
+    <OperationContract>
+    Function SaveAutoBenefitsBatchIssuances(ByVal Issuances As List(Of AutoBenefitsBatchIssuance)) As Boolean
+
+    <OperationContract>
+    Sub SaveDelayedSignatureIssuanceForReplacement(ByVal FoodInstruments As List(Of FoodInstrument), ByVal ExistingParticipationIDs As List(Of Integer), ByVal IsDisconnected As Boolean)
+
+    <OperationContract>
+    Function SaveEBTACHPaymentRequest(ByVal EBTACHPaymentRequest As EBTACHPaymentRequest) As Integer
+
+    <OperationContract>
+    Function SaveEBTDailyBenefitTransaction(ByVal EBTDailyBenefitTransactionList As List(Of EBTBenefitActivity)) As Tuple(Of Boolean, String)
+
+    <OperationContract>
+    Function SaveEBTRedemptionTransaction(ByVal EBTRedemptionTransactionList As List(Of EBTRedemptionTransaction)) As Tuple(Of Boolean, String)
+
+    <OperationContract>
+    Function SaveFMRedemptionTransaction(ByVal FMRedemptionTransactionList As List(Of FarmersMarketEBTRedemptionTransaction)) As Tuple(Of Boolean, String)
+
+    <OperationContract>
+    Function SaveFarmersMarketEBANumber(ByVal FMEBANumber As FarmersMarketEBANumber) As Boolean
+
+    <OperationContract>
+    Function SaveFoodPrescription(ByVal FoodPrescription As FoodPrescription, ByVal FoodPrescriptionDetails As List(Of FoodPrescriptionDetail)) As FoodPrescriptionSaveResultObject
+
+    <OperationContract>
+    Function SaveFoodSubcategoryAuthorization(ByVal Authorization As FoodSubcategoryAuthorization) As Integer
+
+    <OperationContract>
+    Sub SaveNteResults(ByVal NteResultList As List(Of NTEResult), ByVal EffectiveDate As Date)
+
+    <OperationContract>
+    Function SaveOrUpdateDelayedSignatureFMParticipationToFMFIs(ByVal DsFMPtoFMFIList As List(Of DelayedSignatureFMFoodInstrumentFMParticipation)) As Boolean
+
+    <OperationContract>
+    Function SaveOrUpdateEBTRedemptionOverride(ByVal EBTRedemptionOverride As EBTRedemptionOverride) As Integer
+
+    <OperationContract>
+    Sub SaveOrUpdateEBTRedemptionOverrideItems(ByVal EBTRedemptionOverrideItems As List(Of EBTRedemptionOverride))
+
+    <OperationContract>
+    Function SaveOrUpdateRebateContract(ByVal RebateContract As RebateContract) As RebateContract
+
+    <OperationContract>
+    Function SavePricingTierList(ByVal PricingTierList As List(Of FoodSubcategoryPricingTier)) As Boolean
+
+    <OperationContract>
+    Function SaveScannedFileInformation(ByVal ScannedDocument As ACHPaymentRequestToScannedDocument) As Integer
+
+    <OperationContract>
+    Function SaveorUpdateDelayedSignatureParticipationToFoodInstruments(ByVal DelayedSignatureParticipationToFoodInstruments As List(Of DelayedSignatureFoodInstrumentParticipation)) As Boolean
+
+    <OperationContract>
+    Function SaveorUpdateEBTBenefitReconciliationException(ByVal EBTBenefitReconciliationException As EBTBenefitReconciliationException) As EBTBenefitReconciliationException
+
+    <OperationContract>
+    Sub SaveorUpdateFarmersMarketFoodInstrument(ByVal FarmersMarketFoodInstrument As FarmersMarketFoodInstrument)
+
+    <OperationContract>
+    Function SaveorUpdateFoodInstrumentDetailsList(ByVal FoodInstrumentDetailsList As List(Of FoodInstrumentDetail)) As List(Of FoodInstrumentDetail)
+
+    <OperationContract>
+    Function SaveorUpdateFoodInstrumentParticipations(ByVal FoodInstrumentParticipations As List(Of FoodInstrumentParticipation)) As Boolean
+
+    <OperationContract>
+    Function SaveorUpdateFoodInstrumentsList(ByVal FoodInstrumentsList As List(Of FoodInstrument)) As Boolean
+
+    <OperationContract>
+    Function SaveorUpdateManualTemplateDetailsList(ByVal ManualTemplateDetailsList As List(Of ManualTemplateDetail)) As List(Of ManualTemplateDetail)
+
+    <OperationContract>
+    Function SearchEBTRedemptionFoodItems(ByVal SearchCriteria As EBTRedemptionOverrideSearchCriteria) As List(Of Tuple(Of EBTRedemptionTransactionDetail, EBTRedemptionTransaction, Nullable(Of Decimal)))
+
+    <OperationContract>
+    Function SearchFoodByName(ByVal CategoryItem As String, ByVal SubcategoryItem As String) As List(Of FoodSubcategory)
+
+    <OperationContract>
+    Function SearchUpcsInSubcategoryExcludeGeneric(ByVal FoodSubcategoryID As Integer, ByVal Upc As String, ByVal Description As String) As List(Of UPC)
+
+    <OperationContract>
+    Function TransferBenefits(ByVal DisconnectedServerID As Integer, ByVal CurrentFamilyID As Integer, ByVal ReceivingFamilyID As Integer, ByVal SelectedClinicID As Integer, ByVal CurrentFamilyFirstUseDate As Date, ByVal CurrentFamilyLastUseDate As Date, ByVal NewFirstUseDate As Date, ByVal NewLastUseDate As Date, ByVal GapFirstUseDate As Date, ByVal GapLastUseDate As Date, ByVal BenefitsTransferring As List(Of FoodIssuanceAggregation), ByVal GAPBenefits As List(Of FoodIssuanceAggregation), ByVal SelectedIndividualParticipations As List(Of Participation)) As List(Of EBTRequestResponsePair(Of EBTAdjustBenefitsRequest))
+
+    <OperationContract>
+    Sub UpdateFoodDetails(ByVal FoodDetails As List(Of Food))
+
+    <OperationContract>
+    Function UpdateFoodPurchaseSize(ByVal FoodPurchaseSizes As List(Of FoodPurchaseSize), ByVal FoodSubcategoryID As Integer) As Integer
+
+    <OperationContract>
+    Function UpdateManualFoodInstrumentsFICreationStatus(ByVal StartingSerialNumber As Decimal, ByVal EndingSerialNumber As Decimal, ByVal FICreationStatus As Lookup.FICreationStatus) As Boolean
+
+    <OperationContract>
+    Function WICVendorOperationalActivationTransaction(ByVal WICVendorOperationalActivationList As List(Of VendorEBTOperationalActivation)) As Tuple(Of Boolean, String)
+
+    <OperationContract>
+    Function GetFoodSubcategories(ByVal FoodCategoryID As Integer) As List(Of FoodSubcategory)
+
 End Interface

@@ -22,7 +22,7 @@ Public Interface ILoginDataService
     Function UpdateAppUserLoginHistory(UserID As Integer, NavPageID As Integer, IsSuccessFul As Boolean) As Boolean
 
     <OperationContract()>
-    Function GetIPAddress() As Net.IPAddress
+    Function GetIPAddress() As System.Net.IPAddress
     <OperationContract()>
     Function IsDisconnectedHub() As Boolean
     <OperationContract()>
@@ -38,4 +38,8 @@ Public Interface ILoginDataService
     Function GetServerTime() As Date
     <OperationContract()>
     Function GetServerID() As Integer
+    <OperationContract()>
+    Function AuthenticateUser(UserName As String, Password As String, ByRef ReturnStatus As AppUser.ReturnCode, ByRef ClinicStatus As AssociatedLocationStatus, ByRef Security As SecurityConfiguration, ByRef IsExternallyAutheticated As Boolean, ByRef ExternalAutheticationResponseMessage As String) As AppUser
+    <OperationContract()>
+    Function LookupUser(GUID As String, EmailAddress As String, FirstName As String, LastName As String, ByRef ReturnStatus As AppUser.ReturnCode, ByRef Security As SecurityConfiguration) As AppUser
 End Interface

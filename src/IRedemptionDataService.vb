@@ -120,4 +120,58 @@ Public Interface IRedemptionDataService
     <OperationContract()> _
      Sub ProcessEBTExceptions()
 #End Region
+    <OperationContract()>
+    Function AddOrUpdateFoodInstrumentOverride(foodInstrumentOverride As FoodInstrumentOverride) As Integer
+    <OperationContract()>
+    Function AddorUpdateFarmersMarketFoodInstrumentReconciliationException(exception As FarmersMarketFoodInstrumentReconciliationException) As Integer
+    <OperationContract()>
+    Function FarmersMarketFoodInstrumentRejectionBySerialNumber(serialNumber As Decimal) As FarmersMarketFoodInstrumentRejection
+    <OperationContract()>
+    Function GetAllBatchProcessLogsByGroup(batchGroupID As Integer) As List(Of BatchProcessLog)
+    <OperationContract()>
+    Function GetAllFIReconciliationExceptions() As List(Of FoodInstrumentReconciliationException)
+    <OperationContract()>
+    Function GetAllFIReconciliationExceptionsbyIsCompletedStatus(IsCompleted As Boolean) As List(Of FoodInstrumentReconciliationException)
+    <OperationContract()>
+    Function GetBatchProcessLogs() As List(Of BatchProcessLog)
+    <OperationContract()>
+    Function GetBatchProcessLogsByGroup(batchGroupID As Integer) As List(Of BatchProcessLog)
+    <OperationContract()>
+    Function GetFIReconciliationExceptionByFoodInstrumentID(FoodInstrumentID As Integer) As List(Of FoodInstrumentReconciliationException)
+    <OperationContract()>
+    Function GetFIReconciliationExceptionByctFIReconciliationExceptionID(ctFIReconciliationExceptionID As Integer) As List(Of FoodInstrumentReconciliationException)
+    <OperationContract()>
+    Function GetFIReconciliationExceptionsBySerialNumber(SerialNumber As Decimal) As List(Of FoodInstrumentReconciliationException)
+    <OperationContract()>
+    Function GetFarmersMarketFoodInstrumentReconciliationExceptionbyId(id As Integer) As FarmersMarketFoodInstrumentReconciliationException
+    <OperationContract()>
+    Function GetFarmersMarketFoodInstrumentReconciliationExceptionsBySerialNumber(serialNumber As Decimal) As List(Of FarmersMarketFoodInstrumentReconciliationException)
+    <OperationContract()>
+    Function GetFarmersMarketFoodInstrumentReconciliationExceptionsbySerialNumberandFIReconciliationExceptionId(presentedSerialNumber As String, FIReconciliationExceptionID As Integer) As List(Of FarmersMarketFoodInstrumentReconciliationException)
+    <OperationContract()>
+    Function GetFarmersMarketFoodInstrumentRejectionListBySerialNumber(SerialNumber As Decimal) As List(Of FarmersMarketFoodInstrumentRejection)
+    <OperationContract()>
+    Function GetFoodInstrumentOverride(foodInstrumentID As Integer) As FoodInstrumentOverride
+    <OperationContract()>
+    Function GetFoodInstrumentOverrideByID(ID As Integer) As FoodInstrumentOverride
+    <OperationContract()>
+    Function GetFoodInstrumentReconciliationExceptionbyId(id As Integer) As FoodInstrumentReconciliationException
+    <OperationContract()>
+    Function GetFoodInstrumentRejectionByFoodInstrumentID(FoodInstrumentID As Integer) As FoodInstrumentRejection
+    <OperationContract()>
+    Function GetFoodInstrumentRejectionsByFoodInstrumentID(FoodInstrumentID As Integer) As List(Of FoodInstrumentRejection)
+    <OperationContract()>
+    Function GetOverrideHistory(foodInstrumentID As Integer) As List(Of FoodInstrumentOverrideWithVendor)
+    <OperationContract()>
+    Function IsEBTFileAlreadySuccessfullyProcessed(ebtFile As EBTFile) As Boolean
+    <OperationContract()>
+    Function IsEBTFileCurrentlyExecuting(ebtFile As EBTFile) As Boolean
+    <OperationContract()>
+    Function SaveEBTFile(ebtFile As EBTFile) As Integer
+    <OperationContract()>
+    Sub SaveOrUpdateBatchProcessCounter(BatchProcessCounter As BatchProcessFileCount)
+    <OperationContract()>
+    Sub UpdateFoodInstrumentReconciliationException(foodInstrumentReconciliationException As FoodInstrumentReconciliationException)
+    <OperationContract()>
+    Function GetBatchProcessLogStatus() As BatchProcessLog
 End Interface

@@ -384,4 +384,522 @@ Partial Public Interface IVendorDataService
     <OperationContract()>
     Function GetFirstAuthorizationEffectiveDate(ByVal VendorID As Integer?) As DateTime? 
 
+    <OperationContract()>
+    Function AddOrUpdateVendorCommunicationTemplate(ByVal VendorCommunicationTemplate As VendorCommunicationTemplate) As Integer
+
+    <OperationContract()>
+    Function AddOrUpdateVendorTermination(ByVal VendorTermination As VendorTermination) As Integer
+
+    <OperationContract()>
+    <TransactionFlow(TransactionFlowOption.Allowed)>
+    Sub DeleteVendorInvestigationAction(ByVal InvestigationID As Integer, ByVal InvestigationAction As InvestigationAction)
+
+    <OperationContract()>
+    Function DetermineGeographicArea(ByVal CountyID As Integer, ByVal ZipCode As String) As GeographicArea
+
+    <OperationContract()>
+    Function DuplicateSNAPIDCheck(ByVal SNAPID As String, ByVal VendorID As Integer) As Vendor
+
+    <OperationContract()>
+    Function FindDuplicateVendors(ByVal VendorID As Integer?, ByVal Address As Address, ByVal VendorName As String) As List(Of Vendor)
+
+    <OperationContract()>
+    Function GetActiveAlternateUnitOfMeasures() As List(Of AlternateUnitOfMeasure)
+
+    <OperationContract()>
+    Function GetActiveFoodBaskets() As List(Of FoodBasket)
+
+    <OperationContract()>
+    Function GetAllAlternateUnitOfMeasures() As List(Of AlternateUnitOfMeasure)
+
+    <OperationContract()>
+    Function GetAllAuthorizedVendors() As List(Of Vendor)
+
+    <OperationContract()>
+    Function GetAllCompletedInventorySurveys(ByVal VendorID As Integer) As List(Of InventorySurvey)
+
+    <OperationContract()>
+    Function GetAllFoodBasketDetails() As List(Of FoodBasketDetail)
+
+    <OperationContract()>
+    Function GetAllFoodBasketDetailsByFoodBasket(ByVal FoodBasketID As Integer) As List(Of FoodBasketDetail)
+
+    <OperationContract()>
+    Function GetAllFoodBaskets() As List(Of FoodBasket)
+
+    <OperationContract()>
+    Function GetAllFormulaSuppliers() As List(Of FormulaSupplier)
+
+    <OperationContract()>
+    Function GetAllGeographicArea() As List(Of GeographicArea)
+
+    <OperationContract()>
+    Function GetAllGeographicAreaDefinition() As List(Of GeographicAreaDefinition)
+
+    <OperationContract()>
+    Function GetAllGrocerySuppliers() As List(Of GrocerySupplier)
+
+    <OperationContract()>
+    Function GetAllRebateFormulaSuppliers() As List(Of FormulaSupplier)
+
+    <OperationContract()>
+    Function GetAllRepresentatives() As List(Of VendorRepresentative)
+
+    <OperationContract()>
+    Function GetAllVendorContactPersons() As List(Of VendorContactPerson)
+
+    <OperationContract()>
+    Function GetAllVendors() As List(Of Vendor)
+
+    <OperationContract()>
+    Function GetAssessedVendorViolationsForComplianceBuy(ByVal ComplianceBuyID As Integer) As List(Of VendorViolation)
+
+    <OperationContract()>
+    Function GetAssessedVendorViolationsForInventoryAudit(ByVal InventoryAuditID As Integer) As List(Of VendorViolation)
+
+    <OperationContract()>
+    Function GetAssessedVendorViolationsForMonitorVisit(ByVal MonitoringVisitID As Integer) As List(Of VendorViolation)
+
+    <OperationContract()>
+    Function GetAuthorizedStates(ByVal VendorOperationID As Integer) As List(Of VendorOperationToState)
+
+    <OperationContract()>
+    Function GetAvailableComplianceBuyEBTRedemptionTransactions(ByVal Filter As ComplianceBuySearchFilter) As List(Of ComplianceBuyEBTRedemptionTransaction)
+
+    <OperationContract()>
+    Function GetAvailableComplianceBuyFoodInstruments(ByVal Filter As ComplianceBuySearchFilter) As List(Of ComplianceBuyDetail)
+
+    <OperationContract()>
+    Function GetCommunicationTemplateByID(ByVal TemplateID As Integer) As VendorCommunicationTemplate
+
+    <OperationContract()>
+    Function GetCommunicationTemplateByName(ByVal Name As String) As VendorCommunicationTemplate
+
+    <OperationContract()>
+    Function GetCommunicationTemplatesByType(ByVal TypeID As Integer) As List(Of VendorCommunicationTemplate)
+
+    <OperationContract()>
+    Function GetComplianceBuy(ByVal ComplianceBuyID As Integer) As ComplianceBuy
+
+    <OperationContract()>
+    Function GetComplianceBuyParticipants() As List(Of MockParticipant)
+
+    <OperationContract()>
+    Function GetCurrentFITypeSettings() As VendorRiskAnalysisFISetting
+
+    <OperationContract()>
+    Function GetCurrentHighRisksByVendor(ByVal VendorID As Integer) As List(Of VendorHighRisk)
+
+    <OperationContract()>
+    Function GetCurrentInventorySurvey(ByVal VendorID As Integer) As InventorySurvey
+
+    <OperationContract()>
+    Function GetCurrentRiskAnalysisSetting() As VendorRiskAnalysisSetting
+
+    <OperationContract()>
+    Function GetCurrentVendorOperation(ByVal VendorID As Integer) As VendorOperation
+
+    <OperationContract()>
+    Function GetCurrentVendorPhysicalAddress(ByVal VendorID As Integer) As Address
+
+    <OperationContract()>
+    Function GetDisqualification(ByVal DisqualificationID As Integer) As VendorDisqualification
+
+    <OperationContract()>
+    Function GetDisqualificationByInvestigation(ByVal InvestigationID As Integer) As VendorDisqualification
+
+    <OperationContract()>
+    Function GetDisqualifications(ByVal VendorID As Integer) As List(Of VendorDisqualification)
+
+    <OperationContract()>
+    Function GetEducationalBuyParticipants() As List(Of MockParticipant)
+
+    <OperationContract()>
+    Function GetExistingOpenInvestigation(ByVal VendorID As Integer) As Investigation
+
+    <OperationContract()>
+    Function GetFIs(ByVal StartDate As Date, ByVal EndDate As Date) As List(Of FoodInstrument)
+
+    <OperationContract()>
+    Function GetFITypesForRiskAnalysisSettings(ByVal FISettings As VendorRiskAnalysisFISetting) As List(Of VendorRiskAnalysisFIType)
+
+    <OperationContract()>
+    Function GetFoodBasket(ByVal FoodBasketID As Integer) As FoodBasket
+
+    <OperationContract()>
+    Function GetFoodBasketAnalysis(ByVal FoodBasketAnalysisID As Integer) As FoodBasketAnalysis
+
+    <OperationContract()>
+    Function GetFormulaSupplierByID(ByVal FormulaSupplierID As Integer) As FormulaSupplier
+
+    <OperationContract()>
+    Function GetFormulaSupplierToAutomatedProcess() As List(Of FormulaSupplierToAutomatedProcess)
+
+    <OperationContract()>
+    Function GetGrocerySupplierByID(ByVal GrocerySupplierID As Integer) As GrocerySupplier
+
+    <OperationContract()>
+    Function GetHighRiskReasonsByHighRiskID(ByVal HighRiskID As Integer) As List(Of VendorHighRiskReason)
+
+    <OperationContract()>
+    Function GetHoursOfOperation(ByVal VendorID As Integer) As List(Of HoursOfOperation)
+
+    <OperationContract()>
+    Function GetInventorySurvey(ByVal InventorySurveyID As Integer) As InventorySurvey
+
+    <OperationContract()>
+    Function GetInventorySurveyItems(ByVal InventorySurveyID As Integer) As List(Of InventorySurveyDetail)
+
+    <OperationContract()>
+    Function GetInvestigation(ByVal InvestigationID As Integer) As Investigation
+
+    <OperationContract()>
+    Function GetInvestigationByComplianceBuy(ByVal ComplianceBuyID As Integer) As Investigation
+
+    <OperationContract()>
+    Function GetInvestigationByInventoryAudit(ByVal InventoryAuditID As Integer) As Investigation
+
+    <OperationContract()>
+    Function GetInvestigations(ByVal VendorID As Integer) As List(Of Investigation)
+
+    <OperationContract()>
+    Function GetInvestigators() As List(Of InvestigationPerson)
+
+    <OperationContract()>
+    Function GetLastestDisqualification(ByVal VendorID As Integer) As VendorDisqualification
+
+    <OperationContract()>
+    Function GetLatestFoodBasketAnalysisByPriceSurveyId(ByVal PriceSurveyID As Integer) As FoodBasketAnalysis
+
+    <OperationContract()>
+    Function GetMockParticipantbyId(ByVal MockParticipantID As Integer) As MockParticipant
+
+    <OperationContract()>
+    Function GetMockParticipants(ByVal Filter As ComplianceBuySearchFilter) As List(Of MockParticipant)
+
+    <OperationContract()>
+    Function GetMonitoringVisit(ByVal MonitoringVisitID As Integer) As MonitoringVisit
+
+    <OperationContract()>
+    Function GetMonitoringVisitObservationsByMonitoringVisit(ByVal MonitoringVisitID As Integer) As List(Of MonitoringVisitObservation)
+
+    <OperationContract()>
+    Function GetMonitoringVisits(ByVal VendorID As Integer) As List(Of MonitoringVisit)
+
+    <OperationContract()>
+    Function GetNewInventorySurveyItems(ByVal PeerGroupID As Integer, ByVal EffectiveDate As Date?, ByVal FoodSubcategoryID As Integer?) As List(Of InventorySurveyDetail)
+
+    <OperationContract()>
+    Function GetOpenInvestigations(ByVal VendorID As Integer) As List(Of Investigation)
+
+    <OperationContract()>
+    Function GetPriorVendorViolationsAssessed(ByVal VendorViolationID As Integer) As List(Of VendorViolation)
+
+    <OperationContract()>
+    Function GetPriorVendorViolationsAssessedByViolation(ByVal CurrentViolationID As Integer, ByVal VendorID As Integer) As List(Of VendorViolation)
+
+    <OperationContract()>
+    Function GetRiskAnalysisSettingByID(ByVal VendorRiskAnalysisSettingID As Integer) As VendorRiskAnalysisSetting
+
+    <OperationContract()>
+    Function GetSurveyDistributionList(ByVal SampleLevelName As String, ByVal SampleLevelLocationID As Integer) As List(Of SurveyDistributionList)
+
+    <OperationContract()>
+    Function GetUnassessedVendorViolationsForComplianceBuy(ByVal ComplianceBuyID As Integer) As List(Of VendorViolation)
+
+    <OperationContract()>
+    Function GetUnassessedVendorViolationsForInventoryAudit(ByVal InventoryAuditID As Integer) As List(Of VendorViolation)
+
+    <OperationContract()>
+    Function GetUnassessedVendorViolationsForMonitorVisit(ByVal MonitoringVisitID As Integer) As List(Of VendorViolation)
+
+    <OperationContract()>
+    Function GetVendor(ByVal VendorID As Integer) As Vendor
+
+    <OperationContract()>
+    Function GetVendorAppeal(ByVal VendorAppealID As Integer) As VendorAppeal
+
+    <OperationContract()>
+    Function GetVendorAppealByInvestigation(ByVal InvestigationID As Integer) As VendorAppeal
+
+    <OperationContract()>
+    Function GetVendorAppealHearings(ByVal VendorAppealID As Integer) As List(Of VendorAppealHearing)
+
+    <OperationContract()>
+    Function GetVendorAppealRepresentative(ByVal VendorRepresentativeID As Integer) As VendorRepresentative
+
+    <OperationContract()>
+    Function GetVendorAppealRepresentatives(ByVal VendorAppealID As Integer) As List(Of VendorRepresentative)
+
+    <OperationContract()>
+    Function GetVendorAppeals(ByVal VendorID As Integer) As List(Of VendorAppeal)
+
+    <OperationContract()>
+    Function GetVendorAppealViolationsReverseds(ByVal VendorAppealID As Integer) As List(Of VendorAppealViolationsReversed)
+
+    <OperationContract()>
+    Function GetVendorBySNAPID(ByVal SNAPID As String) As Vendor
+
+    <OperationContract()>
+    Function GetVendorByWicID(ByVal WicID As String) As Vendor
+
+    <OperationContract()>
+    Function GetVendorCommunication(ByVal VendorCommunicationID As Integer) As VendorCommunication
+
+    <OperationContract()>
+    Function GetVendorContactPerson(ByVal VendorContactPersonID As Integer) As VendorContactPerson
+
+    <OperationContract()>
+    Function GetVendorContactPersonByPerson(ByVal PersonID As Integer) As VendorContactPerson
+
+    <OperationContract()>
+    Function GetVendorContactPersons(ByVal VendorID As Integer) As List(Of VendorContactPerson)
+
+    <OperationContract()>
+    Function GetVendorFIs(ByVal VendorID As Integer, ByVal StartDate As Date, ByVal EndDate As Date) As List(Of FoodInstrument)
+
+    <OperationContract()>
+    Function GetVendorFoodInstrumentOverpayment(ByVal StartDate As Date?, ByVal EndDate As Date?) As List(Of VendorPriceSurveyOverpayment)
+
+    <OperationContract()>
+    Function GetVendorOnlyByWicID(ByVal WicID As String) As Vendor
+
+    <OperationContract()>
+    Function GetVendorOpenedComplianceBuy(ByVal VendorID As Integer) As ComplianceBuy
+
+    <OperationContract()>
+    Function GetVendorOperation(ByVal VendorOperationID As Integer) As VendorOperation
+
+    <OperationContract()>
+    Function GetVendorOwner(ByVal VendorOwnerID As Integer) As VendorOwner
+
+    <OperationContract()>
+    Function GetVendorOwners(ByVal VendorID As Integer) As List(Of VendorOwner)
+
+    <OperationContract()>
+    Function GetVendorParent(ByVal VendorParentID As Integer) As VendorParent
+
+    <OperationContract()>
+    Function GetVendorParentAll() As List(Of VendorParent)
+
+    <OperationContract()>
+    Function GetVendorParentExistingMatches(ByVal VendorParentID As Integer) As List(Of VendorParent)
+
+    <OperationContract()>
+    Function GetVendorParentVendors(ByVal VendorParentID As Integer) As List(Of Vendor)
+
+    <OperationContract()>
+    Function GetVendorPhysicalAddressHistory(ByVal VendorID As Integer) As List(Of Address)
+
+    <OperationContract()>
+    Function GetVendorRiskAnalysisByID(ByVal VendorRiskAnalysisID As Integer) As VendorRiskAnalysis
+
+    <OperationContract()>
+    Function GetVendorTermination(ByVal VendorTerminationID As Integer) As VendorTermination
+
+    <OperationContract()>
+    Function GetVendorToVendorOwners(ByVal VendorID As Integer) As List(Of VendorToVendorOwner)
+
+    <OperationContract()>
+    Function GetVendorToVendorRiskAnalysisByRiskAnalysisID(ByVal RiskAnalysisID As Integer, ByVal VendorID As Integer) As VendorToVendorRiskAnalysis
+
+    <OperationContract()>
+    Function GetVendorViolation(ByVal VendorViolationID As Integer) As VendorViolation
+
+    <OperationContract()>
+    Function GetVendorViolations(ByVal VendorID As Integer) As List(Of VendorViolation)
+
+    <OperationContract()>
+    Function GetVendorViolationsForInvestigation(ByVal InvestigationID As Integer) As List(Of VendorViolation)
+
+    <OperationContract()>
+    Function GetVendorViolationsForVendorHistory(ByVal VendorID As Integer, ByVal SearchStartDate As Date) As List(Of VendorViolation)
+
+    <OperationContract()>
+    Function GetVendorViolationToAssess(ByVal VendorViolationID As Integer, ByVal ViolationReviewPeriodDefinitionID As Integer, ByVal ContractExpirationExpiresViolations As Boolean) As VendorViolation
+
+    <OperationContract()>
+    Function GetVendorViolationToAssessForNewVendorViolation(ByVal ViolationID As Integer, _
+                                                             ByVal VendorID As Integer, _
+                                                             ByVal TriggeringEventTypeID As Integer, _
+                                                             ByVal TriggeringEventID As Integer, _
+                                                             ByVal TriggeringEventDate As Date, _
+                                                             ByVal ViolationReviewPeriodDefinitionID As Integer, _
+                                                             ByVal ContractExpirationExpiresViolations As Boolean) As VendorViolation
+
+    <OperationContract()>
+    Function GetVendorWicIdHistory(ByVal VendorID As Integer, ByVal StartDate As Date?, ByVal EndDate As Date?) As List(Of VendorWICIdHistory)
+
+    <OperationContract()>
+    Function GetViolation(ByVal ViolationID As Integer) As Violation
+
+    <OperationContract()>
+    Function GetViolationPenalties(ByVal ViolationID As Integer) As List(Of ViolationPenalty)
+
+    <OperationContract()>
+    Function GetViolationPenalty(ByVal ViolationPenaltyID As Integer) As ViolationPenalty
+
+    <OperationContract()>
+    Function GetViolations(ByVal ActiveOnly As Boolean) As List(Of Violation)
+
+    <OperationContract()>
+    Function InsertOrUpdateAppealHearing(ByVal VendorAppealHearing As VendorAppealHearing) As VendorAppealHearing
+
+    <OperationContract()>
+    Function InsertOrUpdateAppealRepresentative(ByVal VendorRepresentative As VendorRepresentative) As VendorRepresentative
+
+    <OperationContract()>
+    Function InsertOrUpdateComplianceBuy(ByVal InvestigationID As Integer?, ByVal ComplianceBuy As ComplianceBuy) As Tuple(Of Integer?, Boolean, Boolean)
+
+    <OperationContract()>
+    Function InsertOrUpdateEducationalBuyByServerID(ByVal ServerID As Integer, ByVal EducationalBuy As EducationalBuy) As EducationalBuy
+
+    <OperationContract()>
+    Function InsertOrUpdateFoodBasket(ByVal FoodBasket As FoodBasket) As FoodBasket
+
+    <OperationContract()>
+    Function InsertOrUpdateFoodBasketAnalysis(ByVal FoodBasketAnalysis As FoodBasketAnalysis) As Integer
+
+    <OperationContract()>
+    Function InsertOrUpdateFoodBasketDetail(ByVal FoodBasketDetail As FoodBasketDetail) As FoodBasketDetail
+
+    <OperationContract()>
+    Function InsertOrUpdateFormulaSupplier(ByVal FormulaSupplier As FormulaSupplier) As FormulaSupplier
+
+    <OperationContract()>
+    Function InsertOrUpdateGeographicArea(ByVal GeographicArea As GeographicArea) As GeographicArea
+
+    <OperationContract()>
+    Function InsertOrUpdateGeographicAreaDefinition(ByVal GeographicAreaDefinitions As List(Of GeographicAreaDefinition)) As List(Of GeographicAreaDefinition)
+
+    <OperationContract()>
+    Function InsertOrUpdateGrocerySupplier(ByVal GrocerySupplier As GrocerySupplier) As GrocerySupplier
+
+    <OperationContract()>
+    Function InsertOrUpdateHighRisk(ByVal HighRisk As VendorHighRisk) As VendorHighRisk
+
+    <OperationContract()>
+    Function InsertOrUpdateHighRiskReasons(ByVal HighRiskReasons As IList(Of VendorHighRiskReason)) As List(Of VendorHighRiskReason)
+
+    <OperationContract()>
+    Sub InsertOrUpdateHoursOfOperation(ByVal HoursOfOperation As HoursOfOperation)
+
+    <OperationContract()>
+    Function InsertOrUpdateInventorySurvey(ByVal InventorySurvey As InventorySurvey) As InventorySurvey
+
+    <OperationContract()>
+    Function InsertOrUpdateManageVendorForms(ByVal ManageVendorForm As VendorManageForm) As VendorManageForm
+
+    <OperationContract()>
+    Function InsertOrUpdateManageVendorFormsDetail(ByVal ManageVendorFormDetail As VendorManageFormDetail) As VendorManageFormDetail
+
+    <OperationContract()>
+    Function InsertOrUpdateMockParticipant(ByVal MockParticipant As MockParticipant) As MockParticipant
+
+    <OperationContract()>
+    Function InsertOrUpdatePhone(ByVal Phone As Phone) As Integer
+
+    <OperationContract()>
+    Function InsertOrUpdateVendor(ByVal VendorStatus As Integer, _
+                                  ByVal Vendor As Vendor, _
+                                  ByVal Address As Address, _
+                                  ByVal VendorOperation As VendorOperation, _
+                                  ByVal HoursOfOperations As List(Of HoursOfOperation), _
+                                  ByVal VendorOwners As List(Of VendorOwner), _
+                                  ByVal VendorToVendorOwners As List(Of VendorToVendorOwner), _
+                                  ByVal VendorOperationToStates As List(Of VendorOperationToState), _
+                                  ByVal SlotOverrideRequired As Boolean, _
+                                  ByVal SlotOverrideAuthorized As Boolean, _
+                                  ByVal AssessmentAnswers As List(Of AssessmentAnswer)) As Vendor
+
+    <OperationContract()>
+    Function InsertOrUpdateVendorAppeal(ByVal VendorAppeal As VendorAppeal) As VendorAppeal
+
+    <OperationContract()>
+    Function InsertOrUpdateVendorAppealViolationsReversed(ByVal VendorAppealViolationsReversed As VendorAppealViolationsReversed) As VendorAppealViolationsReversed
+
+    <OperationContract()>
+    Function InsertOrUpdateVendorContactPerson(ByVal VendorContactPerson As VendorContactPerson) As VendorContactPerson
+
+    <OperationContract()>
+    Function InsertOrUpdateVendorDisqualification(ByVal VendorDisqualification As VendorDisqualification) As VendorDisqualification
+
+    <OperationContract()>
+    Function InsertOrUpdateVendorInvestigation(ByVal Investigation As Investigation) As Investigation
+
+    <OperationContract()>
+    Function InsertOrUpdateVendorMonitoringVisit(ByVal MonitoringVisit As MonitoringVisit) As MonitoringVisit
+
+    <OperationContract()>
+    Function InsertOrUpdateVendorOperation(ByVal VendorOperation As VendorOperation) As Integer
+
+    <OperationContract()>
+    Function InsertOrUpdateVendorParent(ByVal VendorParent As VendorParent) As VendorParent
+
+    <OperationContract()>
+    Function InsertOrUpdateVendorParentOwner(ByVal VendorParentOwner As VendorParentOwner) As VendorParentOwner
+
+    <OperationContract()>
+    Function InsertOrUpdateVendorPortalVendorOwner(ByVal Vendor As Vendor, ByVal VendorOwner As VendorOwner, ByVal VendorToVendorOwner As VendorToVendorOwner) As VendorOwner
+
+    <OperationContract()>
+    Function InsertOrUpdateVendorToVendorOwner(ByVal VendorToVendorOwner As VendorToVendorOwner) As VendorToVendorOwner
+
+    <OperationContract()>
+    Function InsertOrUpdateVendorViolation(ByVal VendorViolation As VendorViolation) As VendorViolation
+
+    <OperationContract()>
+    Function InsertOrUpdateViolation(ByVal Violation As Violation) As Violation
+
+    <OperationContract()>
+    Function InsertOrUpdateViolationPenalty(ByVal ViolationPenalty As ViolationPenalty) As ViolationPenalty
+
+    <OperationContract()>
+    Function InsertRiskAnalysisFISetting(ByVal VendorRiskAnalysisFISetting As VendorRiskAnalysisFISetting) As VendorRiskAnalysisFISetting
+
+    <OperationContract()>
+    Function InsertRiskAnalysisSetting(ByVal VendorRiskAnalysisSetting As VendorRiskAnalysisSetting) As VendorRiskAnalysisSetting
+
+    <OperationContract()>
+    Function RunAnalysis(ByVal Filter As VendorHighRiskAnalysisFilter) As List(Of VendorToVendorRiskAnalysis)
+
+    <OperationContract()>
+    Function SaveAlternateUnitOfMeasure(ByVal AlternateUnitOfMeasure As AlternateUnitOfMeasure) As Integer
+
+    <OperationContract()>
+    Sub SaveComplianceBuyScannedFileInformation(ByVal ScannedDocument As ComplianceBuyToScannedDocument)
+
+    <OperationContract()>
+    Sub SaveFormulaSupplierToAutomatedProcess(ByVal FormulaSupplierToAutomatedProcess As FormulaSupplierToAutomatedProcess)
+
+    <OperationContract()>
+    Sub SaveInvestigationScannedFileInformation(ByVal ScannedDocument As InvestigationToScannedDocument)
+
+    <OperationContract()>
+    Sub SaveMonitoringVisitScannedFileInformation(ByVal ScannedDocument As MonitoringVisitToScannedDocument)
+
+    <OperationContract()>
+    Function SaveRiskAnalysis(ByVal VendorRiskAnalysis As VendorRiskAnalysis) As Integer
+
+    <OperationContract()>
+    Function SearchForComplianceBuySearchItems(ByVal Filter As ComplianceBuySearchFilter) As List(Of ComplianceBuySearchResult)
+
+    <OperationContract()>
+    Function UpdateVendor(ByVal Vendor As Vendor) As Vendor
+
+    <OperationContract()>
+    Function UpdateVendorPhysicalAddress(ByVal VendorID As Integer, ByVal NewAddress As Address) As Integer
+
+    <OperationContract()>
+    Function VendorSearch(ByVal Filter As VendorSearchFilter) As List(Of VendorSearchResult)
+
+    <OperationContract()>
+    Sub WriteEmailToCommunicationLog(ByVal VendorCommunication As VendorCommunication, ByVal Message As String)
+
+    <OperationContract()>
+    Sub WritePrintToCommunicationLog(ByVal VendorCommunication As VendorCommunication, ByVal Message As List(Of Byte))
+
+    <OperationContract()>
+    Sub WriteToCommunicationLog(ByVal VendorCommunication As VendorCommunication)
+
 End Interface

@@ -9,4 +9,10 @@ Partial Public Interface IVendorDataService
     <OperationContract()>
     Function SearchVendorPriceSurveyAndMinimumInventoryDefintion(ByVal FoodSubcategoryID As Integer) As Integer
 
+    <OperationContract()>
+    Function GetCurrentVendorMinimumInventory(ByVal PeerGroupID As Integer) As VendorMinimumInventory
+
+    <OperationContract()>
+    Function InsertVendorMinimumInventory(ByVal VendorMinimumInventory As VendorMinimumInventory) As Integer
+
 End Interface

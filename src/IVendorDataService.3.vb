@@ -10,4 +10,10 @@ Partial Public Interface IVendorDataService
     <OperationContract()>
     Function GetInventoryAuditRedemptionData(ByVal filter As InventoryAuditRedemptionFilter) As List(Of InventoryAuditRedemptionRow)
 
+    <OperationContract()>
+    Function GetInventoryAuditUPCList(ByVal filter As InventoryAuditRedemptionFilter) As List(Of UPC)
+
+    <OperationContract()>
+    Function InsertOrUpdateInventoryAudit(ByVal InvestigationID As Integer, ByVal InventoryAudit As InventoryAudit) As InventoryAudit
+
 End Interface

@@ -13,4 +13,16 @@ Partial Public Interface IVendorDataService
     <OperationContract()>
     Function DeleteTIPReportDetails(ByVal TIPReportID As Integer) As Boolean
 
+    <OperationContract()>
+    Function GetTIPReport(ByVal TIPReportID As Integer) As TIPReport
+
+    <OperationContract()>
+    Function GetTIPReportDetails(ByVal TIPReportID As Integer) As List(Of TIPReportDetail)
+
+    <OperationContract()>
+    Function InsertOrUpdateTipReport(ByVal TIPReport As TIPReport) As TIPReport
+
+    <OperationContract()>
+    Function SaveTipReportDetail(ByVal TIPReportDetail As TIPReportDetail) As Boolean
+
 End Interface

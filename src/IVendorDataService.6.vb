@@ -24,4 +24,44 @@ Partial Public Interface IVendorDataService
     <OperationContract()>
     Function MassPeerGroupUpdate(_List As List(Of MassPeerGroupEvalItem)) As Boolean
 
+    <OperationContract()>
+    Function AssignPeerGroup(ByVal PeerGroupAssignment As PeerGroupAssignment) As Integer
+
+    <OperationContract()>
+    <TransactionFlow(TransactionFlowOption.Allowed)>
+    Function DeletePeerGroup(ByVal PeerGroup As PeerGroup) As Boolean
+
+    <OperationContract()>
+    Function GetActivePeerGroupCriteriaSettings() As PeerGroupCriteriaSetting
+
+    <OperationContract()>
+    Function GetAllPeerGroups() As List(Of PeerGroup)
+
+    <OperationContract()>
+    Function GetAllPeerGroupsIncludingInactive() As List(Of PeerGroup)
+
+    <OperationContract()>
+    Function GetAssignedPeerGroupCriteriaSettings(ByVal PeerGroupCriteriaSettingID As Integer) As PeerGroupCriteriaSetting
+
+    <OperationContract()>
+    Function GetCriteria(ByVal PeerGroupID As Integer) As PeerGroupCriteria
+
+    <OperationContract()>
+    Function GetCriteriaForAllPeerGroups() As List(Of PeerGroupCriteria)
+
+    <OperationContract()>
+    Function GetCurrentPeerGroupAssignment(ByVal VendorID As Integer) As PeerGroupAssignment
+
+    <OperationContract()>
+    Function GetPeerGroup(ByVal PeerGroupID As Integer) As PeerGroup
+
+    <OperationContract()>
+    Function GetVendorPeerGroupAssignment(ByVal VendorID As Integer, ByVal AsOfDate As Date) As PeerGroupAssignment
+
+    <OperationContract()>
+    Function InsertOrUpdatePeerGroup(ByVal PeerGroup As PeerGroup, ByVal PeerGroupCriteria As PeerGroupCriteria) As Integer
+
+    <OperationContract()>
+    Function InsertPeerGroupCriteriaSetting(ByVal PeerGroupCriteriaSetting As PeerGroupCriteriaSetting) As PeerGroupCriteriaSetting
+
 End Interface

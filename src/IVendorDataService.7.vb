@@ -9,4 +9,26 @@ Partial Public Interface IVendorDataService
     ''' <returns>Matching farmers market information.</returns>
     <OperationContract()>
     Function GetFarmersMarketInfoByCriteria(ByVal FarmerName As String, ByVal MarketName As String, ByVal SeasonID As Integer) As List(Of FarmersMarketSearch_Result)
+
+    <OperationContract()>
+    Function GetAllFarmersMarkets() As List(Of FarmersMarket)
+
+    <OperationContract()>
+    Function GetAllFarmersMarketVendors() As List(Of FarmersMarketVendor)
+
+    <OperationContract()>
+    Function GetAllFarmersMarketVendorWICIdHistory() As List(Of FarmersMarketVendorWICIdHistory)
+
+    <OperationContract()>
+    Function GetFarmersMarketById(ByVal FarmersMarketID As Integer) As FarmersMarket
+
+    <OperationContract()>
+    Function GetFarmersMarketVendorbyId(ByVal FarmersMarketVendorID As Integer) As FarmersMarketVendor
+
+    <OperationContract()>
+    Function GetFarmersMarketVendorWICIdHistorybyWICId(ByVal FarmersMarketVendorWICId As String) As FarmersMarketVendorWICIdHistory
+
+    <OperationContract()>
+    Function GetFMNPVendorBatchFile() As List(Of FMNPVendorForBatchFile)
+
 End Interface

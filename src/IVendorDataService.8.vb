@@ -19,4 +19,49 @@ Partial Public Interface IVendorDataService
     Function GetVendorAuthorizationPrintoutByModel(ByVal model As VendorInformation) As Byte()
 #End Region
 
+    <OperationContract()>
+    Function BeginReauthorization(ByVal VendorID As Integer, ByVal CurrentExpirationDate As Date, ByVal Address As Address) As VendorAuthorization
+
+    <OperationContract()>
+    Function CreateNewVendorAuthorization(ByVal VendorID As Integer, _
+                                          ByVal VendorOperationID As Integer, _
+                                          ByVal AssessmentAnswers As List(Of AssessmentAnswer), _
+                                          ByVal IsReAuthorization As Boolean, _
+                                          ByVal SlotOverrideRequired As Boolean, _
+                                          ByVal SlotOverrideAuthorized As Boolean, _
+                                          ByVal Address As Address) As VendorAuthorization
+
+    <OperationContract()>
+    Function GetCurrentVendorAuthorization(ByVal VendorID As Integer) As VendorAuthorization
+
+    <OperationContract()>
+    Function GetReAuthorization(ByVal VendorID As Integer) As VendorAuthorization
+
+    <OperationContract()>
+    Function GetVendorAuthorization(ByVal VendorAuthorizationID As Integer) As VendorAuthorization
+
+    <OperationContract()>
+    Function GetVendorAuthorizationHistory(ByVal VendorID As Integer) As List(Of VendorAuthorization)
+
+    <OperationContract()>
+    Function GetVendorAuthorizationStep(ByVal VendorAuthorizationStepID As Integer) As VendorAuthorizationStep
+
+    <OperationContract()>
+    Function GetVendorAuthorizationSteps(ByVal VendorAuthorizationID As Integer) As List(Of VendorAuthorizationStep)
+
+    <OperationContract()>
+    Sub UpdateVendorAuthorization(ByVal VendorAuthorization As VendorAuthorization)
+
+    <OperationContract()>
+    Function UpdateVendorAuthorizationStep(ByVal VendorAuthorizationStep As VendorAuthorizationStep) As VendorAuthorizationStep
+
+    <OperationContract()>
+    Function SaveScannedFileInformation(ByVal ScannedDocument As VendorAuthorizationToScannedDocument) As Integer
+
+    <OperationContract()>
+    Function GetVendorSignature(ByVal VendorAuthorizationID As Integer) As VendorSignature
+
+    <OperationContract()>
+    Sub SaveVendorSignature(ByVal VendorSignature As VendorSignature)
+
 End Interface

@@ -25,4 +25,19 @@ Partial Public Interface IVendorDataService
     <OperationContract()>
     Function IsVendorApplicationUpdated(ByVal model As VendorInformation) As Boolean
 
+    <OperationContract()>
+    Function GetCorporateBankInfo(ByVal VendorParentID As Integer) As CorporateBankInfo
+
+    <OperationContract()>
+    Function InsertOrUpdateCorporateBankInfo(ByVal CorporateBankInfo As CorporateBankInfo) As Integer
+
+    <OperationContract()>
+    Function GetAllVendorBankInfo() As List(Of VendorBankInfo)
+
+    <OperationContract()>
+    Function GetVendorBankInfo(ByVal VendorID As Integer) As VendorBankInfo
+
+    <OperationContract()>
+    Function InsertOrUpdateVendorBankInfo(ByVal VendorBankInfo As VendorBankInfo) As Integer
+
 End Interface

@@ -11,6 +11,12 @@ Imports System.Runtime.InteropServices
 Public Class ImageDocumentStream
     Inherits System.IO.MemoryStream
 
+    ''' <summary>
+    ''' Opaque black and opaque white as ARGB values.
+    ''' </summary>
+    Private Const ARGB_COLOR_BLACK As Integer = &HFF000000
+    Private Const ARGB_COLOR_WHITE As Integer = &HFFFFFFFF
+
 #Region "Default Settings "
 
     ''' <summary>

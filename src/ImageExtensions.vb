@@ -221,11 +221,14 @@ Public Module ImageExtensions
 					Next
 
 				Case PixelFormat.Format24bppRgb
-					' Three bytes per pixel with no alpha channel.
-					For i As Int32 = 0 To upperBound Step 3
-						data(i) = CByte(data(i + 2) * GrayscaleRedFactor + data(i + 1) * GrayscaleGreenFactor + data(i) * GrayscaleBlueFactor)
-						data(i + 1) = data(i)
-						data(i + 2) = data(i)
+					' Three bytes per pixel with no alpha channel; each row is padded to its stride.
+					Dim stride As Int32 = data.Length \ image.Height
+					For row As Int32 = 0 To upperBound Step stride
+						For i As Int32 = row To row + image.Width * 3 - 1 Step 3
+							data(i) = CByte(data(i + 2) * GrayscaleRedFactor + data(i + 1) * GrayscaleGreenFactor + data(i) * GrayscaleBlueFactor)
+							data(i + 1) = data(i)
+							data(i + 2) = data(i)
+						Next
 					Next
 			End Select
 

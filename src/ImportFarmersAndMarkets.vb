@@ -92,8 +92,8 @@ Public Class ImportFarmersAndMarkets
     If DuplicateMarketStampCount > 0 Then ResultsMsg += DuplicateMarketStampCount & " duplcate Market(s) could not be added. " & vbCrLf
   End Sub
   ''' <summary>
-  ''' Farmers are matched by Stamp. A farmer's Link must equal the Code of a market in
-  ''' ExistingMarkets, or the dictionary lookup throws KeyNotFoundException.
+  ''' Farmers are matched by Stamp. A farmer whose Link equals the Code of no market in
+  ''' ExistingMarkets is counted as without a market and not added.
   ''' </summary>
   Public Sub ProcessFarmers()
     For Each line In m_Lines
@@ -170,7 +170,11 @@ Public Class ImportFarmersAndMarkets
       wicId.ExpiryDate = DefaultContractEnd
       newFarmer.Historys.Add(wicId)
       Dim linkstamp As String = recordMatch.Groups("Link").Value.Trim
-      Dim linkmatch As Boolean = True
+      Dim linkmatch As Boolean = DicExistingMarkets.ContainsKey(linkstamp)
+      If Not linkmatch Then
+        FarmersWithNoMarket += 1
+        Return
+      End If
       newFarmer.FarmersMarketID = Me.DicExistingMarkets(linkstamp).ID
       ' For a repeated stamp the first record is kept and the later ones are only counted.
       If ImportedFarmers.ContainsKey(stamp) Then

@@ -287,6 +287,15 @@ Public MustInherit Class Individual
     Private _IsRaceObserved As Boolean?
 
     ''' <summary>
+    ''' The individual's tobacco use category; SmokeCategory is the category object loaded with
+    ''' the individual.
+    ''' </summary>
+    <DataMember()>
+    Public Overridable Property SmokeCategoryID As Integer?
+    <DataMember()>
+    Public Overridable Property SmokeCategory As Lookup.SmokeCategory
+
+    ''' <summary>
     ''' Controls whether FosterIncomeContact is loaded at all.
     ''' </summary>
     <DataMember()>
@@ -658,7 +667,7 @@ Public MustInherit Class Individual
             If ID > 0 AndAlso Not m_IsEverCertified.HasValue Then
                 Return DataServicesFactory.GetCertificationDataService.IsIndividualCertifiedAtleastOnce(ID)
             End If
-            Return m_IsEverCertified.Value
+            Return m_IsEverCertified.GetValueOrDefault()
         End Get
     End Property
     Private m_IsEverCertified As Boolean?
@@ -948,7 +957,7 @@ Public MustInherit Class Individual
     ''' </summary>
     ''' <value>The online applicant status.</value>
     ''' <remarks></remarks>
-    Public Property OnlineApplicantStatus As OnlineApplicantStatus
+    Public Property OnlineApplicantStatus As Lookup.OnlineApplicantStatus
         Get
             ' Same lookup rule as ProofOfFosterCare, resolved against the configured online
             ' applicant statuses.
@@ -957,7 +966,7 @@ Public MustInherit Class Individual
             End If
             Return m_OnlineApplicantStatus
         End Get
-        Set(value As OnlineApplicantStatus)
+        Set(value As Lookup.OnlineApplicantStatus)
             m_OnlineApplicantStatus = value
             If m_OnlineApplicantStatus IsNot Nothing Then
                 OnlineApplicantStatusID = m_OnlineApplicantStatus.ID
@@ -966,7 +975,7 @@ Public MustInherit Class Individual
             End If
         End Set
     End Property
-    Private m_OnlineApplicantStatus As OnlineApplicantStatus
+    Private m_OnlineApplicantStatus As Lookup.OnlineApplicantStatus
     ''' <summary>
     ''' Gets a bool value specifying whether the individual is a woman or not.
     ''' </summary>
@@ -1111,7 +1120,7 @@ Public MustInherit Class Individual
         ' True. Termination, ineligibility or death sets only IsCertified to False, because
         ' having been certified once stays true. Any other action only refreshes WicStatus.
         m_WicStatus = DataServicesFactory.GetCertificationDataService().GetIndividualWICStatus(ID)
-        If CertAction = WICStatusChangeAction.AuditApproved OrElse CertAction = WICStatusChangeAction.CertificationReinstated Then
+        If CertAction = WICStatusChangeAction.Certified OrElse CertAction = WICStatusChangeAction.CertificationReinstated Then
             m_IsCertified = True
             m_IsEverCertified = True
         ElseIf CertAction = WICStatusChangeAction.CertificationTerminated OrElse
@@ -1167,6 +1176,12 @@ Public MustInherit Class Individual
 #End Region
 
 #Region " WIC Category "
+
+    ''' <summary>
+    ''' True while the individual's category still makes them eligible (a child until the fifth
+    ''' birthday, a woman by her category and pregnancy dates).
+    ''' </summary>
+    Public MustOverride ReadOnly Property IsCategorilyEligible As Boolean
 
     ''' <summary>
     ''' Get category name of the Individual in the system.

@@ -2,7 +2,9 @@
 ''' Orders people from youngest to oldest. A later birth date sorts first.
 ''' </summary>
 Public Class IndividualComparerForFoodIssuance
-    Public Function Compare(x As Individual, y As Individual) As Integer
+    Implements IComparer(Of Individual)
+
+    Public Function Compare(x As Individual, y As Individual) As Integer Implements IComparer(Of Individual).Compare
         ' Equal birth dates compare as 0, so their relative order is left to the sort.
         If x.DateOfBirth = y.DateOfBirth Then
             Return 0

@@ -44,6 +44,7 @@ Imports System.Runtime.Serialization
 #End Region
 
 #Region "PrimitiveProperties"
+    Private _InventoryAuditID As Int32
     <DataMember()> Public Overloads Property InventoryAuditID As Int32
         Get
             Return _InventoryAuditID
@@ -53,6 +54,7 @@ Imports System.Runtime.Serialization
         End Set
     End Property
 
+    Private _UPCID As Int32?
     <DataMember()> Public Overloads Property UPCID As Int32?
         Get
             Return _UPCID
@@ -62,6 +64,7 @@ Imports System.Runtime.Serialization
         End Set
     End Property
 
+    Private _FoodSubCategoryID As Int32
     <DataMember()> Public Overloads Property FoodSubCategoryID As Int32
         Get
             Return _FoodSubCategoryID
@@ -71,6 +74,7 @@ Imports System.Runtime.Serialization
         End Set
     End Property
 
+    Private _Price1 As Decimal
     <DataMember()> Public Overloads Property Price1 As Decimal
         Get
             Return _Price1
@@ -80,6 +84,7 @@ Imports System.Runtime.Serialization
         End Set
     End Property
 
+    Private _PriceFactor As Decimal?
     <DataMember()> Public Overloads Property PriceFactor As Decimal?
         Get
             Return _PriceFactor
@@ -89,6 +94,7 @@ Imports System.Runtime.Serialization
         End Set
     End Property
 
+    Private _ShelfQuantity1 As System.Decimal
     <DataMember()> Public Overloads Property ShelfQuantity1 As System.Decimal
         Get
             Return _ShelfQuantity1
@@ -99,6 +105,7 @@ Imports System.Runtime.Serialization
     End Property
 
 
+    Private _StorageQuantity1 As System.Decimal
     <DataMember()> Public Overloads Property StorageQuantity1 As System.Decimal
         Get
             Return _StorageQuantity1
@@ -108,6 +115,7 @@ Imports System.Runtime.Serialization
         End Set
     End Property
 
+    Private _UnRedeemedFICount1 As Decimal?
     <DataMember()> Public Overloads Property UnRedeemedFICount1 As Decimal?
         Get
             Return _UnRedeemedFICount1
@@ -117,6 +125,7 @@ Imports System.Runtime.Serialization
         End Set
     End Property
 
+    Private _Price2 As System.Decimal?
     <DataMember()> Public Overloads Property Price2 As System.Decimal?
         Get
             Return _Price2
@@ -126,6 +135,7 @@ Imports System.Runtime.Serialization
         End Set
     End Property
 
+    Private _ShelfQuantity2 As System.Decimal?
     <DataMember()> Public Overloads Property ShelfQuantity2 As System.Decimal?
         Get
             Return _ShelfQuantity2
@@ -135,6 +145,7 @@ Imports System.Runtime.Serialization
         End Set
     End Property
 
+    Private _StorageQuantity2 As System.Decimal?
     <DataMember()> Public Overloads Property StorageQuantity2 As System.Decimal?
         Get
             Return _StorageQuantity2
@@ -144,6 +155,7 @@ Imports System.Runtime.Serialization
         End Set
     End Property
 
+    Private _UnRedeemedFICount2 As System.Decimal?
     <DataMember()> Public Overloads Property UnRedeemedFICount2 As System.Decimal?
         Get
             Return _UnRedeemedFICount2
@@ -153,6 +165,7 @@ Imports System.Runtime.Serialization
         End Set
     End Property
 
+    Private _InvoiceQuantity As Decimal?
     <DataMember()> Public Overloads Property InvoiceQuantity As Decimal?
         Get
             Return _InvoiceQuantity
@@ -162,6 +175,7 @@ Imports System.Runtime.Serialization
         End Set
     End Property
 
+    Private _InvoicedTotal As Decimal?
     <DataMember()> Public Overloads Property InvoicedTotal As Decimal?
         Get
             Return _InvoicedTotal
@@ -172,6 +186,7 @@ Imports System.Runtime.Serialization
     End Property
 
 
+    Private _RedeemedTotal As Decimal?
     <DataMember()> Public Overloads Property RedeemedTotal As Decimal?
         Get
             Return _RedeemedTotal
@@ -183,6 +198,7 @@ Imports System.Runtime.Serialization
 #End Region
 
 #Region "Reference Navigation"
+    Private m_FoodCategory As FoodCategory
     <DataMember()> Public Overloads Property FoodCategory As FoodCategory
         Get
             Return m_FoodCategory
@@ -192,6 +208,7 @@ Imports System.Runtime.Serialization
         End Set
     End Property
 
+    Private m_FoodSubcategory As FoodSubcategory
     <DataMember()> Public Overloads Property FoodSubcategory As FoodSubcategory
         Get
             Return m_FoodSubcategory
@@ -201,6 +218,7 @@ Imports System.Runtime.Serialization
         End Set
     End Property
 
+    Private m_UPC As UPC
     <DataMember()> Public Overloads Property UPC As UPC
         Get
             Return m_UPC
@@ -216,6 +234,7 @@ Imports System.Runtime.Serialization
     ''' Not a DataMember, so the parent audit is not carried across serialization.
     ''' </summary>
     Public Overloads Property InventoryAudit As InventoryAudit
+    Private m_InventoryAuditInvoices As List(Of InventoryAuditInvoice)
     <DataMember()> Public Overloads Property InventoryAuditInvoices() As List(Of InventoryAuditInvoice)
         Get
             ' Created lazily so callers and the invoice fixup can always call Contains, Add or Sum
@@ -311,6 +330,7 @@ Imports System.Runtime.Serialization
 End Class
 <DataContract()> Partial Public Class InventoryAuditInvoice
     Inherits ModelBase
+    Private _InventoryAuditDetailID As Int32
     <DataMember()> Public Overloads Property InventoryAuditDetailID As Int32
         Get
             Return _InventoryAuditDetailID
@@ -320,6 +340,7 @@ End Class
         End Set
     End Property
 
+    Private _DateReceived As DateTime
     <DataMember()> Public Overloads Property DateReceived As DateTime
         Get
             Return _DateReceived
@@ -329,6 +350,7 @@ End Class
         End Set
     End Property
 
+    Private _GrocerySupplierID As Int32?
     <DataMember()> Public Overloads Property GrocerySupplierID As Int32?
         Get
             Return _GrocerySupplierID
@@ -338,6 +360,7 @@ End Class
         End Set
     End Property
 
+    Private _FormulaSupplierID As Int32?
     <DataMember()> Public Overloads Property FormulaSupplierID As Int32?
         Get
             Return _FormulaSupplierID
@@ -346,6 +369,7 @@ End Class
             _FormulaSupplierID = Value
         End Set
     End Property
+    Private _UPC As [String]
     <DataMember()> Public Overloads Property UPC As [String]
         Get
             Return _UPC
@@ -355,6 +379,7 @@ End Class
         End Set
     End Property
 
+    Private _PriceFactor As Decimal
     <DataMember()> Public Overloads Property PriceFactor As Decimal
         Get
             Return _PriceFactor
@@ -364,6 +389,7 @@ End Class
         End Set
     End Property
 
+    Private _UPCDescription As [String]
     <DataMember()> Public Overloads Property UPCDescription As [String]
         Get
             Return _UPCDescription
@@ -373,6 +399,7 @@ End Class
         End Set
     End Property
 
+    Private _QuantityReceived As Decimal
     <DataMember()> Public Overloads Property QuantityReceived As Decimal
         Get
             Return _QuantityReceived
@@ -382,6 +409,7 @@ End Class
         End Set
     End Property
 
+    Private _WholeSalerName As [String]
     <DataMember()> Public Overloads Property WholeSalerName As [String]
         Get
             Return _WholeSalerName
@@ -391,6 +419,7 @@ End Class
         End Set
     End Property
 
+    Private _UnitPricePaid As Decimal
     <DataMember()> Public Overloads Property UnitPricePaid As Decimal
         Get
             Return _UnitPricePaid
@@ -400,6 +429,7 @@ End Class
         End Set
     End Property
 
+    Private _TotalPricePaid As Decimal
     <DataMember()> Public Overloads Property TotalPricePaid As Decimal
         Get
             Return _TotalPricePaid
@@ -409,6 +439,7 @@ End Class
         End Set
     End Property
 
+    Private _CommentThreadID As Int32?
     <DataMember()> Public Overloads Property CommentThreadID As Int32?
         Get
             Return _CommentThreadID
@@ -418,6 +449,7 @@ End Class
         End Set
     End Property
 
+    Private _InventoryAuditDetail As InventoryAuditDetail
     Public Overridable Property InventoryAuditDetail As InventoryAuditDetail
         Get
             Return _InventoryAuditDetail
@@ -458,6 +490,7 @@ End Class
 End Class
 <DataContract()> Partial Public Class InventoryAuditToScannedDocument
     Inherits ScannedDocument
+    Private _InventoryAuditID As Int32
     <DataMember()> Public Overloads Property InventoryAuditID As Int32
         Get
             Return _InventoryAuditID
@@ -467,6 +500,7 @@ End Class
         End Set
     End Property
 
+    Private m_InventoryAudit As InventoryAudit
     ''' <summary>
     ''' Not a DataMember, so only InventoryAuditID travels with the serialized document link.
     ''' </summary>

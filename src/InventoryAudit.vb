@@ -234,8 +234,8 @@ Public Class InventoryAudit
         Return Not CompletedDate.HasValue AndAlso
             Date1.HasValue AndAlso
             Date2.HasValue AndAlso
-            lkInventoryAuditDataSourceID.GetValueOrDefault.IsIn(LookupData.InventoryAuditDataSource.InvoiceRedemption, LookupData.InventoryAuditDataSource.PriceSurvey) AndAlso
-            lkInventoryAuditPriceFactorLevelID.GetValueOrDefault.IsIn(LookupData.InventoryAuditPriceFactorLevel.Subcategory, LookupData.InventoryAuditPriceFactorLevel.Category, LookupData.InventoryAuditPriceFactorLevel.Vendor)
+            lkInventoryAuditDataSourceID.GetValueOrDefault.IsIn(InventoryAuditDataSourceEnum.Redemption, InventoryAuditDataSourceEnum.PriceSurvey) AndAlso
+            lkInventoryAuditPriceFactorLevelID.GetValueOrDefault.IsIn(InventoryAuditPriceFactorLevelEnum.High, InventoryAuditPriceFactorLevelEnum.Average, InventoryAuditPriceFactorLevelEnum.Low)
     End Function
 
     ''' <summary>
@@ -284,10 +284,10 @@ Public Class InventoryAudit
                 Detail.RedeemedTotal = 0
             End If
             Dim PriceSurveyMatch = PriceSurveyRows.FirstOrDefault(Function(r) r.FoodSubCategoryID = Detail.FoodSubCategoryID AndAlso r.UpcID.GetValueOrDefault = Detail.UPCID.GetValueOrDefault)
-            ' The price factor comes from the other data source. InvoiceRedemption audits use the
+            ' The price factor comes from the other data source. Redemption audits use the
             ' price survey rows, and PriceSurvey audits use the redemption rows. A Nothing data
             ' source ID compares as not equal and falls to the Else branch.
-            If Me.lkInventoryAuditDataSourceID = LookupData.InventoryAuditDataSource.InvoiceRedemption Then
+            If Me.lkInventoryAuditDataSourceID = InventoryAuditDataSourceEnum.Redemption Then
                 If PriceSurveyMatch IsNot Nothing AndAlso (Not Detail.PriceFactor.HasValue OrElse Not Detail.PriceFactor.Value = PriceSurveyMatch.GetPriceFactor(Me.lkInventoryAuditPriceFactorLevelID)) Then
                     UpdateRedemptionSummaryFields = True
                     Detail.PriceFactor = PriceSurveyMatch.GetPriceFactor(Me.lkInventoryAuditPriceFactorLevelID)
@@ -295,7 +295,7 @@ Public Class InventoryAudit
                     UpdateRedemptionSummaryFields = True
                     Detail.PriceFactor = 0
                 End If
-            ElseIf Me.lkInventoryAuditDataSourceID = LookupData.InventoryAuditDataSource.PriceSurvey Then
+            ElseIf Me.lkInventoryAuditDataSourceID = InventoryAuditDataSourceEnum.PriceSurvey Then
                 If RedemptionMatch IsNot Nothing AndAlso (Not Detail.PriceFactor.HasValue OrElse Not Detail.PriceFactor.Value = RedemptionMatch.GetPriceFactor(Me.lkInventoryAuditPriceFactorLevelID)) Then
                     UpdateRedemptionSummaryFields = True
                     Detail.PriceFactor = RedemptionMatch.GetPriceFactor(Me.lkInventoryAuditPriceFactorLevelID)

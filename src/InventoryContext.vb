@@ -10,7 +10,7 @@ Partial Public Class InventoryContext
     Public Sub New()
         MyBase.New("name=InventoryContext")
     End Sub
-    Public Sub New(ByVal DataService As Framework.IDataService)
+    Public Sub New(ByVal DataService As IDataService)
         MyBase.New("name=InventoryContext")
         Me.DataService = DataService
     End Sub

@@ -242,7 +242,7 @@ Public Class InventoryTransaction
 	Public Shared Function GetAddToOnHandTransactionTypes() As List(Of Integer)
 		If _AddToOnHandTransactionTypes Is Nothing Then
 			_AddToOnHandTransactionTypes = New List(Of Integer)
-			_AddToOnHandTransactionTypes.MergeRange(New Integer() {TransactionTypes.BeginningBalance, TransactionTypes.Receive, TransactionTypes.StatusChangeToAvailable, 10})
+			_AddToOnHandTransactionTypes.MergeRange(New Integer() {TransactionTypes.Inventory_Debit, TransactionTypes.Available, 10})
 		End If
 		Return _AddToOnHandTransactionTypes
 	End Function
@@ -251,14 +251,14 @@ Public Class InventoryTransaction
 	Public Shared Function GetSubtractFromOnHandTransactionTypes() As List(Of Integer)
 		If _SubtractFromOnHandTransactionTypes Is Nothing Then
 			_SubtractFromOnHandTransactionTypes = New List(Of Integer)
-			_SubtractFromOnHandTransactionTypes.MergeRange(New Integer() {TransactionTypes.Transfer, 7, TransactionTypes.Issuance, 9})
+			_SubtractFromOnHandTransactionTypes.MergeRange(New Integer() {TransactionTypes.Transfer_Debit, 7, TransactionTypes.Issued, 9})
 		End If
 		Return _SubtractFromOnHandTransactionTypes
 	End Function
 
 	''' <summary>
-	''' The add list is checked before the subtract list. For example, Receive returns 1,
-	''' Transfer returns -1, and a type in neither list returns 0.
+	''' The add list is checked before the subtract list. For example, Inventory_Debit returns
+	''' 1, Transfer_Debit returns -1, and a type in neither list returns 0.
 	''' </summary>
 	Public Shared Function GetOnHandTransactionCoefficient(ByVal TransactionTypeID As Integer) As Integer
 		If GetAddToOnHandTransactionTypes().Contains(TransactionTypeID) Then
@@ -274,7 +274,7 @@ Public Class InventoryTransaction
 	Public Shared Function GetAddToReservedTransactionTypes() As List(Of Integer)
 		If _AddToReservedTransactionTypes Is Nothing Then
 			_AddToReservedTransactionTypes = New List(Of Integer)
-			_AddToReservedTransactionTypes.MergeRange(New Integer() {TransactionTypes.Issuance, 7})
+			_AddToReservedTransactionTypes.MergeRange(New Integer() {TransactionTypes.Issued, 7})
 		End If
 		Return _AddToReservedTransactionTypes
 	End Function
@@ -283,14 +283,14 @@ Public Class InventoryTransaction
 	Public Shared Function GetSubtractFromReservedTransactionTypes() As List(Of Integer)
 		If _SubtractFromReservedTransactionTypes Is Nothing Then
 			_SubtractFromReservedTransactionTypes = New List(Of Integer)
-			_SubtractFromReservedTransactionTypes.MergeRange(New Integer() {Integer.MinValue, TransactionTypes.StatusChangeToAvailable})
+			_SubtractFromReservedTransactionTypes.MergeRange(New Integer() {Integer.MinValue, TransactionTypes.Available})
 		End If
 		Return _SubtractFromReservedTransactionTypes
 	End Function
 
 	''' <summary>
-	''' Issuance returns 1 here but -1 for on-hand, so issuing moves stock from on-hand to
-	''' reserved. StatusChangeToAvailable returns -1 here and 1 for on-hand.
+	''' Issued returns 1 here but -1 for on-hand, so issuing moves stock from on-hand to
+	''' reserved. Available returns -1 here and 1 for on-hand.
 	''' </summary>
 	Public Shared Function GetReservedTransactionCoefficient(ByVal TransactionTypeID As Integer) As Integer
 		If GetAddToReservedTransactionTypes().Contains(TransactionTypeID) Then
@@ -303,14 +303,14 @@ Public Class InventoryTransaction
 	End Function
 
 	''' <summary>
-	''' The item counts as reserved only while Issuance transactions outnumber
-	''' StatusChangeToAvailable ones. For example, 2 issuances and 1 release count as reserved,
+	''' The item counts as reserved only while Issued transactions outnumber Available
+	''' ones. For example, 2 issuances and 1 release count as reserved,
 	''' while 1 and 1 return 0. An item with no transactions also returns 0.
 	''' </summary>
 	Public Shared Function GetCurrentlyReservedFamilyID(ByVal ItemID As Integer) As Integer
 		Dim InventoryTransactions As List(Of InventoryTransaction) = GetInventoryTransactionByItemID(ItemID).ToList
 
-		If InventoryTransactions.Where(Function(x) x.ctTransactionTypeID = TransactionTypes.StatusChangeToAvailable).Count >= InventoryTransactions.Where(Function(x) x.ctTransactionTypeID = TransactionTypes.Issuance).Count Then
+		If InventoryTransactions.Where(Function(x) x.ctTransactionTypeID = TransactionTypes.Available).Count >= InventoryTransactions.Where(Function(x) x.ctTransactionTypeID = TransactionTypes.Issued).Count Then
 			Return 0
 		Else
 			Dim ProductIssuanceItem As ProductItemIssuance = ProductItemIssuance.GetProductItemIssuanceByItemID(ItemID)

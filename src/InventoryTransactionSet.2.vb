@@ -4,6 +4,8 @@ Partial Public Class InventoryTransactionSet
 
     Inherits ModelBase
 
+    Private _productItemIssuanceID As Integer?
+    Private _settingFK As Boolean
     ''' <summary>
     ''' _settingFK stays True while the key changes. Clearing a mismatched navigation then does not
     ''' reset the key to Nothing through FixupProductItemIssuance.
@@ -38,6 +40,7 @@ Partial Public Class InventoryTransactionSet
 
 #Region "Navigation properties"
 
+    Private m_InventoryTransactions As ICollection(Of InventoryTransaction)
     ''' <summary>
     ''' Created lazily with a change handler, so adding or removing an item updates that item's back
     ''' reference to this set.
@@ -67,6 +70,7 @@ Partial Public Class InventoryTransactionSet
         End Set
     End Property
 
+    Private _productItemIssuance As ProductItemIssuance
     Public Overridable Property ProductItemIssuance As ProductItemIssuance
         Get
             Return Me._productItemIssuance

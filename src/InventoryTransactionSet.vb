@@ -5,6 +5,7 @@ Partial Public Class InventoryTransactionSet
 
     Inherits ModelBase
 
+    Private m_InventoryOrderID As Integer?
     ''' <summary>
     ''' Nullable, so a set may exist without an order.
     ''' </summary>

@@ -184,8 +184,8 @@ Public Class InventoryTransferRequest
     End Function
 
     ''' <summary>
-    ''' Applies stock changes for this save, then writes the request. Closed applies approval
-    ''' and receipt deltas. FinalOrderApproval keeps stored receipts. A request with no stored
+    ''' Applies stock changes for this save, then writes the request. RequestClosed applies
+    ''' approval and receipt deltas. RequestFulfilled keeps stored receipts. A request with no stored
     ''' copy adds its requested quantities to on-order counts.
     ''' </summary>
     Public Sub Save()
@@ -209,7 +209,7 @@ Public Class InventoryTransferRequest
         Dim lotToWarehouse As Warehouse = Model.Warehouse.GetWarehouse(ToWarehouseID)
         Dim lotFromWarehouse As Warehouse = If(FromWarehouseID Is Nothing OrElse Not FromWarehouseID.HasValue, Nothing, Model.Warehouse.GetWarehouse(FromWarehouseID))
         If (ltoInventoryTransferRequestDB IsNot Nothing AndAlso lodtlInventoryTransferRequestProductDB IsNot Nothing) Then
-            If (Me.ctInventoryTransferRequestStatusID = Framework.InventoryTransferRequestStatus.Closed) Then
+            If (Me.ctInventoryTransferRequestStatusID = InventoryTransferRequestStatus.RequestClosed) Then
                 'Me.QuantityReceived is not set at the form creation on the presentation layer until the transfer request becomes closed
                 For Each lodtlInventoryTransferRequestProduct As InventoryTransferRequestProduct In InventoryTransferRequestProducts
                     For Each lotInventoryTransferRequestItem As InventoryTransferRequestItem In lodtlInventoryTransferRequestProduct.InventoryTransferRequestItems
@@ -263,7 +263,7 @@ Public Class InventoryTransferRequest
                                     ' AddItemToInventoryFromOrder.
                                     lotInventoryTransferRequestItem.Item = Model.Item.GetItem(lotInventoryTransferRequestItem.ItemID)
 
-                                    If lotProxyOrder IsNot Nothing AndAlso lotProxyOrder.ctInventoryTransferRequestStatusID = InventoryTransferRequestStatus.Closed Then
+                                    If lotProxyOrder IsNot Nothing AndAlso lotProxyOrder.ctInventoryTransferRequestStatusID = InventoryTransferRequestStatus.RequestClosed Then
                                         'this is NOT customer order flow
                                         lotToWarehouse.TransferIn(lotInventoryTransferRequestItem.ItemID, lnQuantityAdjustment)
                                     Else
@@ -280,7 +280,7 @@ Public Class InventoryTransferRequest
                     Next lotInventoryTransferRequestItem 'ENUMERATE INTO INVENTORY REQUEST ITEMS
                 Next lodtlInventoryTransferRequestProduct 'ENUMERATE PRODUCTS
 
-            ElseIf (Me.ctInventoryTransferRequestStatusID = Framework.InventoryTransferRequestStatus.FinalOrderApproval) Then
+            ElseIf (Me.ctInventoryTransferRequestStatusID = InventoryTransferRequestStatus.RequestFulfilled) Then
                 For Each lodtlInventoryTransferRequestProduct As InventoryTransferRequestProduct In InventoryTransferRequestProducts
                     For Each lotInventoryTransferRequestItem As InventoryTransferRequestItem In lodtlInventoryTransferRequestProduct.InventoryTransferRequestItems
                         ' At this status, received quantities above zero are reset to the
@@ -380,7 +380,7 @@ Public Class InventoryTransferRequest
     End Sub
 
     ''' <summary>
-    ''' Builds an unsaved pending copy that points to this request as parent and targets the
+    ''' Builds an unsaved new copy that points to this request as parent and targets the
     ''' proxy warehouse. Approval, comments, submit type and requester are cleared.
     ''' </summary>
     Public Function CreateCopyProxyOrder(ProxyWarehouse As Warehouse) As InventoryTransferRequest
@@ -388,7 +388,7 @@ Public Class InventoryTransferRequest
         lotInventoryTransferRequest.ID = 0 ' reset, this will be saved as new
         lotInventoryTransferRequest.ParentInventoryTransferRequestID = Me.ID 'set the value of the parent transfer request
         lotInventoryTransferRequest.ctInventoryTransferRequestSubmitToTypeID = Nothing 'reset
-        lotInventoryTransferRequest.ctInventoryTransferRequestStatusID = InventoryTransferRequestStatus.Pending
+        lotInventoryTransferRequest.ctInventoryTransferRequestStatusID = InventoryTransferRequestStatus.RequestNew
         lotInventoryTransferRequest.ApprovalAppUserID = Nothing 'reset
         lotInventoryTransferRequest.ApprovalDate = Nothing 'reset
         lotInventoryTransferRequest.CommentThreadID = Nothing 'reset

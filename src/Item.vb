@@ -108,10 +108,10 @@ Public Class Item
 	Public Shared Function GetAvailableSerialNumbersCount(warehouseID As Integer, count As Integer) As IList(Of Item)
 		'For FM Booklets, We need to not use only the active products assigned directly to a warehouse
 		If SystemConfiguration.Current.IsFMBooklets = True Then
-			Dim lproducts As IList(Of Product) = Product.GetProducts(ProductTypes.FarmersMarketBooklet)
+			Dim lproducts As IList(Of Product) = Product.GetProducts(ProductTypes.FarmersMarketBooklets)
 			' The first active farmers market booklet product is used, whichever warehouse it
 			' is assigned to. Other active booklet products are ignored.
-			Dim lSelectedProduct As Product = lproducts.FirstOrDefault(Function(m) m.Active = True AndAlso m.ProductTypeID = ProductTypes.FarmersMarketBooklet)
+			Dim lSelectedProduct As Product = lproducts.FirstOrDefault(Function(m) m.Active = True AndAlso m.ProductTypeID = ProductTypes.FarmersMarketBooklets)
 			If lSelectedProduct IsNot Nothing Then
 				Return DataServicesFactory.getInventoryDataservice.UpdateWarehouseSerializedProduct(warehouseID, lSelectedProduct.ID, 7, count)
 			End If
@@ -187,6 +187,7 @@ Public Class Item
 
 				DataServicesFactory.GetInventoryDataservice().UpdateWarehouseInventorySummary(WarehouseID, lProductID, Integer.MinValue, lItemCountToRemove)
 			Next
+			Return True
 		Else
 			Return False
 		End If

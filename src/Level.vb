@@ -37,7 +37,7 @@ Public Class Level4
 
 #Region "Class Methods"
     Public Shared Function GetAllLevel4() As List(Of Level4)
-        Dim listAll = Cache.RetrieveList(Of Level4)()
+        Dim listAll = Cache.RetrieveList(Of Level4)(0)
         ' Returns a new list, so callers can add or remove entries without altering the cached
         ' list. The items themselves are shared, so editing one edits the cached entry.
         Return listAll.Select(Function(_L) _L).ToList
@@ -57,7 +57,7 @@ Public Class Level4
 
     Public Shared Function GetLevelbyID(id As Integer) As Level4
         ' Served from the cached list, not read from the database.
-        Return Cache.RetrieveFromList(Of Level4)(id)
+        Return Cache.RetrieveFromList(Of Level4)(0, id)
     End Function
 #End Region
 End Class
@@ -75,7 +75,7 @@ Public Class Level3
 
 #Region "Class Methods"
     Public Shared Function GetAllLevel3() As List(Of Level3)
-        Dim listAll = Cache.RetrieveList(Of Level3)()
+        Dim listAll = Cache.RetrieveList(Of Level3)(0)
         Return listAll.Select(Function(_L) _L).ToList
     End Function
 
@@ -91,7 +91,7 @@ Public Class Level3
     End Function
 
     Public Shared Function GetLevelbyID(id As Integer) As Level3
-        Return Cache.RetrieveFromList(Of Level3)(id)
+        Return Cache.RetrieveFromList(Of Level3)(0, id)
     End Function
 #End Region
 End Class
@@ -109,7 +109,7 @@ Public Class Level2
 
 #Region "Class Methods"
     Public Shared Function GetAllLevel2() As List(Of Level2)
-        Dim listAll = Cache.RetrieveList(Of Level2)()
+        Dim listAll = Cache.RetrieveList(Of Level2)(0)
         Return listAll.Select(Function(_L) _L).ToList
     End Function
 
@@ -125,7 +125,7 @@ Public Class Level2
     End Function
 
     Public Shared Function GetLevelbyID(id As Integer) As Level2
-        Return Cache.RetrieveFromList(Of Level2)(id)
+        Return Cache.RetrieveFromList(Of Level2)(0, id)
     End Function
 #End Region
 End Class
@@ -143,7 +143,7 @@ Public Class Level1
 
 #Region "Class Methods"
     Public Shared Function GetAllLevel1() As List(Of Level1)
-        Dim listAll = Cache.RetrieveList(Of Level1)()
+        Dim listAll = Cache.RetrieveList(Of Level1)(0)
         Return listAll.Select(Function(_L1) _L1).ToList
     End Function
     Public Shared Function GetEnabledLevel1() As List(Of Level1)
@@ -158,7 +158,7 @@ Public Class Level1
     End Function
 
     Public Shared Function GetLevelbyID(id As Integer) As Level1
-        Return Cache.RetrieveFromList(Of Level1)(id)
+        Return Cache.RetrieveFromList(Of Level1)(0, id)
     End Function
 #End Region
 End Class

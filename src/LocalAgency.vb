@@ -10,6 +10,7 @@ Partial Public Class LocalAgency
     Inherits ModelBase
 
 #Region " Properties "
+    Private m_LocalAgencyName As String
     <DataMember()> _
     Public Property LocalAgencyName As String
         Get
@@ -20,6 +21,7 @@ Partial Public Class LocalAgency
         End Set
     End Property
 
+    Private m_LocalAgencyNameSOUNDEX As String
     <DataMember()> _
     Public Property LocalAgencyNameSOUNDEX As String
         Get
@@ -30,6 +32,7 @@ Partial Public Class LocalAgency
         End Set
     End Property
 
+    Private m_AlternateId As String
     <DataMember()> _
     Public Property AlternateId As String
         Get
@@ -40,6 +43,7 @@ Partial Public Class LocalAgency
         End Set
     End Property
 
+    Private m_EmailAddress As String
     <DataMember(EmitDefaultValue:=False)> _
     Public Property EmailAddress As String
         Get
@@ -50,6 +54,7 @@ Partial Public Class LocalAgency
         End Set
     End Property
 
+    Private m_Clinics As List(Of Clinic)
     Public Property Clinics() As List(Of Clinic)
         Get
             ' Reading goes through LocalClinics so the first read triggers the load, while the
@@ -63,6 +68,7 @@ Partial Public Class LocalAgency
 
 #Region " Navigation Properties - virtual for lazy loading "
 
+    Private _stateAgencyID As Integer
     <DataMember()>
     Public Overridable Property StateAgencyID() As Integer
         Get
@@ -121,6 +127,7 @@ Partial Public Class LocalAgency
         End Get
     End Property
 
+    Private m_OrganizationTypeID As Nullable(Of Integer)
     <DataMember(EmitDefaultValue:=False)> _
     Public Property OrganizationTypeID() As Nullable(Of Integer)
         Get
@@ -139,6 +146,7 @@ Partial Public Class LocalAgency
             End If
         End Set
     End Property
+    Private m_OrganizationType As Lookup.OrganizationType
     Public Property OrganizationType As Lookup.OrganizationType
         Get
             Return m_OrganizationType
@@ -148,6 +156,7 @@ Partial Public Class LocalAgency
         End Set
     End Property
 
+    Private m_RegionID As Nullable(Of Integer)
     <DataMember(EmitDefaultValue:=False)> _
     Public Property RegionID() As Nullable(Of Integer)
         Get
@@ -165,6 +174,7 @@ Partial Public Class LocalAgency
             End If
         End Set
     End Property
+    Private m_Region As Lookup.Region
     Public Property Region As Lookup.Region
         Get
             Return m_Region
@@ -174,6 +184,7 @@ Partial Public Class LocalAgency
         End Set
     End Property
 
+    Private m_FinanceBillingCode As String
     <DataMember(EmitDefaultValue:=False)> _
     Public Property FinanceBillingCode As String
         Get
@@ -184,6 +195,7 @@ Partial Public Class LocalAgency
         End Set
     End Property
 
+    Private m_IsMailingAddressDifferent As Nullable(Of Boolean)
     <DataMember(EmitDefaultValue:=False)> _
     Public Property IsMailingAddressDifferent() As Nullable(Of Boolean)
         Get
@@ -203,6 +215,7 @@ Partial Public Class LocalAgency
         End Set
     End Property
 
+    Private m_MailingAddress As LocalAgencyToAddress
     <DataMember(EmitDefaultValue:=False)> _
     Public Property MailingAddress As LocalAgencyToAddress
         Get
@@ -213,6 +226,7 @@ Partial Public Class LocalAgency
         End Set
     End Property
 
+    Private m_PhysicalAddress As LocalAgencyToAddress
     <DataMember(EmitDefaultValue:=False)> _
     Public Property PhysicalAddress As LocalAgencyToAddress
         Get
@@ -223,6 +237,7 @@ Partial Public Class LocalAgency
         End Set
     End Property
 
+    Private m_Telephone As LocalAgencyToPhone
     <DataMember(EmitDefaultValue:=False)> _
     Public Property Telephone As LocalAgencyToPhone
         Get
@@ -233,6 +248,7 @@ Partial Public Class LocalAgency
         End Set
     End Property
 
+    Private m_FaxNumber As LocalAgencyToPhone
     <DataMember(EmitDefaultValue:=False)> _
     Public Property FaxNumber As LocalAgencyToPhone
         Get
@@ -243,6 +259,7 @@ Partial Public Class LocalAgency
         End Set
     End Property
 
+    Private m_Person As LocalAgencyContactPerson
     <DataMember(EmitDefaultValue:=False)> _
     Public Property ContactPerson As LocalAgencyContactPerson
         Get
@@ -253,6 +270,7 @@ Partial Public Class LocalAgency
         End Set
     End Property
 
+    Private m_ContactPersonToPhones As List(Of LocalAgencyContactPersonToPhone)
     <DataMember(EmitDefaultValue:=False)> _
     Public Property LocalAgencyContactPersonToPhones() As List(Of LocalAgencyContactPersonToPhone)
         Get
@@ -272,6 +290,7 @@ Partial Public Class LocalAgency
         End Set
     End Property
 
+    Private m_StartFiscalYearID As Integer
     <DataMember(EmitDefaultValue:=False)> _
     Public Property StartFiscalYearID() As Integer
         Get
@@ -282,6 +301,7 @@ Partial Public Class LocalAgency
         End Set
     End Property
 
+    Private m_EndFiscalYearID As Nullable(Of Integer)
     <DataMember(EmitDefaultValue:=False)> _
     Public Property EndFiscalYearID() As Nullable(Of Integer)
         Get
@@ -292,6 +312,7 @@ Partial Public Class LocalAgency
         End Set
     End Property
 
+    Private m_LocalAgencyDefaultHoursNote As String
     <DataMember(EmitDefaultValue:=False)> _
     Public Property LocalAgencyDefaultHoursNote As String
         Get
@@ -310,6 +331,7 @@ Partial Public Class LocalAgency
         End Get
     End Property
 
+    Private _WICTasks As WICTask
     <DataMember(EmitDefaultValue:=False)>
     Public Overridable Property WICTasks() As WICTask
         Get
@@ -320,6 +342,7 @@ Partial Public Class LocalAgency
         End Set
     End Property
 
+    Private _LocalAgencyMonitorings As LocalAgencyMonitoring
     <DataMember(EmitDefaultValue:=False)>
     Public Overridable Property LocalAgencyMonitorings() As LocalAgencyMonitoring
         Get
@@ -330,6 +353,7 @@ Partial Public Class LocalAgency
         End Set
     End Property
 
+    Private _StateAgency As StateAgency
     <DataMember(EmitDefaultValue:=False)>
     Public Overridable Property StateAgency() As StateAgency
         Get
@@ -340,6 +364,7 @@ Partial Public Class LocalAgency
         End Set
     End Property
 
+    Private _HoursOfOperations As ICollection(Of LocalAgencyHoursOfOperation)
     <DataMember(EmitDefaultValue:=False)>
     Public Overridable Property HoursOfOperations() As ICollection(Of LocalAgencyHoursOfOperation)
         Get

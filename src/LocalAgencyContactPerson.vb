@@ -15,6 +15,7 @@ Public Partial Class LocalAgencyContactPerson
         m_Telephones = New List(Of Phone)
     End Sub
 
+    Private _LocalAgencyID As Int32
     <DataMember()>
     Public Overridable Property LocalAgencyID() As Int32
         Get
@@ -24,6 +25,7 @@ Public Partial Class LocalAgencyContactPerson
             _LocalAgencyID = value
         End Set
     End Property
+    Private m_PersonID As Int32
     <DataMember()>
     Public Overridable Property PersonID As Int32
         Get
@@ -40,6 +42,7 @@ Public Partial Class LocalAgencyContactPerson
             End If
         End Set
     End Property
+    Private _Title As String
     <DataMember()>
     Public Overridable Property Title As String
         Get
@@ -49,6 +52,7 @@ Public Partial Class LocalAgencyContactPerson
             _Title = value
         End Set
     End Property
+    Private _IsActive As Boolean
     <DataMember()>
     Public Overridable Property IsActive As Boolean
         Get
@@ -59,6 +63,7 @@ Public Partial Class LocalAgencyContactPerson
         End Set
     End Property
 
+    Private _IsPrimary As Boolean?
     <DataMember()>
     Public Overridable Property IsPrimary As Boolean?
         Get
@@ -68,6 +73,7 @@ Public Partial Class LocalAgencyContactPerson
             _IsPrimary = value
         End Set
     End Property
+    Private m_Telephones As IList(Of Phone)
     <DataMember()>
     Public Overridable Property Telephones As IList(Of Phone)
         Get
@@ -95,6 +101,7 @@ Public Partial Class LocalAgencyContactPerson
         End Set
     End Property
 
+    Private m_Person As Person
     <DataMember()>
     Public Overridable Property Person As Person
         Get
@@ -109,6 +116,7 @@ Public Partial Class LocalAgencyContactPerson
         End Set
     End Property
 
+    Private m_PrimaryTelephone As Phone
     ''' <summary>
     ''' Order 11 makes this member read after the unordered ones. Its setter therefore runs last
     ''' and overwrites PrimaryTelephoneID with the phone's ID, or with Nothing when no phone
@@ -129,6 +137,7 @@ Public Partial Class LocalAgencyContactPerson
         End Set
     End Property
 
+    Private m_PrimaryTelephoneID As Integer?
     <DataMember()>
     Public Property PrimaryTelephoneID As Integer?
         Get

@@ -5,6 +5,7 @@ Imports System.Runtime.Serialization
 Partial Public Class LocalAgencyToAddress
     Inherits ModelBase
 
+    Private _LocalAgencyID As Int32
     <DataMember()>
     Public Property LocalAgencyID() As Int32
         Get
@@ -15,6 +16,7 @@ Partial Public Class LocalAgencyToAddress
         End Set
     End Property
 
+    Private _AddressID As Int32
     <DataMember()>
     Public Property AddressID() As Int32
         Get
@@ -25,6 +27,7 @@ Partial Public Class LocalAgencyToAddress
         End Set
     End Property
 
+    Private _IsMailingAddress As Boolean
     <DataMember()>
     Public Property IsMailingAddress() As Boolean
         Get
@@ -35,6 +38,7 @@ Partial Public Class LocalAgencyToAddress
         End Set
     End Property
 
+    Private _IsActive As Boolean
     <DataMember()>
     Public Property IsActive() As Boolean
         Get
@@ -45,6 +49,7 @@ Partial Public Class LocalAgencyToAddress
         End Set
     End Property
 
+    Private m_Address As Address
     ''' <summary>
     ''' The full Address travels with the link, but setting it leaves AddressID unchanged, so
     ''' set both when building a link.
@@ -59,6 +64,7 @@ Partial Public Class LocalAgencyToAddress
         End Set
     End Property
 
+    Private m_LocalAgency As LocalAgency
     ''' <summary>
     ''' No DataMember here, so the data contract serializer leaves LocalAgency out. A received
     ''' link carries only LocalAgencyID, and this property arrives as Nothing.

@@ -4,6 +4,7 @@ Imports System.Runtime.Serialization
 Partial Public Class LoginHistory
 	Inherits ModelBase
 
+	Private _AppUserID As Integer?
 	''' <summary>
 	''' Nullable, so a row can be stored without a user ID. UserName is kept as a separate value.
 	''' </summary>
@@ -17,6 +18,7 @@ Partial Public Class LoginHistory
 		End Set
 	End Property
 
+	Private _UserName As String
 	<DataMember()>
 	Public Property UserName As String
 		Get
@@ -27,6 +29,7 @@ Partial Public Class LoginHistory
 		End Set
 	End Property
 
+	Private _IsSuccessful As Boolean
 	<DataMember()> _
 	Public Property IsSuccessful As Boolean
 		Get
@@ -37,6 +40,7 @@ Partial Public Class LoginHistory
 		End Set
 	End Property
 
+	Private _LastAccessedNavPageID As Integer
 	<DataMember()> _
 	Public Property LastAccessedNavPageID As Integer
 		Get
@@ -47,6 +51,7 @@ Partial Public Class LoginHistory
 		End Set
 	End Property
 
+	Private _IPAddress As String
 	<DataMember()> _
 	Public Property IPAddress As String
 		Get
@@ -57,6 +62,7 @@ Partial Public Class LoginHistory
 		End Set
 	End Property
 
+	Private m_NavPage As NavPage
 	''' <summary>
 	''' Held apart from LastAccessedNavPageID. Setting either one does not update the other.
 	''' </summary>

@@ -186,4 +186,17 @@ Partial Public Class MaintainFarmersMarketBankTransfers
         Next
         _Context.SaveChanges()
     End Sub
+
+    ''' <summary>
+    ''' Paid amounts of the farmers market food instruments, summed per paid day, for the days from
+    ''' StartDate through EndDate.
+    ''' </summary>
+    Private Function CalculateFMFoodRedemptionTotals(StartDate As Date, EndDate As Date) As Dictionary(Of Date?, Decimal)
+        Dim FromDay As Date = StartDate.Date
+        Dim ToDay As Date = EndDate.Date.AddDays(1)
+        Return (From _fi In _FoodContext.FarmersMarketFoodInstruments
+                Where _fi.PaidDate >= FromDay AndAlso _fi.PaidDate < ToDay
+                Group By PaidDay = System.Data.Entity.DbFunctions.TruncateTime(_fi.PaidDate) Into Total = Sum(_fi.PaidAmount)).
+                ToDictionary(Function(_t) _t.PaidDay, Function(_t) _t.Total.GetValueOrDefault)
+    End Function
 End Class

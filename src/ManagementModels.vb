@@ -20,6 +20,19 @@ Partial Public Class PersonFilter
     Public Function Search(values As IEnumerable(Of Person)) As IQueryable(Of Person)
         Return Search(values.AsSafeQueryable())
     End Function
+
+    ''' <summary>
+    ''' Applies the criteria that are set to the query; Nothing gives Nothing.
+    ''' </summary>
+    Public Function Search(values As IQueryable(Of Person)) As IQueryable(Of Person)
+        If values Is Nothing Then Return Nothing
+        Dim result As IQueryable(Of Person) = values
+        If IDs IsNot Nothing Then
+            Dim idList As List(Of Integer) = IDs.ToList()
+            result = result.Where(Function(a) idList.Contains(a.ID))
+        End If
+        Return result
+    End Function
 End Class
 
 <Serializable(), DataContract>
@@ -31,6 +44,19 @@ Partial Public Class PhoneFilter
     End Function
     Public Function Search(values As IEnumerable(Of Phone)) As IQueryable(Of Phone)
         Return Search(values.AsSafeQueryable())
+    End Function
+
+    ''' <summary>
+    ''' Applies the criteria that are set to the query; Nothing gives Nothing.
+    ''' </summary>
+    Public Function Search(values As IQueryable(Of Phone)) As IQueryable(Of Phone)
+        If values Is Nothing Then Return Nothing
+        Dim result As IQueryable(Of Phone) = values
+        If IDs IsNot Nothing Then
+            Dim idList As List(Of Integer) = IDs.ToList()
+            result = result.Where(Function(a) idList.Contains(a.ID))
+        End If
+        Return result
     End Function
 End Class
 
@@ -47,6 +73,23 @@ Partial Public Class StaffEducationFilter
     Public Function Search(values As IEnumerable(Of StaffEducation)) As IQueryable(Of StaffEducation)
         Return Search(values.AsSafeQueryable())
     End Function
+
+    ''' <summary>
+    ''' Applies the criteria that are set to the query; Nothing gives Nothing.
+    ''' </summary>
+    Public Function Search(values As IQueryable(Of StaffEducation)) As IQueryable(Of StaffEducation)
+        If values Is Nothing Then Return Nothing
+        Dim result As IQueryable(Of StaffEducation) = values
+        If IDs IsNot Nothing Then
+            Dim idList As List(Of Integer) = IDs.ToList()
+            result = result.Where(Function(a) idList.Contains(a.ID))
+        End If
+        If AppUserIDs IsNot Nothing Then
+            Dim appUserIDList As List(Of Integer) = AppUserIDs.ToList()
+            result = result.Where(Function(a) appUserIDList.Contains(a.AppUserID))
+        End If
+        Return result
+    End Function
 End Class
 
 <Serializable(), DataContract>
@@ -61,6 +104,23 @@ Partial Public Class StaffEducationToScannedDocumentFilter
     Public Function Search(values As IEnumerable(Of StaffEducationToScannedDocument)) As IQueryable(Of StaffEducationToScannedDocument)
         Return Search(values.AsSafeQueryable())
     End Function
+
+    ''' <summary>
+    ''' Applies the criteria that are set to the query; Nothing gives Nothing.
+    ''' </summary>
+    Public Function Search(values As IQueryable(Of StaffEducationToScannedDocument)) As IQueryable(Of StaffEducationToScannedDocument)
+        If values Is Nothing Then Return Nothing
+        Dim result As IQueryable(Of StaffEducationToScannedDocument) = values
+        If IDs IsNot Nothing Then
+            Dim idList As List(Of Integer) = IDs.ToList()
+            result = result.Where(Function(a) idList.Contains(a.ID))
+        End If
+        If StaffEducationIDs IsNot Nothing Then
+            Dim staffEducationIDList As List(Of Integer) = StaffEducationIDs.ToList()
+            result = result.Where(Function(a) staffEducationIDList.Contains(a.StaffEducationID))
+        End If
+        Return result
+    End Function
 End Class
 
 <Serializable(), DataContract>
@@ -72,6 +132,19 @@ Partial Public Class GrocerySupplierFilter
     End Function
     Public Function Search(values As IEnumerable(Of GrocerySupplier)) As IQueryable(Of GrocerySupplier)
         Return Search(values.AsSafeQueryable())
+    End Function
+
+    ''' <summary>
+    ''' Applies the criteria that are set to the query; Nothing gives Nothing.
+    ''' </summary>
+    Public Function Search(values As IQueryable(Of GrocerySupplier)) As IQueryable(Of GrocerySupplier)
+        If values Is Nothing Then Return Nothing
+        Dim result As IQueryable(Of GrocerySupplier) = values
+        If IDs IsNot Nothing Then
+            Dim idList As List(Of Integer) = IDs.ToList()
+            result = result.Where(Function(a) idList.Contains(a.ID))
+        End If
+        Return result
     End Function
 End Class
 
@@ -85,6 +158,19 @@ Partial Public Class FormulaSupplierFilter
     End Function
     Public Function Search(values As IEnumerable(Of FormulaSupplier)) As IQueryable(Of FormulaSupplier)
         Return Search(values.AsSafeQueryable())
+    End Function
+
+    ''' <summary>
+    ''' Applies the criteria that are set to the query; Nothing gives Nothing.
+    ''' </summary>
+    Public Function Search(values As IQueryable(Of FormulaSupplier)) As IQueryable(Of FormulaSupplier)
+        If values Is Nothing Then Return Nothing
+        Dim result As IQueryable(Of FormulaSupplier) = values
+        If IDs IsNot Nothing Then
+            Dim idList As List(Of Integer) = IDs.ToList()
+            result = result.Where(Function(a) idList.Contains(a.ID))
+        End If
+        Return result
     End Function
 End Class
 
@@ -102,6 +188,27 @@ Partial Public Class HoursOfOperationFilter
     End Function
     Public Function Search(values As IEnumerable(Of HoursOfOperation)) As IQueryable(Of HoursOfOperation)
         Return Search(values.AsSafeQueryable())
+    End Function
+
+    ''' <summary>
+    ''' Applies the criteria that are set to the query; Nothing gives Nothing.
+    ''' </summary>
+    Public Function Search(values As IQueryable(Of HoursOfOperation)) As IQueryable(Of HoursOfOperation)
+        If values Is Nothing Then Return Nothing
+        Dim result As IQueryable(Of HoursOfOperation) = values
+        If IDs IsNot Nothing Then
+            Dim idList As List(Of Integer) = IDs.ToList()
+            result = result.Where(Function(a) idList.Contains(a.ID))
+        End If
+        If VendorOperationIDs IsNot Nothing Then
+            Dim vendorOperationIDList As List(Of Integer) = VendorOperationIDs.ToList()
+            result = result.Where(Function(a) a.VendorOperationID.HasValue AndAlso vendorOperationIDList.Contains(a.VendorOperationID.Value))
+        End If
+        If DayOfWeekIDs IsNot Nothing Then
+            Dim dayOfWeekIDList As List(Of Integer) = DayOfWeekIDs.ToList()
+            result = result.Where(Function(a) dayOfWeekIDList.Contains(a.DayOfWeek))
+        End If
+        Return result
     End Function
 End Class
 
@@ -254,11 +361,11 @@ Public Class InventoryAuditRedemptionSummaryRow
     ''' </summary>
     Public Function GetPriceFactor(lkInventoryAuditPriceFactorLevelID As Integer?) As Decimal
         Select Case lkInventoryAuditPriceFactorLevelID.GetValueOrDefault()
-            Case lkInventoryAuditPriceFactorLevel.Min
+            Case InventoryAuditPriceFactorLevelEnum.Low
                 Return MinPriceFactor.GetValueOrDefault()
-            Case lkInventoryAuditPriceFactorLevel.Avg
+            Case InventoryAuditPriceFactorLevelEnum.Average
                 Return AvgPriceFactor.GetValueOrDefault()
-            Case lkInventoryAuditPriceFactorLevel.Max
+            Case InventoryAuditPriceFactorLevelEnum.High
                 Return MaxPriceFactor.GetValueOrDefault()
         End Select
         Return 0D

@@ -247,7 +247,7 @@ Public Class MasterCalendarSlot
         Dim strRequiredDuration As String = AppointmentModule.MarkTimeSpanAsAvailable(RequiredEndTime - RequiredStartTime)
         'Make the required duration as not available so that we can avoid matching in the Reservation bits if any.
         strRequiredDuration = strRequiredDuration.Replace(CType(1, Byte).ToString(), CType(0, Byte).ToString())
-        AvailabilityBitCopyToModify = AvailabilityBitCopyToModify.Replace(strRequiredDuration, lstIndex(0) - StartPos)
+        AvailabilityBitCopyToModify = AvailabilityBitCopyToModify.Remove(lstIndex(0) - StartPos, strRequiredDuration.Length).Insert(lstIndex(0) - StartPos, strRequiredDuration)
         'Get the available contigious slot which is greater than 15 min
         Dim FifteenMinDuration As New TimeSpan(0, 15, 0)
         Dim lstOATimes As List(Of TimeSlot) = GetOpenAccessTimes(FifteenMinDuration)
@@ -275,7 +275,7 @@ Public Class MasterCalendarSlot
             Exit For
           Else
             strTS = strTS.Replace(CType(1, Byte).ToString(), CType(0, Byte).ToString())
-            AvailabilityBitCopyToModify = AvailabilityBitCopyToModify.Replace(strTS, iIndexstrTS)
+            AvailabilityBitCopyToModify = AvailabilityBitCopyToModify.Remove(iIndexstrTS, strTS.Length).Insert(iIndexstrTS, strTS)
           End If
         Next
       End If

@@ -186,13 +186,13 @@ Public Class MedicaidBillingFile
 	Public Sub Save()
 		' The ID returned by the finance service overwrites this object's ID. A new file gets its
 		' key here, and an existing one takes whatever ID the service returns.
-		Me.ID = Global.Tormevo.DataServices.DataServicesFactory.GetFinanceDataService().SaveMedicaidBillingFile(Me)
+		Me.ID = DataServicesFactory.GetFinanceDataService().SaveMedicaidBillingFile(Me)
 	End Sub
 	Public Shared Function GetByID(medicaidBillingFileID As Integer) As MedicaidBillingFile
-		Return DataServices.DataServicesFactory.GetFinanceDataService().GetMedicaidBillingFileByID(medicaidBillingFileID)
+		Return DataServicesFactory.GetFinanceDataService().GetMedicaidBillingFileByID(medicaidBillingFileID)
 	End Function
 	Public Shared Function GetInDateRange(startDate As Date, endDate As Date) As List(Of MedicaidBillingFile)
-		Return DataServices.DataServicesFactory.GetFinanceDataService().GetMedicaidBillingFilesInDateRange(startDate, endDate)
+		Return DataServicesFactory.GetFinanceDataService().GetMedicaidBillingFilesInDateRange(startDate, endDate)
 	End Function
 	Public Shared Function GetFiltered(filter As MedicaidBillingFileFilter) As List(Of MedicaidBillingFile)
 		Return DataServicesFactory.GetFinanceDataService().GetMedicaidBillingFilesFiltered(filter)

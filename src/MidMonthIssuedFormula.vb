@@ -4,6 +4,7 @@ Imports System.Runtime.Serialization
 Partial Public Class MidMonthIssuedFormula
     Inherits ModelBase
 
+    Private _ReturnedFormulaID As Integer
     ''' <summary>
     ''' Links this reissue to the ReturnedFormula it was made for.
     ''' </summary>
@@ -16,6 +17,7 @@ Partial Public Class MidMonthIssuedFormula
             _ReturnedFormulaID = value
         End Set
     End Property
+    Private _FamilyID As Integer
     <DataMember()> _
     Public Property FamilyID() As Integer
         Get
@@ -25,6 +27,7 @@ Partial Public Class MidMonthIssuedFormula
             _FamilyID = value
         End Set
     End Property
+    Private _IndividualID As Integer
     <DataMember()> _
     Public Property IndividualID() As Integer
         Get
@@ -34,6 +37,7 @@ Partial Public Class MidMonthIssuedFormula
             _IndividualID = value
         End Set
     End Property
+    Private _MidMonthIssueDate As DateTime
     <DataMember()> _
     Public Property MidMonthIssueDate() As DateTime
         Get
@@ -43,6 +47,7 @@ Partial Public Class MidMonthIssuedFormula
             _MidMonthIssueDate = value
         End Set
     End Property
+    Private _OriginalFoodSubcategoryID As Integer
     ''' <summary>
     ''' The original and new subcategory are kept separately, so a reissue can move to a different
     ''' subcategory than the returned one.
@@ -56,6 +61,7 @@ Partial Public Class MidMonthIssuedFormula
             _OriginalFoodSubcategoryID = value
         End Set
     End Property
+    Private _NewFoodSubcategoryID As Integer
     <DataMember()> _
     Public Property NewFoodSubcategoryID() As Integer
         Get
@@ -65,6 +71,7 @@ Partial Public Class MidMonthIssuedFormula
             _NewFoodSubcategoryID = value
         End Set
     End Property
+    Private _IncreasedReconstitutedFluidOunce As Integer
     ''' <summary>
     ''' Whole ounces here, unlike the nullable Decimal in
     ''' FoodSubcategoryAuthorization.ReconstitutedFluidOunces.

@@ -18,6 +18,7 @@ Partial Public Class MonitoringVisitObservation
     <DataMember()>
     Public Overridable Property CommentThreadID As Integer?
 
+    Private m_lkMonitoringVisitObservation As Lookup.MonitoringVisitObservation
     ''' <summary>
     ''' Not a DataMember; after deserialization it is resolved again from
     ''' lkMonitoringVisitObservationID.

@@ -63,7 +63,7 @@ Imports System.ServiceModel
 #Region "Methods"
 
 	Public Function GetNavDashboardItem(DashboardItemID As Integer) As NavDashboardItem
-		Dim dataservice As Common.ISecurityCommonDataService = DataServicesFactory.GetSecurityDataservice()
+		Dim dataservice As ISecurityDataService = DataServicesFactory.GetSecurityDataservice()
 		Dim DashboardItem As NavDashboardItem = dataservice.GetNavDashboardItem(DashboardItemID)
 		Return DashboardItem
 	End Function
@@ -72,13 +72,13 @@ Imports System.ServiceModel
 	''' instance.
 	''' </summary>
 	Public Function AddOrUpdateNavDashboardItem() As NavDashboardItem
-		Dim dataservice As Common.ISecurityCommonDataService = DataServicesFactory.GetSecurityDataservice()
+		Dim dataservice As ISecurityDataService = DataServicesFactory.GetSecurityDataservice()
 		Dim DashboardItem As NavDashboardItem = dataservice.AddOrUpdateNavDashboardItem(Me)
 		Return DashboardItem
 	End Function
 
 	Public Function DeleteNavDashboardItem() As Boolean
-		Dim dataservice As Common.ISecurityCommonDataService = DataServicesFactory.GetSecurityDataservice()
+		Dim dataservice As ISecurityDataService = DataServicesFactory.GetSecurityDataservice()
 		' Deletes by ID only, so an unsaved item with ID 0 is passed as 0.
 		Dim deleted As Boolean = dataservice.DeleteNavDashboardItem(Me.ID)
 		Return deleted

@@ -188,14 +188,14 @@ Public Class NavPageToctWICCategory
     <DataMember>
     Public Overridable Property WICCategoryID As Integer
 
-    Private m_WICCategory As WICCategory
-    Public Property WICCategory As WICCategory
+    Private m_WICCategory As Lookup.WICCategory
+    Public Property WICCategory As Lookup.WICCategory
         Get
             ' A WICCategoryID of 0 means no category. Single throws when a nonzero ID is missing.
             If (WICCategoryID <> 0) AndAlso (m_WICCategory Is Nothing) Then m_WICCategory = Configuration.Current.WICCategories.Where(Function(_W) _W.ID = WICCategoryID).Single
             Return m_WICCategory
         End Get
-        Set(value As WICCategory)
+        Set(value As Lookup.WICCategory)
             m_WICCategory = value
             ' Assigning Nothing throws NullReferenceException here.
             WICCategoryID = m_WICCategory.ID

@@ -3,6 +3,7 @@ Imports System.Runtime.Serialization
 <DataContract()>
 Partial Public Class News
     Inherits ModelBase
+    Private _Title As String
     <DataMember()> Public Overridable Property Title() As String
         Get
             Return _Title
@@ -11,6 +12,7 @@ Partial Public Class News
             _Title = value
         End Set
     End Property
+    Private _ExternalLink As String
     <DataMember()> Public Overridable Property ExternalLink() As String
         Get
             Return _ExternalLink
@@ -19,6 +21,7 @@ Partial Public Class News
             _ExternalLink = value
         End Set
     End Property
+    Private _NewsArticle As String
     <DataMember()> Public Overridable Property NewsArticle() As String
         Get
             Return _NewsArticle
@@ -27,6 +30,7 @@ Partial Public Class News
             _NewsArticle = value
         End Set
     End Property
+    Private _PriorityID As Integer
     <DataMember()> Public Overridable Property PriorityID() As Integer
         Get
             Return _PriorityID
@@ -35,6 +39,7 @@ Partial Public Class News
             _PriorityID = value
         End Set
     End Property
+    Private _StateID As Integer?
     <DataMember()> Public Overridable Property StateID() As Integer?
         Get
             Return _StateID
@@ -43,6 +48,7 @@ Partial Public Class News
             _StateID = value
         End Set
     End Property
+    Private _LAID As Integer?
     <DataMember()> Public Overridable Property LAID() As Integer?
         Get
             Return _LAID
@@ -51,6 +57,7 @@ Partial Public Class News
             _LAID = value
         End Set
     End Property
+    Private _ClinicID As Integer?
     <DataMember()> Public Overridable Property ClinicID() As Integer?
         Get
             Return _ClinicID
@@ -59,6 +66,7 @@ Partial Public Class News
             _ClinicID = value
         End Set
     End Property
+    Private _EffectiveDate As Date
     ''' <summary>
     ''' Effective and expiration dates are not nullable, so an unset value is Date.MinValue, 1
     ''' January 0001.
@@ -71,6 +79,7 @@ Partial Public Class News
             _EffectiveDate = value
         End Set
     End Property
+    Private _ExpirationDate As Date
     <DataMember()> Public Overridable Property ExpirationDate() As Date
         Get
             Return _ExpirationDate

@@ -30,6 +30,7 @@ Partial Public Class NutritionEducationTopicCategory
     End Property
     Private m_NutritionEducationTopic As NutritionEducationTopic
 
+    Private _ctWICCategoryID As Integer
     <DataMember()> Public Property ctWICCategoryID() As Integer
         Get
             Return _ctWICCategoryID

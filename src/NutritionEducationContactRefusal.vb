@@ -43,7 +43,7 @@ Public Class NutritionEducationContactRefusal
                 AndAlso (NutritionalEducationRefusedReasonID IsNot Nothing AndAlso NutritionalEducationRefusedReasonID <> 0) Then
                 ' Single throws if the ID is missing from the lookup list or appears in it more
                 ' than once.
-                m_RefusedReason = Configuration.Current.NutritionalEducationRefusedReasons.Where(Function(_Item) _Item.ID = NutritionalEducationRefusedReasonID).Single()
+                m_RefusedReason = Configuration.Current.NutritionalEducationRefusedReasons.Where(Function(_Item) _Item.ID = NutritionalEducationRefusedReasonID.Value).Single()
             End If
             Return m_RefusedReason
         End Get

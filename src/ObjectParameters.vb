@@ -16,6 +16,10 @@ Public Class ObjectParameters
     Private disposedValue As Boolean ' To detect redundant calls
 
 #Region " Public Methods "
+    Public Overridable Sub Add(ByVal Parameter As ObjectParameter)
+        MyBase.Add(Parameter)
+    End Sub
+
     Public Overridable Sub Add(ByVal ParameterName As String, ByVal Value As Boolean)
         MyBase.Add(New ObjectParameter(ParameterName, Value))
     End Sub
@@ -69,6 +73,14 @@ Public Class ObjectParameters
 
     Public Overridable Sub Add(ByVal ParameterName As String, ByVal Value As Long)
         MyBase.Add(New ObjectParameter(ParameterName, Value))
+    End Sub
+
+    Public Overridable Sub Add(ByVal ParameterName As String, ByVal Value As Integer?)
+        If Value.HasValue Then Me.Add(ParameterName, Value.Value)
+    End Sub
+
+    Public Overridable Sub Add(ByVal ParameterName As String, ByVal Value As Long?)
+        If Value.HasValue Then Me.Add(ParameterName, Value.Value)
     End Sub
 
     Public Overridable Sub Add(ByVal ParameterName As String, ByVal Value As Short)

@@ -58,27 +58,27 @@ Public Class ObligationRedemptionPercentage
 	End Sub
 
 	Public Shared Function GetObligationRedemptionPercentageCalCulationDates() As List(Of Date)
-		Return DataServices.DataServicesFactory.GetFinanceDataService().GetObligationRedemptionPercentageCalCulationDates()
+		Return DataServicesFactory.GetFinanceDataService().GetObligationRedemptionPercentageCalCulationDates()
 	End Function
 
 	Public Shared Function GetObligationRedemptionPercentagesbyCalculationDate(calculationDate As Date) As List(Of ObligationRedemptionPercentage)
-		Return DataServices.DataServicesFactory.GetFinanceDataService().GetObligationRedemptionPercentagesbyCalculationDate(calculationDate)
+		Return DataServicesFactory.GetFinanceDataService().GetObligationRedemptionPercentagesbyCalculationDate(calculationDate)
 	End Function
 
 	Public Shared Function AddorUpdateObligationRedemptionPercentage(obligationRedemptionPercentage As ObligationRedemptionPercentage) As Integer
-		Return DataServices.DataServicesFactory.GetFinanceDataService().AddorUpdateObligationRedemptionPercentage(obligationRedemptionPercentage)
+		Return DataServicesFactory.GetFinanceDataService().AddorUpdateObligationRedemptionPercentage(obligationRedemptionPercentage)
 	End Function
 
 	Public Shared Function CalculateFoodInstrumentRedemptionProbabilities() As Boolean
-		Return DataServices.DataServicesFactory.GetFinanceDataService().CalculateFoodInstrumentRedemptionProbabilities()
+		Return DataServicesFactory.GetFinanceDataService().CalculateFoodInstrumentRedemptionProbabilities()
 	End Function
 
 	Public Shared Function CalculateProbableFoodInstrumentObligation(stateAgencyID As Integer, participationMonthID As Integer, includeRedemption As Boolean) As Decimal
-		Return DataServices.DataServicesFactory.GetFinanceDataService().CalculateFoodInstrumentEstimatedObligation(stateAgencyID, participationMonthID, includeRedemption)
+		Return DataServicesFactory.GetFinanceDataService().CalculateFoodInstrumentEstimatedObligation(stateAgencyID, participationMonthID, includeRedemption)
 	End Function
 
 	Public Shared Function GetLatestByDate(calculationDate As Date) As List(Of ObligationRedemptionPercentage)
-		Return DataServices.DataServicesFactory.GetFinanceDataService().GetLatestObligationRedemptionPercentageByDate(calculationDate)
+		Return DataServicesFactory.GetFinanceDataService().GetLatestObligationRedemptionPercentageByDate(calculationDate)
 	End Function
 
 End Class

@@ -25,6 +25,7 @@ Partial Public Class OutreachCampaignActivity
         End Set
     End Property
     Private _outreachCampaignID As Integer
+    Private _Name As String
     <DataMember()> Public Overridable Property Name() As String
         Get
             Return _Name
@@ -34,6 +35,7 @@ Partial Public Class OutreachCampaignActivity
         End Set
     End Property
 
+    Private _Description As String
     <DataMember()> Public Overridable Property Description() As String
         Get
             Return _Description
@@ -43,6 +45,7 @@ Partial Public Class OutreachCampaignActivity
         End Set
     End Property
 
+    Private _StartDate As Nullable(Of Date)
     <DataMember()> Public Overridable Property StartDate() As Nullable(Of Date)
         Get
             Return _StartDate
@@ -52,6 +55,7 @@ Partial Public Class OutreachCampaignActivity
         End Set
     End Property
 
+    Private _EndDate As Nullable(Of Date)
     <DataMember()> Public Overridable Property EndDate() As Nullable(Of Date)
         Get
             Return _EndDate
@@ -61,6 +65,7 @@ Partial Public Class OutreachCampaignActivity
         End Set
     End Property
 
+    Private _ManagerName As String
     <DataMember()> Public Overridable Property ManagerName() As String
         Get
             Return _ManagerName

@@ -44,6 +44,7 @@ Partial Public Class OutreachOrganization
     <DataMember()>
     Public Overridable Property Comments As String
 
+    Private _address As Address
     <DataMember()>
     Public Overridable Property MailAddress As Address
         Get
@@ -59,6 +60,7 @@ Partial Public Class OutreachOrganization
             End If
         End Set
     End Property
+    Private _FaxNumber As Phone
     <DataMember()>
     Public Overridable Property FaxNumber As Phone
         Get
@@ -72,6 +74,7 @@ Partial Public Class OutreachOrganization
             End If
         End Set
     End Property
+    Private _TelephoneNumber As Phone
     <DataMember()>
     Public Overridable Property TelephoneNumber As Phone
         Get
@@ -85,6 +88,7 @@ Partial Public Class OutreachOrganization
             End If
         End Set
     End Property
+    Private _outreachOrganizationSites As IList(Of OutreachOrganizationSite)
     ''' <summary>
     ''' No change handler is attached here, so adding sites sets no IDs on them. The same holds
     ''' for the contact person list below.
@@ -100,6 +104,7 @@ Partial Public Class OutreachOrganization
             End If
         End Set
     End Property
+    Private _outreachOrganizationToAddresses As ICollection(Of OutreachOrganizationToAddress)
     Public Overridable Property OutreachOrganizationToAddresses As ICollection(Of OutreachOrganizationToAddress)
         Get
             ' The collection is created on first read with the handler attached, so items
@@ -129,6 +134,7 @@ Partial Public Class OutreachOrganization
             End If
         End Set
     End Property
+    Private _outreachOrganizationHoursOfOperations As ICollection(Of OutreachOrganizationHoursOfOperation)
     <DataMember()>
     Public Overridable Property OutreachOrganizationHoursOfOperations As ICollection(Of OutreachOrganizationHoursOfOperation)
         Get
@@ -155,6 +161,7 @@ Partial Public Class OutreachOrganization
             End If
         End Set
     End Property
+    Private _outreachOrganizationContactPersons As IList(Of OutreachOrganizationContactPerson)
     <DataMember()>
     Public Overridable Property OutreachOrganizationContactPersons As IList(Of OutreachOrganizationContactPerson)
         Get
@@ -167,6 +174,7 @@ Partial Public Class OutreachOrganization
         End Set
     End Property
 
+    Private _settingFK As Boolean
     Sub New()
         Me._settingFK = False
     End Sub

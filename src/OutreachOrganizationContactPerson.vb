@@ -25,6 +25,7 @@ Partial Public Class OutreachOrganizationContactPerson
     <DataMember()>
     Public Overridable Property OutreachOrganizationSiteID As Integer?
 
+    Private _personID As Integer
     <DataMember()>
     Public Overridable Property PersonID As Integer
         Get
@@ -43,6 +44,7 @@ Partial Public Class OutreachOrganizationContactPerson
         End Set
     End Property
 
+    Private _phoneID As Integer
     <DataMember()>
     Public Overridable Property PhoneID As Integer
         Get
@@ -66,6 +68,7 @@ Partial Public Class OutreachOrganizationContactPerson
     <DataMember()>
     Public Overridable Property IsPrimary As Boolean?
 
+    Private _person As Person
     <DataMember()>
     Public Overridable Property Person As Person
         Get
@@ -80,6 +83,7 @@ Partial Public Class OutreachOrganizationContactPerson
         End Set
     End Property
 
+    Private _phone As Phone
     <DataMember()>
     Public Overridable Property Phone As Phone
         Get

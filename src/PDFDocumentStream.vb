@@ -707,7 +707,7 @@ Public Module PDFExtensions
     ' Creates a font.
     ' </summary>
     <System.Runtime.CompilerServices.Extension()>
-    Public Function CreateFont(element As IElement, FontName As String, Optional SizeInPoints As Single = 10.0F, Optional Style As PdfFontStyle = PdfFontStyle.Normal, Optional color As Color = Nothing) As Font
+    Public Function CreateFont(element As IElement, FontName As String, Optional SizeInPoints As Single = 10.0F, Optional Style As PdfFontStyle = PdfFontStyle.Normal, Optional color As BaseColor = Nothing) As Font
 
         If color Is Nothing Then
             ' Style is passed as its integer value, which iText reads as style bits. A color
@@ -736,7 +736,7 @@ Public Module PDFExtensions
     ''' Adds a cell to the table.
     ''' </summary>
     <System.Runtime.CompilerServices.Extension()>
-    Public Sub AddCell(table As PdfPTable, Optional cell As PdfPCell = Nothing, Optional Border As Integer? = Nothing, Optional FillHeight As Single? = Nothing, Optional BackgrounColor As Color = Nothing)
+    Public Sub AddCell(table As PdfPTable, Optional cell As PdfPCell = Nothing, Optional Border As Integer? = Nothing, Optional FillHeight As Single? = Nothing, Optional BackgrounColor As BaseColor = Nothing)
         ' Nothing becomes an empty top-left cell. Border, FillHeight and background override
         ' the cell only when given. MinimumHeight still lets the row grow taller than
         ' FillHeight.

@@ -20,6 +20,19 @@ Public NotInheritable Class PDFHelper
         Return Nothing
     End Function
 
+    ''' <summary>
+    ''' One PDF of the files in order: a .pdf file adds its pages and any other file is read as an
+    ''' image on a page of its own. Returns Nothing when no page was added.
+    ''' </summary>
+    Private Shared Function CreatePDF(ParamArray FilePaths() As String) As Byte()
+        Using pdf As New PDFDocumentStream()
+            For Each FilePath In FilePaths
+                If Path.GetExtension(FilePath & String.Empty).ToLower() = ".pdf" Then pdf.AddPDF(FilePath) Else pdf.AddImagePage(FilePath)
+            Next
+            Return If(pdf.IsOpen(), pdf.ToArray(), Nothing)
+        End Using
+    End Function
+
     Public Shared Function CreateFileBytesToIsolatedStorageFile(ParamArray FilePaths() As String) As String
         ' Only the first path is read, and the stored copy always gets a .pdf extension
         ' whatever its content.

@@ -81,12 +81,12 @@ Public Class PDFImage
 			End If
 		End If
 		If mImage IsNot Nothing Then
-			' MemoryBmp is mapped to Bmp, the same as in ConvertImageStream.
-			If mImage.RawFormat.Equals(ImageFormat.MemoryBmp) Then
-				Return iTextSharp.text.Image.GetInstance(mImage, ImageFormat.Bmp)
-			Else
-				Return iTextSharp.text.Image.GetInstance(mImage, mImage.RawFormat)
-			End If
+			' MemoryBmp is mapped to Bmp, the same as in ConvertImageStream. The image is saved in
+			' that format and iText reads the bytes.
+			Using ms As New MemoryStream()
+				mImage.Save(ms, If(mImage.RawFormat.Equals(ImageFormat.MemoryBmp), ImageFormat.Bmp, mImage.RawFormat))
+				Return iTextSharp.text.Image.GetInstance(ms.ToArray())
+			End Using
 		End If
 		Return Nothing
 	End Function

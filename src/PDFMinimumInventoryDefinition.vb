@@ -46,7 +46,7 @@ Public Class PDFMinimumInventoryDefinition
         If Items IsNot Nothing Then
             Dim rowList As New List(Of RowData)
             ' Items must hold only InventorySurveyDetail objects.
-            Dim items2 As List(Of InventorySurveyDetail) = Items.ToList(Of InventorySurveyDetail)
+            Dim items2 As List(Of InventorySurveyDetail) = Items.Cast(Of InventorySurveyDetail)().ToList()
             For Each i As InventorySurveyDetail In items2
                 Dim fsc = FoodSubcategory.GetFoodSubcategory(i.FoodSubCategoryID)
                 rowList.Add(New RowData() With {.Category = fsc.FoodCategory.Description, _

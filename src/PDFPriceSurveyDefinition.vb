@@ -35,7 +35,7 @@ Public Class PDFPriceSurveyDefinition
         Dim PdfStream As New PDFDocumentStream(PaperKind.Letter, 18, 72, 18, 36) With {.Landscape = True}
 
         If Items IsNot Nothing Then
-            Dim items2 As List(Of PriceSurveyUpc) = Items.ToList(Of PriceSurveyUpc)
+            Dim items2 As List(Of PriceSurveyUpc) = Items.Cast(Of PriceSurveyUpc)().ToList()
             ' Sorts by category, subcategory, then UPC code. Every item needs a UPC with a
             ' subcategory and a category, since the keys read through them.
             Dim orderedList = (From p In items2 Order By p.UPC.FoodSubcategory.FoodCategory.Description, p.UPC.FoodSubcategory.Description, p.UPC.Code).ToList

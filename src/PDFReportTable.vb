@@ -30,11 +30,11 @@ Public Class PDFReportTable
 		End Get
 	End Property
 
-	Private Shared mHeaderBackgroundColor As Color
-	Public Shared ReadOnly Property HeaderBackgroundColor() As Color
+	Private Shared mHeaderBackgroundColor As BaseColor
+	Public Shared ReadOnly Property HeaderBackgroundColor() As BaseColor
 		Get
 			If mHeaderBackgroundColor Is Nothing Then
-				mHeaderBackgroundColor = New Color(240, 240, 240)
+				mHeaderBackgroundColor = New BaseColor(240, 240, 240)
 			End If
 			Return mHeaderBackgroundColor
 		End Get
@@ -264,8 +264,8 @@ Public Class PDFReportTable
         If HasPrintDocumentHeaderData() Then
             Dim PageSize = pdf.GetPageSize()
             Dim Table = If(PageSize.Width > PageSize.Height, New PdfPTable(New Single() {90}), New PdfPTable(New Single() {90}))
-            PDFExtensions.AddCell(Table, CreateCell(Table, ReportTitle, PdfAnchor.MiddleCenter, LargeHeadingFont), 0, Nothing, Nothing)
-            PDFExtensions.AddCell(Table, CreateCell(Table, StateTitle, PdfAnchor.MiddleCenter, LargeHeadingFont), 0, Nothing, Nothing)
+            PDFExtensions.AddCell(Table, PDFExtensions.CreateCell(Table, ReportTitle, PdfAnchor.MiddleCenter, LargeHeadingFont), 0, Nothing, Nothing)
+            PDFExtensions.AddCell(Table, PDFExtensions.CreateCell(Table, StateTitle, PdfAnchor.MiddleCenter, LargeHeadingFont), 0, Nothing, Nothing)
             Return Table
         End If
         Return Nothing
@@ -287,44 +287,44 @@ Public Class PDFReportTable
             Table.WidthPercentage = 100.0F
             ' Every row needs exactly three cells, so a missing value still adds an empty cell to
             ' keep later cells in their columns.
-            PDFExtensions.AddCell(Table, CreateCell(Table, String.Empty, PdfAnchor.TopLeft, Nothing), 0, Nothing, Nothing)
-            PDFExtensions.AddCell(Table, CreateCell(Table, ReportTitle, PdfAnchor.MiddleCenter, LargeHeadingFont), 0, Nothing, Nothing)
+            PDFExtensions.AddCell(Table, PDFExtensions.CreateCell(Table, String.Empty, PdfAnchor.TopLeft, Nothing), 0, Nothing, Nothing)
+            PDFExtensions.AddCell(Table, PDFExtensions.CreateCell(Table, ReportTitle, PdfAnchor.MiddleCenter, LargeHeadingFont), 0, Nothing, Nothing)
             If RunDate.HasValue Then
-                PDFExtensions.AddCell(Table, CreateCell(Table, String.Format(RunDateFormat, RunDate.Value), PdfAnchor.MiddleRight, DefaultFont), 0, Nothing, Nothing)
+                PDFExtensions.AddCell(Table, PDFExtensions.CreateCell(Table, String.Format(RunDateFormat, RunDate.Value), PdfAnchor.MiddleRight, DefaultFont), 0, Nothing, Nothing)
             Else
-                PDFExtensions.AddCell(Table, CreateCell(Table, EmptyRunDateFormat, PdfAnchor.MiddleRight, DefaultFont), 0, Nothing, Nothing)
+                PDFExtensions.AddCell(Table, PDFExtensions.CreateCell(Table, EmptyRunDateFormat, PdfAnchor.MiddleRight, DefaultFont), 0, Nothing, Nothing)
             End If
-            PDFExtensions.AddCell(Table, CreateCell(Table, String.Empty, PdfAnchor.TopLeft, Nothing), 0, Nothing, Nothing)
-            PDFExtensions.AddCell(Table, CreateCell(Table, StateTitle, PdfAnchor.MiddleCenter, LargeHeadingFont), 0, Nothing, Nothing)
+            PDFExtensions.AddCell(Table, PDFExtensions.CreateCell(Table, String.Empty, PdfAnchor.TopLeft, Nothing), 0, Nothing, Nothing)
+            PDFExtensions.AddCell(Table, PDFExtensions.CreateCell(Table, StateTitle, PdfAnchor.MiddleCenter, LargeHeadingFont), 0, Nothing, Nothing)
             If ReplicationDate.HasValue Then
-                PDFExtensions.AddCell(Table, CreateCell(Table, String.Format(DataUpdatedFormat, ReplicationDate.Value), PdfAnchor.MiddleRight, DefaultFont), 0, Nothing, Nothing)
+                PDFExtensions.AddCell(Table, PDFExtensions.CreateCell(Table, String.Format(DataUpdatedFormat, ReplicationDate.Value), PdfAnchor.MiddleRight, DefaultFont), 0, Nothing, Nothing)
             Else
-                PDFExtensions.AddCell(Table, CreateCell(Table, EmptyDataUpdatedFormat, PdfAnchor.MiddleRight, DefaultFont), 0, Nothing, Nothing)
+                PDFExtensions.AddCell(Table, PDFExtensions.CreateCell(Table, EmptyDataUpdatedFormat, PdfAnchor.MiddleRight, DefaultFont), 0, Nothing, Nothing)
             End If
 
-            PDFExtensions.AddCell(Table, CreateCell(Table, String.Empty, PdfAnchor.TopLeft, Nothing), 0, Nothing, Nothing)
+            PDFExtensions.AddCell(Table, PDFExtensions.CreateCell(Table, String.Empty, PdfAnchor.TopLeft, Nothing), 0, Nothing, Nothing)
             ' Any date, full range or one-sided, replaces ReportSubTitle. The subtitle shows only
             ' when both dates are Nothing.
             If StartDate.HasValue OrElse EndDate.HasValue Then
                 If StartDate.HasValue AndAlso EndDate.HasValue Then
                     Dim Title = String.Format(DateRangeFormat, StartDate.Value, EndDate.Value)
-                    PDFExtensions.AddCell(Table, CreateCell(Table, Title, PdfAnchor.MiddleCenter, LargeHeadingFont), 0, Nothing, Nothing)
+                    PDFExtensions.AddCell(Table, PDFExtensions.CreateCell(Table, Title, PdfAnchor.MiddleCenter, LargeHeadingFont), 0, Nothing, Nothing)
                 ElseIf StartDate.HasValue Then
                     Dim Title = String.Format(StartDateRangeFormat, StartDate.Value)
-                    PDFExtensions.AddCell(Table, CreateCell(Table, Title, PdfAnchor.MiddleCenter, LargeHeadingFont), 0, Nothing, Nothing)
+                    PDFExtensions.AddCell(Table, PDFExtensions.CreateCell(Table, Title, PdfAnchor.MiddleCenter, LargeHeadingFont), 0, Nothing, Nothing)
                 ElseIf EndDate.HasValue Then
                     Dim Title = String.Format(EndDateRangeFormat, EndDate.Value)
-                    PDFExtensions.AddCell(Table, CreateCell(Table, Title, PdfAnchor.MiddleCenter, LargeHeadingFont), 0, Nothing, Nothing)
+                    PDFExtensions.AddCell(Table, PDFExtensions.CreateCell(Table, Title, PdfAnchor.MiddleCenter, LargeHeadingFont), 0, Nothing, Nothing)
                 End If
 			ElseIf Not String.IsNullOrWhiteSpace(ReportSubTitle) Then
-				PDFExtensions.AddCell(Table, CreateCell(Table, ReportSubTitle, PdfAnchor.MiddleCenter, LargeHeadingFont), 0, Nothing, Nothing)
+				PDFExtensions.AddCell(Table, PDFExtensions.CreateCell(Table, ReportSubTitle, PdfAnchor.MiddleCenter, LargeHeadingFont), 0, Nothing, Nothing)
 			Else
-				PDFExtensions.AddCell(Table, CreateCell(Table, String.Empty, PdfAnchor.MiddleCenter, LargeHeadingFont), 0, Nothing, Nothing)
+				PDFExtensions.AddCell(Table, PDFExtensions.CreateCell(Table, String.Empty, PdfAnchor.MiddleCenter, LargeHeadingFont), 0, Nothing, Nothing)
 			End If
 			If Not String.IsNullOrWhiteSpace(ReportRDD) Then
-				PDFExtensions.AddCell(Table, CreateCell(Table, String.Format(RDDFormat, ReportRDD), PdfAnchor.MiddleRight, DefaultFont), 0, Nothing, Nothing)
+				PDFExtensions.AddCell(Table, PDFExtensions.CreateCell(Table, String.Format(RDDFormat, ReportRDD), PdfAnchor.MiddleRight, DefaultFont), 0, Nothing, Nothing)
 			Else
-				PDFExtensions.AddCell(Table, CreateCell(Table, String.Empty, PdfAnchor.MiddleRight, DefaultFont), 0, Nothing, Nothing)
+				PDFExtensions.AddCell(Table, PDFExtensions.CreateCell(Table, String.Empty, PdfAnchor.MiddleRight, DefaultFont), 0, Nothing, Nothing)
 			End If
 			Return Table
 		End If
@@ -355,18 +355,18 @@ Public Class PDFReportTable
         If HasFooterTableData() Then
             Dim Table As New PdfPTable(New Single() {50, 50})
             Table.WidthPercentage = 100.0F
-            Dim FillerCell = CreateCell(Table, String.Empty, PdfAnchor.TopLeft, Nothing)
+            Dim FillerCell = PDFExtensions.CreateCell(Table, String.Empty, PdfAnchor.TopLeft, Nothing)
             FillerCell.Colspan = 2
             ' The filler fills the space from the current position down to the bottom margin,
             ' pushing the run-time and page row to the bottom. A position of 500 gives a 464-point
             ' filler, rounded to whole points by CInt.
             PDFExtensions.AddCell(Table, FillerCell, New Integer?(0), New Single?(CInt(pdf.VerticalPosition - PDFReportTable.MarginBottomDefault)), Nothing)
             If RunDate.HasValue Then
-                PDFExtensions.AddCell(Table, CreateCell(Table, String.Format(RunDateTimeFormat, RunDate.Value), PdfAnchor.MiddleLeft, DefaultFont), 0, Nothing, Nothing)
+                PDFExtensions.AddCell(Table, PDFExtensions.CreateCell(Table, String.Format(RunDateTimeFormat, RunDate.Value), PdfAnchor.MiddleLeft, DefaultFont), 0, Nothing, Nothing)
             Else
-                PDFExtensions.AddCell(Table, CreateCell(Table, String.Empty, PdfAnchor.MiddleLeft, DefaultFont), 0, Nothing, Nothing)
+                PDFExtensions.AddCell(Table, PDFExtensions.CreateCell(Table, String.Empty, PdfAnchor.MiddleLeft, DefaultFont), 0, Nothing, Nothing)
             End If
-            PDFExtensions.AddCell(Table, CreateCell(Table, String.Format(PaginatorFormat, pageIndex, pageCount), PdfAnchor.MiddleRight, DefaultFont), 0, Nothing, Nothing)
+            PDFExtensions.AddCell(Table, PDFExtensions.CreateCell(Table, String.Format(PaginatorFormat, pageIndex, pageCount), PdfAnchor.MiddleRight, DefaultFont), 0, Nothing, Nothing)
             Return Table
         End If
         Return Nothing

@@ -51,7 +51,7 @@ Public Class PDFSurveyUtility
 
 					' A text question gets a single row holding the first matching answer's
 					' free text.
-					If question.QuestionTypeID = EnumQuestionType.x_TextField Then
+					If question.QuestionTypeID = QuestionTypeEnum.FreeForm_Text Then
 						Dim FreeFormFilter As New AssessmentAnswerFilter
 						FreeFormFilter.AssessmentQuestionIDs = {ID}
 
@@ -82,7 +82,7 @@ Public Class PDFSurveyUtility
 
 							' Multi-select questions show checkboxes. Every other non-text
 							' type shows radio buttons.
-							If question.QuestionTypeID = EnumQuestionType.x_MultiSelect Then
+							If question.QuestionTypeID = QuestionTypeEnum.Multiple_Select Then
 								AddMultipleSelectRow(table, SectionStyle, ColumnStyle, isSelected, answerText, freeformtext)
 							Else
 								AddMultipleChoiceRow(table, SectionStyle, ColumnStyle, isSelected, answerText, freeformtext)
@@ -165,6 +165,38 @@ Public Class PDFSurveyUtility
 		row.AddCell(SectionStyle.DataAnchor.Left.ID, AnswerText)
 		row.AddCell(SectionStyle.DataAnchor.Left.ID, FreeFormText)
 
+
+	End Sub
+
+	''' <summary>
+	''' Adds one row of two check boxes, Yes then No, each mark right-aligned in its label column
+	''' with the word after it. Value True checks Yes, False checks No and Nothing leaves both empty.
+	''' </summary>
+	Public Shared Sub AddYesNoCheckBoxRow(ByVal table As IElementTable, ByVal SectionStyle As FlowDocumentSectionStyle, ByVal ColumnStyle As TertiaryElementStyle, ByVal Value As Boolean?)
+		AddYesNoRow(table, SectionStyle, Value, False)
+	End Sub
+
+	''' <summary>
+	''' Same as AddYesNoCheckBoxRow with radio buttons.
+	''' </summary>
+	Public Shared Sub AddYesNoRadioButtonRow(ByVal table As IElementTable, ByVal SectionStyle As FlowDocumentSectionStyle, ByVal ColumnStyle As TertiaryElementStyle, ByVal Value As Boolean?)
+		AddYesNoRow(table, SectionStyle, Value, True)
+	End Sub
+
+	Private Shared Sub AddYesNoRow(ByVal table As IElementTable, ByVal SectionStyle As FlowDocumentSectionStyle, ByVal Value As Boolean?, ByVal IsRadioButton As Boolean)
+
+		If table Is Nothing Then
+			Exit Sub
+		End If
+
+		Dim row As ElementTableRow = table.AddRow(SectionStyle.Row.ID)
+
+		For Each answer In {True, False}
+			Dim SymbolCell As ElementTableCell = row.AddCell(SectionStyle.SymbolStyle.Right.ID)
+			Dim IsSelected As Boolean = Value.HasValue AndAlso Value.Value = answer
+			If IsRadioButton Then SymbolCell.AddRadioButton(SectionStyle.SymbolStyle.Right.ID, IsSelected) Else SymbolCell.AddCheckBox(SectionStyle.SymbolStyle.Right.ID, IsSelected)
+			row.AddCell(SectionStyle.DataAnchor.Left.ID, If(answer, "Yes", "No"))
+		Next
 
 	End Sub
 End Class

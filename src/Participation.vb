@@ -17,6 +17,7 @@ Partial Public Class Participation
         m_ParticipationToFoodInstruments = New System.Collections.ObjectModel.ObservableCollection(Of FoodInstrumentParticipation)
     End Sub
 
+    Private m_ParticipationMonthID As Integer
     ''' <summary>
     ''' Each DataMember here takes its property name as its contract name, so renaming a
     ''' property changes the serialized contract that clients and services exchange.
@@ -30,6 +31,7 @@ Partial Public Class Participation
             m_ParticipationMonthID = value
         End Set
     End Property
+    Private m_IndividualID As Integer
     <DataMember()>
     Public Overridable Property IndividualID As Integer
         Get
@@ -39,6 +41,7 @@ Partial Public Class Participation
             m_IndividualID = value
         End Set
     End Property
+    Private m_ClinicID As Integer
     <DataMember()>
     Public Overridable Property ClinicID As Integer
         Get
@@ -48,6 +51,7 @@ Partial Public Class Participation
             m_ClinicID = value
         End Set
     End Property
+    Private m_FoodClassificationID As Integer
     <DataMember()>
     Public Overridable Property FoodClassificationID As Integer
         Get
@@ -57,6 +61,7 @@ Partial Public Class Participation
             m_FoodClassificationID = value
         End Set
     End Property
+    Private m_FamilyCountyID As Integer
     <DataMember()>
     Public Overridable Property FamilyCountyID As Integer
         Get
@@ -67,6 +72,7 @@ Partial Public Class Participation
         End Set
     End Property
 
+    Private m_PriorityLevelID As Integer
     'LINE::Newly added lines added in 16.12.01 start
     <DataMember()>
     Public Overridable Property ctPriorityLevelID As Integer
@@ -82,6 +88,7 @@ Partial Public Class Participation
 
     'LINE::End'
 
+    Private m_IsMigrant As Boolean
     <DataMember()>
     Public Overridable Property IsMigrant As Boolean
         Get
@@ -92,6 +99,7 @@ Partial Public Class Participation
         End Set
     End Property
 
+    Private m_IsMedicaid As Boolean
     <DataMember()>
     Public Overridable Property IsMedicaid As Boolean
         Get
@@ -102,6 +110,7 @@ Partial Public Class Participation
         End Set
     End Property
 
+    Private m_IsMilitary As Boolean
     <DataMember()>
     Public Overridable Property IsMilitary As Boolean
         Get
@@ -112,6 +121,7 @@ Partial Public Class Participation
         End Set
     End Property
 
+    Private m_IsFoster As Boolean
     <DataMember()>
     Public Overridable Property IsFoster As Boolean
         Get
@@ -122,6 +132,7 @@ Partial Public Class Participation
         End Set
     End Property
 
+    Private m_IsDeleted As Boolean
     <DataMember()>
     Public Overridable Property IsDeleted As Boolean
         Get
@@ -131,6 +142,7 @@ Partial Public Class Participation
             m_IsDeleted = value
         End Set
     End Property
+    Private m_OperationalParticipationMonthID As Integer
     ''' <summary>
     ''' When a participation record is added or updated after a participation month has been closed, this field will hold
     ''' the next open participation month ID
@@ -147,6 +159,7 @@ Partial Public Class Participation
             m_OperationalParticipationMonthID = value
         End Set
     End Property
+    Private m_IsDisregarded As Boolean
     ''' <summary>
     ''' Used to prevent duplicate participations when using the Participation On-Site/Off-Site parameter on the main report.
     ''' </summary>
@@ -163,6 +176,7 @@ Partial Public Class Participation
         End Set
     End Property
 
+    Private m_OperationalParticipationMonth As ParticipationMonth
     ''' <summary>
     ''' When a participation record is added or updated after a participation month has been closed, this 
     ''' property is provided to access its associated <see cref="ParticipationMonth"/></summary>
@@ -188,6 +202,7 @@ Partial Public Class Participation
         End Set
     End Property
 
+    Private m_ParticipationToFoodInstruments As System.Collections.ObjectModel.ObservableCollection(Of FoodInstrumentParticipation)
     <DataMember()>
     Public Property ParticipationToFoodInstruments() As System.Collections.ObjectModel.ObservableCollection(Of FoodInstrumentParticipation)
         Get

@@ -6,6 +6,7 @@ Partial Public Class ParticipationMonth
     Inherits ModelBase
     Implements IComparable
 
+    Private m_Year As Integer
     <System.Runtime.Serialization.DataMember()> _
     Public Overridable Property Year() As Integer
         Get
@@ -16,6 +17,7 @@ Partial Public Class ParticipationMonth
         End Set
     End Property
 
+    Private m_Month As Short
     <System.Runtime.Serialization.DataMember()> _
     Public Overridable Property Month() As Short
         Get
@@ -26,6 +28,7 @@ Partial Public Class ParticipationMonth
         End Set
     End Property
 
+    Private m_Description As String
     <System.Runtime.Serialization.DataMember()> _
     Public Overridable Property Description() As String
         Get
@@ -73,7 +76,7 @@ Partial Public Class ParticipationMonth
     ''' <param name="toMonth">The ending month</param>
     ''' <param name="toYear">The ending year</param>
     Public Shared Function GetInRange(ByVal fromMonth As Integer, ByVal fromYear As Integer, ByVal toMonth As Integer, ByVal toYear As Integer) As List(Of ParticipationMonth)
-        Dim ps As IParticipationService = DataServicesFactory.GetFoodDataService()
+        Dim ps As IFoodDataService = DataServicesFactory.GetFoodDataService()
 
 
         Return ps.GetParticipationMonthsInRange(fromMonth, fromYear, toMonth, toYear)
@@ -102,7 +105,7 @@ Partial Public Class ParticipationMonth
     End Function
 
     Public Shared Function GetAvailableMonthsforCurrentYear() As List(Of ParticipationMonth)
-        Dim ps As IParticipationService = DataServicesFactory.GetFoodDataService()
+        Dim ps As IFoodDataService = DataServicesFactory.GetFoodDataService()
         Return ps.GetAvailableMonthsforCurrentYear()
     End Function
     ''' <summary>
@@ -240,9 +243,9 @@ Partial Public Class ParticipationMonth
            input.StartDate = Me.StartDate AndAlso
            input.Year = Me.Year AndAlso
            input.Month = Me.Month Then
-            Return 1
-        Else
             Return 0
+        Else
+            Return Me.StartDate.CompareTo(input.StartDate)
         End If
 
 

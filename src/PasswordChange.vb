@@ -2,6 +2,7 @@
     Partial Public Class PasswordChange
         Inherits ModelBase
 
+        Private m_Password As String
         <System.Runtime.Serialization.DataMember()> _
         Public Property Password() As String
             Get
@@ -12,6 +13,7 @@
             End Set
         End Property
 
+        Private m_ChangedDate As Date
         <System.Runtime.Serialization.DataMember()> _
         Public Property ChangedDate() As Date
             Get
@@ -22,6 +24,7 @@
             End Set
         End Property
 
+        Private m_AppUser As AppUser
         <System.Runtime.Serialization.DataMember()> _
          Public Property AppUser() As AppUser
             Get
@@ -36,6 +39,7 @@
 
             End Set
         End Property
+        Private m_AppUserID As Integer
         ''' <summary>
         ''' AppUserID can also be set on its own, so it is not guaranteed to match AppUser.ID.
         ''' </summary>

@@ -247,7 +247,7 @@ Public Class PeerGroupAssignmentEvaluator
             VendorStat.CriteriaName = "(" & VendorStat.CriteriaPriority & ") Recently Authorized"
 
             'Check previous Authorization status
-            If Me.Vendor.CurrentVendorAuthorization.VendorAuthorizationStatusID = VendorAuthorizationStatus.StatusID.Active Then
+            If Me.Vendor.CurrentVendorAuthorization.VendorAuthorizationStatusID = Vendor.VendorAuthorizationStatuses.Authorized Then
 
                 ' DateDiff counts month boundaries crossed, not elapsed days, so the 31st of one
                 ' month to the 1st of the next counts as 1. Index 0 assumes the history holds at

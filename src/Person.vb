@@ -148,7 +148,7 @@ Public Class Person
     ''' unchanged.
     ''' </summary>
     Public Function Save() As Integer
-        Dim DSF As DataServicesFactory = DataServicesFactory.GetSecurityDataservice()
+        Dim DSF As ISecurityDataService = DataServicesFactory.GetSecurityDataservice()
         Return DSF.SaveOrUpdatePerson(Me)
     End Function
 
@@ -157,7 +157,7 @@ Public Class Person
     ''' service as given.
     ''' </summary>
     Public Shared Function GetPersonByID(UserID As Integer) As Person
-        Dim DSF As DataServicesFactory = DataServicesFactory.GetSecurityDataservice()
+        Dim DSF As ISecurityDataService = DataServicesFactory.GetSecurityDataservice()
         Return DSF.GetPersonByID(UserID)
     End Function
 End Class

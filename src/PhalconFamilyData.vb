@@ -7,6 +7,10 @@ Partial Public Class PhalconFamilyData
 	<DataMember()> Public MessageControlID As String
 	<DataMember()> Public IdentificationProofDocumentIDs As Dictionary(Of String, Integer)
 	<DataMember()> Public CHRNumber As String
+	<DataMember()> Public Family As Family
+	<DataMember()> Public Participants As List(Of Individual)
+	<DataMember()> Public PhysicalAddress As Address
+	<DataMember()> Public MailingAddress As Address
 
 	''' <summary>
 	''' Parameterless constructor for callers that fill the fields themselves.

@@ -13,6 +13,7 @@ Imports Tormevo.Framework.Formatting
 Partial Public Class Phone
     Inherits ModelBase
 
+    Private _FamilyID As Integer?
     <DataMember()> _
     Public Property FamilyID As Integer?
         Get
@@ -46,6 +47,7 @@ Partial Public Class Phone
         End Set
     End Property
 
+    Private _Number As String
     <DataMember()> _
     Public Overridable Property Number As String
         Get
@@ -56,6 +58,7 @@ Partial Public Class Phone
         End Set
     End Property
 
+    Private _PhoneTypeID As Integer
     <DataMember()> _
     Public Property PhoneTypeID As Integer
         Get
@@ -66,9 +69,9 @@ Partial Public Class Phone
         End Set
     End Property
 
-    Private m_Type As PhoneType
+    Private m_Type As Lookup.PhoneType
 
-    Public Property Type As PhoneType
+    Public Property Type As Lookup.PhoneType
         Get
             ' The lookup runs once, only when PhoneTypeID is nonzero and no type is held yet.
             ' Single throws if Configuration.Current.PhoneTypes has no entry or more than one
@@ -79,7 +82,7 @@ Partial Public Class Phone
             End If
             Return m_Type
         End Get
-        Set(value As PhoneType)
+        Set(value As Lookup.PhoneType)
             m_Type = value
             ' Assigning Nothing clears the held type but keeps PhoneTypeID.
             If (m_Type IsNot Nothing) Then
@@ -88,6 +91,7 @@ Partial Public Class Phone
         End Set
     End Property
 
+    Private _CellPhoneCarrierID As Integer?
     <DataMember()> _
     Public Property CellPhoneCarrierID As Integer?
         Get
@@ -122,6 +126,7 @@ Partial Public Class Phone
     End Property
 
 
+    Private _IsDoNotCall As Boolean
     <DataMember()> _
     Public Overridable Property IsDoNotCall As Boolean
         Get
@@ -132,6 +137,7 @@ Partial Public Class Phone
         End Set
     End Property
 
+    Private _IsAutoDial As Boolean
     <DataMember()> _
     Public Overridable Property IsAutoDial As Boolean
         Get
@@ -142,6 +148,7 @@ Partial Public Class Phone
         End Set
     End Property
 
+    Private _IsSMS As Boolean?
     <DataMember()> _
     Public Overridable Property IsSMS As Boolean?
         Get
@@ -152,6 +159,7 @@ Partial Public Class Phone
         End Set
     End Property
 
+    Private _IsPrimary As Boolean
     <DataMember()> _
     Public Overridable Property IsPrimary As Boolean
         Get
@@ -162,6 +170,7 @@ Partial Public Class Phone
         End Set
     End Property
 
+    Private _lkPhoneTypeID As Integer
     <DataMember()> _
     Public Overridable Property lkPhoneTypeID As Integer
         Get
@@ -172,6 +181,7 @@ Partial Public Class Phone
         End Set
     End Property
 
+    Private _lkCellPhoneCarrierID As Integer?
     <DataMember()> _
     Public Overridable Property lkCellPhoneCarrierID As Integer?
         Get
@@ -186,7 +196,7 @@ Partial Public Class Phone
     Sub New()
     End Sub
 
-    Sub New(number As String, type As PhoneType, isDoNotCall As Boolean, isAutoDial As Boolean)
+    Sub New(number As String, type As Lookup.PhoneType, isDoNotCall As Boolean, isAutoDial As Boolean)
         Me.Number = number
         ' The Type setter also fills PhoneTypeID.
         Me.Type = type

@@ -52,8 +52,8 @@ Public Class Pregnancy
         m_FirstPrenatalHealthcareVisit = Nothing
         ' A pregnancy starts with one infant or fetus.
         m_InfantFetusCount = 1
-        m_PrePregnancyWeight = New Weight(CrossCutting.MeasurementType.English, 0)
-        m_PrePregnancyHeight = New Length(CrossCutting.MeasurementType.English, 0)
+        m_PrePregnancyWeight = New Weight(MeasurementType.English, 0)
+        m_PrePregnancyHeight = New Length(MeasurementType.English, 0)
         m_NumberOfHealthcareVisits = Nothing
         Me.PregnancyLaborMedications = New List(Of PregnancyLaborMedication)
     End Sub
@@ -157,7 +157,7 @@ Public Class Pregnancy
     Public ReadOnly Property IsWomanPostPartum() As Boolean
         Get
             ' Only categories B and N count. Woman must be available, or reading this throws.
-            If Me.Woman.WicCategory = CrossCutting.WicCategory.B OrElse Me.Woman.WicCategory = CrossCutting.WicCategory.N Then
+            If Me.Woman.WicCategory = WicCategory.B OrElse Me.Woman.WicCategory = WicCategory.N Then
                 Return True
             Else
                 Return False
@@ -527,7 +527,7 @@ Public Class Pregnancy
         Get
             ' Built fresh from PrePregnancyWeightInGrams on every read, with Nothing read as 0
             ' grams.
-            Return New Weight(CrossCutting.MeasurementType.English, If(Me.PrePregnancyWeightInGrams.HasValue, Me.PrePregnancyWeightInGrams.Value, 0D))
+            Return New Weight(MeasurementType.English, If(Me.PrePregnancyWeightInGrams.HasValue, Me.PrePregnancyWeightInGrams.Value, 0D))
         End Get
         Set(ByVal value As Weight)
             Me.PrePregnancyWeightInGrams = value.TotalWeightInGrams
@@ -539,9 +539,9 @@ Public Class Pregnancy
     Public Property WeightAtDelivery() As Weight
         Get
             If Me.WeightAtDeliveryInGrams.HasValue = True Then
-                Return New Weight(CrossCutting.MeasurementType.English, Me.WeightAtDeliveryInGrams.Value)
+                Return New Weight(MeasurementType.English, Me.WeightAtDeliveryInGrams.Value)
             End If
-            Return New Weight(CrossCutting.MeasurementType.English, 0)
+            Return New Weight(MeasurementType.English, 0)
         End Get
         Set(ByVal value As Weight)
             Me.WeightAtDeliveryInGrams = value.TotalWeightInGrams
@@ -579,7 +579,7 @@ Public Class Pregnancy
             ' Loads only for a saved pregnancy whose outcomes field is Nothing. Each loaded
             ' outcome gets its back-reference to this pregnancy.
             If Me.ID AndAlso m_PregnancyOutcomes Is Nothing Then
-                Dim ds As Tormevo.Framework.IFamilyDataService
+                Dim ds As IFamilyDataService
                 ds = DataServicesFactory.GetFamilyDataservice()
                 m_PregnancyOutcomes = ds.GetPregnancyOutcomes(ID)
                 For Each outcome As PregnancyOutcome In m_PregnancyOutcomes
@@ -679,9 +679,9 @@ Public Class Pregnancy
                 ' example, 70,000 g before and 68,000 g at delivery gives 2,000 g; the
                 ' direction comes from IsTotalWeightGainNegative.
                 Dim Value As Decimal = Math.Abs((Me.WeightAtDeliveryInGrams - Me.PrePregnancyWeightInGrams).Value)
-                Return New Weight(CrossCutting.MeasurementType.English, Value)
+                Return New Weight(MeasurementType.English, Value)
             Else
-                Return New Weight(CrossCutting.MeasurementType.English, 0)
+                Return New Weight(MeasurementType.English, 0)
             End If
         End Get
     End Property
@@ -924,7 +924,7 @@ Public Class Pregnancy
     ''' changed.
     ''' </summary>
     Public Sub UpdatePregnancyWeightAtDelivery(ByVal PregnancyId As Integer, ByVal WeightAtDeliveryInGrams As Decimal)
-        Dim ds As Tormevo.Framework.IFamilyDataService
+        Dim ds As IFamilyDataService
         ds = DataServicesFactory.GetFamilyDataservice
         ds.UpdatePregnancyWeightAtDelivery(PregnancyId, WeightAtDeliveryInGrams)
     End Sub
@@ -943,7 +943,7 @@ Public Class Pregnancy
         ' Returns Nothing, not an empty list, when there is no delivery date. Children are
         ' matched on date of birth only; no filter by woman is applied here.
         If (Me.DeliveryDate.HasValue = True) Then
-            Dim df As Tormevo.Framework.IFamilyDataService
+            Dim df As IFamilyDataService
             df = DataServicesFactory.GetFamilyDataservice
             Return df.GetChildsByDOB(Me.DeliveryDate.Value)
 

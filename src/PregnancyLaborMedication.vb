@@ -2,6 +2,7 @@
 Partial Public Class PregnancyLaborMedication
     Inherits ModelBase
 
+    Private _LaborMedicationID As Integer
     <System.Runtime.Serialization.DataMember()> _
     Public Property LaborMedicationID() As Integer
         Get
@@ -11,6 +12,7 @@ Partial Public Class PregnancyLaborMedication
             _LaborMedicationID = value
         End Set
     End Property
+    Private _PregnancyID As Integer
     <System.Runtime.Serialization.DataMember()> _
     Public Property PregnancyID() As Integer
         Get
@@ -30,6 +32,7 @@ Partial Public Class PregnancyLaborMedication
         Me.LaborMedication = LaborMedicationInput
     End Sub
 
+    Private m_LaborMedication As Lookup.LaborMedication
     Public Property LaborMedication() As Lookup.LaborMedication
         Get
             ' For an Integer, "<> Nothing" means "<> 0". Single throws unless exactly one

@@ -1,6 +1,7 @@
 Imports System.Runtime.Serialization
 Imports Tormevo.Framework.Exceptions
 Imports Tormevo.Model.Lookup
+Imports Tormevo.Framework
 
 <Serializable()>
 <DataContract()>
@@ -519,12 +520,12 @@ Public Class PregnancyOutcome
                     ' delivery. Example: births on the 10th and 12th give a count of 2, while
                     ' a sibling born on the 1st is 9 days off and is left out.
                     Pregnancy.InfantFetusCount = (From _Infant In _ChildrenOut
-                                                    Where Math.Abs(DateDiff(DateInterval.Day, _Infant.DateOfBirth, _DeliveryDate)) <= 4).Count()
+                                                    Where Math.Abs(DateDiff(DateInterval.Day, _Infant.DateOfBirth, _DeliveryDate.Value)) <= 4).Count()
                     'Update Delivery Date and Infant Count
                     If Pregnancy.InfantFetusCount > 0 Then
                         For Each _Infant In _ChildrenOut
                             Dim _Child As Child = _Infant
-                            If Math.Abs(DateDiff(DateInterval.Day, _Infant.DateOfBirth, _DeliveryDate)) <= 4 Then
+                            If Math.Abs(DateDiff(DateInterval.Day, _Infant.DateOfBirth, _DeliveryDate.Value)) <= 4 Then
                                 Dim _PregnancyOutcome As PregnancyOutcome = _Child.PregnancyOutcome
                                 ' Only an outcome that is already saved (ID > 0), still has no
                                 ' PregnancyID and allows auto-linking is linked. Setting
@@ -560,7 +561,7 @@ Public Class PregnancyOutcome
                 ' on, together with the caller's CanBeAutoDYADLinked.
                 If Pregnancy.InfantFetusCount > 0 Then
                     For Each _Infant In _ChildrenIn
-                        If Math.Abs(DateDiff(DateInterval.Day, _Infant.DateOfBirth, _DeliveryDate)) <= 4 Then
+                        If Math.Abs(DateDiff(DateInterval.Day, _Infant.DateOfBirth, _DeliveryDate.Value)) <= 4 Then
                             If CType(_Infant, Child).PregnancyOutcome IsNot Nothing AndAlso (CType(_Infant, Child).PregnancyOutcome.PregnancyID Is Nothing OrElse CType(_Infant, Child).PregnancyOutcome.PregnancyID = Nothing) Then
                                 Pregnancy.UnlinkPregnancyOutcome(CType(_Infant, Child).PregnancyOutcome, CanBeAutoDYADLinked)
                             End If

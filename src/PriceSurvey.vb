@@ -19,6 +19,7 @@ Partial Public Class PriceSurvey
 
 #Region "ModelBase Overrides"
 #Region "Properties"
+    Private m_VendorID As Integer
     <Runtime.Serialization.DataMember()>
     Public Property VendorID As Integer
         Get
@@ -35,6 +36,7 @@ Partial Public Class PriceSurvey
     <Runtime.Serialization.DataMember()>
     Public Property VendorAuthorizationStatusId As Integer
 
+    Private m_SurveyDate As Date
     <Runtime.Serialization.DataMember()>
     Public Property SurveyDate As Date
         Get
@@ -47,6 +49,7 @@ Partial Public Class PriceSurvey
         End Set
     End Property
 
+    Private m_EffectiveDate As Date
     <Runtime.Serialization.DataMember()>
     Public Property EffectiveDate As Date
         Get
@@ -76,6 +79,7 @@ Partial Public Class PriceSurvey
     <Runtime.Serialization.DataMember()>
     Public Property CompletedByAppUserID As Integer
 
+    Private m_PriceSurveyStatus As Lookup.PriceSurveyStatus
     Public Property PriceSurveyStatus As Lookup.PriceSurveyStatus
         Get
             ' The status is resolved lazily from configuration. Single throws if the ID
@@ -89,6 +93,7 @@ Partial Public Class PriceSurvey
         End Set
     End Property
 
+    Private m_PriceSurveyStatusDisplay As String
     Public ReadOnly Property PriceSurveyStatusDisplay As String
         Get
             ' For Submitted, the date checks run in order: expired, then pending, then
@@ -115,6 +120,7 @@ Partial Public Class PriceSurvey
         End Get
     End Property
 
+    Private m_ScannedDocuments As List(Of PriceSurveyToScannedDocument)
     <Runtime.Serialization.DataMember()>
     Public Property ScannedDocuments As List(Of PriceSurveyToScannedDocument)
         Get
@@ -136,6 +142,7 @@ Partial Public Class PriceSurvey
         End Set
     End Property
 
+    Private m_VendorIdsToCascade As List(Of Integer)
     <Runtime.Serialization.DataMember()>
     Public Property VendorIdsToCascade As List(Of Integer)
         Get
@@ -146,6 +153,7 @@ Partial Public Class PriceSurvey
         End Set
     End Property
 
+    Private m_IsACopy As Boolean
     Public Property IsACopy As Boolean
         Get
             Return m_IsACopy
@@ -155,6 +163,7 @@ Partial Public Class PriceSurvey
         End Set
     End Property
 
+    Private _PriceSurveyUpcs As ICollection(Of PriceSurveyUpc)
     <Runtime.Serialization.DataMember()>
     Public Overridable Property PriceSurveyUpcs As ICollection(Of PriceSurveyUpc)
         Get
@@ -250,6 +259,14 @@ Partial Public Class PriceSurvey
     End Function
     Public Shared Function GetPriceSurveyID(VendorID As Integer, Optional EffectiveDate As Date? = Nothing) As Integer?
         Return DataServicesFactory.GetVendorDataservice.GetPriceSurveyID(VendorID, EffectiveDate)
+    End Function
+    ''' <summary>
+    ''' The vendor's price survey that GetPriceSurveyID picks for EffectiveDate, or Nothing when
+    ''' there is none.
+    ''' </summary>
+    Public Shared Function GetCurrentPriceSurvey(VendorID As Integer, Optional EffectiveDate As Date? = Nothing) As PriceSurvey
+        Dim PriceSurveyID As Integer? = GetPriceSurveyID(VendorID, EffectiveDate)
+        Return If(PriceSurveyID.HasValue, GetPriceSurvey(PriceSurveyID.Value), Nothing)
     End Function
     Public Shared Function GetPriceSurveyStatusID(VendorID As Integer, Optional EffectiveDate As Date? = Nothing) As PriceSurveyStatuses?
         Dim iStatusId As Integer? = DataServicesFactory.GetVendorDataservice.GetPriceSurveyStatusID(VendorID, EffectiveDate)
@@ -476,7 +493,7 @@ Partial Public Class PriceSurvey
                         Try
                             currentRow = csvReader.ReadFields()
                         Catch malFormedLine As Exception
-                            currentRow = New List(Of String).ToArray
+                            currentRow = (New List(Of String)).ToArray
                         End Try
                         ' Quotes, "=" and "#" are stripped so a UPC written by
                         ' DownloadTemplate as ="#code" reads back as the bare code.

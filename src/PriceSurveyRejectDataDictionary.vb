@@ -61,7 +61,7 @@ Public Class PriceSurveyRejectDataDictionary
             End If
 
             If pui.UPC.FoodSubcategory.Description IsNot Nothing Then
-                fitems.Append("Subategory:" & pui.UPC.FoodSubcategory.Description).AppendLine()
+                fitems.Append("Subcategory:" & pui.UPC.FoodSubcategory.Description).AppendLine()
             End If
 
             If pui.UPC.Description IsNot Nothing Then

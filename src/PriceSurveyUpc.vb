@@ -30,6 +30,7 @@ Partial Public Class PriceSurveyUpc
         End If
     End Sub
 
+    Private _PriceSurveyID As Integer
     <DataMember()>
     Public Property PriceSurveyID As Integer
         Get
@@ -40,6 +41,7 @@ Partial Public Class PriceSurveyUpc
         End Set
     End Property
 
+    Private m_UPCID As Integer
     <DataMember()>
     Public Property UpcID As Integer
         Get
@@ -50,6 +52,7 @@ Partial Public Class PriceSurveyUpc
         End Set
     End Property
 
+    Private m_SurveyPrice As Decimal
     <DataMember()>
     Public Property SurveyPrice As Decimal
         Get
@@ -60,6 +63,7 @@ Partial Public Class PriceSurveyUpc
         End Set
     End Property
 
+    Private m_IsExcluded As Boolean
     <DataMember()>
     Public Property IsExcluded As Boolean
         Get
@@ -70,6 +74,7 @@ Partial Public Class PriceSurveyUpc
         End Set
     End Property
 
+    Private m_NTE As Nullable(Of Decimal)
     <DataMember()>
     Public Property NTE As Nullable(Of Decimal)
         Get
@@ -80,6 +85,7 @@ Partial Public Class PriceSurveyUpc
         End Set
     End Property
 
+    Private m_IsRequiredOnPriceSurvey As Boolean
     <DataMember()>
     Public Property IsRequiredOnPriceSurvey As Boolean
         Get
@@ -90,6 +96,7 @@ Partial Public Class PriceSurveyUpc
         End Set
     End Property
 
+    Private m_IsAvailableOnPriceSurvey As Boolean
     <DataMember()>
     Public Property IsAvailableOnPriceSurvey As Boolean
         Get
@@ -100,6 +107,7 @@ Partial Public Class PriceSurveyUpc
         End Set
     End Property
 
+    Private m_AlternateUnitOfMeasure As AlternateUnitOfMeasure
     <DataMember()>
     Public Property AlternateUnitOfMeasure As AlternateUnitOfMeasure
         Get
@@ -199,6 +207,7 @@ Partial Public Class PriceSurveyUpc
         Return PriceSurveyUpcsModel
     End Function
 
+    Private _UPC As UPC
     <DataMember()>
     Public Overridable Property UPC As UPC
         Get

@@ -42,7 +42,7 @@ Public Class PriceSurveyValidationFilter
     Public Sub New()
         ' The default comes from system configuration, so every filter follows the system-wide
         ' subcategory setting.
-        IsSubCategoryLevel = Utilities.SystemConfiguration.Current.IsSubcategoryLevelPriceSurvey()
+        IsSubCategoryLevel = SystemConfiguration.Current.IsSubcategoryLevelPriceSurvey()
     End Sub
 
     Sub New(PriceSurvey As PriceSurvey)
@@ -52,7 +52,7 @@ Public Class PriceSurveyValidationFilter
             Me.PeerGroupID = PriceSurvey.VendorPeerGroupId
             Me.VendorID = PriceSurvey.VendorID
             ' An unset (default) created date falls back to the current time.
-            Me.CreatedDate = If(PriceSurvey.CreatedDate <> Nothing, PriceSurvey.CreatedDate, Utilities.TormevoDateTime.Now)
+            Me.CreatedDate = If(PriceSurvey.CreatedDate <> Nothing, PriceSurvey.CreatedDate, TormevoDateTime.Now)
             Me.SurveyDate = PriceSurvey.SurveyDate
             Me.EffectiveDate = PriceSurvey.EffectiveDate
             Me.CascadeVendorIDs = PriceSurvey.VendorIdsToCascade

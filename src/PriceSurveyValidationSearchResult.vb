@@ -123,7 +123,7 @@ Public Class PriceSurveyValidationSearchResult
     ''' exceeded: with a limit of 3, a count of 3 fails and 2 passes.
     ''' </summary>
     Private Function IsResubmissionLimitExceeded(Value As Decimal?) As Boolean
-        Dim PriceSurveyResubmissionLimit As Integer = Utilities.SystemConfiguration.Current.PriceSurveyResubmissionsAllowed()
+        Dim PriceSurveyResubmissionLimit As Integer = SystemConfiguration.Current.PriceSurveyResubmissionsAllowed()
         Return (PriceSurveyResubmissionLimit > 0) AndAlso (Value.GetValueOrDefault() >= PriceSurveyResubmissionLimit)
     End Function
 
@@ -192,8 +192,8 @@ Public Class PriceSurveyValidationSearchResult
         If Validations IsNot Nothing Then
             ' With no denial date, these bounds start from Date.MinValue. For example, a first
             ' denial on day 0 with 30 grace days gives a latest date of day 30.
-            Dim MaxResubmissionDate As Date = FirstDenialDate.GetValueOrDefault().Date().AddDays(Utilities.SystemConfiguration.Current.MaximumDaysGracePriceSurveyResubmissionAllowed())
-            Dim MinResubmissionDate As Date = LastDenialDate.GetValueOrDefault().Date().AddDays(Utilities.SystemConfiguration.Current.MinimumWaitDaysToResubmitPriceSurvey())
+            Dim MaxResubmissionDate As Date = FirstDenialDate.GetValueOrDefault().Date().AddDays(SystemConfiguration.Current.MaximumDaysGracePriceSurveyResubmissionAllowed())
+            Dim MinResubmissionDate As Date = LastDenialDate.GetValueOrDefault().Date().AddDays(SystemConfiguration.Current.MinimumWaitDaysToResubmitPriceSurvey())
 
             Dim DenialCountValue As Decimal = DenialCount.GetValueOrDefault()
 

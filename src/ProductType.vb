@@ -169,8 +169,8 @@ Public Class ProductType
 
         'Different things needs to happen depending on which type of inventory is being requested
         Select Case ProductType
-            Case ProductTypeCategory.MultiUserElectricBreastPumps, ProductTypeCategory.SingleUserElectricBreastPumps,
-                 ProductTypeCategory.ManualBreastPumps, ProductTypeCategory.SingleUseManualBreastPumps
+            Case ProductTypeCategory.MultiUseBreastPumps, ProductTypeCategory.SingleUseElectricBreastPumps,
+                 ProductTypeCategory.SingleUseBreastPumps, ProductTypeCategory.SingleUseManualBreastPumps
                 ITL = DataServicesFactory.GetInventoryDataservice().GetBreastPumps()
             Case ProductTypeCategory.BreastPumpSupplies
                 ITL = DataServicesFactory.GetInventoryDataservice().GetBreastPumpSupplies()

@@ -690,7 +690,7 @@ Partial Public NotInheritable Class Queries
     Public Overloads Shared Function GetVendorMonitorVisitDocsByID(ID As Integer?, values As IQueryable(Of VendorPrintableDocsSharedInfo)) As VendorPrintableDocsSharedInfo
         If values Is Nothing Then Return Nothing
         Dim fID As Integer = ID.GetValueOrDefault(Integer.MinValue)
-        Return values.FirstOrDefault
+        Return values.FirstOrDefault(Function(x) x.VenID = fID)
     End Function
 
     Public Overloads Shared Function GetVendorMonitorVisitFormsByID(ID As Integer?, ParamArray values As VendorPDFForms()) As VendorPDFForms
@@ -704,7 +704,7 @@ Partial Public NotInheritable Class Queries
     Public Overloads Shared Function GetVendorMonitorVisitFormsByID(ID As Integer?, values As IQueryable(Of VendorPDFForms)) As VendorPDFForms
         If values Is Nothing Then Return Nothing
         Dim fID As Integer = ID.GetValueOrDefault(Integer.MinValue)
-        Return values.FirstOrDefault
+        Return values.FirstOrDefault(Function(x) x.ID = fID)
     End Function
 
     Public Overloads Shared Function GetVendorMonitorVisitDocsPrintout(VendorID As Integer, VenFrm As Integer) As FlowDocument
@@ -952,10 +952,11 @@ Partial Public NotInheritable Class Queries
 #Region "== InventoryAudit Validation =="
     Public Overloads Shared Function GetInventoryAuditValidationSummaryData(ByVal dataService As IDataService, ByVal filter As InventoryAuditRedemptionFilter, InitialLoad As Boolean) As InventoryAuditAndSummaryData
         Dim result As New InventoryAuditAndSummaryData
-        ' The casts require dataService to implement IVendorDataService and filter to be a
-        ' PriceSurveySearch, or an InvalidCastException is thrown. The price survey is read
-        ' through the service, outside the FoodContext below.
-        result.PriceSurvey = GetInventoryAuditPriceSurvey(DirectCast(dataService, IVendorDataService), DirectCast(filter, PriceSurveySearch))
+        ' The cast requires dataService to implement IVendorDataService, or an
+        ' InvalidCastException is thrown; the filter converts to a PriceSurveySearch through its
+        ' widening operator. The price survey is read through the service, outside the
+        ' FoodContext below.
+        result.PriceSurvey = GetInventoryAuditPriceSurvey(DirectCast(dataService, IVendorDataService), CType(filter, PriceSurveySearch))
         ' Both summaries and the UPC rows share one FoodContext, which is disposed when this block
         ' ends.
         Using fDbo As New FoodContext(dataService)
@@ -969,6 +970,18 @@ Partial Public NotInheritable Class Queries
             End If
         End Using
         Return result
+    End Function
+
+    ''' <summary>
+    ''' The survey the validation prices against, picked as in GetInventoryAuditPriceSurveySummary:
+    ''' the vendor's submitted survey with the highest ID whose effective-to-expiration window
+    ''' overlaps the search's effective date range. Nothing when none qualifies.
+    ''' </summary>
+    Private Shared Function GetInventoryAuditPriceSurvey(ByVal vendorService As IVendorDataService, ByVal search As PriceSurveySearch) As PriceSurveySearchResult
+        Return vendorService.GetSubmittedPriceSurveysByVendor(search.VendorID).
+            Where(Function(ps) ps.PriceSurveyStatusID = PriceSurvey.PriceSurveyStatuses.Submitted AndAlso ps.EffectiveDate <= search.EffectiveDateTo AndAlso
+                      (Not ps.ExpirationDate.HasValue OrElse search.EffectiveDateFrom <= ps.ExpirationDate.Value)).
+            OrderByDescending(Function(ps) ps.ID).FirstOrDefault()
     End Function
 #End Region
 

@@ -30,7 +30,7 @@ Public Class RandomPassword : Inherits ModelBase
         Dim Result As String
 
         If minLength <= 0 Then
-            Result = Nothing
+            Return Nothing
         ElseIf minLength < IncludeLowerCase + IncludeSpecialCharacters + IncludeNumbers + IncludeUpperCase Then
             'Throw error if the requirement < minLength.
             Throw New ArgumentException("Invalid Password Settings in Configuration")
@@ -42,6 +42,11 @@ Public Class RandomPassword : Inherits ModelBase
         sb.Append(GetRandomCharsFromString(PASSWORD_CHARS_NUMERIC, IncludeNumbers))
         sb.Append(GetRandomCharsFromString(PASSWORD_CHARS_SPECIAL, IncludeSpecialCharacters))
         sb.Append(GetRandomCharsFromString(PASSWORD_CHARS_LCASE, IncludeLowerCase))
+        'Top the pool up to minLength with other letters and digits, so the draw below keeps every required character.
+        If sb.Length < minLength Then
+            Dim others As String = String.Concat((PASSWORD_CHARS_LCASE & PASSWORD_CHARS_UCASE & PASSWORD_CHARS_NUMERIC).Where(Function(c) sb.ToString().IndexOf(c) < 0))
+            sb.Append(GetRandomCharsFromString(others, minLength - sb.Length))
+        End If
 
         'Return the Random Password.
         Result = GetRandomCharsFromString(sb.ToString(), minLength)

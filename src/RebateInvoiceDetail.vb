@@ -117,6 +117,12 @@ Public Class RebateInvoiceDetail
         Return MyBase.ToString() & " " & ID
     End Function
     ''' <summary>
+    ''' The folder, relative to the common data service's internal file area, that holds the rebate
+    ''' invoice detail files.
+    ''' </summary>
+    Private Const RebateDirectoryName As String = "Rebate"
+
+    ''' <summary>
     ''' fileName is taken as relative to RebateDirectoryName. errorMessage receives whatever the
     ''' common data service reports.
     ''' </summary>

@@ -16,8 +16,8 @@ Public Class RedemptionBatchFileProcessor
     End Enum
 
     Public Sub New()
-        BatchProcessType = BatchProcessTypeEnum.RedemptionTransactionProcessor
-        BatchProcessID = BatchProcessIDEnum.RedemptionTransactionProcessor
+        BatchProcessType = Lookup.BatchGroups.RedemptionFileEBT
+        BatchProcessID = Lookup.BatchProcessEnum.RetrieveEBTRedemptionFileviaFTP
     End Sub
 
     ''' <summary>
@@ -121,7 +121,7 @@ Public Class RedemptionBatchFileProcessor
                         End If
                         ' Every transaction starts with no rejection reason and not
                         ' reconciled.
-                        .lkEBTRejectionReasonID = CInt(EBTRedemptionTransaction.EBTRejectionReason.NoRejectionReason)
+                        .lkEBTRejectionReasonID = CInt(Lookup.EBTRejectionReasonEnum.NoRejectionReason)
                         .IsReconciled = False
 
                         ' A whitespace-only value counts as missing, but a present value is
@@ -387,7 +387,7 @@ Public Class RedemptionBatchFileProcessor
                             HasRejection = True
                         End If
 
-                        If dr.CreditDebitIndicator = CreditDebitIndicatorEnum.CreditEntry Or dr.CreditDebitIndicator = CreditDebitIndicatorEnum.DebitEntry Then
+                        If dr.CreditDebitIndicator = CreditDebitIndicator.Credit Or dr.CreditDebitIndicator = CreditDebitIndicator.Debit Then
                             ' The result is False only for an indicator of 1 (1 - 1 = 0); an
                             ' indicator of 2 gives 1, which is True. This relies on the credit
                             ' member having value 1.
@@ -403,7 +403,7 @@ Public Class RedemptionBatchFileProcessor
                         ' added rejection row makes RejectedCount above zero, so the batch is
                         ' not saved.
                         If Not String.IsNullOrEmpty(dr.EBTCardNumber.Trim()) Then
-                            Dim Chkitem As Item = Item.GetItemByProductType(dr.EBTCardNumber, CtProductTypeEnum.EBTCard)
+                            Dim Chkitem As Item = Item.GetItemByProductType(dr.EBTCardNumber, ProductTypes.EBTCard)
                             If Chkitem IsNot Nothing Then
                                 .EBTCardInventoryItemID = Chkitem.ID
                             Else
@@ -582,25 +582,25 @@ Public Class RedemptionBatchFileProcessor
 
                                     Dim FmFoodInstruments As List(Of FarmersMarketFoodInstrument) = DataServicesFactory.GetFoodDataService().GetFarmersMarketFoodInstrumentsEBTByEBANumber(dr.HouseholdID, Nothing)
 
-                                    Dim FmFoodInstrumentsDeliveredList As List(Of FarmersMarketFoodInstrument) = FmFoodInstruments.Where(Function(x) x.FICreationStatusID = CInt(FarmersMarketEBTFICreationStatus.Delivered)).ToList()
+                                    Dim FmFoodInstrumentsDeliveredList As List(Of FarmersMarketFoodInstrument) = FmFoodInstruments.Where(Function(x) x.FICreationStatusID = CInt(Lookup.FICreationStatusEnum.Issued)).ToList()
 
-                                    ' Only instruments in Delivered status are changed. If
-                                    ' PaidDate is after ExpirationDate, the status is Expired.
-                                    ' If PaidDate is after LastUseDate but not after
-                                    ' ExpirationDate, it is Reconcilliation. Otherwise it is
-                                    ' Redeemed. For example, with LastUseDate on day 10 and
-                                    ' ExpirationDate on day 20: paid on day 15 gives
-                                    ' Reconcilliation, day 25 gives Expired, and day 5 gives
-                                    ' Redeemed.
+                                    ' Only instruments in Issued (delivered) status are changed.
+                                    ' If PaidDate is after ExpirationDate, the status is
+                                    ' RedeemedAfterExpiration. If PaidDate is after LastUseDate
+                                    ' but not after ExpirationDate, it is RedeemedAfterLDTS, left
+                                    ' for reconciliation. Otherwise it is Redeemed. For example,
+                                    ' with LastUseDate on day 10 and ExpirationDate on day 20:
+                                    ' paid on day 15 gives RedeemedAfterLDTS, day 25 gives
+                                    ' RedeemedAfterExpiration, and day 5 gives Redeemed.
                                     For Each fmFoodInstrument As FarmersMarketFoodInstrument In FmFoodInstrumentsDeliveredList
                                         If fmFoodInstrument.PaidDate > fmFoodInstrument.ExpirationDate Then
-                                            fmFoodInstrument.FICreationStatusID = CInt(FarmersMarketEBTFICreationStatus.Expired)
+                                            fmFoodInstrument.FICreationStatusID = CInt(Lookup.FICreationStatusEnum.RedeemedAfterExpiration)
                                             '' Set Expired Status
                                         ElseIf fmFoodInstrument.PaidDate > fmFoodInstrument.LastUseDate AndAlso fmFoodInstrument.PaidDate <= fmFoodInstrument.ExpirationDate Then
-                                            fmFoodInstrument.FICreationStatusID = CInt(FarmersMarketEBTFICreationStatus.Reconcilliation)
+                                            fmFoodInstrument.FICreationStatusID = CInt(Lookup.FICreationStatusEnum.RedeemedAfterLDTS)
                                             ' this is this scenario it could result when the vendor submits a redmeption without the all the food instruments delivered , This make it available for reconcilliation
                                         Else
-                                            fmFoodInstrument.FICreationStatusID = CInt(FarmersMarketEBTFICreationStatus.Redeemed)
+                                            fmFoodInstrument.FICreationStatusID = CInt(Lookup.FICreationStatusEnum.Redeemed)
                                             'set redeemed 
                                         End If
                                         ' Each voucher is saved as soon as its status is set,

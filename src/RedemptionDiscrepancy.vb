@@ -30,22 +30,22 @@ Public Class RedemptionDiscrepancy
     End Sub
 
     ''' <summary>
-    ''' Paging and sorting go straight through to ServiceBroker. Rows come back as search objects,
+    ''' Paging and sorting go straight through to the food data service. Rows come back as search objects,
     ''' not as instances of this class.
     ''' </summary>
     Public Shared Function GetEBTRedemptionDiscrepancies(IncludeDismissed As Boolean, TakeThisMany As Integer, SkipThisMany As Integer, sortFields As List(Of SortDescription), filter As EBTRedemptionDiscrepancySearchObject) As List(Of EBTRedemptionDiscrepancySearchObject)
-        Return ServiceBroker.GetEBTRedemptionDiscrepancies(IncludeDismissed, TakeThisMany, SkipThisMany, sortFields, filter)
+        Return DataServicesFactory.GetFoodDataService().GetEBTRedemptionDiscrepancies(IncludeDismissed, TakeThisMany, SkipThisMany, sortFields, filter)
     End Function
     ''' <summary>
     ''' Pass the same IncludeDismissed and filter as the page lookup, or the total will not agree
     ''' with the pages it is meant to count.
     ''' </summary>
     Public Shared Function GetEBTRedemptionDiscrepancyCount(IncludeDismissed As Boolean, filter As EBTRedemptionDiscrepancySearchObject) As Integer
-        Return ServiceBroker.GetEBTRedemptionDiscrepancyCount(IncludeDismissed, filter)
+        Return DataServicesFactory.GetFoodDataService().GetEBTRedemptionDiscrepancyCount(IncludeDismissed, filter)
     End Function
 
     ''' <summary>
-    ''' Unlike the lookups, this writes through the food data service, and the result is that
+    ''' Unlike the lookups, this writes (through the same food data service), and the result is that
     ''' service's own success flag.
     ''' </summary>
     Public Shared Function SaveDismissals(List As List(Of Integer)) As Boolean

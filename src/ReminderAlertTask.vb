@@ -9,6 +9,7 @@ Partial Public Class ReminderAlertTask
 
     Public Overridable Property VendorRelatedID As Int32
 
+    Private _WICTaskTypeID As Int32
     Public Overridable Property WICTaskTypeID As Int32
         Get
             Return _WICTaskTypeID
@@ -25,6 +26,7 @@ Partial Public Class ReminderAlertTask
         End Set
     End Property
 
+    Private _VendorID As Int32
     Public Overridable Property VendorID As Int32
         Get
             Return _VendorID
@@ -41,6 +43,7 @@ Partial Public Class ReminderAlertTask
         End Set
     End Property
 
+    Private _WICTaskType As WICTaskType
     Public Overridable Property WICTaskType As WICTaskType
         Get
             Return _WICTaskType
@@ -56,6 +59,7 @@ Partial Public Class ReminderAlertTask
         End Set
     End Property
 
+    Private _Vendor As Vendor
     Public Overridable Property Vendor As Vendor
         Get
             Return _Vendor

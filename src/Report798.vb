@@ -148,9 +148,9 @@ Public Class Report798
         Me.Forecaster = ForecastModel.Get798Model(Me.StateAgencyID)
         Me.Forecaster.LoadForecastComponents()
 
-        Me.CurrentFiscalYear = FiscalYear.GetFiscalYear(Me.ReportFiscalYear, TORMEVO.YearTypeEnum.Federal)
-        Me.PriorFiscalYear = FiscalYear.GetFiscalYear(Me.ReportFiscalYear - 1, TORMEVO.YearTypeEnum.Federal)
-        Me.NextFiscalYear = FiscalYear.GetFiscalYear(Me.ReportFiscalYear + 1, TORMEVO.YearTypeEnum.Federal)
+        Me.CurrentFiscalYear = FiscalYear.GetFiscalYear(Me.ReportFiscalYear, YearTypeEnum.Federal)
+        Me.PriorFiscalYear = FiscalYear.GetFiscalYear(Me.ReportFiscalYear - 1, YearTypeEnum.Federal)
+        Me.NextFiscalYear = FiscalYear.GetFiscalYear(Me.ReportFiscalYear + 1, YearTypeEnum.Federal)
 
         ' Sorted by StartDate so that position 0 is the first month of the fiscal year. Every
         ' monthly list is appended in this order, and the derived properties rely on that
@@ -1113,7 +1113,7 @@ Public Class Report798
 
                 Dim fiscalYearNumber As Integer = Convert.ToInt32(fYear)
 
-                Dim fiscalYr As FiscalYear = FiscalYear.GetFiscalYear(fiscalYearNumber, TORMEVO.YearTypeEnum.Federal)
+                Dim fiscalYr As FiscalYear = FiscalYear.GetFiscalYear(fiscalYearNumber, YearTypeEnum.Federal)
 
                 ' When no fiscal year matches, no branch returns, and the function ends with
                 ' Nothing.

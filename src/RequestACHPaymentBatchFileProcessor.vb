@@ -1,4 +1,5 @@
 Imports System.IO
+Imports Tormevo.Common.Services
 
 Partial Public Class RequestACHPaymentBatchFileProcessor
     Inherits EbtBatchFileProcessor

@@ -16,6 +16,7 @@ Partial Public Class ReturnedFormula
 
 
 
+    Private m_FoodSubCategory As FoodSubcategory
     ''' <summary>
     ''' Not a DataMember. Only FoodSubcategoryID crosses the wire, and the object is rebuilt from
     ''' the cache on first read.
@@ -47,6 +48,7 @@ Partial Public Class ReturnedFormula
         End Get
     End Property
 
+    Private m_FoodSubCategoryID As Integer
     <DataMember()> _
     Public Property FoodSubcategoryID() As Integer
         Get
@@ -57,6 +59,7 @@ Partial Public Class ReturnedFormula
         End Set
     End Property
 
+    Private _FamilyID As Integer?
     <DataMember()> _
     Public Property FamilyID() As Integer?
         Get
@@ -66,6 +69,7 @@ Partial Public Class ReturnedFormula
             _FamilyID = value
         End Set
     End Property
+    Private _IndividualID As Integer?
     <DataMember()> _
     Public Property IndividualID() As Integer?
         Get
@@ -75,6 +79,7 @@ Partial Public Class ReturnedFormula
             _IndividualID = value
         End Set
     End Property
+    Private _ReturnedInventoryTransactionID As Integer?
     <DataMember()> _
     Public Property ReturnedInventoryTransactionID() As Integer?
         Get
@@ -84,6 +89,7 @@ Partial Public Class ReturnedFormula
             _ReturnedInventoryTransactionID = value
         End Set
     End Property
+    Private _IssuedInventoryTransactionID As Integer?
     <DataMember()> _
     Public Property IssuedInventoryTransactionID() As Integer?
         Get
@@ -93,6 +99,7 @@ Partial Public Class ReturnedFormula
             _IssuedInventoryTransactionID = value
         End Set
     End Property
+    Private _EBTVoidTransactionID As Integer?
     <DataMember()> _
     Public Property EBTVoidTransactionID() As Integer?
         Get
@@ -102,6 +109,7 @@ Partial Public Class ReturnedFormula
             _EBTVoidTransactionID = value
         End Set
     End Property
+    Private m_ReturnedFormulaIssuedFoodInstruments As List(Of ReturnedFormulaIssuedFoodInstrument)
     ''' <summary>
     ''' Instruments issued against this return and instruments voided by it are kept in two separate
     ''' lists of link rows.
@@ -115,6 +123,7 @@ Partial Public Class ReturnedFormula
             m_ReturnedFormulaIssuedFoodInstruments = value
         End Set
     End Property
+    Private m_ReturnedFormulaVoidFoodInstruments As List(Of ReturnedFormulaVoidFoodInstrument)
     <DataMember()> _
     Public Property ReturnedFormulaVoidFoodInstruments() As List(Of ReturnedFormulaVoidFoodInstrument)
         Get
@@ -124,6 +133,7 @@ Partial Public Class ReturnedFormula
             m_ReturnedFormulaVoidFoodInstruments = value
         End Set
     End Property
+    Private m_EBTVoidTransaction As EBTVoidTransaction
     <DataMember()> _
     Public Property EBTVoidTransaction() As EBTVoidTransaction
         Get
@@ -133,6 +143,7 @@ Partial Public Class ReturnedFormula
             m_EBTVoidTransaction = value
         End Set
     End Property
+    Private _IncreasedFormulaIssuance As MidMonthIssuedFormula
     ''' <summary>
     ''' Optional reissue tied to this return. AddReturnedFormula takes the reissue as its own
     ''' argument rather than reading this property.

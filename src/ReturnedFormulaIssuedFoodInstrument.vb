@@ -2,6 +2,7 @@ Imports System.Runtime.Serialization
 <DataContract()> _
 Partial Public Class ReturnedFormulaIssuedFoodInstrument
     Inherits ModelBase
+    Private _ReturnedFormulaID As Integer
     ''' <summary>
     ''' Link row for an instrument issued against a return. FoodInstrument is carried as given and
     ''' is never loaded from FoodInstrumentID here.
@@ -15,6 +16,7 @@ Partial Public Class ReturnedFormulaIssuedFoodInstrument
             _ReturnedFormulaID = value
         End Set
     End Property
+    Private _FoodInstrumentID As Integer
     <DataMember()> _
     Public Property FoodInstrumentID() As Integer
         Get
@@ -24,6 +26,7 @@ Partial Public Class ReturnedFormulaIssuedFoodInstrument
             _FoodInstrumentID = value
         End Set
     End Property
+    Private _FoodInstrument As FoodInstrument
     <DataMember()> _
     Public Property FoodInstrument() As FoodInstrument
         Get

@@ -10,6 +10,7 @@ Partial Public Class RiskCode
 
 #Region "Fields"
 
+    Private _RiskTypeID As Integer
     <DataMember()> _
     Public Property RiskTypeID() As Integer
         Get

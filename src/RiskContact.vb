@@ -10,6 +10,7 @@ Partial Public Class RiskContact
 
 #Region " Fields & Construction "
 
+    Private _IndividualID As Integer
     <DataMember()> _
      Public Property IndividualID() As Integer
         Get
@@ -231,7 +232,7 @@ Partial Public Class RiskContact
                     NewCertEnd = Individual.ActiveCertification.EndDate
                     ' First throws if the active certification's RiskContactID is not among this
                     ' individual's contacts.
-                    RCHistoryForCarePlan.Add(RCList.Where(Function(x) x.ID = Individual.ActiveCertification.RiskContactID).First)
+                    RCHistoryForCarePlan.Add(RCList.Where(Function(x) x.ID = Individual.ActiveCertification.RiskContactID.GetValueOrDefault()).First)
                 Else
                     'Get last RC -> Get the associated CertID -> GetCertWhere ID=CertID and Get it's StartDate & EndDate
                     Dim LastRC = RCHistory.OrderBy(Function(y) y.Item2).Last

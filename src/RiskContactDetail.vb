@@ -9,6 +9,7 @@ Partial Public Class RiskContactDetail
 
 #Region " RiskContactDetail Fields "
 
+    Private _RiskContactID As Integer
     <DataMember()> _
     Public Property RiskContactID() As Integer
         Get
@@ -19,6 +20,7 @@ Partial Public Class RiskContactDetail
         End Set
     End Property
 
+    Private _RiskFactorID As Integer
     <DataMember()> _
     Public Property RiskFactorID() As Integer
         Get
@@ -29,6 +31,7 @@ Partial Public Class RiskContactDetail
         End Set
     End Property
 
+    Private _HasCPAOverridden As Nullable(Of Boolean)
     ''' <summary>
     ''' Three states. Nothing must be handled apart from False.
     ''' </summary>
@@ -42,6 +45,7 @@ Partial Public Class RiskContactDetail
         End Set
     End Property
 
+    Private _CommentThreadID As Nullable(Of Integer)
     <DataMember()> _
     Public Property CommentThreadID() As Nullable(Of Integer)
         Get

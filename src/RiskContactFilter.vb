@@ -26,4 +26,29 @@ Partial Public Class RiskContactFilter
         Return Search(values.AsSafeQueryable)
     End Function
 
+    ''' <summary>
+    ''' Applies the criteria that are set to the query; Nothing gives Nothing.
+    ''' </summary>
+    Public Overloads Function Search(values As IQueryable(Of RiskContact)) As IQueryable(Of RiskContact)
+        If values Is Nothing Then Return Nothing
+        Dim result As IQueryable(Of RiskContact) = values
+        If IDs IsNot Nothing Then
+            Dim idList As List(Of Integer) = IDs.ToList()
+            result = result.Where(Function(a) idList.Contains(a.ID))
+        End If
+        If IndividualIDs IsNot Nothing Then
+            Dim individualIDList As List(Of Integer) = IndividualIDs.ToList()
+            result = result.Where(Function(a) individualIDList.Contains(a.IndividualID))
+        End If
+        If ContactStartDate.HasValue Then
+            Dim contactStartDateValue = ContactStartDate.Value
+            result = result.Where(Function(a) a.ContactDate >= contactStartDateValue)
+        End If
+        If ContactEndDate.HasValue Then
+            Dim contactEndDateValue = ContactEndDate.Value
+            result = result.Where(Function(a) a.ContactDate <= contactEndDateValue)
+        End If
+        Return result
+    End Function
+
 End Class

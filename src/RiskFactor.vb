@@ -37,6 +37,12 @@ Public Class RiskFactor
     <DataMember()>
     Public Property RiskCodeID As Integer
 
+    ''' <summary>
+    ''' The date from which these thresholds apply (WICCategoryRiskCode.RiskCodeThresholds).
+    ''' </summary>
+    <DataMember()>
+    Public Property EffectiveDate As Date
+
     Private m_RiskCode As RiskCode
     Public Property RiskCode As RiskCode
         Get
@@ -154,6 +160,16 @@ Public Class RiskFactor
                 Throw New ArgumentException()
             End If
         End Set
+    End Property
+
+    ''' <summary>
+    ''' Assignment type 1 marks a factor that the system assigns itself; such factors are never
+    ''' offered for manual choice (RiskContact.GetAvailableRiskCode).
+    ''' </summary>
+    Public ReadOnly Property IsSystemAssigned As Boolean
+        Get
+            Return RiskFactorAssignmentTypeID = 1
+        End Get
     End Property
 
     ''' <summary>

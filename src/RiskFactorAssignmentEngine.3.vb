@@ -53,7 +53,7 @@ Partial Public Class RiskFactorAssignmentEngine
             wicCategory = _Individual.GetWICCategory()
             ' The category value is 1-based and the list is 0-based, so category 1 selects the
             ' first entry. A value of 0 or one past the list throws.
-            Dim WicCat As WICCategory = Configuration.Current.WICCategories(wicCategory - 1)
+            Dim WicCat As Lookup.WICCategory = Configuration.Current.WICCategories(wicCategory - 1)
 
             Dim LowHematocrit As RiskFactor = Nothing
             Dim ElevatedBloodLead As RiskFactor = Nothing
@@ -99,7 +99,7 @@ Partial Public Class RiskFactorAssignmentEngine
                 ' For women, low hematocrit is checked only when CheckDummyPregnancy returns
                 ' True. Blood lead below is checked either way.
                 If (CheckDummyPregnancy(_Individual)) Then
-                    If bloodworkContact IsNot Nothing AndAlso Application.BloodworkContact.CollectedDate.HasValue AndAlso DateDiffInDays(TormevoDate.Today.Date, Application.BloodworkContact.CollectedDate.Value) <= m_BioChemicalCutOffDays Then
+                    If bloodworkContact IsNot Nothing AndAlso Application.BloodworkContact.CollectedDate.HasValue AndAlso DateDiffInDays(Application.BloodworkContact.CollectedDate.Value, TormevoDate.Today.Date) <= m_BioChemicalCutOffDays Then
                         If LowHematocrit IsNot Nothing Then
                             ' Unlike the child branch, a zero reading is not excluded here.
                             If (bloodworkContact.Hematocrit IsNot Nothing AndAlso bloodworkContact.IsHematocritAboveThreshold = False) OrElse (bloodworkContact.Hemoglobin IsNot Nothing AndAlso bloodworkContact.IsHemoglobinAboveThreshold = False) Then
@@ -130,5 +130,21 @@ Partial Public Class RiskFactorAssignmentEngine
         Return assignedRiskFactors
     End Function
 
+
+    ''' <summary>
+    ''' The low hematocrit or hemoglobin factor (risk code 201) for the age and category, or Nothing
+    ''' when the category has none.
+    ''' </summary>
+    Private Function AssignHematocritABOVEasRiskFactor(ByVal _Age As Age, ByVal WicCatObj As Lookup.WICCategory, ByVal ComputeOnlySystemAssigned As Boolean) As RiskFactor
+        Return GetRiskFactor("201", "1", _Age.AgeInMonths, WicCatObj.ID, ComputeOnlySystemAssigned)
+    End Function
+
+    ''' <summary>
+    ''' The elevated blood lead level factor (risk code 211) for the age and category, or Nothing
+    ''' when the category has none.
+    ''' </summary>
+    Private Function AssignELEVATEDBloodleadLevelAsRiskFactor(ByVal WicCatObj As Lookup.WICCategory, ByVal _Age As Age, ByVal ComputeOnlySystemAssigned As Boolean) As RiskFactor
+        Return GetRiskFactor("211", "1", _Age.AgeInMonths, WicCatObj.ID, ComputeOnlySystemAssigned)
+    End Function
 
 End Class

@@ -1,3 +1,4 @@
+Imports Tormevo.Framework.Utilities
 Partial Public Class RiskFactorAssignmentEngine
     Inherits ModelBase
 
@@ -208,7 +209,7 @@ Partial Public Class RiskFactorAssignmentEngine
                             End If
 
                             'All Outcomes, past and present - repeats gestation check for each pregnancy and assigns risk factor if any meets the threshold
-                            Dim _PregnancyOutComes = _Pregnancies.Where(Function(_Item) _Item.DeliveryDate.HasValue).SelectMany(Function(_Item) _Item.PregnancyOutcomes, Function(_Item, _Item2) New With {_Item, _Item2}).Where(Function(a) ((a._Item2.WeeksGestation.HasValue) AndAlso ((a._Item2.PregnancyBirthResultID = PregnancyBirthResultTypeEnum.LIVE_BIRTH) OrElse (a._Item2.PregnancyBirthResultID = PregnancyBirthResultTypeEnum.STILLBIRTH)))).Select(Function(a) a._Item2.WeeksGestation).ToList
+                            Dim _PregnancyOutComes = _Pregnancies.Where(Function(_Item) _Item.DeliveryDate.HasValue).SelectMany(Function(_Item) _Item.PregnancyOutcomes, Function(_Item, _Item2) New With {_Item, _Item2}).Where(Function(a) ((a._Item2.WeeksGestation.HasValue) AndAlso ((a._Item2.PregnancyBirthResultID = PregnancyBirthResultEnum.LiveTermBirth) OrElse (a._Item2.PregnancyBirthResultID = PregnancyBirthResultEnum.FetalDeath)))).Select(Function(a) a._Item2.WeeksGestation).ToList
                             ' One qualifying outcome is enough. The Contains check keeps the
                             ' factor in the list once, however many outcomes match.
                             For Each item As Integer? In _PregnancyOutComes
@@ -242,20 +243,20 @@ Partial Public Class RiskFactorAssignmentEngine
                                 ' Counts abortion outcomes from delivered pregnancies whose
                                 ' gestation meets the threshold. Only outcomes with recorded weeks
                                 ' are compared.
-                                _HighBloodPressureCount = _Pregnancies.Where(Function(_Item) _Item.DeliveryDate.HasValue).SelectMany(Function(_Item) _Item.PregnancyOutcomes, Function(_Item, _Item2) New With {_Item, _Item2}).Where(Function(a) a._Item2.PregnancyBirthResultID = PregnancyBirthResultTypeEnum.ABORTION AndAlso a._Item2.WeeksGestation.HasValue AndAlso HighBloodPressureCHK.Invoke(a._Item2.WeeksGestation.Value, _MedExpHighBloodPressure.AssignmentThreshold.Value)).Select(Function(a) a._Item2).Count
+                                _HighBloodPressureCount = _Pregnancies.Where(Function(_Item) _Item.DeliveryDate.HasValue).SelectMany(Function(_Item) _Item.PregnancyOutcomes, Function(_Item, _Item2) New With {_Item, _Item2}).Where(Function(a) a._Item2.PregnancyBirthResultID = PregnancyBirthResultEnum.Abortion AndAlso a._Item2.WeeksGestation.HasValue AndAlso HighBloodPressureCHK.Invoke(a._Item2.WeeksGestation.Value, _MedExpHighBloodPressure.AssignmentThreshold.Value)).Select(Function(a) a._Item2).Count
 
 
                             End If
                             If _MedExpSeizureDisorder IsNot Nothing Then
                                 Dim SeizureDisorderCHK As Func(Of Decimal, Decimal, Boolean) = GetOperator(_MedExpSeizureDisorder.AssignmentThreshold.Operator.OperatorNameEnum)
-                                _SeizureDisorderCount = _Pregnancies.Where(Function(_Item) _Item.DeliveryDate.HasValue).SelectMany(Function(_Item) _Item.PregnancyOutcomes, Function(_Item, _Item2) New With {_Item, _Item2}).Where(Function(a) a._Item2.PregnancyBirthResultID = PregnancyBirthResultTypeEnum.MISCARRIAGE AndAlso a._Item2.WeeksGestation.HasValue AndAlso SeizureDisorderCHK.Invoke(a._Item2.WeeksGestation.Value, _MedExpSeizureDisorder.AssignmentThreshold.Value)).Select(Function(a) a._Item2).Count
+                                _SeizureDisorderCount = _Pregnancies.Where(Function(_Item) _Item.DeliveryDate.HasValue).SelectMany(Function(_Item) _Item.PregnancyOutcomes, Function(_Item, _Item2) New With {_Item, _Item2}).Where(Function(a) a._Item2.PregnancyBirthResultID = PregnancyBirthResultEnum.Miscarriage AndAlso a._Item2.WeeksGestation.HasValue AndAlso SeizureDisorderCHK.Invoke(a._Item2.WeeksGestation.Value, _MedExpSeizureDisorder.AssignmentThreshold.Value)).Select(Function(a) a._Item2).Count
 
 
                             End If
                             If _MedExpRetainedPlacenta IsNot Nothing Then
                                 ' Counts every stillbirth outcome from delivered pregnancies, with
                                 ' no threshold applied.
-                                _StillBirthCount = _Pregnancies.Where(Function(_Item) _Item.DeliveryDate.HasValue).SelectMany(Function(_Item) _Item.PregnancyOutcomes, Function(_Item, _Item2) New With {_Item, _Item2}).Where(Function(a) a._Item2.PregnancyBirthResultID = PregnancyBirthResultTypeEnum.STILLBIRTH).Select(Function(a) a._Item2).Count
+                                _StillBirthCount = _Pregnancies.Where(Function(_Item) _Item.DeliveryDate.HasValue).SelectMany(Function(_Item) _Item.PregnancyOutcomes, Function(_Item, _Item2) New With {_Item, _Item2}).Where(Function(a) a._Item2.PregnancyBirthResultID = PregnancyBirthResultEnum.FetalDeath).Select(Function(a) a._Item2).Count
 
 
                             End If
@@ -297,7 +298,7 @@ Partial Public Class RiskFactorAssignmentEngine
                             If _Pregnancy.PregnancyOutcomes.Count > 0 Then
                                 ' Categories B and N look only at the current pregnancy's
                                 ' outcomes, not at the full history used for P.
-                                Dim _PregnancyOutComes = _Pregnancy.PregnancyOutcomes.Where(Function(_Item) ((_Item.WeeksGestation.HasValue AndAlso (_Item.PregnancyBirthResultID = PregnancyBirthResultTypeEnum.LIVE_BIRTH)) OrElse (_Item.PregnancyBirthResultID = PregnancyBirthResultTypeEnum.STILLBIRTH))).Select(Function(_Item) _Item.WeeksGestation).ToList
+                                Dim _PregnancyOutComes = _Pregnancy.PregnancyOutcomes.Where(Function(_Item) ((_Item.WeeksGestation.HasValue AndAlso (_Item.PregnancyBirthResultID = PregnancyBirthResultEnum.LiveTermBirth)) OrElse (_Item.PregnancyBirthResultID = PregnancyBirthResultEnum.FetalDeath))).Select(Function(_Item) _Item.WeeksGestation).ToList
                                 For Each item As Integer? In _PregnancyOutComes
                                     If _PreTermNoAssistedBirth IsNot Nothing Then
                                         Dim PBirthOutcomeCHK As Func(Of Decimal, Decimal, Boolean) = GetOperator(_PreTermNoAssistedBirth.AssignmentThreshold.Operator.OperatorNameEnum)
@@ -331,7 +332,7 @@ Partial Public Class RiskFactorAssignmentEngine
                                 If _MedExpHighBloodPressure IsNot Nothing Then
                                     Dim PBirthOutcomeCHK As Func(Of Decimal, Decimal, Boolean) = GetOperator(_MedExpHighBloodPressure.AssignmentThreshold.Operator.OperatorNameEnum)
                                     For Each Outcome In _Pregnancy.PregnancyOutcomes
-                                        If (Outcome.PregnancyBirthResultID = PregnancyBirthResultTypeEnum.ABORTION) AndAlso (Outcome.WeeksGestation.HasValue AndAlso PBirthOutcomeCHK.Invoke(Outcome.WeeksGestation.Value, _MedExpHighBloodPressure.AssignmentThreshold.Value)) Then
+                                        If (Outcome.PregnancyBirthResultID = PregnancyBirthResultEnum.Abortion) AndAlso (Outcome.WeeksGestation.HasValue AndAlso PBirthOutcomeCHK.Invoke(Outcome.WeeksGestation.Value, _MedExpHighBloodPressure.AssignmentThreshold.Value)) Then
                                             HasHighBloodPressure = True
                                         End If
                                     Next
@@ -340,7 +341,7 @@ Partial Public Class RiskFactorAssignmentEngine
                                 If _MedExpSeizureDisorder IsNot Nothing Then
                                     Dim SeizureDisorderCHK As Func(Of Decimal, Decimal, Boolean) = GetOperator(_MedExpSeizureDisorder.AssignmentThreshold.Operator.OperatorNameEnum)
                                     For Each Outcome In _Pregnancy.PregnancyOutcomes
-                                        If (Outcome.PregnancyBirthResultID = PregnancyBirthResultTypeEnum.MISCARRIAGE) AndAlso (Outcome.WeeksGestation.HasValue AndAlso SeizureDisorderCHK.Invoke(Outcome.WeeksGestation.Value, _MedExpSeizureDisorder.AssignmentThreshold.Value)) Then
+                                        If (Outcome.PregnancyBirthResultID = PregnancyBirthResultEnum.Miscarriage) AndAlso (Outcome.WeeksGestation.HasValue AndAlso SeizureDisorderCHK.Invoke(Outcome.WeeksGestation.Value, _MedExpSeizureDisorder.AssignmentThreshold.Value)) Then
                                             HasSeizureDisorder = True
                                         End If
                                     Next
@@ -349,7 +350,7 @@ Partial Public Class RiskFactorAssignmentEngine
                                 'Determine if the pregnancy had a still birth outcome
                                 If _MedExpRetainedPlacenta IsNot Nothing Then
                                     For Each Outcome In _Pregnancy.PregnancyOutcomes
-                                        If (Outcome.PregnancyBirthResultID = PregnancyBirthResultTypeEnum.STILLBIRTH) Then
+                                        If (Outcome.PregnancyBirthResultID = PregnancyBirthResultEnum.FetalDeath) Then
                                             HasStillBirth = True
                                         End If
                                     Next

@@ -3,6 +3,7 @@ Imports Tormevo.Framework.Data
 Imports Tormevo.Framework.Serialization
 Imports Tormevo.Model.Lookup
 Imports Tormevo.Framework.Logging
+Imports Tormevo.Framework.Utilities
 
 Partial Public Class RiskFactorAssignmentEngine
     Inherits ModelBase
@@ -678,6 +679,87 @@ Partial Public Class RiskFactorAssignmentEngine
 
         Return AssignedRiskFactors
 
+    End Function
+
+    ''' <summary>
+    ''' The low income factor for the age and category, or Nothing when the category has none. No
+    ''' national risk code covers income; 803, next to homelessness (801) and migrancy (802), is
+    ''' the code this engine gives it.
+    ''' </summary>
+    Private Function AssignLowIncomeRiskFactor(ByVal _Age As Age, ByVal WicCatObj As Lookup.WICCategory, ByVal ComputeOnlySystemAssigned As Boolean) As RiskFactor
+        Return GetRiskFactor("803", "1", _Age.AgeInMonths, WicCatObj.ID, ComputeOnlySystemAssigned)
+    End Function
+
+    ''' <summary>
+    ''' The low resources factor for the age and category, or Nothing when the category has none.
+    ''' Like low income it has no national code; 804 is the code this engine gives it.
+    ''' </summary>
+    Private Function AssignLowResourcesRiskFactor(ByVal _Age As Age, ByVal WicCatObj As Lookup.WICCategory, ByVal ComputeOnlySystemAssigned As Boolean) As RiskFactor
+        Return GetRiskFactor("804", "1", _Age.AgeInMonths, WicCatObj.ID, ComputeOnlySystemAssigned)
+    End Function
+
+    ''' <summary>
+    ''' The homelessness factor (risk code 801) for the age and category, or Nothing when the
+    ''' category has none.
+    ''' </summary>
+    Private Function AssignHomeLessRiskFactor(ByVal _Age As Age, ByVal WicCatObj As Lookup.WICCategory, ByVal ComputeOnlySystemAssigned As Boolean) As RiskFactor
+        Return GetRiskFactor("801", "1", _Age.AgeInMonths, WicCatObj.ID, ComputeOnlySystemAssigned)
+    End Function
+
+    ''' <summary>
+    ''' The migrancy factor (risk code 802) for the age and category, or Nothing when the category
+    ''' has none.
+    ''' </summary>
+    Private Function AssignMigrantFarmWorkerRiskFactor(ByVal _Age As Age, ByVal WicCatObj As Lookup.WICCategory, ByVal ComputeOnlySystemAssigned As Boolean) As RiskFactor
+        Return GetRiskFactor("802", "1", _Age.AgeInMonths, WicCatObj.ID, ComputeOnlySystemAssigned)
+    End Function
+
+    ''' <summary>
+    ''' The recipient of abuse factor (risk code 901) for the age and category, or Nothing when the
+    ''' category has none.
+    ''' </summary>
+    Private Function AssignRecipientOfAbuseRiskFactor(ByVal _Age As Age, ByVal WicCatObj As Lookup.WICCategory, ByVal ComputeOnlySystemAssigned As Boolean) As RiskFactor
+        Return GetRiskFactor("901", "1", _Age.AgeInMonths, WicCatObj.ID, ComputeOnlySystemAssigned)
+    End Function
+
+    ''' <summary>
+    ''' The limited ability to make feeding decisions factor (risk code 902) for the age and
+    ''' category, or Nothing when the category has none.
+    ''' </summary>
+    Private Function AssignLimitedAbilityToFeedRiskFactor(ByVal _Age As Age, ByVal WicCatObj As Lookup.WICCategory, ByVal ComputeOnlySystemAssigned As Boolean) As RiskFactor
+        Return GetRiskFactor("902", "1", _Age.AgeInMonths, WicCatObj.ID, ComputeOnlySystemAssigned)
+    End Function
+
+    ''' <summary>
+    ''' The foster care factor (risk code 903) for the age and category, or Nothing when the
+    ''' category has none.
+    ''' </summary>
+    Private Function AssignFosterCareRiskFactor(ByVal _Age As Age, ByVal WicCatObj As Lookup.WICCategory, ByVal ComputeOnlySystemAssigned As Boolean) As RiskFactor
+        Return GetRiskFactor("903", "1", _Age.AgeInMonths, WicCatObj.ID, ComputeOnlySystemAssigned)
+    End Function
+
+    ''' <summary>
+    ''' The environmental tobacco smoke exposure factor (risk code 904) for the age and category, or
+    ''' Nothing when the category has none.
+    ''' </summary>
+    Private Function AssignSmokingRiskFactor(ByVal _Age As Age, ByVal WicCatObj As Lookup.WICCategory, ByVal ComputeOnlySystemAssigned As Boolean) As RiskFactor
+        Return GetRiskFactor("904", "1", _Age.AgeInMonths, WicCatObj.ID, ComputeOnlySystemAssigned)
+    End Function
+
+    ''' <summary>
+    ''' The infant of a WIC mother or of a WIC-eligible mother factor (risk code 701) for the age
+    ''' and category, or Nothing when the category has none.
+    ''' </summary>
+    Private Function AssignWICMotherRiskFactor(ByVal _Age As Age, ByVal WicCatObj As Lookup.WICCategory, ByVal ComputeOnlySystemAssigned As Boolean) As RiskFactor
+        Return GetRiskFactor("701", "1", _Age.AgeInMonths, WicCatObj.ID, ComputeOnlySystemAssigned)
+    End Function
+
+    ''' <summary>
+    ''' The infant born of a woman with intellectual disability or alcohol or drug abuse factor
+    ''' (risk code 703) for the age and category, or Nothing when the category has none.
+    ''' </summary>
+    Private Function AssignMaternalSubstanceAbuseRiskFactor(ByVal _Age As Age, ByVal WicCatObj As Lookup.WICCategory, ByVal ComputeOnlySystemAssigned As Boolean) As RiskFactor
+        Return GetRiskFactor("703", "1", _Age.AgeInMonths, WicCatObj.ID, ComputeOnlySystemAssigned)
     End Function
 
 #End Region

@@ -1,3 +1,4 @@
+Imports Tormevo.Framework.Utilities
 Partial Public Class RiskFactorAssignmentEngine
     Inherits ModelBase
 
@@ -60,7 +61,7 @@ Partial Public Class RiskFactorAssignmentEngine
                             End If
                         End If
                     Case "103"
-                        Dim _ChildThinness As New HighRiskCheckState
+                        Dim _ChildThinness As New HighRiskCheckState("103", _IdAge.AgeInMonths, _WicCategoryObject.ID, ComputeOnlySystemAssigned)
                         ' The call waits for PerformCheck to finish, so Threshold can be read
                         ' right after it. With no threshold or no high-risk threshold, the
                         ' factor is not marked.
@@ -98,7 +99,7 @@ Partial Public Class RiskFactorAssignmentEngine
 
                         End If
                     Case "121"
-                        Dim _ChildStunting As New HighRiskCheckState
+                        Dim _ChildStunting As New HighRiskCheckState("121", _IdAge.AgeInMonths, _WicCategoryObject.ID, ComputeOnlySystemAssigned)
 
                         StartAsynchronousTasksAndWait(New Action() {New Action(AddressOf _ChildStunting.PerformCheck)})
                         Dim _Comparer As Func(Of Decimal, Decimal, Boolean)
@@ -109,7 +110,7 @@ Partial Public Class RiskFactorAssignmentEngine
                                 If _IdAge.AgeInMonths < 24 Then
                                     ' A height of zero means no length was taken, so the
                                     ' percentile is not compared.
-                                    If _ChildAnthropometricContact.Height.ToFloat > 0 Then
+                                    If _ChildAnthropometricContact.Height.Value > 0 Then
                                         If _Comparer.Invoke(_ChildAnthropometricContact.WHOLengthToAgePercentile, _ChildStunting.Threshold.HighRiskThreshold.Value) Then
                                             Dim _RiskFactor121 As RiskFactor = AssignedRiskFactors.Where(Function(_RF) _RF.RiskCode.Code = "121").Single
 
@@ -122,7 +123,7 @@ Partial Public Class RiskFactorAssignmentEngine
                                     ' The measurement must also have been taken at 24 months
                                     ' or later. An earlier measurement is not judged on
                                     ' stature-for-age, even if the child is older now.
-                                    If _ChildAnthropometricContact.Height.ToFloat > 0 AndAlso _ChildAnthropometricContact.AgeAtMeasurementInMonths >= 24 Then
+                                    If _ChildAnthropometricContact.Height.Value > 0 AndAlso _ChildAnthropometricContact.AgeAtMeasurementInMonths >= 24 Then
                                         If _Comparer.Invoke(_ChildAnthropometricContact.StatureToAgePercentile, _ChildStunting.Threshold.HighRiskThreshold.Value) Then
                                             Dim _RiskFactor121 As RiskFactor = AssignedRiskFactors.Where(Function(_RF) _RF.RiskCode.Code = "121").Single
 
@@ -155,7 +156,7 @@ Partial Public Class RiskFactorAssignmentEngine
                             hrfs.Add(_RiskFactor135)
                         End If
                     Case "141"
-                        Dim _LBW As New HighRiskCheckState
+                        Dim _LBW As New HighRiskCheckState("141", _IdAge.AgeInMonths, _WicCategoryObject.ID, ComputeOnlySystemAssigned)
                         StartAsynchronousTasksAndWait(New Action() {New Action(AddressOf _LBW.PerformCheck)})
 
                         If _LBW.Threshold IsNot Nothing Then
@@ -199,7 +200,7 @@ Partial Public Class RiskFactorAssignmentEngine
                             hrfs.Add(_RiskFactor303)
                         End If
                     Case "331"
-                        Dim _RRAP As New HighRiskCheckState
+                        Dim _RRAP As New HighRiskCheckState("331", _IdAge.AgeInMonths, _WicCategoryObject.ID, ComputeOnlySystemAssigned)
 
                         StartAsynchronousTasksAndWait(New Action() {New Action(AddressOf _RRAP.PerformCheck)})
                         Dim _Comparer As Func(Of Decimal, Decimal, Boolean)

@@ -317,14 +317,14 @@ Partial Public Class RiskFactorAssignmentEngine
                                 Where _RF.RiskCode.Code = Code AndAlso
                                       _RF.RiskCode.InternalSubCode = InternalSubCode AndAlso
                                       _RF.WicCategoryID = WICCategoryID AndAlso
-                                      _RF.AssignmentAgeFractionMonths <= AgeInMonths AndAlso
+                                      _RF.RiskAgeCategory.LowValue <= AgeInMonths AndAlso
                                       _RF.IsSystemAssigned).ToList
         Else
             _RiskFactorFetch = (From _RF In m_RiskFactors
                                 Where _RF.RiskCode.Code = Code AndAlso
                                       _RF.RiskCode.InternalSubCode = InternalSubCode AndAlso
                                       _RF.WicCategoryID = WICCategoryID AndAlso
-                                      _RF.AssignmentAgeFractionMonths <= AgeInMonths).ToList
+                                      _RF.RiskAgeCategory.LowValue <= AgeInMonths).ToList
         End If
         Return _RiskFactorFetch
     End Function
@@ -340,11 +340,60 @@ Partial Public Class RiskFactorAssignmentEngine
                              Where _RF.RiskCode.Code = Code AndAlso
                                    _RF.RiskCode.InternalSubCode = InternalSubCode AndAlso
                                    _RF.WicCategoryID = WICCategoryID AndAlso
-                                   _RF.AssignmentAgeFractionMonths <= AgeInMonths AndAlso
+                                   _RF.RiskAgeCategory.LowValue <= AgeInMonths AndAlso
                                    _RF.AssignmentThreshold IsNot Nothing AndAlso
                                    _RF.AssignmentThreshold.UnitTotalMonths > 0 AndAlso
                                    _RF.AssignmentThreshold.UnitOfMeasureID = UnitOfMeasureID
                                    ).FirstOrDefault
         Return _RiskFactor
+    End Function
+
+    ''' <summary>
+    ''' The category's single factor for one pregnancy check (see the overload of GetRiskFactors
+    ''' below); SingleOrDefault throws if the check's code and sub-code give several.
+    ''' </summary>
+    Public Shared Function GetRiskFactor(WICCategory As Lookup.WICCategory, RiskFactorType As RiskFactorTypeEnum, RiskFactorSubType As RiskFactorSubTypeEnum, ComputeOnlySystemAssigned As Boolean) As RiskFactor
+        Return GetRiskFactors(WICCategory, RiskFactorType, RiskFactorSubType, ComputeOnlySystemAssigned).SingleOrDefault
+    End Function
+
+    ''' <summary>
+    ''' The category's factors for one pregnancy check of AssignClinicalOrMedicalRiskFactors. The
+    ''' check names its national risk code (internal sub-code 1); the three fetal-loss counts share
+    ''' 321 so that it is added once, and the stillbirth weights, which carry thresholds of their
+    ''' own, are 321 sub-code 2. The checks pass no age, so every risk age category counts.
+    ''' </summary>
+    Public Shared Function GetRiskFactors(WICCategory As Lookup.WICCategory, RiskFactorType As RiskFactorTypeEnum, RiskFactorSubType As RiskFactorSubTypeEnum, ComputeOnlySystemAssigned As Boolean) As List(Of RiskFactor)
+        Dim Code As String = Nothing
+        Dim InternalSubCode As String = "1"
+        Select Case RiskFactorType
+            Case RiskFactorTypeEnum.PREGNANCY_MSNFOD_MEDICALHISTORY
+                Select Case RiskFactorSubType
+                    Case RiskFactorSubTypeEnum.PRETERMBELOW38WEEKS_MEDASSISTED
+                        Code = "311"
+                    Case RiskFactorSubTypeEnum.LOWBIRTHWEIGHTBABY_NOT1STORPREVASSIST
+                        Code = "312"
+                    Case RiskFactorSubTypeEnum.MEDICAL_EXPLANATION, RiskFactorSubTypeEnum.SEIZURE_DISORDER, RiskFactorSubTypeEnum.RETAINED_PLACENTA
+                        Code = "321"
+                    Case RiskFactorSubTypeEnum.STILLBIRHT
+                        Code = "321"
+                        InternalSubCode = "2"
+                End Select
+            Case RiskFactorTypeEnum.PREGNANCY_PRENATAL_AGEATCONCEPTION
+                Code = "331"
+            Case RiskFactorTypeEnum.PREGNANCY_PRENATAL_LESS18MONTHSBWPREGNANCY
+                Code = "332"
+            Case RiskFactorTypeEnum.PREGNANCY_PRENATAL_HIGHPARITY_YOUNGAGE
+                Code = "333"
+            Case RiskFactorTypeEnum.PREGNANCY_MSNFOD_PRENATALCARE_START
+                Code = "334"
+            Case RiskFactorTypeEnum.PREGNANCY_PRENATAL_MORETHAN2FETUS
+                Code = "335"
+            Case RiskFactorTypeEnum.PREGNANCY_POSTPARTUM_STILLBREASTFEEDING_CURRENTLY
+                Code = "338"
+            Case RiskFactorTypeEnum.PREGNANCY_POSTPARTUM_SMOKERINHOUSEHOLD
+                Code = "371"
+        End Select
+        If Code Is Nothing Then Return New List(Of RiskFactor)
+        Return GetRiskFactors(Code, InternalSubCode, Integer.MaxValue, WICCategory.ID, ComputeOnlySystemAssigned)
     End Function
 End Class

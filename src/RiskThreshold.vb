@@ -32,6 +32,10 @@ Imports Tormevo.Model.Lookup
     ''' </summary>
     <DataMember()> Public Property UnitOfMeasureID As Integer
     ''' <summary>
+    ''' The span of the threshold in whole months, as stored with it; 0 when it spans no months.
+    ''' </summary>
+    <DataMember()> Public Property UnitTotalMonths As Integer
+    ''' <summary>
     ''' Gets/Sets the Text description of the RiskThreshold
     ''' </summary>
     <DataMember()> Public Property Description() As String

@@ -12,6 +12,7 @@ Partial Public Class SSO
     End Sub
 
 
+    Private m_UserName As String
     Property UserName As String
         Get
             Return m_UserName
@@ -21,6 +22,7 @@ Partial Public Class SSO
         End Set
     End Property
 
+    Private m_Password As String
     Property Password As String
         Get
             Return m_Password
@@ -30,6 +32,7 @@ Partial Public Class SSO
         End Set
     End Property
 
+    Private m_RedirectUrl As String
     Property RedirectUrl As String
         Get
             Return m_RedirectUrl
@@ -39,6 +42,7 @@ Partial Public Class SSO
         End Set
     End Property
 
+    Private m_SessionID As String
     Property SessionID As String
         Get
             Return m_SessionID
@@ -48,6 +52,7 @@ Partial Public Class SSO
         End Set
     End Property
 
+    Private m_SSOPasskey As String
     ReadOnly Property SSOPasskey As String
         Get
             Return m_SSOPasskey

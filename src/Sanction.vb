@@ -10,6 +10,14 @@ Imports Tormevo.Framework.Data
 Public Class Sanction
     Inherits ModelBase
 
+    ''' <summary>
+    ''' Whom a sanction is against, as a sanction search filters by it.
+    ''' </summary>
+    Public Enum SanctionType
+        Vendor = 1
+        Family = 2
+    End Enum
+
     <DataMember()> _
     Public Property VendorID() As Nullable(Of Integer)
         Get

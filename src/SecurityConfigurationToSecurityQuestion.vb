@@ -6,6 +6,7 @@ Partial Public Class SecurityConfigurationToSecurityQuestion : Inherits ModelBas
     Public Sub New()
     End Sub
 
+    Private m_SecurityConfigurationID As Integer
     <DataMember()> _
     Public Property SecurityConfigurationID As Integer
         Get
@@ -16,6 +17,7 @@ Partial Public Class SecurityConfigurationToSecurityQuestion : Inherits ModelBas
         End Set
     End Property
 
+    Private m_SecurityQuestionID As Integer
     <DataMember()> _
     Public Property SecurityQuestionID As Integer
         Get

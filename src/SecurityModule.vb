@@ -55,22 +55,22 @@ Public Module SecurityModule
     ''' not cached here.
     ''' </summary>
     Public Function GetAppRoles() As IList(Of AppRole)
-        Dim SecurityDataService As Tormevo.Utilities.Interfaces.ISecurityService = DataServicesFactory.CreateSecurityDataService()
+        Dim SecurityDataService As ISecurityDataService = DataServicesFactory.GetSecurityDataservice()
         Return SecurityDataService.GetAppRoles()
     End Function
 
     Public Function GetAppRolesByClinicID(ByVal ClinicID As Int32) As IList(Of AppRole)
-        Dim SecurityDataService As Tormevo.Utilities.Interfaces.ISecurityService = DataServicesFactory.CreateSecurityDataService()
+        Dim SecurityDataService As ISecurityDataService = DataServicesFactory.GetSecurityDataservice()
         Return SecurityDataService.GetAppRolesByClinicID(ClinicID)
     End Function
 
     Public Function GetAppRolesByLocalAgencyID(ByVal LocalAgencyID As Int32) As IList(Of AppRole)
-        Dim SecurityDataService As Tormevo.Utilities.Interfaces.ISecurityService = DataServicesFactory.CreateSecurityDataService()
+        Dim SecurityDataService As ISecurityDataService = DataServicesFactory.GetSecurityDataservice()
         Return SecurityDataService.GetAppRolesByLocalAgencyID(LocalAgencyID)
     End Function
 
     Public Function GetAppRolesByStateID(ByVal StateID As Int32) As IList(Of AppRole)
-        Dim SecurityDataService As Tormevo.Utilities.Interfaces.ISecurityService = DataServicesFactory.CreateSecurityDataService()
+        Dim SecurityDataService As ISecurityDataService = DataServicesFactory.GetSecurityDataservice()
         Return SecurityDataService.GetAppRolesByStateID(StateID)
     End Function
 
@@ -83,7 +83,7 @@ Public Module SecurityModule
     End Function
 
     Public Function GetAllAppPermissionsByParentCode(ByVal AppPermissionCode As Integer) As IList(Of AppPermission)
-        Dim SecurityDataService As Tormevo.Utilities.Interfaces.ISecurityService = DataServicesFactory.CreateSecurityDataService()
+        Dim SecurityDataService As ISecurityDataService = DataServicesFactory.GetSecurityDataservice()
         Return SecurityDataService.GetAllAppPermissionsByParentCode(AppPermissionCode)
     End Function
 

@@ -19,6 +19,7 @@ Imports System.Linq
     End Sub
 
 #Region "Scalar"
+    Private _ScannedDocuments As IList(Of StaffEventToScannedDocument)
     ' ScannedDocuments
     <DataMemberAttribute()> Public Property ScannedDocuments As IList(Of StaffEventToScannedDocument)
         Get
@@ -39,6 +40,8 @@ Imports System.Linq
         End Set
     End Property
 
+    Private _settingFK As Boolean
+    Private _ClinicID As System.Nullable(Of Int32)
     ' Foreign keys
     <DataMember()> _
     Public Overridable Property ClinicID() As System.Nullable(Of Int32)
@@ -65,6 +68,7 @@ Imports System.Linq
         End Set
     End Property
 
+    Private _Title As String
     <DataMember()> _
     Public Property Title() As String
         Get
@@ -75,6 +79,7 @@ Imports System.Linq
         End Set
     End Property
 
+    Private _Description As String
     <DataMember()> _
     Public Property Description() As String
         Get
@@ -85,6 +90,7 @@ Imports System.Linq
         End Set
     End Property
 
+    Private _Capacity As Int32
     <DataMember()> _
     Public Property Capacity() As Int32
         Get
@@ -95,6 +101,7 @@ Imports System.Linq
         End Set
     End Property
 
+    Private _OverbookingCapacity As Int32
     <DataMember()> _
     Public Property OverbookingCapacity() As Int32
         Get
@@ -105,6 +112,7 @@ Imports System.Linq
         End Set
     End Property
 
+    Private _LocationText As String
     <DataMember()> _
     Public Property LocationText() As String
         Get
@@ -115,6 +123,7 @@ Imports System.Linq
         End Set
     End Property
 
+    Private _Directions As String
     <DataMember()> _
     Public Property Directions() As String
         Get
@@ -125,6 +134,7 @@ Imports System.Linq
         End Set
     End Property
 
+    Private _IsOpenEvent As System.Nullable(Of Boolean)
     <DataMember()> _
     Public Property IsOpenEvent() As System.Nullable(Of Boolean)
         Get
@@ -135,6 +145,7 @@ Imports System.Linq
         End Set
     End Property
 
+    Private _StaffEventStatusID As Int32
     <DataMember()> _
     Public Property StaffEventStatusID() As Int32
         Get
@@ -145,6 +156,7 @@ Imports System.Linq
         End Set
     End Property
 
+    Private _StaffTrainingTypeID As System.Nullable(Of Int32)
     <DataMember()> _
     Public Property StaffTrainingTypeID() As System.Nullable(Of Int32)
         Get
@@ -155,6 +167,7 @@ Imports System.Linq
         End Set
     End Property
 
+    Private _ClosedRegistrationDate As System.Nullable(Of Date)
     <DataMember()> _
     Public Property ClosedRegistrationDate() As System.Nullable(Of Date)
         Get
@@ -165,7 +178,8 @@ Imports System.Linq
         End Set
     End Property
 
-    Public Property StaffEventStatus() As StaffEventStatus
+    Private m_StaffEventStatus As Lookup.StaffEventStatus
+    Public Property StaffEventStatus() As Lookup.StaffEventStatus
         Get
             ' Single throws if StaffEventStatusID matches no configured status, or more than one.
             ' An ID of 0 means no status, and the getter returns Nothing.
@@ -174,7 +188,7 @@ Imports System.Linq
             End If
             Return Me.m_StaffEventStatus
         End Get
-        Set(ByVal value As StaffEventStatus)
+        Set(ByVal value As Lookup.StaffEventStatus)
             ' Assigning Nothing clears only the cached object. StaffEventStatusID keeps its value,
             ' so the next read loads the status again.
             m_StaffEventStatus = value
@@ -184,6 +198,7 @@ Imports System.Linq
         End Set
     End Property
 
+    Private _ctEventTypeID As Integer
     <DataMember()> _
     Public Overridable Property ctEventTypeID As Integer
         Get
@@ -207,6 +222,7 @@ Imports System.Linq
         End Set
     End Property
 
+    Private _ctTrainingEventTypeID As System.Nullable(Of Integer)
     <DataMember()> _
     Public Overridable Property ctTrainingEventTypeID As System.Nullable(Of Integer)
         Get
@@ -227,6 +243,7 @@ Imports System.Linq
         End Set
     End Property
 
+    Private _LocalAgencyID As System.Nullable(Of Int32)
     ' Foreign keys
     <DataMember()> _
     Public Overridable Property LocalAgencyID() As System.Nullable(Of Int32)
@@ -248,6 +265,7 @@ Imports System.Linq
         End Set
     End Property
 
+    Private _StateAgencyID As System.Nullable(Of Int32)
     <DataMember()> _
     Public Overridable Property StateAgencyID() As System.Nullable(Of Int32)
         Get
@@ -268,6 +286,7 @@ Imports System.Linq
         End Set
     End Property
 
+    Private _RescheduleAssetsAndStaffs As Boolean
     <DataMember()> _
     Public Property RescheduleAssetsAndStaffs As Boolean
         Get
@@ -278,6 +297,7 @@ Imports System.Linq
         End Set
     End Property
 
+    Private _Clinic As Clinic
     <DataMember()> _
     Public Overridable Property Clinic() As Clinic
         Get
@@ -291,6 +311,7 @@ Imports System.Linq
         End Set
     End Property
 
+    Private m_StaffEventAssets As List(Of StaffEventAsset)
     <DataMember()> _
     Public Property StaffEventAssets() As List(Of StaffEventAsset)
         Get
@@ -304,6 +325,7 @@ Imports System.Linq
         End Set
     End Property
 
+    Private m_StaffEventStaffs As List(Of StaffEventStaff)
     <DataMember()> _
     Public Property StaffEventStaffs() As List(Of StaffEventStaff)
         Get
@@ -317,6 +339,7 @@ Imports System.Linq
         End Set
     End Property
 
+    Private m_StaffEventToRoles As List(Of StaffEventToRole)
     <DataMember()> _
     Public Property StaffEventToRoles() As List(Of StaffEventToRole)
         Get
@@ -330,6 +353,7 @@ Imports System.Linq
         End Set
     End Property
 
+    Private m_VendorTrainingEventHistories As List(Of VendorTrainingEventHistory)
     <DataMember()> _
     Public Overridable Property VendorTrainingEventHistories() As List(Of VendorTrainingEventHistory)
         Get
@@ -346,6 +370,7 @@ Imports System.Linq
 #End Region
 
 #Region "Navigation"
+    Private _Vendors As ICollection(Of Vendor)
     Public Overridable Property Vendors As ICollection(Of Vendor)
         Get
             If _Vendors Is Nothing Then
@@ -372,6 +397,7 @@ Imports System.Linq
             End If
         End Set
     End Property
+    Private _VendorRepresentatives As List(Of VendorRepresentative)
     Public Overridable Property VendorRepresentatives As List(Of VendorRepresentative)
         Get
             If _VendorRepresentatives Is Nothing Then
@@ -383,6 +409,7 @@ Imports System.Linq
             _VendorRepresentatives = value
         End Set
     End Property
+    Private _StaffEventToVendors As IList(Of StaffEventToVendor)
     Public Overridable Property StaffEventToVendors As IList(Of StaffEventToVendor)
         Get
             If _StaffEventToVendors Is Nothing Then
@@ -406,6 +433,7 @@ Imports System.Linq
             End If
         End Set
     End Property
+    Private _StaffEventToVendorRepresentatives As IList(Of StaffEventToVendorRepresentative)
     Public Overridable Property StaffEventToVendorRepresentatives As IList(Of StaffEventToVendorRepresentative)
         Get
             If _StaffEventToVendorRepresentatives Is Nothing Then
@@ -432,6 +460,7 @@ Imports System.Linq
 
     ' Navigation properties
 
+    Private _AppUser As WICStaff
     Public Overridable Property AppUser As WICStaff
         Get
             Return _AppUser
@@ -446,6 +475,7 @@ Imports System.Linq
         End Set
     End Property
 
+    Private _AppUser1 As WICStaff
     Public Overridable Property AppUser1 As WICStaff
         Get
             Return _AppUser1
@@ -460,6 +490,7 @@ Imports System.Linq
         End Set
     End Property
 
+    Private _ctEventType As Lookup.EventType
     Public Overridable Property ctEventType As Lookup.EventType
         Get
             ' FirstOrDefault returns Nothing for an ID missing from configuration, and the lookup
@@ -479,6 +510,7 @@ Imports System.Linq
         End Set
     End Property
 
+    Private _ctTrainingEventType As Lookup.TrainingEventType
     Public Overridable Property ctTrainingEventType As Lookup.TrainingEventType
         Get
             ' When the ID is Nothing, the comparison with 0 yields Nothing, which If treats as
@@ -498,6 +530,7 @@ Imports System.Linq
         End Set
     End Property
 
+    Private _LocalAgency As LocalAgency
     Public Overridable Property LocalAgency As LocalAgency
         Get
             Return _LocalAgency
@@ -512,6 +545,7 @@ Imports System.Linq
         End Set
     End Property
 
+    Private _StateAgency As StateAgency
     Public Overridable Property StateAgency As StateAgency
         Get
             Return _StateAgency
@@ -769,7 +803,7 @@ Imports System.Linq
     Public Function GetTrainingEventVendorAttendees(StaffEventID As Integer) As StaffEvent
         Dim SE As StaffEvent = GetTrainingEvent2(StaffEventID)
         If SE IsNot Nothing Then
-            Dim VTEHs As List(Of VendorTrainingEventHistory) = Tormevo.Model.DataServices.DataServicesFactory.GetAppointmentDataService.GetVendorTrainingEventHistoryForEvent(StaffEventID)
+            Dim VTEHs As List(Of VendorTrainingEventHistory) = DataServicesFactory.GetAppointmentDataService.GetVendorTrainingEventHistoryForEvent(StaffEventID)
             ' The documents are captured before ClearLists so they are kept alongside the vendor
             ' histories.
             Dim sDocs As IList(Of StaffEventToScannedDocument) = SE.ScannedDocuments
@@ -835,11 +869,11 @@ Imports System.Linq
     End Function
 
     Public Shared Function GetFutureVendorTrainingEventsByVendorID(VendorID As Integer) As List(Of VendorTrainingEventDisplay)
-        Return Tormevo.Model.DataServices.DataServicesFactory.GetAppointmentDataService.GetFutureVendorTrainingEventsByVendorID(VendorID)
+        Return DataServicesFactory.GetAppointmentDataService.GetFutureVendorTrainingEventsByVendorID(VendorID)
     End Function
 
     Public Shared Function GetPastVendorTrainingEventsByVendorID(VendorID As Integer) As List(Of StaffEvent)
-        Return Tormevo.Model.DataServices.DataServicesFactory.GetAppointmentDataService.GetPastVendorTrainingEventsByVendorID(VendorID)
+        Return DataServicesFactory.GetAppointmentDataService.GetPastVendorTrainingEventsByVendorID(VendorID)
     End Function
 
     Public Shared Function GetFutureOpenVendorAuthorizationTrainingEvents(ParamArray VendorIDs As Integer()) As List(Of StaffEvent)
@@ -848,7 +882,7 @@ Imports System.Linq
         ' ParamArray gives an empty array when no IDs are passed. Nothing reaches the service only
         ' when Nothing is passed explicitly.
         If VendorIDs IsNot Nothing Then VendorIDsList = VendorIDs.ToList
-        Return Tormevo.Model.DataServices.DataServicesFactory.GetAppointmentDataService.GetFutureOpenVendorTrainingEvents(VendorIDsList, StatusIDsList, True)
+        Return DataServicesFactory.GetAppointmentDataService.GetFutureOpenVendorTrainingEvents(VendorIDsList, StatusIDsList, True)
     End Function
 
     Public Shared Function GetFutureOpenVendorTrainingEvents(ParamArray VendorIDs As Integer()) As List(Of StaffEvent)
@@ -857,11 +891,11 @@ Imports System.Linq
         Dim StatusIDsList As List(Of Integer) = Nothing
         Dim VendorIDsList As List(Of Integer) = Nothing
         If VendorIDs IsNot Nothing Then VendorIDsList = VendorIDs.ToList
-        Return Tormevo.Model.DataServices.DataServicesFactory.GetAppointmentDataService.GetFutureOpenVendorTrainingEvents(VendorIDsList, StatusIDsList, True)
+        Return DataServicesFactory.GetAppointmentDataService.GetFutureOpenVendorTrainingEvents(VendorIDsList, StatusIDsList, True)
     End Function
 
     Public Shared Function InsertOrUpdateStaffEventVendorRepresentatives(StaffEventID As Integer, VendorID As Integer, VendorRepresentatives As List(Of VendorRepresentative)) As StaffEvent
-        Return Tormevo.Model.DataServices.DataServicesFactory.GetAppointmentDataService.InsertOrUpdateStaffEventVendorRepresentatives(StaffEventID, VendorID, 2, VendorRepresentatives)
+        Return DataServicesFactory.GetAppointmentDataService.InsertOrUpdateStaffEventVendorRepresentatives(StaffEventID, VendorID, 2, VendorRepresentatives)
     End Function
 
 End Class

@@ -40,6 +40,7 @@ Public Partial Class StaffReport
         End Set
     End Property
     Private m_AppRoleID As Integer
+    Private m_FTECount As Decimal?
     ''' <summary>
     ''' Reading rounds to 2 decimal places and writes the result back, so a value from the setter
     ''' keeps full precision only until the first read. Math.Round on Decimal rounds halves to even,

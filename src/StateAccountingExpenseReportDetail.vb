@@ -13,6 +13,7 @@ Partial Public Class StateAccountingExpenseReportDetail
     <DataMember()>
     Public Property StateAccountingExpenseReportID As Integer
 
+    Private m_LevelInfoID As Integer
     ''' <summary>
     '''    FK to LevelInfo.ID
     ''' </summary>
@@ -50,6 +51,7 @@ Partial Public Class StateAccountingExpenseReportDetail
     Public Property StateAccountingTransactionID As Nullable(Of Integer)
 #End Region
 
+    Private m_LevelInfo As LevelInfo
     ''' <summary>
     '''   the level info object
     ''' </summary>

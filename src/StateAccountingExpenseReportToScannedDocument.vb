@@ -6,6 +6,7 @@ Imports Tormevo.Framework.ExtensionMethods
 Partial Public Class StateAccountingExpenseReportToScannedDocument
     Inherits ScannedDocument
 
+    Private _StateAccountingExpenseReportID As Integer
     <DataMember()> Public Property StateAccountingExpenseReportID As Integer
         Get
             Return Me._StateAccountingExpenseReportID
@@ -14,6 +15,7 @@ Partial Public Class StateAccountingExpenseReportToScannedDocument
             Me._StateAccountingExpenseReportID = value
         End Set
     End Property
+    Private _Dummy As Boolean
     ''' <summary>
     ''' Not a data member, so its value is not sent through the data services. This class adds
     ''' only StateAccountingExpenseReportID to what ScannedDocument carries.

@@ -263,6 +263,22 @@ Partial Public Class StateAccountingTransaction : Inherits ModelBase
     End Function
 
     ''' <summary>
+    ''' Total of the state agency's transactions dated from startDate through endDate whose level
+    ''' info is in one of the expense or revenue categories. Without a context the finance data
+    ''' service sums them; with one, they are summed in financeContext.
+    ''' </summary>
+    Private Shared Function GetStateAccountingTransactionAmountByStateAgencyAndCategories(stateAgencyID As Integer, categoryIDs As List(Of Integer), startDate As DateTime, endDate As DateTime, financeContext As FinanceContext) As Decimal
+        If financeContext Is Nothing Then
+            Return DataServicesFactory.GetFinanceDataService.GetStateAccountingTransactionAmountByStateAgencyAndCategories(stateAgencyID, categoryIDs, startDate, endDate)
+        End If
+        Return If((From t In financeContext.StateAccountingTransactions
+                   Join l In financeContext.LevelInfoes On l.ID Equals t.LevelInfoID
+                   Where t.StateAgencyID = stateAgencyID AndAlso l.ExpenseRevenueCategoryID.HasValue AndAlso categoryIDs.Contains(l.ExpenseRevenueCategoryID.Value) _
+                       AndAlso t.TransactionDateTime >= startDate AndAlso t.TransactionDateTime <= endDate
+                   Select CType(t.TransactionAmount, Decimal?)).Sum(), 0D)
+    End Function
+
+    ''' <summary>
     ''' This takes any category list the caller builds, for state agencies only. The named
     ''' spending methods above are fixed lists sent through the same service call.
     ''' </summary>

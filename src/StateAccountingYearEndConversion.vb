@@ -67,6 +67,7 @@ Partial Public Class StateAccountingYearEndConversion
     <DataMember()>
     Public Property ReportOn798 As Boolean
 
+    Private m_ScannedDocuments As IList(Of YearEndConversionToScannedDocument)
     ''' <summary>
     ''' The list is fetched from the service only for a saved conversion (ID not 0); an unsaved
     ''' one gets an empty list with no service call. Once filled, the list is kept and not

@@ -112,9 +112,11 @@ Public Class SurveyDistributionList : Inherits ModelBase
         'Randomly select records from survey distribution list
         Dim Rand As New Random()
         Dim intRandomPosition As Integer
+        Dim Remaining As New List(Of SurveyDistributionList)(DistributionList)
         For i As Integer = 1 To intSampleSize
-            intRandomPosition = Rand.Next(intCount)
-            RandomDistributionList.Add(DistributionList(intRandomPosition))
+            intRandomPosition = Rand.Next(Remaining.Count)
+            RandomDistributionList.Add(Remaining(intRandomPosition))
+            Remaining.RemoveAt(intRandomPosition)
         Next
 
         'The subset is the new sample distribution list

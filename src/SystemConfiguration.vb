@@ -2365,13 +2365,13 @@ Public Class SystemConfiguration
     ''' False, and every rule below that depends only on them returns False.
     ''' </summary>
     Public Function EBTSystemIsSolutran() As Boolean
-        Return IsEBTEnabled AndAlso WICEBTSystemID = CType(WICEBTSystemEnum.Solutran, Int16)
+        Return IsEBTEnabled AndAlso WICEBTSystemID = CType(Lookup.WICEBTSystemEnum.Solutran, Int16)
     End Function
     ''' <summary>
     ''' IsEBTEnabled gates this the same way.
     ''' </summary>
     Public Function EBTSystemIsCDP() As Boolean
-        Return IsEBTEnabled AndAlso WICEBTSystemID = CType(WICEBTSystemEnum.IDS_CDP, Int16)
+        Return IsEBTEnabled AndAlso WICEBTSystemID = CType(Lookup.WICEBTSystemEnum.CDPFIS, Int16)
     End Function
     ''' <summary>
     ''' This is a narrower case of EBTSystemIsCDP. Any configuration that passes here also

@@ -29,8 +29,10 @@ End Enum
 Public Enum FoodAgeCategoryEnum
     ''' <summary>
     ''' Each category has a fixed value, so you can reorder or insert members without shifting
-    ''' the existing numbers. Keep new values after 7.
+    ''' the existing numbers. Keep new values after 13. None (0) is passed where no age
+    ''' category applies, as for women.
     ''' </summary>
+    None = 0
     Month0 = 1
     Months1To3 = 2
     Months4To5 = 3
@@ -38,6 +40,16 @@ Public Enum FoodAgeCategoryEnum
     Months12To23 = 5
     Years2To5 = 6
     Years8To65 = 7
+    ''' <summary>
+    ''' The categories FoodInstrumentQuantityValidator groups by: infants, medical exceptions under
+    ''' and over 12 months, over 12 months, and the other WIC participants.
+    ''' </summary>
+    Months0To3 = 8
+    Months6To12 = 9
+    MedicalUnder12 = 10
+    AgeOver12 = 11
+    MedicalOver12 = 12
+    WIC = 13
 End Enum
 
 ''' <summary>

@@ -174,11 +174,11 @@ Public Class UPC
             ' from Configuration.Current.UnitOfMeasures.
             If m_UPCUnitOfMeasure Is Nothing Then
                 If Me.ctUnitOfMeasureID.HasValue Then
-                    m_UPCUnitOfMeasure = (From i In Configuration.Configuration.Current.UnitOfMeasures Where i.ID = Me.ctUnitOfMeasureID Select i).Single()
+                    m_UPCUnitOfMeasure = (From i In Configuration.Current.UnitOfMeasures Where i.ID = Me.ctUnitOfMeasureID Select i).Single()
                 ElseIf (Me.FoodSubcategory IsNot Nothing AndAlso Me.FoodSubcategory.ctUnitOfMeasureID.HasValue) Then
                     ' This reads the m_FoodSubcategory field directly. The FoodSubcategory
                     ' call in the condition above has already loaded it from the cache.
-                    m_UPCUnitOfMeasure = (From i In Configuration.Configuration.Current.UnitOfMeasures Where i.ID = m_FoodSubcategory.ctUnitOfMeasureID Select i).Single()
+                    m_UPCUnitOfMeasure = (From i In Configuration.Current.UnitOfMeasures Where i.ID = m_FoodSubcategory.ctUnitOfMeasureID Select i).Single()
                 End If
             End If
 
@@ -192,9 +192,9 @@ Public Class UPC
             If m_PackageUnitOfMeasure Is Nothing Then
                 If (Me.FoodSubcategory IsNot Nothing _
                     AndAlso Me.FoodSubcategory.ctUnitOfMeasureID.HasValue) Then
-                    m_PackageUnitOfMeasure = (From i In Configuration.Configuration.Current.UnitOfMeasures Where i.ID = m_FoodSubcategory.ctUnitOfMeasureID Select i).Single
+                    m_PackageUnitOfMeasure = (From i In Configuration.Current.UnitOfMeasures Where i.ID = m_FoodSubcategory.ctUnitOfMeasureID Select i).Single
                 ElseIf (Me.ctUnitOfMeasureID) Then
-                    m_PackageUnitOfMeasure = (From i In Configuration.Configuration.Current.UnitOfMeasures Where i.ID = ctUnitOfMeasureID Select i).Single
+                    m_PackageUnitOfMeasure = (From i In Configuration.Current.UnitOfMeasures Where i.ID = ctUnitOfMeasureID Select i).Single
                 End If
             End If
 
@@ -246,7 +246,7 @@ Public Class UPC
             ' lkPackageTypeID has a nonzero value.
             If lkPackageTypeID IsNot Nothing AndAlso (lkPackageTypeID Is Nothing OrElse lkPackageTypeID) Then
                 If (m_PackageType Is Nothing AndAlso lkPackageTypeID IsNot Nothing) Then
-                    m_PackageType = (From x In Configuration.Configuration.Current.PackageTypes Where x.ID = lkPackageTypeID Select x).Single()
+                    m_PackageType = (From x In Configuration.Current.PackageTypes Where x.ID = lkPackageTypeID Select x).Single()
                 End If
             End If
 
@@ -263,7 +263,7 @@ Public Class UPC
             If lkPackageTypeID IsNot Nothing Then
                 ' This is looked up again on every read and is not cached. Single throws when
                 ' the ID is absent from Configuration.Current.PackageTypes.
-                Dim packageType = (From x In Configuration.Configuration.Current.PackageTypes Where x.ID = lkPackageTypeID Select x.Name).Single
+                Dim packageType = (From x In Configuration.Current.PackageTypes Where x.ID = lkPackageTypeID Select x.Name).Single
                 Return packageType
             Else
                 Return Nothing
@@ -394,6 +394,17 @@ Public Class UPC
 #End Region
 
 #Region " Static Public Methods "
+
+    ''' <summary>
+    ''' Reads the UPC through the food data service, or from foodContext when one is given.
+    ''' Nothing when no UPC has that ID.
+    ''' </summary>
+    Public Shared Function GetUpc(ByVal UpcID As Integer, Optional ByVal foodContext As FoodContext = Nothing) As UPC
+        If foodContext Is Nothing Then
+            Return DataServicesFactory.GetFoodDataService().GetUpc(UpcID)
+        End If
+        Return foodContext.UPCs.FirstOrDefault(Function(u) u.ID = UpcID)
+    End Function
 
     Public Shared Function GetUPCByCode(ByVal UPCCode As String) As UPC
 
@@ -823,6 +834,7 @@ Public Class UPC
 
         Using SW As New StreamWriter(DownloadPath)
             SW.Write(Result.ToString())
+            ReturnValue = True
         End Using
 
         Return ReturnValue
@@ -1039,6 +1051,7 @@ Public Class UPC
         ' the file is written empty.
         Using SW As New StreamWriter(DownloadPath)
             SW.Write(Result.ToString())
+            ReturnValue = True
         End Using
         Return ReturnValue
     End Function

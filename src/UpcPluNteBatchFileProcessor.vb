@@ -12,9 +12,9 @@ Public Class UpcPluNteBatchFileProcessor
     ''' Initializes a new instance of the <see cref="UpcPluNteBatchFileProcessor"/> class.
     ''' </summary>
     Public Sub New()
-        FileName = GetFileNameFormat(FileType.UpcPluAndNte)
-        BatchProcessID = BatchProcess.UpcPluNte
-        BatchGroup = ModelProcessBatchGroup.UpcPluNte
+        FileName = GetFileNameFormat(BatchProcessType.UPCNTE)
+        BatchProcessID = Lookup.BatchProcessEnum.GenerateEBTUPCPLUNTEBatchFile
+        BatchGroup = BatchProcessType.UPCNTE
     End Sub
 
     ''' <summary>

@@ -1,6 +1,13 @@
 Partial Public Class UpdateParticipantPrescriptions
     Inherits ModelBase
 
+    Private m_CurrentBenefits As List(Of FoodIssuanceAggregation)
+    Private m_Individuals As List(Of Individual)
+    Private m_OriginalPrescriptionDate As Date
+    Private m_IsEBT As Boolean
+    Private m_ForBenefitSplit As Boolean
+    Private m_OriginalPrescriptions As List(Of FoodPrescription)
+    Private m_NewPrescriptions As List(Of FoodPrescription)
     Public Sub New(ByVal CurrentBenefits As List(Of FoodIssuanceAggregation), ByVal Individuals As List(Of Individual), ByVal OriginalPrescriptionDate As Date, ByVal IsEBT As Boolean, ByVal FirstUseDate As Date?, ByVal LastUseDate As Date?, ByVal ForBenefitSplit As Boolean, ByVal ForOriginalPrescriptionOnly As Boolean)
         ' A new list of new aggregations is built, so the caller's list is never reordered or
         ' changed by the deductions.
@@ -17,7 +24,7 @@ Partial Public Class UpdateParticipantPrescriptions
             ' match, and only ForBenefitSplit can lead to a recalculation.
             m_NewPrescriptions = FoodPrescription.GetFoodPrescriptionsUsedForTheBenefitsIssued(IndividualIDs, m_OriginalPrescriptionDate)
         Else
-            m_NewPrescriptions = FoodPrescription.GetFoodPrescriptions(IndividualIDs, Tormevo.Common.TormevoDate.Today)
+            m_NewPrescriptions = FoodPrescription.GetFoodPrescriptions(IndividualIDs, TormevoDate.Today)
         End If
 
         If FirstUseDate.HasValue AndAlso LastUseDate.HasValue Then
@@ -91,7 +98,7 @@ Partial Public Class UpdateParticipantPrescriptions
             If (Convert.ToDouble(detail.Quantity) < 0.01) Then
                 detail.Quantity = 0
             ElseIf detail.FoodSubcategory IsNot Nothing Then
-                detail.Quantity = FoodIssuance.AdjustForMinimumPackageSize(detail.FoodSubcategory, detail.Quantity, rule, FirstUseDate, Tormevo.Common.TormevoDateTime.Now)
+                detail.Quantity = FoodIssuance.AdjustForMinimumPackageSize(detail.FoodSubcategory, detail.Quantity, rule, FirstUseDate, TormevoDateTime.Now)
             End If
         Next
     End Sub

@@ -107,6 +107,8 @@ Partial Public Class Vendor
 
 #Region "FK Navigation Properties "
 
+    Private m_MailingAddressID As System.Nullable(Of Integer)
+    Private _settingFK As Boolean
     ''' <summary>
     ''' Gets or sets the Address for a Vendor.
     ''' </summary>
@@ -146,6 +148,7 @@ Partial Public Class Vendor
     <DataMember()>
     Public Overridable Property IsMailingAddressDifferent As System.Nullable(Of Boolean)
 
+    Private m_FaxNumberID As System.Nullable(Of Integer)
     ''' <summary>
     ''' Gets or sets the Phone for a Vendor.
     ''' </summary>
@@ -175,6 +178,7 @@ Partial Public Class Vendor
 
     End Property
 
+    Private m_PhoneID As System.Nullable(Of Integer)
     ''' <summary>
     ''' Gets or sets the Phone for a Vendor.
     ''' </summary>
@@ -1154,6 +1158,7 @@ Partial Public Class Vendor
 
 #Region " Functional Properties "
 
+    Private m_WicId As String
     ''' <summary>
     ''' The formatted ID is cached: "V" plus the stored WIC ID, so "1234" becomes "V1234". When no
     ''' history entry covers the current moment, an empty string is cached and the service is not
@@ -1197,6 +1202,7 @@ Partial Public Class Vendor
         End Get
     End Property
 
+    Private m_CurrentPhysicalAddress As Address
     ''' <summary>
     ''' The setter only replaces the cached address and persists nothing.
     ''' UpdateRelatedEntitiesOnSave writes it when its ID is 0.
@@ -1213,6 +1219,7 @@ Partial Public Class Vendor
         End Set
     End Property
 
+    Private m_PhysicalAddressHistory As IList(Of Address)
     Public ReadOnly Property PhysicalAddressHistory As IList(Of Address)
         Get
             If m_PhysicalAddressHistory Is Nothing Then
@@ -1261,6 +1268,7 @@ Partial Public Class Vendor
 
     Private m_VendorStoreType As Lookup.VendorStoreType
 
+    Private m_CurrentVendorAuthorization As VendorAuthorization
     ''' <summary>
     ''' The authorization and operation lookups below cache only a result that is not Nothing. While
     ''' the service returns Nothing, every read asks it again.
@@ -1274,6 +1282,7 @@ Partial Public Class Vendor
         End Get
     End Property
 
+    Private m_Reauthorization As VendorAuthorization
     Public ReadOnly Property ReauthorizationVendorAuthorization As VendorAuthorization
         Get
             If m_Reauthorization Is Nothing Then
@@ -1283,6 +1292,7 @@ Partial Public Class Vendor
         End Get
     End Property
 
+    Private m_VendorAuthorizationHistory As IList(Of VendorAuthorization)
     Public ReadOnly Property VendorAuthorizationHistory As IList(Of VendorAuthorization)
         Get
             If m_VendorAuthorizationHistory Is Nothing Then
@@ -1292,6 +1302,7 @@ Partial Public Class Vendor
         End Get
     End Property
 
+    Private m_CurrentVendorOperation As VendorOperation
     Public ReadOnly Property CurrentVendorOperation As VendorOperation
         Get
             If m_CurrentVendorOperation Is Nothing Then
@@ -1301,6 +1312,7 @@ Partial Public Class Vendor
         End Get
     End Property
 
+    Private m_CurrentIsHighRisk As Boolean?
     ''' <summary>
     ''' The result is cached as a nullable flag after the first read. ResetHighRisk clears it so the
     ''' next read queries current high risks again.
@@ -1324,6 +1336,7 @@ Partial Public Class Vendor
         m_CurrentIsHighRisk = Nothing
     End Sub
 
+    Private m_VendorOwners As IList(Of VendorOwner)
     Public Property VendorOwners As IList(Of VendorOwner)
         Get
             Return m_VendorOwners
@@ -1333,6 +1346,7 @@ Partial Public Class Vendor
         End Set
     End Property
 
+    Private m_VendorTerminations As IList(Of VendorTermination)
     Public Property VendorTerminations As IList(Of VendorTermination)
         Get
             Return m_VendorTerminations
@@ -1367,6 +1381,7 @@ Partial Public Class Vendor
         End Get
     End Property
 
+    Private m_FirstAuthorizationEffectiveDate As Nullable(Of Date)
     Public ReadOnly Property FirstAuthorizationEffectiveDate As Nullable(Of Date)
         Get
             ' Same rule here: while no first effective date exists, every read queries again.
@@ -1401,7 +1416,7 @@ Partial Public Class Vendor
     ''' </summary>
     Public Sub AddNewWicId(ByVal WicId As String)
         DataServicesFactory.GetVendorDataservice().AddNewVendorWicID(Me.ID, WicId)
-        m_WicId = WicId
+        m_WicId = String.Concat("V", WicId)
     End Sub
 
     ''' <summary>
@@ -1629,6 +1644,37 @@ Partial Public Class Vendor
 #End Region
 
 #Region " Static Methods "
+
+    ''' <summary>
+    ''' The WIC IDs in effect on AsOfDate (today when Nothing), each with its vendor ID (Item1)
+    ''' and the vendor's peer group (Item2), for matching the vendor IDs in EBT files. Reads db,
+    ''' or a new context on svc when db is Nothing.
+    ''' </summary>
+    Public Shared Function GetVendorRedemptionDictionary(svc As IDataService, AsOfDate As Date?, Optional db As VendorContext = Nothing) As Dictionary(Of String, Tuple(Of Integer, Integer))
+        Dim OnDate As Date = If(AsOfDate, TormevoDate.Today).Date
+        Return GetWICIdHistoryDictionary(svc, db, Function(h) h.StartDate <= OnDate AndAlso (Not h.EndDate.HasValue OrElse h.EndDate.Value >= OnDate))
+    End Function
+
+    ''' <summary>
+    ''' Same as GetVendorRedemptionDictionary for the WIC IDs retired before AsOfDate; a WIC ID
+    ''' retired more than once keeps its latest vendor.
+    ''' </summary>
+    Public Shared Function GetRetiredVendorDictionary(svc As IDataService, AsOfDate As Date?, Optional db As VendorContext = Nothing) As Dictionary(Of String, Tuple(Of Integer, Integer))
+        Dim OnDate As Date = If(AsOfDate, TormevoDate.Today).Date
+        Return GetWICIdHistoryDictionary(svc, db, Function(h) h.EndDate.HasValue AndAlso h.EndDate.Value < OnDate)
+    End Function
+
+    Private Shared Function GetWICIdHistoryDictionary(svc As IDataService, db As VendorContext, IsWanted As System.Linq.Expressions.Expression(Of Func(Of VendorWICIdHistory, Boolean))) As Dictionary(Of String, Tuple(Of Integer, Integer))
+        Dim Context As VendorContext = If(db, New VendorContext(svc))
+        Try
+            Return Context.VendorWICIdHistories.Where(IsWanted).ToList().
+                GroupBy(Function(h) h.VendorWICId).
+                Select(Function(g) g.OrderByDescending(Function(h) h.StartDate).First()).
+                ToDictionary(Function(h) h.VendorWICId, Function(h) Tuple.Create(h.VendorID, h.VendorCurrentPeerGroupID))
+        Finally
+            If db Is Nothing Then Context.Dispose()
+        End Try
+    End Function
 
     ''' <summary>
     ''' Appeals and disqualifications are loaded here because IsDisqualifiedReapplyEnabled and

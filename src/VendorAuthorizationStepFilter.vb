@@ -39,4 +39,33 @@ Partial Public Class VendorAuthorizationStepFilter
         Return Search(values.AsSafeQueryable)
     End Function ' Search(values As IEnumerable(Of VendorAuthorizationStep)) As IQueryable(Of VendorAuthorizationStep)
 
+    ''' <summary>
+    ''' Applies the criteria that are set to the query; Nothing gives Nothing.
+    ''' </summary>
+    Public Function Search(values As IQueryable(Of VendorAuthorizationStep)) As IQueryable(Of VendorAuthorizationStep)
+        If values Is Nothing Then Return Nothing
+        Dim result As IQueryable(Of VendorAuthorizationStep) = values
+        If IDs IsNot Nothing Then
+            Dim idList As List(Of Integer) = IDs.ToList()
+            result = result.Where(Function(a) idList.Contains(a.ID))
+        End If
+        If VendorAuthorizationIDs IsNot Nothing Then
+            Dim vendorAuthorizationIDList As List(Of Integer) = VendorAuthorizationIDs.ToList()
+            result = result.Where(Function(a) vendorAuthorizationIDList.Contains(a.VendorAuthorizationID))
+        End If
+        If SystemDefinedVendorAuthorizationStepIDs IsNot Nothing Then
+            Dim systemDefinedVendorAuthorizationStepIDList As List(Of Integer) = SystemDefinedVendorAuthorizationStepIDs.ToList()
+            result = result.Where(Function(a) a.SystemDefinedVendorAuthorizationStepID.HasValue AndAlso systemDefinedVendorAuthorizationStepIDList.Contains(a.SystemDefinedVendorAuthorizationStepID.Value))
+        End If
+        If UserDefinedVendorAuthorizationStepIDs IsNot Nothing Then
+            Dim userDefinedVendorAuthorizationStepIDList As List(Of Integer) = UserDefinedVendorAuthorizationStepIDs.ToList()
+            result = result.Where(Function(a) a.UserDefinedVendorAuthorizationStepID.HasValue AndAlso userDefinedVendorAuthorizationStepIDList.Contains(a.UserDefinedVendorAuthorizationStepID.Value))
+        End If
+        If IsCompleted.HasValue Then
+            Dim isCompletedValue = IsCompleted.Value
+            result = result.Where(Function(a) a.CompletedDatetime.HasValue = isCompletedValue)
+        End If
+        Return result
+    End Function
+
 End Class ' VendorAuthorizationStepFilter

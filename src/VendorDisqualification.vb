@@ -129,7 +129,7 @@ Public Class VendorDisqualification
                                                              ' VendorID is read when the task runs, not when Save
                                                              ' is called.
                                                              Dim request As New Model.EBTUpdateVendorRequest With {.VendorID = Me.VendorID, .IsDisconnected = IsDisconnected, .AllowInactive = True}
-                                                             Dim _Dataservice As IVendorDataService = Services.DataServicesFactory.GetVendorDataservice()
+                                                             Dim _Dataservice As IVendorDataService = DataServicesFactory.GetVendorDataservice()
                                                              _Dataservice.CreateOrUpdateVendorInEBT(request)
 
                                                          End Sub)

@@ -5,6 +5,7 @@ Partial Public Class VendorEBTOperationalActivation
 	Public Sub New()
 	End Sub
 
+	Private _VendorID As Integer
 	<DataMember()>
 	Public Property VendorID() As Integer
 		Get
@@ -15,6 +16,7 @@ Partial Public Class VendorEBTOperationalActivation
 		End Set
 	End Property
 
+	Private _IsEBTOperational As Boolean
 	<DataMember()>
 	Public Property IsEBTOperational() As Boolean
 		Get
@@ -25,6 +27,7 @@ Partial Public Class VendorEBTOperationalActivation
 		End Set
 	End Property
 
+	Private _ActivationDate As DateTime?
 	''' <summary>
 	''' Nullable, so an activation row can exist without a date.
 	''' </summary>

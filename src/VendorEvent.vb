@@ -334,7 +334,7 @@ Public Class VendorEvent
             ' "by".
             Case Vendor.VendorAuthorizationStatuses.Authorized, Vendor.VendorAuthorizationStatuses.Expired, Vendor.VendorAuthorizationStatuses.Terminated
 
-                Dim VendorAuthorizationStep As VendorAuthorizationStep = VendorAuthorization.VendorAuthorizationSteps.Where(Function(_Item) _Item.SystemDefinedVendorAuthorizationStepID = SystemDefinedVendorAuthorizationSteps.Endorse).FirstOrDefault
+                Dim VendorAuthorizationStep As VendorAuthorizationStep = VendorAuthorization.VendorAuthorizationSteps.Where(Function(_Item) _Item.SystemDefinedVendorAuthorizationStepID = VendorAuthorization.SystemVendorAuthorizationSteps.Endorse).FirstOrDefault
 
                 Dim EndorsedByUserName As String = String.Empty
 
@@ -370,7 +370,7 @@ Public Class VendorEvent
                 ' "Applicant was denied." An empty status gives "Applicant was ."
                 LongDescription = $"Applicant was {Status.ToLower}."
                 ' Steps with no system-defined ID are skipped before the comparison.
-                Dim VendorAuthorizationStep As VendorAuthorizationStep = VendorAuthorization.VendorAuthorizationSteps.Where(Function(_Item) _Item.SystemDefinedVendorAuthorizationStepID IsNot Nothing AndAlso _Item.SystemDefinedVendorAuthorizationStepID = SystemDefinedVendorAuthorizationSteps.Deny).FirstOrDefault
+                Dim VendorAuthorizationStep As VendorAuthorizationStep = VendorAuthorization.VendorAuthorizationSteps.Where(Function(_Item) _Item.SystemDefinedVendorAuthorizationStepID IsNot Nothing AndAlso _Item.SystemDefinedVendorAuthorizationStepID = VendorAuthorization.SystemVendorAuthorizationSteps.Deny).FirstOrDefault
                 If VendorAuthorizationStep IsNot Nothing Then
                     ' The comment is appended as given, followed by a trailing space.
                     If VendorAuthorizationStep.Comment IsNot Nothing Then LongDescription = $"{LongDescription} Denied comments: {VendorAuthorizationStep.Comment} "

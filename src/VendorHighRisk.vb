@@ -32,6 +32,7 @@ Public Class VendorHighRisk
     Public Overridable Property ExpirationDate As Date?
     Public Overridable Property AssignmentComment As String
     Public Overridable Property RemovalComment As String
+    Public Overridable Property ResolveDate As Date?
 
 
     Public Overridable Property Vendor As Vendor

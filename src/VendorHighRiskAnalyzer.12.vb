@@ -25,7 +25,7 @@ Partial Public NotInheritable Class VendorHighRiskAnalyzer
             ' Score is the change as a rounded percentage: 200 to 250 gives 0.25, so 25.
             Matches.ForEach(Sub(m) m.Vendor.InappropiateVolumeChangeScore = SafeRound(CType(100D * m.Value, Decimal?)))
 
-            ' The threshold is checked against the unscaled fraction, not the percentage.
+            ' ExceedsThreshold takes the unscaled fraction and compares it as a percentage.
             Dim HighRisk = Matches.Where(Function(m) ExceedsThreshold(m.Value, Threshold)).ToList()
             HighRisk.ForEach(Sub(m) ApplyWeight(m.Vendor, Weight))
 

@@ -1,6 +1,6 @@
 Partial Public NotInheritable Class VendorHighRiskAnalyzer
 
-    Public Shared Function CalculateHighPercentOfGeographicAreasWICBusinessScore(ByVal Vendors As List(Of VendorToVendorRiskAnalysis), ByVal Threshold As Decimal?, ByVal Weight As Decimal?, ByVal FoodInstrumentGeographicSales As IEnumerable(Of FoodInstrumentSummary)) As List(Of VendorToVendorRiskAnalysis)
+    Public Overloads Shared Function CalculateHighPercentOfGeographicAreasWICBusinessScore(ByVal Vendors As List(Of VendorToVendorRiskAnalysis), ByVal Threshold As Decimal?, ByVal Weight As Decimal?, ByVal FoodInstrumentGeographicSales As IEnumerable(Of FoodInstrumentSummary)) As List(Of VendorToVendorRiskAnalysis)
         '' Compute percentage of WIC business by geographic area
 
         '' If the input vendor list is empty, there is nothing left to do.

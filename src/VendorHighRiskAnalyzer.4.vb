@@ -4,7 +4,6 @@ Imports System.Xml.Linq
 
 Partial Public NotInheritable Class VendorHighRiskAnalyzer
 
-    Private Const Zero As Decimal = 0D
 
     Private Shared Function GetRedeemedPriceHigherThanListPrice(
         dbo As FoodContext,

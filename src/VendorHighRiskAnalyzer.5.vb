@@ -45,7 +45,7 @@ Partial Public NotInheritable Class VendorHighRiskAnalyzer
             ' Tests the raw value, not the rounded score, before evaluating against the
             ' threshold.
             With (From v In LowVarianceComparedToMaxPriceScore Where v.Value <> Zero)
-                .ToList.ForEach(Sub(v) v.Vendor.EvaluateRiskAnalisys(Threshold, Weight, VendorRiskAnalysisFindings.Nothing))
+                .ToList.ForEach(Sub(v) v.Vendor.EvaluateRiskAnalisys(Threshold, Weight, VendorRiskAnalysisFindings.LowVarianceComparedToMaximumScore))
             End With
 
         End If
@@ -88,7 +88,7 @@ Partial Public NotInheritable Class VendorHighRiskAnalyzer
 
             ' Tests the stored score after rounding.
             With (From v In HighPercentAtSamePriceScore Where v.Vendor.HighPercentAtSamePriceScore <> Zero)
-                .ToList.ForEach(Sub(v) v.Vendor.EvaluateRiskAnalisys(Threshold, Weight, VendorRiskAnalysisFindings.Nothing))
+                .ToList.ForEach(Sub(v) v.Vendor.EvaluateRiskAnalisys(Threshold, Weight, VendorRiskAnalysisFindings.HighPercentAtSamePriceScore))
             End With
 
         End If
@@ -116,7 +116,7 @@ Partial Public NotInheritable Class VendorHighRiskAnalyzer
             HighVarianceInFormulaPriceScore.ForEach(Sub(v) v.Vendor.HighVarianceInFormulaPriceScore = SafeRound(100D * v.Value))
 
             With (From v In HighVarianceInFormulaPriceScore Where v.Vendor.HighVarianceInFormulaPriceScore <> Zero)
-                ' Only this check records a specific finding; the other two pass Nothing.
+                ' Each check names its own finding, which is also the score the vendor evaluates.
                 .ToList.ForEach(Sub(v) v.Vendor.EvaluateRiskAnalisys(Threshold, Weight, VendorRiskAnalysisFindings.HighVarianceInFormulaPriceScore))
             End With
 

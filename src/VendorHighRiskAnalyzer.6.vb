@@ -21,7 +21,7 @@ Partial Public NotInheritable Class VendorHighRiskAnalyzer
 
             ' Tests the unscaled value, so this selects scores above 40.
             Dim itemsAbove40Cents = vendorScoreMap.Where(Function(x) x.Value > 0.4).ToList()
-            itemsAbove40Cents.ForEach(Sub(x) System.Diagnostics.Debug.WriteLine(x.Vendor.VendorCode + " = " + x.Vendor.HighAveragePriceInPeerGroupScore.ToString()))
+            itemsAbove40Cents.ForEach(Sub(x) System.Diagnostics.Debug.WriteLine(x.Vendor.VendorID.ToString() + " = " + x.Vendor.HighAveragePriceInPeerGroupScore.ToString()))
 
         End If
 

@@ -54,7 +54,7 @@ Public Class VendorManageForm
     Public Shared Function DeleteManageVendorForm(ByVal ManageVendorFormId As Integer) As Boolean
         DataServicesFactory.GetVendorDataservice().DeleteManageVendorForms(ManageVendorFormId)
 
-        Return Nothing
+        Return True
     End Function
 
     Public Shared Function GetAllVendorFormSelection(ByVal StatusSelection As Boolean) As List(Of VendorForms)

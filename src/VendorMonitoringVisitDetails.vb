@@ -40,4 +40,17 @@ Partial Public Class VendorOperationFilter
     Public Function Search(values As IEnumerable(Of VendorOperation)) As IQueryable(Of VendorOperation)
         Return Search(values.AsSafeQueryable)
     End Function
+
+    ''' <summary>
+    ''' Applies the criteria that are set to the query; Nothing gives Nothing.
+    ''' </summary>
+    Public Function Search(values As IQueryable(Of VendorOperation)) As IQueryable(Of VendorOperation)
+        If values Is Nothing Then Return Nothing
+        Dim result As IQueryable(Of VendorOperation) = values
+        If IDs IsNot Nothing Then
+            Dim idList As List(Of Integer) = IDs.ToList()
+            result = result.Where(Function(a) idList.Contains(a.ID))
+        End If
+        Return result
+    End Function
 End Class

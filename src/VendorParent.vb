@@ -4,6 +4,7 @@ Partial Public Class VendorParent
     Inherits ModelBase
 
 
+    Private m_CorporateName As String
     ''' <summary>
     ''' Name shares its storage with the corporate name field and has no value of its own.
     ''' </summary>
@@ -17,6 +18,8 @@ Partial Public Class VendorParent
     End Property
 
     Public Overridable Property FederalTaxId As String
+    Private m_MailingAddressID As Integer
+    Private _settingFK As Boolean
     Public Overridable Property MailingAddressID As Integer
         Get
             Return Me.m_MailingAddressID
@@ -42,6 +45,7 @@ Partial Public Class VendorParent
             End Try
         End Set
     End Property
+    Private m_PhysicalAddressID As Integer
     Public Overridable Property PhysicalAddressID As Integer
         Get
             Return Me.m_PhysicalAddressID
@@ -61,6 +65,7 @@ Partial Public Class VendorParent
         End Set
     End Property
 
+    Private m_OfficePhoneID As System.Nullable(Of Integer)
     Public Overridable Property OfficePhoneID As System.Nullable(Of Integer)
         Get
             Return Me.m_OfficePhoneID
@@ -81,6 +86,7 @@ Partial Public Class VendorParent
             End Try
         End Set
     End Property
+    Private m_OfficeFaxNumberID As System.Nullable(Of Integer)
     Public Overridable Property OfficeFaxNumberID As System.Nullable(Of Integer)
         Get
             Return Me.m_OfficeFaxNumberID
@@ -106,6 +112,7 @@ Partial Public Class VendorParent
 
 
     Public Overridable Property IsApproved As Boolean
+    Private m_CommunicationPreference As Lookup.CommunicationPreference
     Public Property CommunicationPreference As Lookup.CommunicationPreference
         Get
             ' A CommunicationPreferenceID of 0 means none is set, and the getter returns Nothing.
@@ -163,6 +170,7 @@ Partial Public Class VendorParent
         End If
     End Sub
 
+    Private m_MailingAddress As Address
     Public Overridable Property MailingAddress() As Address
         Get
             Return Me.m_MailingAddress
@@ -178,6 +186,7 @@ Partial Public Class VendorParent
         End Set
     End Property
 
+    Private m_PhysicalAddress As Address
     Public Overridable Property PhysicalAddress() As Address
         Get
             Return Me.m_PhysicalAddress
@@ -190,6 +199,7 @@ Partial Public Class VendorParent
             End If
         End Set
     End Property
+    Private m_OfficePhone As Phone
     Public Overridable Property OfficePhone() As Phone
         Get
             Return Me.m_OfficePhone
@@ -203,6 +213,7 @@ Partial Public Class VendorParent
         End Set
     End Property
 
+    Private m_OfficeFax As Phone
     Public Overridable Property OfficeFax() As Phone
         Get
             Return Me.m_OfficeFax
@@ -216,6 +227,7 @@ Partial Public Class VendorParent
         End Set
     End Property
 
+    Private m_VendorContactPersons As ICollection(Of VendorContactPerson)
     <DataMember>
     Public Overridable Property VendorContactPersons() As ICollection(Of VendorContactPerson)
         Get
@@ -247,6 +259,7 @@ Partial Public Class VendorParent
         End Set
     End Property
 
+    Private m_CorporateBankInfoes As ICollection(Of CorporateBankInfo)
     <DataMember>
     Public Overridable Property CorporateBankInfoes() As ICollection(Of CorporateBankInfo)
         Get
@@ -274,6 +287,7 @@ Partial Public Class VendorParent
         End Set
     End Property
 
+    Private m_VendorParentOwners As ICollection(Of VendorParentOwner)
     <DataMember>
     Public Overridable Property VendorParentOwners() As ICollection(Of VendorParentOwner)
         Get

@@ -3,6 +3,8 @@ Imports System.Runtime.Serialization
 <DataContract()>
 Partial Public Class VendorParentOwner
     Inherits ModelBase
+    Private m_PersonID As Integer
+    Private _settingFK As Boolean
     ''' <summary>
     ''' Same pattern as the vendor parent's ID setters: an unchanged value does nothing, and a bound
     ''' Person with a different ID is dropped.
@@ -26,6 +28,7 @@ Partial Public Class VendorParentOwner
             End Try
         End Set
     End Property
+    Private m_VendorParentID As Integer
     <DataMember()>
     Public Overridable Property VendorParentID As Integer
         Get
@@ -45,6 +48,7 @@ Partial Public Class VendorParentOwner
             End Try
         End Set
     End Property
+    Private m_PhoneID As Integer
     <DataMember()>
     Public Overridable Property PhoneID As Integer
         Get
@@ -64,6 +68,7 @@ Partial Public Class VendorParentOwner
             End Try
         End Set
     End Property
+    Private m_ResidentialAddressID As System.Nullable(Of Integer)
     <DataMember()>
     Public Overridable Property ResidentialAddressID As System.Nullable(Of Integer)
         Get
@@ -85,6 +90,7 @@ Partial Public Class VendorParentOwner
             End Try
         End Set
     End Property
+    Private m_PercentOwned As Integer
     ''' <summary>
     ''' The setter accepts any integer and enforces no range here.
     ''' </summary>
@@ -98,6 +104,7 @@ Partial Public Class VendorParentOwner
         End Set
     End Property
 
+    Private m_ResidentialAddress As Address
     <DataMember()>
     Public Overridable Property ResidentialAddress() As Address
         Get
@@ -112,6 +119,7 @@ Partial Public Class VendorParentOwner
         End Set
     End Property
 
+    Private m_IsActive As Boolean
     <DataMember()>
     Public Overridable Property IsActive() As Boolean
         Get
@@ -122,6 +130,7 @@ Partial Public Class VendorParentOwner
         End Set
     End Property
 
+    Private m_Person As Person
     <DataMember()>
     Public Overridable Property Person() As Person
         Get
@@ -136,6 +145,7 @@ Partial Public Class VendorParentOwner
         End Set
     End Property
 
+    Private m_Phone As Phone
     <DataMember()>
     Public Overridable Property Phone() As Phone
         Get
@@ -150,6 +160,7 @@ Partial Public Class VendorParentOwner
         End Set
     End Property
 
+    Private m_VendorParent As VendorParent
     ''' <summary>
     ''' This setter only stores the reference. VendorParentID is not changed by it, so set the ID
     ''' separately.

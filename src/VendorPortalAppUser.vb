@@ -14,6 +14,7 @@ Partial Public Class VendorPortalAppUser : Inherits ModelBase
     <DataMember()>
     Public Overridable Property VendorParentID As Integer?
 
+    Private m_VendorName As String
     <DataMember()>
     Public Property VendorName() As String
         Get
@@ -24,6 +25,7 @@ Partial Public Class VendorPortalAppUser : Inherits ModelBase
         End Set
     End Property
 
+    Private m_SnapID As String
     <DataMember()>
     Public Property SNAPID() As String
         Get
@@ -34,6 +36,7 @@ Partial Public Class VendorPortalAppUser : Inherits ModelBase
         End Set
     End Property
 
+    Private m_FederalTaxID As String
     <DataMember()>
     Public Property FederalTaxID() As String
         Get
@@ -44,6 +47,7 @@ Partial Public Class VendorPortalAppUser : Inherits ModelBase
         End Set
     End Property
 
+    Private m_StateTaxID As String
     <DataMember()>
     Public Property StateTaxID() As String
         Get
@@ -54,6 +58,7 @@ Partial Public Class VendorPortalAppUser : Inherits ModelBase
         End Set
     End Property
 
+    Private m_VendorPhysicalAddress As Address
     <DataMember()>
     Public Property VendorPhysicalAddress() As Address
         Get
@@ -64,6 +69,7 @@ Partial Public Class VendorPortalAppUser : Inherits ModelBase
         End Set
     End Property
 
+    Private m_VendorMailingAddress As Address
     <DataMember()>
     Public Property VendorMailingAddress() As Address
         Get
@@ -74,6 +80,7 @@ Partial Public Class VendorPortalAppUser : Inherits ModelBase
         End Set
     End Property
 
+    Private m_VendorPhone As Phone
     <DataMember()>
     Public Property Phone() As Phone
         Get
@@ -84,6 +91,7 @@ Partial Public Class VendorPortalAppUser : Inherits ModelBase
         End Set
     End Property
 
+    Private m_VendorFax As Phone
     <DataMember()>
     Public Property Fax() As Phone
         Get
@@ -94,6 +102,7 @@ Partial Public Class VendorPortalAppUser : Inherits ModelBase
         End Set
     End Property
 
+    Private m_VendorContact As VendorContactPerson
     <DataMember()>
     Public Property ContactInfo() As VendorContactPerson
         Get
@@ -104,6 +113,7 @@ Partial Public Class VendorPortalAppUser : Inherits ModelBase
         End Set
     End Property
 
+    Private m_VendorStatus As String
     <DataMember()>
     Public Property Status() As String
         Get
@@ -114,6 +124,7 @@ Partial Public Class VendorPortalAppUser : Inherits ModelBase
         End Set
     End Property
 
+    Private m_VendorAuthorization As VendorAuthorization
     <DataMember()>
     Public Property VendorAuthorization() As VendorAuthorization
         Get
@@ -125,6 +136,7 @@ Partial Public Class VendorPortalAppUser : Inherits ModelBase
     End Property
 
 
+    Private m_LoggedInUser As AppUser
     <DataMember()>
     Public Property LoggedInUser() As AppUser
         Get
@@ -135,6 +147,7 @@ Partial Public Class VendorPortalAppUser : Inherits ModelBase
         End Set
     End Property
 
+    Private m_Application As Application
     <DataMember()>
     Public Property Application() As Application
         Get
@@ -145,6 +158,7 @@ Partial Public Class VendorPortalAppUser : Inherits ModelBase
         End Set
     End Property
 
+    Private m_IsActive As Boolean
     <DataMember()>
     Public Property IsActive() As Boolean
         Get
@@ -155,6 +169,7 @@ Partial Public Class VendorPortalAppUser : Inherits ModelBase
         End Set
     End Property
 
+    Private m_NCIDGuid As String
     <DataMember()>
     Public Property NCIDGuid() As String
         Get
@@ -334,7 +349,7 @@ Partial Public Class VendorPortalAppUser : Inherits ModelBase
         EmailBody.AppendLine("<br/>")
         EmailBody.Append("WIC Administration")
         EmailBody.AppendLine("<br/>")
-        EmailBody.Append("</html></body>")
+        EmailBody.Append("</body></html>")
 
         Return EmailBody.ToString()
 
@@ -364,7 +379,7 @@ Partial Public Class VendorPortalAppUser : Inherits ModelBase
         EmailBody.AppendLine("<br/>")
         EmailBody.Append("WIC Administration")
         EmailBody.AppendLine("<br/>")
-        EmailBody.Append("</html></body>")
+        EmailBody.Append("</body></html>")
 
         Return EmailBody.ToString()
 

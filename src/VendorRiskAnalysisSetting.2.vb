@@ -1,6 +1,5 @@
 Imports System.Runtime.Serialization
 
-<DataContract()>
 Partial Public Class VendorRiskAnalysisSetting
     Inherits ModelBase
 
@@ -217,6 +216,7 @@ Partial Public Class VendorRiskAnalysisSetting
 
 #Region "TipReport"
 
+    Private m_TipReportColumns As List(Of Lookup.TipReportColumn)
     ''' <summary>
     ''' Fetched from TIPReport on first read and cached in the field, so the call runs at most
     ''' once per instance while the field stays set. This property is private and has no
@@ -234,6 +234,7 @@ Partial Public Class VendorRiskAnalysisSetting
     End Property
 
 
+    Private m_TipReportColumnCalculations As List(Of Lookup.TipReportColumnCalculation)
     ''' <summary>
     ''' Same lazy caching as TipReportColumns. It is private and not part of the data contract.
     ''' </summary>
@@ -251,6 +252,7 @@ Partial Public Class VendorRiskAnalysisSetting
     End Property
 
 
+    Private m_TipReportOrderColumns As Dictionary(Of String, Integer)
     ''' <summary>
     ''' Lazily builds the default report position for each indicator, numbered 1 to 35 with no
     ''' gaps. The dictionary is built once per instance on first read and then reused.

@@ -1,12 +1,12 @@
 Imports System.Runtime.Serialization
 Imports Tormevo.Framework
 
-<DataContract()>
 Partial Public Class VendorRiskAnalysisSetting
     Inherits ModelBase
 
 #Region "Vendor Observation Navigation"
 
+    Private _MultipleParticipantComplaintsCode As String
     ''' <summary>
     ''' These Code properties cover the observation indicators, from MultipleParticipantComplaints
     ''' through TotalHighRiskAssessment, eighteen in all. Each one has a Name and a ToolTip property
@@ -25,6 +25,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _MultipleParticipantComplaintsCode = Value
         End Set
     End Property
+    Private _CountOfSalesOutsideServiceAreaCode As String
     Public Property CountOfSalesOutsideServiceAreaCode() As String
         Get
             Return _CountOfSalesOutsideServiceAreaCode
@@ -33,6 +34,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _CountOfSalesOutsideServiceAreaCode = Value
         End Set
     End Property
+    Private _TotalSalesOutsideServiceAreaCode As String
     Public Property TotalSalesOutsideServiceAreaCode() As String
         Get
             Return _TotalSalesOutsideServiceAreaCode
@@ -41,6 +43,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _TotalSalesOutsideServiceAreaCode = Value
         End Set
     End Property
+    Private _HighHealthRiskRedemptionCode As String
     Public Property HighHealthRiskRedemptionCode() As String
         Get
             Return _HighHealthRiskRedemptionCode
@@ -49,6 +52,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _HighHealthRiskRedemptionCode = Value
         End Set
     End Property
+    Private _ConsecutiveCheckNumbersCode As String
     Public Property ConsecutiveCheckNumbersCode() As String
         Get
             Return _ConsecutiveCheckNumbersCode
@@ -57,6 +61,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _ConsecutiveCheckNumbersCode = Value
         End Set
     End Property
+    Private _HighPercentOfManualFoodInstrumentsCode As String
     Public Property HighPercentOfManualFoodInstrumentsCode() As String
         Get
             Return _HighPercentOfManualFoodInstrumentsCode
@@ -65,6 +70,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _HighPercentOfManualFoodInstrumentsCode = Value
         End Set
     End Property
+    Private _ExcessiveNumberOfCheckErrorsCode As String
     Public Property ExcessiveNumberOfCheckErrorsCode() As String
         Get
             Return _ExcessiveNumberOfCheckErrorsCode
@@ -73,6 +79,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _ExcessiveNumberOfCheckErrorsCode = Value
         End Set
     End Property
+    Private _VendorWithSanctionsCode As String
     Public Property VendorWithSanctionsCode() As String
         Get
             Return _VendorWithSanctionsCode
@@ -81,6 +88,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _VendorWithSanctionsCode = Value
         End Set
     End Property
+    Private _RecordedInvestigationsCode As String
     Public Property RecordedInvestigationsCode() As String
         Get
             Return _RecordedInvestigationsCode
@@ -89,6 +97,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _RecordedInvestigationsCode = Value
         End Set
     End Property
+    Private _AssociationsWithKnownViolatorsCode As String
     Public Property AssociationsWithKnownViolatorsCode() As String
         Get
             Return _AssociationsWithKnownViolatorsCode
@@ -97,6 +106,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _AssociationsWithKnownViolatorsCode = Value
         End Set
     End Property
+    Private _OwnershipsWithKnownViolatorsCode As String
     Public Property OwnershipsWithKnownViolatorsCode() As String
         Get
             Return _OwnershipsWithKnownViolatorsCode
@@ -105,6 +115,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _OwnershipsWithKnownViolatorsCode = Value
         End Set
     End Property
+    Private _OccurencesWithInsufficientInventoryCode As String
     Public Property OccurencesWithInsufficientInventoryCode() As String
         Get
             Return _OccurencesWithInsufficientInventoryCode
@@ -113,6 +124,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _OccurencesWithInsufficientInventoryCode = Value
         End Set
     End Property
+    Private _NewVendorCode As String
     Public Property NewVendorCode() As String
         Get
             Return _NewVendorCode
@@ -121,6 +133,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _NewVendorCode = Value
         End Set
     End Property
+    Private _RandomlySelectedCode As String
     Public Property RandomlySelectedCode() As String
         Get
             Return _RandomlySelectedCode
@@ -129,6 +142,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _RandomlySelectedCode = Value
         End Set
     End Property
+    Private _MonitoringVisitIssuesCode As String
     Public Property MonitoringVisitIssuesCode() As String
         Get
             Return _MonitoringVisitIssuesCode
@@ -137,6 +151,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _MonitoringVisitIssuesCode = Value
         End Set
     End Property
+    Private _HighShelfPricesInPeerGroupCode As String
     Public Property HighShelfPricesInPeerGroupCode() As String
         Get
             Return _HighShelfPricesInPeerGroupCode
@@ -145,6 +160,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _HighShelfPricesInPeerGroupCode = Value
         End Set
     End Property
+    Private _MissedTrainingCode As String
     Public Property MissedTrainingCode() As String
         Get
             Return _MissedTrainingCode
@@ -153,6 +169,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _MissedTrainingCode = Value
         End Set
     End Property
+    Private _TotalHighRiskAssessmentCode As String
     Public Property TotalHighRiskAssessmentCode() As String
         Get
             Return _TotalHighRiskAssessmentCode
@@ -162,6 +179,7 @@ Partial Public Class VendorRiskAnalysisSetting
         End Set
     End Property
 
+    Private _LowVarianceInPriceName As String
     ''' <summary>
     ''' Display names for the seventeen price and volume indicators. Each has a ToolTip counterpart
     ''' with the same prefix, in the same order, in the group that starts at
@@ -175,6 +193,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _LowVarianceInPriceName = value
         End Set
     End Property
+    Private _LowVarianceComparedToMaximumName As String
     Public Property LowVarianceComparedToMaximumName() As String
         Get
             Return _LowVarianceComparedToMaximumName
@@ -183,6 +202,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _LowVarianceComparedToMaximumName = value
         End Set
     End Property
+    Private _HighPercentAtSamePriceName As String
     Public Property HighPercentAtSamePriceName() As String
         Get
             Return _HighPercentAtSamePriceName
@@ -191,6 +211,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _HighPercentAtSamePriceName = value
         End Set
     End Property
+    Private _HighVarianceInFormulaPriceName As String
     Public Property HighVarianceInFormulaPriceName() As String
         Get
             Return _HighVarianceInFormulaPriceName
@@ -199,6 +220,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _HighVarianceInFormulaPriceName = value
         End Set
     End Property
+    Private _HighAveragePriceInPeerGroupName As String
     Public Property HighAveragePriceInPeerGroupName() As String
         Get
             Return _HighAveragePriceInPeerGroupName
@@ -207,6 +229,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _HighAveragePriceInPeerGroupName = value
         End Set
     End Property
+    Private _HighAveragePriceComparedToMARName As String
     Public Property HighAveragePriceComparedToMARName() As String
         Get
             Return _HighAveragePriceComparedToMARName
@@ -215,6 +238,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _HighAveragePriceComparedToMARName = value
         End Set
     End Property
+    Private _RedeemedPriceHigherThanListPriceName As String
     Public Property RedeemedPriceHigherThanListPriceName() As String
         Get
             Return _RedeemedPriceHigherThanListPriceName
@@ -223,6 +247,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _RedeemedPriceHigherThanListPriceName = value
         End Set
     End Property
+    Private _HighPercentOfHighPricedchecksName As String
     Public Property HighPercentOfHighPricedchecksName() As String
         Get
             Return _HighPercentOfHighPricedchecksName
@@ -231,6 +256,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _HighPercentOfHighPricedchecksName = value
         End Set
     End Property
+    Private _HighVolumeOfWICBusinessName As String
     Public Property HighVolumeOfWICBusinessName() As String
         Get
             Return _HighVolumeOfWICBusinessName
@@ -239,6 +265,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _HighVolumeOfWICBusinessName = value
         End Set
     End Property
+    Private _LowVolumeOfWICBusinessName As String
     Public Property LowVolumeOfWICBusinessName() As String
         Get
             Return _LowVolumeOfWICBusinessName
@@ -247,6 +274,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _LowVolumeOfWICBusinessName = value
         End Set
     End Property
+    Private _VolumeOfWICBusinessName As String
     Public Property VolumeOfWICBusinessName() As String
         Get
             Return _VolumeOfWICBusinessName
@@ -255,6 +283,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _VolumeOfWICBusinessName = value
         End Set
     End Property
+    Private _InappropiateVolumeChangeName As String
     Public Property InappropiateVolumeChangeName() As String
         Get
             Return _InappropiateVolumeChangeName
@@ -263,6 +292,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _InappropiateVolumeChangeName = value
         End Set
     End Property
+    Private _HighIncreaseInVolumeOverTimeName As String
     Public Property HighIncreaseInVolumeOverTimeName() As String
         Get
             Return _HighIncreaseInVolumeOverTimeName
@@ -271,6 +301,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _HighIncreaseInVolumeOverTimeName = value
         End Set
     End Property
+    Private _HighPercentOfGeographicAreaWICBusinessName As String
     Public Property HighPercentOfGeographicAreaWICBusinessName() As String
         Get
             Return _HighPercentOfGeographicAreaWICBusinessName
@@ -279,6 +310,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _HighPercentOfGeographicAreaWICBusinessName = value
         End Set
     End Property
+    Private _HighWICToTotalSalesRatioName As String
     Public Property HighWICToTotalSalesRatioName() As String
         Get
             Return _HighWICToTotalSalesRatioName
@@ -287,6 +319,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _HighWICToTotalSalesRatioName = value
         End Set
     End Property
+    Private _HighWICToSNAPRatioName As String
     Public Property HighWICToSNAPRatioName() As String
         Get
             Return _HighWICToSNAPRatioName
@@ -295,6 +328,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _HighWICToSNAPRatioName = value
         End Set
     End Property
+    Private _HighWICPlusSNAPToTotalSalesRatioName As String
     Public Property HighWICPlusSNAPToTotalSalesRatioName() As String
         Get
             Return _HighWICPlusSNAPToTotalSalesRatioName
@@ -304,6 +338,7 @@ Partial Public Class VendorRiskAnalysisSetting
         End Set
     End Property
 
+    Private _MultipleParticipantComplaintsName As String
     ''' <summary>
     ''' Display names for the eighteen observation indicators. They are in the same order as the
     ''' Code group above and the ToolTip group that starts at MultipleParticipantComplaintsToolTip.
@@ -318,6 +353,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _MultipleParticipantComplaintsName = Value
         End Set
     End Property
+    Private _CountOfSalesOutsideServiceAreaName As String
     Public Property CountOfSalesOutsideServiceAreaName() As String
         Get
             Return _CountOfSalesOutsideServiceAreaName
@@ -326,6 +362,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _CountOfSalesOutsideServiceAreaName = Value
         End Set
     End Property
+    Private _TotalSalesOutsideServiceAreaName As String
     Public Property TotalSalesOutsideServiceAreaName() As String
         Get
             Return _TotalSalesOutsideServiceAreaName
@@ -334,6 +371,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _TotalSalesOutsideServiceAreaName = Value
         End Set
     End Property
+    Private _HighHealthRiskRedemptionName As String
     Public Property HighHealthRiskRedemptionName() As String
         Get
             Return _HighHealthRiskRedemptionName
@@ -342,6 +380,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _HighHealthRiskRedemptionName = Value
         End Set
     End Property
+    Private _ConsecutiveCheckNumbersName As String
     Public Property ConsecutiveCheckNumbersName() As String
         Get
             Return _ConsecutiveCheckNumbersName
@@ -350,6 +389,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _ConsecutiveCheckNumbersName = Value
         End Set
     End Property
+    Private _HighPercentOfManualFoodInstrumentsName As String
     Public Property HighPercentOfManualFoodInstrumentsName() As String
         Get
             Return _HighPercentOfManualFoodInstrumentsName
@@ -358,6 +398,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _HighPercentOfManualFoodInstrumentsName = Value
         End Set
     End Property
+    Private _ExcessiveNumberOfCheckErrorsName As String
     Public Property ExcessiveNumberOfCheckErrorsName() As String
         Get
             Return _ExcessiveNumberOfCheckErrorsName
@@ -366,6 +407,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _ExcessiveNumberOfCheckErrorsName = Value
         End Set
     End Property
+    Private _VendorWithSanctionsName As String
     Public Property VendorWithSanctionsName() As String
         Get
             Return _VendorWithSanctionsName
@@ -374,6 +416,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _VendorWithSanctionsName = Value
         End Set
     End Property
+    Private _RecordedInvestigationsName As String
     Public Property RecordedInvestigationsName() As String
         Get
             Return _RecordedInvestigationsName
@@ -382,6 +425,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _RecordedInvestigationsName = Value
         End Set
     End Property
+    Private _AssociationsWithKnownViolatorsName As String
     Public Property AssociationsWithKnownViolatorsName() As String
         Get
             Return _AssociationsWithKnownViolatorsName
@@ -390,6 +434,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _AssociationsWithKnownViolatorsName = Value
         End Set
     End Property
+    Private _OwnershipsWithKnownViolatorsName As String
     Public Property OwnershipsWithKnownViolatorsName() As String
         Get
             Return _OwnershipsWithKnownViolatorsName
@@ -398,6 +443,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _OwnershipsWithKnownViolatorsName = Value
         End Set
     End Property
+    Private _OccurencesWithInsufficientInventoryName As String
     Public Property OccurencesWithInsufficientInventoryName() As String
         Get
             Return _OccurencesWithInsufficientInventoryName
@@ -406,6 +452,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _OccurencesWithInsufficientInventoryName = Value
         End Set
     End Property
+    Private _NewVendorName As String
     Public Property NewVendorName() As String
         Get
             Return _NewVendorName
@@ -414,6 +461,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _NewVendorName = Value
         End Set
     End Property
+    Private _RandomlySelectedName As String
     Public Property RandomlySelectedName() As String
         Get
             Return _RandomlySelectedName
@@ -422,6 +470,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _RandomlySelectedName = Value
         End Set
     End Property
+    Private _MonitoringVisitIssuesName As String
     Public Property MonitoringVisitIssuesName() As String
         Get
             Return _MonitoringVisitIssuesName
@@ -430,6 +479,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _MonitoringVisitIssuesName = Value
         End Set
     End Property
+    Private _HighShelfPricesInPeerGroupName As String
     Public Property HighShelfPricesInPeerGroupName() As String
         Get
             Return _HighShelfPricesInPeerGroupName
@@ -438,6 +488,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _HighShelfPricesInPeerGroupName = Value
         End Set
     End Property
+    Private _MissedTrainingName As String
     Public Property MissedTrainingName() As String
         Get
             Return _MissedTrainingName
@@ -446,6 +497,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _MissedTrainingName = Value
         End Set
     End Property
+    Private _TotalHighRiskAssessmentName As String
     Public Property TotalHighRiskAssessmentName() As String
         Get
             Return _TotalHighRiskAssessmentName
@@ -455,6 +507,7 @@ Partial Public Class VendorRiskAnalysisSetting
         End Set
     End Property
 
+    Private _LowVarianceInPriceToolTip As String
     ''' <summary>
     ''' Tooltip text for the price and volume indicators, paired by prefix with the Name group that
     ''' starts at LowVarianceInPriceName. For example, HighWICToSNAPRatioToolTip goes with
@@ -468,6 +521,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _LowVarianceInPriceToolTip = value
         End Set
     End Property
+    Private _LowVarianceComparedToMaximumToolTip As String
     Public Property LowVarianceComparedToMaximumToolTip() As String
         Get
             Return _LowVarianceComparedToMaximumToolTip
@@ -476,6 +530,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _LowVarianceComparedToMaximumToolTip = value
         End Set
     End Property
+    Private _HighPercentAtSamePriceToolTip As String
     Public Property HighPercentAtSamePriceToolTip() As String
         Get
             Return _HighPercentAtSamePriceToolTip
@@ -484,6 +539,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _HighPercentAtSamePriceToolTip = value
         End Set
     End Property
+    Private _HighVarianceInFormulaPriceToolTip As String
     Public Property HighVarianceInFormulaPriceToolTip() As String
         Get
             Return _HighVarianceInFormulaPriceToolTip
@@ -492,6 +548,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _HighVarianceInFormulaPriceToolTip = value
         End Set
     End Property
+    Private _HighAveragePriceInPeerGroupToolTip As String
     Public Property HighAveragePriceInPeerGroupToolTip() As String
         Get
             Return _HighAveragePriceInPeerGroupToolTip
@@ -500,6 +557,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _HighAveragePriceInPeerGroupToolTip = value
         End Set
     End Property
+    Private _HighAveragePriceComparedToMARToolTip As String
     Public Property HighAveragePriceComparedToMARToolTip() As String
         Get
             Return _HighAveragePriceComparedToMARToolTip
@@ -508,6 +566,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _HighAveragePriceComparedToMARToolTip = value
         End Set
     End Property
+    Private _RedeemedPriceHigherThanListPriceToolTip As String
     Public Property RedeemedPriceHigherThanListPriceToolTip() As String
         Get
             Return _RedeemedPriceHigherThanListPriceToolTip
@@ -516,6 +575,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _RedeemedPriceHigherThanListPriceToolTip = value
         End Set
     End Property
+    Private _HighPercentOfHighPricedchecksToolTip As String
     Public Property HighPercentOfHighPricedchecksToolTip() As String
         Get
             Return _HighPercentOfHighPricedchecksToolTip
@@ -524,6 +584,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _HighPercentOfHighPricedchecksToolTip = value
         End Set
     End Property
+    Private _HighVolumeOfWICBusinessToolTip As String
     Public Property HighVolumeOfWICBusinessToolTip() As String
         Get
             Return _HighVolumeOfWICBusinessToolTip
@@ -532,6 +593,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _HighVolumeOfWICBusinessToolTip = value
         End Set
     End Property
+    Private _LowVolumeOfWICBusinessToolTip As String
     Public Property LowVolumeOfWICBusinessToolTip() As String
         Get
             Return _LowVolumeOfWICBusinessToolTip
@@ -540,6 +602,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _LowVolumeOfWICBusinessToolTip = value
         End Set
     End Property
+    Private _VolumeOfWICBusinessToolTip As String
     Public Property VolumeOfWICBusinessToolTip() As String
         Get
             Return _VolumeOfWICBusinessToolTip
@@ -548,6 +611,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _VolumeOfWICBusinessToolTip = value
         End Set
     End Property
+    Private _InappropiateVolumeChangeToolTip As String
     Public Property InappropiateVolumeChangeToolTip() As String
         Get
             Return _InappropiateVolumeChangeToolTip
@@ -556,6 +620,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _InappropiateVolumeChangeToolTip = value
         End Set
     End Property
+    Private _HighIncreaseInVolumeOverTimeToolTip As String
     Public Property HighIncreaseInVolumeOverTimeToolTip() As String
         Get
             Return _HighIncreaseInVolumeOverTimeToolTip
@@ -564,6 +629,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _HighIncreaseInVolumeOverTimeToolTip = value
         End Set
     End Property
+    Private _HighPercentOfGeographicAreaWICBusinessToolTip As String
     Public Property HighPercentOfGeographicAreaWICBusinessToolTip() As String
         Get
             Return _HighPercentOfGeographicAreaWICBusinessToolTip
@@ -572,6 +638,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _HighPercentOfGeographicAreaWICBusinessToolTip = value
         End Set
     End Property
+    Private _HighWICToTotalSalesRatioToolTip As String
     Public Property HighWICToTotalSalesRatioToolTip() As String
         Get
             Return _HighWICToTotalSalesRatioToolTip
@@ -580,6 +647,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _HighWICToTotalSalesRatioToolTip = value
         End Set
     End Property
+    Private _HighWICToSNAPRatioToolTip As String
     Public Property HighWICToSNAPRatioToolTip() As String
         Get
             Return _HighWICToSNAPRatioToolTip
@@ -588,6 +656,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _HighWICToSNAPRatioToolTip = value
         End Set
     End Property
+    Private _HighWICPlusSNAPToTotalSalesRatioToolTip As String
     Public Property HighWICPlusSNAPToTotalSalesRatioToolTip() As String
         Get
             Return _HighWICPlusSNAPToTotalSalesRatioToolTip
@@ -597,6 +666,7 @@ Partial Public Class VendorRiskAnalysisSetting
         End Set
     End Property
 
+    Private _MultipleParticipantComplaintsToolTip As String
     ''' <summary>
     ''' Tooltip text for the observation indicators. Together with the Code and Name groups, each
     ''' indicator is one prefix shared by three properties. For example, MissedTraining has
@@ -610,6 +680,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _MultipleParticipantComplaintsToolTip = Value
         End Set
     End Property
+    Private _CountOfSalesOutsideServiceAreaToolTip As String
     Public Property CountOfSalesOutsideServiceAreaToolTip() As String
         Get
             Return _CountOfSalesOutsideServiceAreaToolTip
@@ -618,6 +689,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _CountOfSalesOutsideServiceAreaToolTip = Value
         End Set
     End Property
+    Private _TotalSalesOutsideServiceAreaToolTip As String
     Public Property TotalSalesOutsideServiceAreaToolTip() As String
         Get
             Return _TotalSalesOutsideServiceAreaToolTip
@@ -626,6 +698,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _TotalSalesOutsideServiceAreaToolTip = Value
         End Set
     End Property
+    Private _HighHealthRiskRedemptionToolTip As String
     Public Property HighHealthRiskRedemptionToolTip() As String
         Get
             Return _HighHealthRiskRedemptionToolTip
@@ -634,6 +707,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _HighHealthRiskRedemptionToolTip = Value
         End Set
     End Property
+    Private _ConsecutiveCheckNumbersToolTip As String
     Public Property ConsecutiveCheckNumbersToolTip() As String
         Get
             Return _ConsecutiveCheckNumbersToolTip
@@ -642,6 +716,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _ConsecutiveCheckNumbersToolTip = Value
         End Set
     End Property
+    Private _HighPercentOfManualFoodInstrumentsToolTip As String
     Public Property HighPercentOfManualFoodInstrumentsToolTip() As String
         Get
             Return _HighPercentOfManualFoodInstrumentsToolTip
@@ -650,6 +725,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _HighPercentOfManualFoodInstrumentsToolTip = Value
         End Set
     End Property
+    Private _ExcessiveNumberOfCheckErrorsToolTip As String
     Public Property ExcessiveNumberOfCheckErrorsToolTip() As String
         Get
             Return _ExcessiveNumberOfCheckErrorsToolTip
@@ -658,6 +734,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _ExcessiveNumberOfCheckErrorsToolTip = Value
         End Set
     End Property
+    Private _VendorWithSanctionsToolTip As String
     Public Property VendorWithSanctionsToolTip() As String
         Get
             Return _VendorWithSanctionsToolTip
@@ -666,6 +743,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _VendorWithSanctionsToolTip = Value
         End Set
     End Property
+    Private _RecordedInvestigationsToolTip As String
     Public Property RecordedInvestigationsToolTip() As String
         Get
             Return _RecordedInvestigationsToolTip
@@ -674,6 +752,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _RecordedInvestigationsToolTip = Value
         End Set
     End Property
+    Private _AssociationsWithKnownViolatorsToolTip As String
     Public Property AssociationsWithKnownViolatorsToolTip() As String
         Get
             Return _AssociationsWithKnownViolatorsToolTip
@@ -682,6 +761,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _AssociationsWithKnownViolatorsToolTip = Value
         End Set
     End Property
+    Private _OwnershipsWithKnownViolatorsToolTip As String
     Public Property OwnershipsWithKnownViolatorsToolTip() As String
         Get
             Return _OwnershipsWithKnownViolatorsToolTip
@@ -690,6 +770,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _OwnershipsWithKnownViolatorsToolTip = Value
         End Set
     End Property
+    Private _OccurencesWithInsufficientInventoryToolTip As String
     Public Property OccurencesWithInsufficientInventoryToolTip() As String
         Get
             Return _OccurencesWithInsufficientInventoryToolTip
@@ -698,6 +779,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _OccurencesWithInsufficientInventoryToolTip = Value
         End Set
     End Property
+    Private _NewVendorToolTip As String
     Public Property NewVendorToolTip() As String
         Get
             Return _NewVendorToolTip
@@ -706,6 +788,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _NewVendorToolTip = Value
         End Set
     End Property
+    Private _RandomlySelectedToolTip As String
     Public Property RandomlySelectedToolTip() As String
         Get
             Return _RandomlySelectedToolTip
@@ -714,6 +797,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _RandomlySelectedToolTip = Value
         End Set
     End Property
+    Private _MonitoringVisitIssuesToolTip As String
     Public Property MonitoringVisitIssuesToolTip() As String
         Get
             Return _MonitoringVisitIssuesToolTip
@@ -722,6 +806,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _MonitoringVisitIssuesToolTip = Value
         End Set
     End Property
+    Private _HighShelfPricesInPeerGroupToolTip As String
     Public Property HighShelfPricesInPeerGroupToolTip() As String
         Get
             Return _HighShelfPricesInPeerGroupToolTip
@@ -730,6 +815,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _HighShelfPricesInPeerGroupToolTip = Value
         End Set
     End Property
+    Private _MissedTrainingToolTip As String
     Public Property MissedTrainingToolTip() As String
         Get
             Return _MissedTrainingToolTip
@@ -738,6 +824,7 @@ Partial Public Class VendorRiskAnalysisSetting
             _MissedTrainingToolTip = Value
         End Set
     End Property
+    Private _TotalHighRiskAssessmentToolTip As String
     Public Property TotalHighRiskAssessmentToolTip() As String
         Get
             Return _TotalHighRiskAssessmentToolTip

@@ -1,6 +1,6 @@
 Imports System.Runtime.Serialization
 
-<DataContract> Partial Public Class VendorRiskAnalysisSetting : Inherits ModelBase
+Partial Public Class VendorRiskAnalysisSetting : Inherits ModelBase
     ''' <summary>
     ''' Copies each indicator's default display order, threshold and weight from
     ''' TipReportColumnCalculations, matched by catalogue ID 1 to 35, then calls FixColumnOrder.

@@ -1,7 +1,6 @@
 Imports System.Reflection
 Imports System.Runtime.Serialization
 
-<DataContract>
 Partial Public Class VendorRiskAnalysisSetting
     Inherits ModelBase
 

@@ -1,7 +1,6 @@
 Imports System.Runtime.Serialization
 Imports Tormevo.Model.Lookup
 
-<DataContract()>
 Partial Public Class VendorRiskAnalysisSetting
     Inherits ModelBase
 
@@ -34,14 +33,14 @@ Partial Public Class VendorRiskAnalysisSetting
 
         If Not calculation Is Nothing Then
             ' A calculation with no column ID is matched as column 0, so it only gets a code
-            ' if some report column really has IdTipReportColumn 0. This variable is set again
+            ' if some report column really has ID 0. This variable is set again
             ' in every block before use, so no block can pick up the column of an earlier
             ' block.
             tipReportColumnId = calculation.ctTipReportColumnID.GetValueOrDefault(0)
             ' The first report column with a matching ID supplies the code. No match, or a
             ' RiskCode of Nothing, gives an empty string, which keeps the next line from
             ' formatting Nothing.
-            Me.LowVarianceInPriceCode = If(columns.Where(Function(c) c.IdTipReportColumn = tipReportColumnId).Select(Function(c) c.RiskCode).FirstOrDefault(), String.Empty)
+            Me.LowVarianceInPriceCode = If(columns.Where(Function(c) c.ID = tipReportColumnId).Select(Function(c) c.RiskCode).FirstOrDefault(), String.Empty)
             ' Codes made only of whitespace are reduced to empty rather than formatted, so
             ' format text such as brackets never appears without a code. For example, " "
             ' gives "" even with format "[{0}]".
@@ -59,7 +58,7 @@ Partial Public Class VendorRiskAnalysisSetting
 
         If Not calculation Is Nothing Then
             tipReportColumnId = calculation.ctTipReportColumnID.GetValueOrDefault(0)
-            Me.LowVarianceComparedToMaximumCode = If(columns.Where(Function(c) c.IdTipReportColumn = tipReportColumnId).Select(Function(c) c.RiskCode).FirstOrDefault(), String.Empty)
+            Me.LowVarianceComparedToMaximumCode = If(columns.Where(Function(c) c.ID = tipReportColumnId).Select(Function(c) c.RiskCode).FirstOrDefault(), String.Empty)
             Me.LowVarianceComparedToMaximumCode = If(String.IsNullOrWhiteSpace(Me.LowVarianceComparedToMaximumCode), String.Empty, String.Format(RiskCodeFormat, Me.LowVarianceComparedToMaximumCode))
             Me.LowVarianceComparedToMaximumName = calculation.Name
             Me.LowVarianceComparedToMaximumToolTip = calculation.ToolTipText
@@ -69,7 +68,7 @@ Partial Public Class VendorRiskAnalysisSetting
 
         If Not calculation Is Nothing Then
             tipReportColumnId = calculation.ctTipReportColumnID.GetValueOrDefault(0)
-            Me.HighPercentAtSamePriceCode = If(columns.Where(Function(c) c.IdTipReportColumn = tipReportColumnId).Select(Function(c) c.RiskCode).FirstOrDefault(), String.Empty)
+            Me.HighPercentAtSamePriceCode = If(columns.Where(Function(c) c.ID = tipReportColumnId).Select(Function(c) c.RiskCode).FirstOrDefault(), String.Empty)
             Me.HighPercentAtSamePriceCode = If(String.IsNullOrWhiteSpace(Me.HighPercentAtSamePriceCode), String.Empty, String.Format(RiskCodeFormat, Me.HighPercentAtSamePriceCode))
             Me.HighPercentAtSamePriceName = calculation.Name
             Me.HighPercentAtSamePriceToolTip = calculation.ToolTipText
@@ -79,7 +78,7 @@ Partial Public Class VendorRiskAnalysisSetting
 
         If Not calculation Is Nothing Then
             tipReportColumnId = calculation.ctTipReportColumnID.GetValueOrDefault(0)
-            Me.HighVarianceInFormulaPriceCode = If(columns.Where(Function(c) c.IdTipReportColumn = tipReportColumnId).Select(Function(c) c.RiskCode).FirstOrDefault(), String.Empty)
+            Me.HighVarianceInFormulaPriceCode = If(columns.Where(Function(c) c.ID = tipReportColumnId).Select(Function(c) c.RiskCode).FirstOrDefault(), String.Empty)
             Me.HighVarianceInFormulaPriceCode = If(String.IsNullOrWhiteSpace(Me.HighVarianceInFormulaPriceCode), String.Empty, String.Format(RiskCodeFormat, Me.HighVarianceInFormulaPriceCode))
             Me.HighVarianceInFormulaPriceName = calculation.Name
             Me.HighVarianceInFormulaPriceToolTip = calculation.ToolTipText
@@ -89,7 +88,7 @@ Partial Public Class VendorRiskAnalysisSetting
 
         If Not calculation Is Nothing Then
             tipReportColumnId = calculation.ctTipReportColumnID.GetValueOrDefault(0)
-            Me.HighAveragePriceInPeerGroupCode = If(columns.Where(Function(c) c.IdTipReportColumn = tipReportColumnId).Select(Function(c) c.RiskCode).FirstOrDefault(), String.Empty)
+            Me.HighAveragePriceInPeerGroupCode = If(columns.Where(Function(c) c.ID = tipReportColumnId).Select(Function(c) c.RiskCode).FirstOrDefault(), String.Empty)
             Me.HighAveragePriceInPeerGroupCode = If(String.IsNullOrWhiteSpace(Me.HighAveragePriceInPeerGroupCode), String.Empty, String.Format(RiskCodeFormat, Me.HighAveragePriceInPeerGroupCode))
             Me.HighAveragePriceInPeerGroupName = calculation.Name
             Me.HighAveragePriceInPeerGroupToolTip = calculation.ToolTipText
@@ -99,7 +98,7 @@ Partial Public Class VendorRiskAnalysisSetting
 
         If Not calculation Is Nothing Then
             tipReportColumnId = calculation.ctTipReportColumnID.GetValueOrDefault(0)
-            Me.HighAveragePriceComparedToMARCode = If(columns.Where(Function(c) c.IdTipReportColumn = tipReportColumnId).Select(Function(c) c.RiskCode).FirstOrDefault(), String.Empty)
+            Me.HighAveragePriceComparedToMARCode = If(columns.Where(Function(c) c.ID = tipReportColumnId).Select(Function(c) c.RiskCode).FirstOrDefault(), String.Empty)
             Me.HighAveragePriceComparedToMARCode = If(String.IsNullOrWhiteSpace(Me.HighAveragePriceComparedToMARCode), String.Empty, String.Format(RiskCodeFormat, Me.HighAveragePriceComparedToMARCode))
             Me.HighAveragePriceComparedToMARName = calculation.Name
             Me.HighAveragePriceComparedToMARToolTip = calculation.ToolTipText
@@ -109,7 +108,7 @@ Partial Public Class VendorRiskAnalysisSetting
 
         If Not calculation Is Nothing Then
             tipReportColumnId = calculation.ctTipReportColumnID.GetValueOrDefault(0)
-            Me.RedeemedPriceHigherThanListPriceCode = If(columns.Where(Function(c) c.IdTipReportColumn = tipReportColumnId).Select(Function(c) c.RiskCode).FirstOrDefault(), String.Empty)
+            Me.RedeemedPriceHigherThanListPriceCode = If(columns.Where(Function(c) c.ID = tipReportColumnId).Select(Function(c) c.RiskCode).FirstOrDefault(), String.Empty)
             Me.RedeemedPriceHigherThanListPriceCode = If(String.IsNullOrWhiteSpace(Me.RedeemedPriceHigherThanListPriceCode), String.Empty, String.Format(RiskCodeFormat, Me.RedeemedPriceHigherThanListPriceCode))
             Me.RedeemedPriceHigherThanListPriceName = calculation.Name
             Me.RedeemedPriceHigherThanListPriceToolTip = calculation.ToolTipText
@@ -119,7 +118,7 @@ Partial Public Class VendorRiskAnalysisSetting
 
         If Not calculation Is Nothing Then
             tipReportColumnId = calculation.ctTipReportColumnID.GetValueOrDefault(0)
-            Me.HighPercentOfHighPricedchecksCode = If(columns.Where(Function(c) c.IdTipReportColumn = tipReportColumnId).Select(Function(c) c.RiskCode).FirstOrDefault(), String.Empty)
+            Me.HighPercentOfHighPricedchecksCode = If(columns.Where(Function(c) c.ID = tipReportColumnId).Select(Function(c) c.RiskCode).FirstOrDefault(), String.Empty)
             Me.HighPercentOfHighPricedchecksCode = If(String.IsNullOrWhiteSpace(Me.HighPercentOfHighPricedchecksCode), String.Empty, String.Format(RiskCodeFormat, Me.HighPercentOfHighPricedchecksCode))
             Me.HighPercentOfHighPricedchecksName = calculation.Name
             Me.HighPercentOfHighPricedchecksToolTip = calculation.ToolTipText
@@ -129,7 +128,7 @@ Partial Public Class VendorRiskAnalysisSetting
 
         If Not calculation Is Nothing Then
             tipReportColumnId = calculation.ctTipReportColumnID.GetValueOrDefault(0)
-            Me.HighVolumeOfWICBusinessCode = If(columns.Where(Function(c) c.IdTipReportColumn = tipReportColumnId).Select(Function(c) c.RiskCode).FirstOrDefault(), String.Empty)
+            Me.HighVolumeOfWICBusinessCode = If(columns.Where(Function(c) c.ID = tipReportColumnId).Select(Function(c) c.RiskCode).FirstOrDefault(), String.Empty)
             Me.HighVolumeOfWICBusinessCode = If(String.IsNullOrWhiteSpace(Me.HighVolumeOfWICBusinessCode), String.Empty, String.Format(RiskCodeFormat, Me.HighVolumeOfWICBusinessCode))
             Me.HighVolumeOfWICBusinessName = calculation.Name
             Me.HighVolumeOfWICBusinessToolTip = calculation.ToolTipText
@@ -139,7 +138,7 @@ Partial Public Class VendorRiskAnalysisSetting
 
         If Not calculation Is Nothing Then
             tipReportColumnId = calculation.ctTipReportColumnID.GetValueOrDefault(0)
-            Me.LowVolumeOfWICBusinessCode = If(columns.Where(Function(c) c.IdTipReportColumn = tipReportColumnId).Select(Function(c) c.RiskCode).FirstOrDefault(), String.Empty)
+            Me.LowVolumeOfWICBusinessCode = If(columns.Where(Function(c) c.ID = tipReportColumnId).Select(Function(c) c.RiskCode).FirstOrDefault(), String.Empty)
             Me.LowVolumeOfWICBusinessCode = If(String.IsNullOrWhiteSpace(Me.LowVolumeOfWICBusinessCode), String.Empty, String.Format(RiskCodeFormat, Me.LowVolumeOfWICBusinessCode))
             Me.LowVolumeOfWICBusinessName = calculation.Name
             Me.LowVolumeOfWICBusinessToolTip = calculation.ToolTipText
@@ -149,7 +148,7 @@ Partial Public Class VendorRiskAnalysisSetting
 
         If Not calculation Is Nothing Then
             tipReportColumnId = calculation.ctTipReportColumnID.GetValueOrDefault(0)
-            Me.VolumeOfWICBusinessCode = If(columns.Where(Function(c) c.IdTipReportColumn = tipReportColumnId).Select(Function(c) c.RiskCode).FirstOrDefault(), String.Empty)
+            Me.VolumeOfWICBusinessCode = If(columns.Where(Function(c) c.ID = tipReportColumnId).Select(Function(c) c.RiskCode).FirstOrDefault(), String.Empty)
             Me.VolumeOfWICBusinessCode = If(String.IsNullOrWhiteSpace(Me.VolumeOfWICBusinessCode), String.Empty, String.Format(RiskCodeFormat, Me.VolumeOfWICBusinessCode))
             Me.VolumeOfWICBusinessName = calculation.Name
             Me.VolumeOfWICBusinessToolTip = calculation.ToolTipText
@@ -159,7 +158,7 @@ Partial Public Class VendorRiskAnalysisSetting
 
         If Not calculation Is Nothing Then
             tipReportColumnId = calculation.ctTipReportColumnID.GetValueOrDefault(0)
-            Me.InappropiateVolumeChangeCode = If(columns.Where(Function(c) c.IdTipReportColumn = tipReportColumnId).Select(Function(c) c.RiskCode).FirstOrDefault(), String.Empty)
+            Me.InappropiateVolumeChangeCode = If(columns.Where(Function(c) c.ID = tipReportColumnId).Select(Function(c) c.RiskCode).FirstOrDefault(), String.Empty)
             Me.InappropiateVolumeChangeCode = If(String.IsNullOrWhiteSpace(Me.InappropiateVolumeChangeCode), String.Empty, String.Format(RiskCodeFormat, Me.InappropiateVolumeChangeCode))
             Me.InappropiateVolumeChangeName = calculation.Name
             Me.InappropiateVolumeChangeToolTip = calculation.ToolTipText
@@ -169,7 +168,7 @@ Partial Public Class VendorRiskAnalysisSetting
 
         If Not calculation Is Nothing Then
             tipReportColumnId = calculation.ctTipReportColumnID.GetValueOrDefault(0)
-            Me.HighIncreaseInVolumeOverTimeCode = If(columns.Where(Function(c) c.IdTipReportColumn = tipReportColumnId).Select(Function(c) c.RiskCode).FirstOrDefault(), String.Empty)
+            Me.HighIncreaseInVolumeOverTimeCode = If(columns.Where(Function(c) c.ID = tipReportColumnId).Select(Function(c) c.RiskCode).FirstOrDefault(), String.Empty)
             Me.HighIncreaseInVolumeOverTimeCode = If(String.IsNullOrWhiteSpace(Me.HighIncreaseInVolumeOverTimeCode), String.Empty, String.Format(RiskCodeFormat, Me.HighIncreaseInVolumeOverTimeCode))
             Me.HighIncreaseInVolumeOverTimeName = calculation.Name
             Me.HighIncreaseInVolumeOverTimeToolTip = calculation.ToolTipText
@@ -179,7 +178,7 @@ Partial Public Class VendorRiskAnalysisSetting
 
         If Not calculation Is Nothing Then
             tipReportColumnId = calculation.ctTipReportColumnID.GetValueOrDefault(0)
-            Me.HighPercentOfGeographicAreaWICBusinessCode = If(columns.Where(Function(c) c.IdTipReportColumn = tipReportColumnId).Select(Function(c) c.RiskCode).FirstOrDefault(), String.Empty)
+            Me.HighPercentOfGeographicAreaWICBusinessCode = If(columns.Where(Function(c) c.ID = tipReportColumnId).Select(Function(c) c.RiskCode).FirstOrDefault(), String.Empty)
             Me.HighPercentOfGeographicAreaWICBusinessCode = If(String.IsNullOrWhiteSpace(Me.HighPercentOfGeographicAreaWICBusinessCode), String.Empty, String.Format(RiskCodeFormat, Me.HighPercentOfGeographicAreaWICBusinessCode))
             Me.HighPercentOfGeographicAreaWICBusinessName = calculation.Name
             Me.HighPercentOfGeographicAreaWICBusinessToolTip = calculation.ToolTipText
@@ -189,7 +188,7 @@ Partial Public Class VendorRiskAnalysisSetting
 
         If Not calculation Is Nothing Then
             tipReportColumnId = calculation.ctTipReportColumnID.GetValueOrDefault(0)
-            Me.HighWICToTotalSalesRatioCode = If(columns.Where(Function(c) c.IdTipReportColumn = tipReportColumnId).Select(Function(c) c.RiskCode).FirstOrDefault(), String.Empty)
+            Me.HighWICToTotalSalesRatioCode = If(columns.Where(Function(c) c.ID = tipReportColumnId).Select(Function(c) c.RiskCode).FirstOrDefault(), String.Empty)
             Me.HighWICToTotalSalesRatioCode = If(String.IsNullOrWhiteSpace(Me.HighWICToTotalSalesRatioCode), String.Empty, String.Format(RiskCodeFormat, Me.HighWICToTotalSalesRatioCode))
             Me.HighWICToTotalSalesRatioName = calculation.Name
             Me.HighWICToTotalSalesRatioToolTip = calculation.ToolTipText
@@ -199,7 +198,7 @@ Partial Public Class VendorRiskAnalysisSetting
 
         If Not calculation Is Nothing Then
             tipReportColumnId = calculation.ctTipReportColumnID.GetValueOrDefault(0)
-            Me.HighWICToSNAPRatioCode = If(columns.Where(Function(c) c.IdTipReportColumn = tipReportColumnId).Select(Function(c) c.RiskCode).FirstOrDefault(), String.Empty)
+            Me.HighWICToSNAPRatioCode = If(columns.Where(Function(c) c.ID = tipReportColumnId).Select(Function(c) c.RiskCode).FirstOrDefault(), String.Empty)
             Me.HighWICToSNAPRatioCode = If(String.IsNullOrWhiteSpace(Me.HighWICToSNAPRatioCode), String.Empty, String.Format(RiskCodeFormat, Me.HighWICToSNAPRatioCode))
             Me.HighWICToSNAPRatioName = calculation.Name
             Me.HighWICToSNAPRatioToolTip = calculation.ToolTipText
@@ -209,7 +208,7 @@ Partial Public Class VendorRiskAnalysisSetting
 
         If Not calculation Is Nothing Then
             tipReportColumnId = calculation.ctTipReportColumnID.GetValueOrDefault(0)
-            Me.HighWICPlusSNAPToTotalSalesRatioCode = If(columns.Where(Function(c) c.IdTipReportColumn = tipReportColumnId).Select(Function(c) c.RiskCode).FirstOrDefault(), String.Empty)
+            Me.HighWICPlusSNAPToTotalSalesRatioCode = If(columns.Where(Function(c) c.ID = tipReportColumnId).Select(Function(c) c.RiskCode).FirstOrDefault(), String.Empty)
             Me.HighWICPlusSNAPToTotalSalesRatioCode = If(String.IsNullOrWhiteSpace(Me.HighWICPlusSNAPToTotalSalesRatioCode), String.Empty, String.Format(RiskCodeFormat, Me.HighWICPlusSNAPToTotalSalesRatioCode))
             Me.HighWICPlusSNAPToTotalSalesRatioName = calculation.Name
             Me.HighWICPlusSNAPToTotalSalesRatioToolTip = calculation.ToolTipText
@@ -219,7 +218,7 @@ Partial Public Class VendorRiskAnalysisSetting
 
         If Not calculation Is Nothing Then
             tipReportColumnId = calculation.ctTipReportColumnID.GetValueOrDefault(0)
-            Me.MultipleParticipantComplaintsCode = If(columns.Where(Function(c) c.IdTipReportColumn = tipReportColumnId).Select(Function(c) c.RiskCode).FirstOrDefault(), String.Empty)
+            Me.MultipleParticipantComplaintsCode = If(columns.Where(Function(c) c.ID = tipReportColumnId).Select(Function(c) c.RiskCode).FirstOrDefault(), String.Empty)
             Me.MultipleParticipantComplaintsCode = If(String.IsNullOrWhiteSpace(Me.MultipleParticipantComplaintsCode), String.Empty, String.Format(RiskCodeFormat, Me.MultipleParticipantComplaintsCode))
             Me.MultipleParticipantComplaintsName = calculation.Name
             Me.MultipleParticipantComplaintsToolTip = calculation.ToolTipText
@@ -229,7 +228,7 @@ Partial Public Class VendorRiskAnalysisSetting
 
         If Not calculation Is Nothing Then
             tipReportColumnId = calculation.ctTipReportColumnID.GetValueOrDefault(0)
-            Me.CountOfSalesOutsideServiceAreaCode = If(columns.Where(Function(c) c.IdTipReportColumn = tipReportColumnId).Select(Function(c) c.RiskCode).FirstOrDefault(), String.Empty)
+            Me.CountOfSalesOutsideServiceAreaCode = If(columns.Where(Function(c) c.ID = tipReportColumnId).Select(Function(c) c.RiskCode).FirstOrDefault(), String.Empty)
             Me.CountOfSalesOutsideServiceAreaCode = If(String.IsNullOrWhiteSpace(Me.CountOfSalesOutsideServiceAreaCode), String.Empty, String.Format(RiskCodeFormat, Me.CountOfSalesOutsideServiceAreaCode))
             Me.CountOfSalesOutsideServiceAreaName = calculation.Name
             Me.CountOfSalesOutsideServiceAreaToolTip = calculation.ToolTipText
@@ -239,7 +238,7 @@ Partial Public Class VendorRiskAnalysisSetting
 
         If Not calculation Is Nothing Then
             tipReportColumnId = calculation.ctTipReportColumnID.GetValueOrDefault(0)
-            Me.TotalSalesOutsideServiceAreaCode = If(columns.Where(Function(c) c.IdTipReportColumn = tipReportColumnId).Select(Function(c) c.RiskCode).FirstOrDefault(), String.Empty)
+            Me.TotalSalesOutsideServiceAreaCode = If(columns.Where(Function(c) c.ID = tipReportColumnId).Select(Function(c) c.RiskCode).FirstOrDefault(), String.Empty)
             Me.TotalSalesOutsideServiceAreaCode = If(String.IsNullOrWhiteSpace(Me.TotalSalesOutsideServiceAreaCode), String.Empty, String.Format(RiskCodeFormat, Me.TotalSalesOutsideServiceAreaCode))
             Me.TotalSalesOutsideServiceAreaName = calculation.Name
             Me.TotalSalesOutsideServiceAreaToolTip = calculation.ToolTipText
@@ -249,7 +248,7 @@ Partial Public Class VendorRiskAnalysisSetting
 
         If Not calculation Is Nothing Then
             tipReportColumnId = calculation.ctTipReportColumnID.GetValueOrDefault(0)
-            Me.HighHealthRiskRedemptionCode = If(columns.Where(Function(c) c.IdTipReportColumn = tipReportColumnId).Select(Function(c) c.RiskCode).FirstOrDefault(), String.Empty)
+            Me.HighHealthRiskRedemptionCode = If(columns.Where(Function(c) c.ID = tipReportColumnId).Select(Function(c) c.RiskCode).FirstOrDefault(), String.Empty)
             Me.HighHealthRiskRedemptionCode = If(String.IsNullOrWhiteSpace(Me.HighHealthRiskRedemptionCode), String.Empty, String.Format(RiskCodeFormat, Me.HighHealthRiskRedemptionCode))
             Me.HighHealthRiskRedemptionName = calculation.Name
             Me.HighHealthRiskRedemptionToolTip = calculation.ToolTipText
@@ -259,7 +258,7 @@ Partial Public Class VendorRiskAnalysisSetting
 
         If Not calculation Is Nothing Then
             tipReportColumnId = calculation.ctTipReportColumnID.GetValueOrDefault(0)
-            Me.ConsecutiveCheckNumbersCode = If(columns.Where(Function(c) c.IdTipReportColumn = tipReportColumnId).Select(Function(c) c.RiskCode).FirstOrDefault(), String.Empty)
+            Me.ConsecutiveCheckNumbersCode = If(columns.Where(Function(c) c.ID = tipReportColumnId).Select(Function(c) c.RiskCode).FirstOrDefault(), String.Empty)
             Me.ConsecutiveCheckNumbersCode = If(String.IsNullOrWhiteSpace(Me.ConsecutiveCheckNumbersCode), String.Empty, String.Format(RiskCodeFormat, Me.ConsecutiveCheckNumbersCode))
             Me.ConsecutiveCheckNumbersName = calculation.Name
             Me.ConsecutiveCheckNumbersToolTip = calculation.ToolTipText
@@ -269,7 +268,7 @@ Partial Public Class VendorRiskAnalysisSetting
 
         If Not calculation Is Nothing Then
             tipReportColumnId = calculation.ctTipReportColumnID.GetValueOrDefault(0)
-            Me.HighPercentOfManualFoodInstrumentsCode = If(columns.Where(Function(c) c.IdTipReportColumn = tipReportColumnId).Select(Function(c) c.RiskCode).FirstOrDefault(), String.Empty)
+            Me.HighPercentOfManualFoodInstrumentsCode = If(columns.Where(Function(c) c.ID = tipReportColumnId).Select(Function(c) c.RiskCode).FirstOrDefault(), String.Empty)
             Me.HighPercentOfManualFoodInstrumentsCode = If(String.IsNullOrWhiteSpace(Me.HighPercentOfManualFoodInstrumentsCode), String.Empty, String.Format(RiskCodeFormat, Me.HighPercentOfManualFoodInstrumentsCode))
             Me.HighPercentOfManualFoodInstrumentsName = calculation.Name
             Me.HighPercentOfManualFoodInstrumentsToolTip = calculation.ToolTipText
@@ -279,7 +278,7 @@ Partial Public Class VendorRiskAnalysisSetting
 
         If Not calculation Is Nothing Then
             tipReportColumnId = calculation.ctTipReportColumnID.GetValueOrDefault(0)
-            Me.ExcessiveNumberOfCheckErrorsCode = If(columns.Where(Function(c) c.IdTipReportColumn = tipReportColumnId).Select(Function(c) c.RiskCode).FirstOrDefault(), String.Empty)
+            Me.ExcessiveNumberOfCheckErrorsCode = If(columns.Where(Function(c) c.ID = tipReportColumnId).Select(Function(c) c.RiskCode).FirstOrDefault(), String.Empty)
             Me.ExcessiveNumberOfCheckErrorsCode = If(String.IsNullOrWhiteSpace(Me.ExcessiveNumberOfCheckErrorsCode), String.Empty, String.Format(RiskCodeFormat, Me.ExcessiveNumberOfCheckErrorsCode))
             Me.ExcessiveNumberOfCheckErrorsName = calculation.Name
             Me.ExcessiveNumberOfCheckErrorsToolTip = calculation.ToolTipText
@@ -289,7 +288,7 @@ Partial Public Class VendorRiskAnalysisSetting
 
         If Not calculation Is Nothing Then
             tipReportColumnId = calculation.ctTipReportColumnID.GetValueOrDefault(0)
-            Me.VendorWithSanctionsCode = If(columns.Where(Function(c) c.IdTipReportColumn = tipReportColumnId).Select(Function(c) c.RiskCode).FirstOrDefault(), String.Empty)
+            Me.VendorWithSanctionsCode = If(columns.Where(Function(c) c.ID = tipReportColumnId).Select(Function(c) c.RiskCode).FirstOrDefault(), String.Empty)
             Me.VendorWithSanctionsCode = If(String.IsNullOrWhiteSpace(Me.VendorWithSanctionsCode), String.Empty, String.Format(RiskCodeFormat, Me.VendorWithSanctionsCode))
             Me.VendorWithSanctionsName = calculation.Name
             Me.VendorWithSanctionsToolTip = calculation.ToolTipText
@@ -304,7 +303,7 @@ Partial Public Class VendorRiskAnalysisSetting
             ' formatted even when no report column is configured, for example "[R&U]" with
             ' format "[{0}]". A column whose RiskCode is an empty or whitespace string still
             ' ends up empty on the next line, because the fallback only replaces Nothing.
-            Me.RecordedInvestigationsCode = If(columns.Where(Function(c) c.IdTipReportColumn = tipReportColumnId).Select(Function(c) c.RiskCode).FirstOrDefault(), "R&U")
+            Me.RecordedInvestigationsCode = If(columns.Where(Function(c) c.ID = tipReportColumnId).Select(Function(c) c.RiskCode).FirstOrDefault(), "R&U")
             ' The "R&U" fallback passes through the same format as a real code, so changing
             ' the format changes this default as well.
             Me.RecordedInvestigationsCode = If(String.IsNullOrWhiteSpace(Me.RecordedInvestigationsCode), String.Empty, String.Format(RiskCodeFormat, Me.RecordedInvestigationsCode))
@@ -316,7 +315,7 @@ Partial Public Class VendorRiskAnalysisSetting
 
         If Not calculation Is Nothing Then
             tipReportColumnId = calculation.ctTipReportColumnID.GetValueOrDefault(0)
-            Me.AssociationsWithKnownViolatorsCode = If(columns.Where(Function(c) c.IdTipReportColumn = tipReportColumnId).Select(Function(c) c.RiskCode).FirstOrDefault(), String.Empty)
+            Me.AssociationsWithKnownViolatorsCode = If(columns.Where(Function(c) c.ID = tipReportColumnId).Select(Function(c) c.RiskCode).FirstOrDefault(), String.Empty)
             Me.AssociationsWithKnownViolatorsCode = If(String.IsNullOrWhiteSpace(Me.AssociationsWithKnownViolatorsCode), String.Empty, String.Format(RiskCodeFormat, Me.AssociationsWithKnownViolatorsCode))
             Me.AssociationsWithKnownViolatorsName = calculation.Name
             Me.AssociationsWithKnownViolatorsToolTip = calculation.ToolTipText
@@ -326,7 +325,7 @@ Partial Public Class VendorRiskAnalysisSetting
 
         If Not calculation Is Nothing Then
             tipReportColumnId = calculation.ctTipReportColumnID.GetValueOrDefault(0)
-            Me.OwnershipsWithKnownViolatorsCode = If(columns.Where(Function(c) c.IdTipReportColumn = tipReportColumnId).Select(Function(c) c.RiskCode).FirstOrDefault(), String.Empty)
+            Me.OwnershipsWithKnownViolatorsCode = If(columns.Where(Function(c) c.ID = tipReportColumnId).Select(Function(c) c.RiskCode).FirstOrDefault(), String.Empty)
             Me.OwnershipsWithKnownViolatorsCode = If(String.IsNullOrWhiteSpace(Me.OwnershipsWithKnownViolatorsCode), String.Empty, String.Format(RiskCodeFormat, Me.OwnershipsWithKnownViolatorsCode))
             Me.OwnershipsWithKnownViolatorsName = calculation.Name
             Me.OwnershipsWithKnownViolatorsToolTip = calculation.ToolTipText
@@ -336,7 +335,7 @@ Partial Public Class VendorRiskAnalysisSetting
 
         If Not calculation Is Nothing Then
             tipReportColumnId = calculation.ctTipReportColumnID.GetValueOrDefault(0)
-            Me.OccurencesWithInsufficientInventoryCode = If(columns.Where(Function(c) c.IdTipReportColumn = tipReportColumnId).Select(Function(c) c.RiskCode).FirstOrDefault(), String.Empty)
+            Me.OccurencesWithInsufficientInventoryCode = If(columns.Where(Function(c) c.ID = tipReportColumnId).Select(Function(c) c.RiskCode).FirstOrDefault(), String.Empty)
             Me.OccurencesWithInsufficientInventoryCode = If(String.IsNullOrWhiteSpace(Me.OccurencesWithInsufficientInventoryCode), String.Empty, String.Format(RiskCodeFormat, Me.OccurencesWithInsufficientInventoryCode))
             Me.OccurencesWithInsufficientInventoryName = calculation.Name
             Me.OccurencesWithInsufficientInventoryToolTip = calculation.ToolTipText
@@ -346,7 +345,7 @@ Partial Public Class VendorRiskAnalysisSetting
 
         If Not calculation Is Nothing Then
             tipReportColumnId = calculation.ctTipReportColumnID.GetValueOrDefault(0)
-            Me.NewVendorCode = If(columns.Where(Function(c) c.IdTipReportColumn = tipReportColumnId).Select(Function(c) c.RiskCode).FirstOrDefault(), String.Empty)
+            Me.NewVendorCode = If(columns.Where(Function(c) c.ID = tipReportColumnId).Select(Function(c) c.RiskCode).FirstOrDefault(), String.Empty)
             Me.NewVendorCode = If(String.IsNullOrWhiteSpace(Me.NewVendorCode), String.Empty, String.Format(RiskCodeFormat, Me.NewVendorCode))
             Me.NewVendorName = calculation.Name
             Me.NewVendorToolTip = calculation.ToolTipText
@@ -356,7 +355,7 @@ Partial Public Class VendorRiskAnalysisSetting
 
         If Not calculation Is Nothing Then
             tipReportColumnId = calculation.ctTipReportColumnID.GetValueOrDefault(0)
-            Me.RandomlySelectedCode = If(columns.Where(Function(c) c.IdTipReportColumn = tipReportColumnId).Select(Function(c) c.RiskCode).FirstOrDefault(), String.Empty)
+            Me.RandomlySelectedCode = If(columns.Where(Function(c) c.ID = tipReportColumnId).Select(Function(c) c.RiskCode).FirstOrDefault(), String.Empty)
             Me.RandomlySelectedCode = If(String.IsNullOrWhiteSpace(Me.RandomlySelectedCode), String.Empty, String.Format(RiskCodeFormat, Me.RandomlySelectedCode))
             Me.RandomlySelectedName = calculation.Name
             Me.RandomlySelectedToolTip = calculation.ToolTipText
@@ -366,7 +365,7 @@ Partial Public Class VendorRiskAnalysisSetting
 
         If Not calculation Is Nothing Then
             tipReportColumnId = calculation.ctTipReportColumnID.GetValueOrDefault(0)
-            Me.MonitoringVisitIssuesCode = If(columns.Where(Function(c) c.IdTipReportColumn = tipReportColumnId).Select(Function(c) c.RiskCode).FirstOrDefault(), String.Empty)
+            Me.MonitoringVisitIssuesCode = If(columns.Where(Function(c) c.ID = tipReportColumnId).Select(Function(c) c.RiskCode).FirstOrDefault(), String.Empty)
             Me.MonitoringVisitIssuesCode = If(String.IsNullOrWhiteSpace(Me.MonitoringVisitIssuesCode), String.Empty, String.Format(RiskCodeFormat, Me.MonitoringVisitIssuesCode))
             Me.MonitoringVisitIssuesName = calculation.Name
             Me.MonitoringVisitIssuesToolTip = calculation.ToolTipText
@@ -376,7 +375,7 @@ Partial Public Class VendorRiskAnalysisSetting
 
         If Not calculation Is Nothing Then
             tipReportColumnId = calculation.ctTipReportColumnID.GetValueOrDefault(0)
-            Me.HighShelfPricesInPeerGroupCode = If(columns.Where(Function(c) c.IdTipReportColumn = tipReportColumnId).Select(Function(c) c.RiskCode).FirstOrDefault(), String.Empty)
+            Me.HighShelfPricesInPeerGroupCode = If(columns.Where(Function(c) c.ID = tipReportColumnId).Select(Function(c) c.RiskCode).FirstOrDefault(), String.Empty)
             Me.HighShelfPricesInPeerGroupCode = If(String.IsNullOrWhiteSpace(Me.HighShelfPricesInPeerGroupCode), String.Empty, String.Format(RiskCodeFormat, Me.HighShelfPricesInPeerGroupCode))
             Me.HighShelfPricesInPeerGroupName = calculation.Name
             Me.HighShelfPricesInPeerGroupToolTip = calculation.ToolTipText
@@ -386,7 +385,7 @@ Partial Public Class VendorRiskAnalysisSetting
 
         If Not calculation Is Nothing Then
             tipReportColumnId = calculation.ctTipReportColumnID.GetValueOrDefault(0)
-            Me.MissedTrainingCode = If(columns.Where(Function(c) c.IdTipReportColumn = tipReportColumnId).Select(Function(c) c.RiskCode).FirstOrDefault(), String.Empty)
+            Me.MissedTrainingCode = If(columns.Where(Function(c) c.ID = tipReportColumnId).Select(Function(c) c.RiskCode).FirstOrDefault(), String.Empty)
             Me.MissedTrainingCode = If(String.IsNullOrWhiteSpace(Me.MissedTrainingCode), String.Empty, String.Format(RiskCodeFormat, Me.MissedTrainingCode))
             Me.MissedTrainingName = calculation.Name
             Me.MissedTrainingToolTip = calculation.ToolTipText
@@ -396,7 +395,7 @@ Partial Public Class VendorRiskAnalysisSetting
 
         If Not calculation Is Nothing Then
             tipReportColumnId = calculation.ctTipReportColumnID.GetValueOrDefault(0)
-            Me.TotalHighRiskAssessmentCode = If(columns.Where(Function(c) c.IdTipReportColumn = tipReportColumnId).Select(Function(c) c.RiskCode).FirstOrDefault(), String.Empty)
+            Me.TotalHighRiskAssessmentCode = If(columns.Where(Function(c) c.ID = tipReportColumnId).Select(Function(c) c.RiskCode).FirstOrDefault(), String.Empty)
             Me.TotalHighRiskAssessmentCode = If(String.IsNullOrWhiteSpace(Me.TotalHighRiskAssessmentCode), String.Empty, String.Format(RiskCodeFormat, Me.TotalHighRiskAssessmentCode))
             Me.TotalHighRiskAssessmentName = calculation.Name
             Me.TotalHighRiskAssessmentToolTip = calculation.ToolTipText

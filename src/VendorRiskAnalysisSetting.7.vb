@@ -3,7 +3,6 @@ Imports System.Runtime.Serialization
 ''' <summary>
 ''' DataContract serialization is opt-in; only DataMember-marked members are serialized.
 ''' </summary>
-<DataContract()>
 Public Class VendorRiskAnalysisSetting
     Inherits ModelBase
 

@@ -42,4 +42,37 @@ Partial Public Class VendorToVendorOwnerFilter
         Return Search(values.AsSafeQueryable)
     End Function ' Search(values As IEnumerable(Of VendorToVendorOwner)) As IQueryable(Of VendorToVendorOwner)
 
+    ''' <summary>
+    ''' Applies the criteria that are set to the query; Nothing gives Nothing.
+    ''' </summary>
+    Public Function Search(values As IQueryable(Of VendorToVendorOwner)) As IQueryable(Of VendorToVendorOwner)
+        If values Is Nothing Then Return Nothing
+        Dim result As IQueryable(Of VendorToVendorOwner) = values
+        If IDs IsNot Nothing Then
+            Dim idList As List(Of Integer) = IDs.ToList()
+            result = result.Where(Function(a) idList.Contains(a.ID))
+        End If
+        If VendorIDs IsNot Nothing Then
+            Dim vendorIDList As List(Of Integer) = VendorIDs.ToList()
+            result = result.Where(Function(a) vendorIDList.Contains(a.VendorID))
+        End If
+        If PersonIDs IsNot Nothing Then
+            Dim personIDList As List(Of Integer) = PersonIDs.ToList()
+            result = result.Where(Function(a) a.VendorOwner IsNot Nothing AndAlso personIDList.Contains(a.VendorOwner.PersonID))
+        End If
+        If IsActive.HasValue Then
+            Dim isActiveValue = IsActive.Value
+            result = result.Where(Function(a) a.IsActive = isActiveValue)
+        End If
+        If PhoneIDs IsNot Nothing Then
+            Dim phoneIDList As List(Of Integer) = PhoneIDs.ToList()
+            result = result.Where(Function(a) a.VendorOwner IsNot Nothing AndAlso phoneIDList.Contains(a.VendorOwner.PhoneID))
+        End If
+        If AddressIDs IsNot Nothing Then
+            Dim addressIDList As List(Of Integer) = AddressIDs.ToList()
+            result = result.Where(Function(a) a.VendorOwner IsNot Nothing AndAlso a.VendorOwner.ResidentialAddressID.HasValue AndAlso addressIDList.Contains(a.VendorOwner.ResidentialAddressID.Value))
+        End If
+        Return result
+    End Function
+
 End Class ' VendorToVendorOwnerFilter

@@ -877,4 +877,25 @@ End Sub
 
 #End Region
 
+#Region "Analysis Results"
+
+	''' <summary>
+	''' Results the individual analyses of VendorHighRiskAnalyzer set on the vendor: flags for a
+	''' check whose value passed its threshold, the weighted scores, and the amounts and counts
+	''' behind a finding.
+	''' </summary>
+	<DataMember()> Public Property Score As Decimal?
+	<DataMember()> Public Property HighRiskScore As Decimal?
+	<DataMember()> Public Property IsHighRisk As Boolean
+	<DataMember()> Public Property WIC_Flag As Boolean
+	<DataMember()> Public Property HighWICToTotalSalesRatioScoreThreshold As Decimal?
+	<DataMember()> Public Property HighWICToTotalSalesRatioScoreFlag As Boolean
+	<DataMember()> Public Property HighShelfPricesInPeerGroups As Boolean
+	<DataMember()> Public Property ExceptionDetails As String
+	<DataMember()> Public Property HealthAmount As Decimal?
+	<DataMember()> Public Property ConsecutiveCheckNumbersAmount As Decimal?
+	<DataMember()> Public Property RedemptionCount As Integer
+
+#End Region
+
 End Class

@@ -26,9 +26,9 @@ Public Class WICCorporationBatchFileProcessor
         MyBase.New()
 
         ' Set Options
-        Me.BatchProcessID = BatchingProcesses.WICCorporations
-        Me.FileName = EbtBatchFileProcessor.GetFileNameFormat(EbtBatchFileProcessor.BatchGroups.WIC)
-        Me.BatchGroup = EbtBatchFileProcessor.BatchGroups.WIC
+        Me.BatchProcessID = Lookup.BatchProcessEnum.GenerateEBTWICCorporationBatchFile
+        Me.FileName = GetFileNameFormat(BatchProcessType.VENDOR_CORP)
+        Me.BatchGroup = BatchProcessType.VENDOR_CORP
 
     End Sub
 
@@ -82,7 +82,7 @@ Public Class WICCorporationBatchFileProcessor
             ' An empty result still counts as success. It is flagged NoData, and no header or rows
             ' are written.
             Me.IsSuccessful = True
-            Me.BatchProcessError = EbtBatchFileProcessor.Errors.NoData
+            Me.BatchProcessError = BatchProcessing.BatchProcessError.NODATAFOUND
             Me.InnerException = ""
             Exit Sub
         End If
@@ -245,7 +245,7 @@ Public Class WICCorporationBatchFileProcessor
             ' The full exception text, including the stack trace, is kept for the batch report.
             Me.IsSuccessful = False
             Me.InnerException = ex.ToString()
-            Me.BatchProcessError = EbtBatchFileProcessor.Errors.BatchCheckFailure
+            Me.BatchProcessError = Lookup.BatchProcessErrorEnum.UnknownErrorType
         End Try
 
     End Sub

@@ -1,6 +1,7 @@
 Partial Public Class WICStaff
     Inherits AppUser
 
+    Private _AppointmentSlotTemplates As List(Of AppointmentSlotTemplate)
     ''' <summary>
     ''' Plain pass-through to the backing list. Unlike the collections further down, adding an item
     ''' here does not link it back to this staff member.
@@ -14,6 +15,7 @@ Partial Public Class WICStaff
         End Set
     End Property
 
+    Private _MasterCalendarSlots As List(Of MasterCalendarSlot)
     ''' <summary>
     ''' Plain pass-through, like AppointmentSlotTemplates. Items get no link back to this staff
     ''' member.
@@ -27,6 +29,7 @@ Partial Public Class WICStaff
         End Set
     End Property
 
+    Private _Appointments As List(Of Appointment)
     ''' <summary>
     ''' Plain pass-through. Appointments added here are not linked back to this staff member.
     ''' </summary>
@@ -39,6 +42,7 @@ Partial Public Class WICStaff
         End Set
     End Property
 
+    Private _NutritionEducationClasses As List(Of NutritionEducationClass)
     ''' <summary>
     ''' Plain pass-through with no link back to this staff member.
     ''' </summary>

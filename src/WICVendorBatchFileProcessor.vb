@@ -22,11 +22,11 @@ Partial Public Class WICVendorBatchFileProcessor
     End Enum
 
     Public Sub New()
-        FileName = GetFileNameFormat(EBTFileGroup.WICVendorBatchFile)
+        FileName = GetFileNameFormat(BatchProcessType.VENDOR)
         ' This constructor fixes the file name, BatchProcessID 52 and the file group for this
         ' batch.
         BatchProcessID = 52
-        BatchGroup = EBTFileGroup.WICVendorBatchFile
+        BatchGroup = BatchProcessType.VENDOR
     End Sub
 
     ''' <summary>
@@ -194,7 +194,7 @@ Partial Public Class WICVendorBatchFileProcessor
 
                     BatchData.WICVendorBatchFile.AddWICVendorBatchFileRow(wicID, vendorName, vendorStatusCode, contractStartDate, contractEndDate, peerGroupCode, wicSaleMorethan50Perc,
                                                                            vendorOwnershipTypeCode, corporationID, ownerVendorFederalTaxId, phoneNumber,
-                                                                           faxNumber, firstName, lastName, email, dateOfBirth, ssn, physicalAddress1, physicalAddress2,
+                                                                           faxNumber, firstName, lastName, Nothing, email, dateOfBirth, physicalAddress1, physicalAddress2,
                                                                            physicalCity, physicalState, physicalZip, mailingAddress1, mailingAddress2,
                                                                            mailingCity, mailingState, mailingZip, bankName, bankRoutingNumber,
                                                                            bankAccountNumber, bankPaymentCode, localAgencyCode)

@@ -11,6 +11,7 @@ Partial Public Class WaitList
     End Sub
 
 #Region "Properties"
+    Private _CertificationID As Integer
     <DataMember()>
     Public Property CertificationID As Integer
         Get
@@ -21,6 +22,7 @@ Partial Public Class WaitList
         End Set
     End Property
 
+    Private _CommunicationQueueID As Integer?
     <DataMember()>
     Public Property CommunicationQueueID As Integer?
         Get
@@ -49,6 +51,7 @@ Partial Public Class WaitList
 
     End Property
 
+    Private _WaitListAddDate As Date
     ''' <summary>
     ''' Not nullable, so an unset add date is Date.MinValue rather than Nothing.
     ''' </summary>
@@ -62,6 +65,7 @@ Partial Public Class WaitList
         End Set
     End Property
     
+    Private _IndividualID As Integer
     <DataMember()>
     Public Property IndividualID As Integer
         Get
@@ -72,6 +76,7 @@ Partial Public Class WaitList
         End Set
     End Property
     
+    Private _IndividualName As String
     <DataMember()>
     Public Property IndividualName As String
         Get
@@ -82,6 +87,7 @@ Partial Public Class WaitList
         End Set
     End Property
     
+    Private _ClinicID As Integer
     <DataMember()>
     Public Property ClinicID As Integer
         Get
@@ -92,6 +98,7 @@ Partial Public Class WaitList
         End Set
     End Property
     
+    Private _WicCategory As WICCategory
     <DataMember()>
     Public Property WicCategory As WICCategory
         Get
@@ -102,6 +109,7 @@ Partial Public Class WaitList
         End Set
     End Property
     
+    Private _DateOfBirth As Date?
     <DataMember()>
     Public Property DateOfBirth As Date?
         Get
@@ -112,6 +120,7 @@ Partial Public Class WaitList
         End Set
     End Property
     
+    Private _Priority As PriorityLevel
     <DataMember()>
     Public Property Priority As PriorityLevel
         Get
@@ -122,6 +131,7 @@ Partial Public Class WaitList
         End Set
     End Property
     
+    Private _IsVoc As Boolean
     <DataMember()>
     Public Property IsVoc As Boolean
         Get
@@ -132,6 +142,7 @@ Partial Public Class WaitList
         End Set
     End Property
     
+    Private _IsHighRisk As Boolean
     <DataMember()>
     Public Property IsHighRisk As Boolean
         Get
@@ -142,6 +153,7 @@ Partial Public Class WaitList
         End Set
     End Property
     
+    Private _RiskScore As Integer?
     <DataMember()>
     Public Property RiskScore As Integer?
         Get
@@ -152,6 +164,7 @@ Partial Public Class WaitList
         End Set
     End Property
 
+    Private _ParentGuardianName As String
     <DataMember()>
     Public Property ParentGuardianName As String
         Get
@@ -162,6 +175,7 @@ Partial Public Class WaitList
         End Set
     End Property
 
+    Private _Address As String
     <DataMember()>
     Public Property Address As String
         Get
@@ -172,6 +186,7 @@ Partial Public Class WaitList
         End Set
     End Property
 
+    Private _Phone As String
     <DataMember()>
     Public Property Phone As String
         Get
@@ -182,6 +197,7 @@ Partial Public Class WaitList
         End Set
     End Property
 
+    Private _Email As String
     <DataMember()>
     Public Property Email As String
         Get
@@ -192,6 +208,7 @@ Partial Public Class WaitList
         End Set
     End Property
 
+    Private _IsNotificationQueued As Boolean
     <DataMember()>
     Public Property IsNotificationQueued As Boolean
         Get
@@ -202,6 +219,7 @@ Partial Public Class WaitList
         End Set
     End Property
 
+    Private _LastNotificationDate As Date?
     <DataMember()>
     Public Property LastNotificationDate As Date?
         Get
@@ -212,6 +230,7 @@ Partial Public Class WaitList
         End Set
     End Property
 
+    Private _LastNotificationIsMail As Boolean?
     <DataMember()>
     Public Property LastNotificationIsMail As Boolean?
         Get
@@ -222,6 +241,7 @@ Partial Public Class WaitList
         End Set
     End Property
 
+    Private _LastNotificationIsPhone As Boolean?
     <DataMember()>
     Public Property LastNotificationIsPhone As Boolean?
         Get
@@ -232,6 +252,7 @@ Partial Public Class WaitList
         End Set
     End Property
 
+    Private _LastNotificationIsEmail As Boolean?
     <DataMember()>
     Public Property LastNotificationIsEmail As Boolean?
         Get
@@ -242,6 +263,7 @@ Partial Public Class WaitList
         End Set
     End Property
 
+    Private _CertificationDate As Date?
     <DataMember()>
     Public Property CertificationDate As Date?
         Get
@@ -252,6 +274,7 @@ Partial Public Class WaitList
         End Set
     End Property
 
+    Private _RemovalDate As Date?
     <DataMember()>
     Public Property RemovalDate As Date?
         Get
@@ -262,6 +285,7 @@ Partial Public Class WaitList
         End Set
     End Property
 
+    Private _RemovalAppUserID As Integer?
     <DataMember()>
     Public Property RemovalAppUserID As Integer?
         Get
@@ -272,6 +296,7 @@ Partial Public Class WaitList
         End Set
     End Property
 
+    Private m_lkCertificationTerminationReasonID As Integer?
     <DataMember()>
     Public Property lkCertificationTerminationReasonID As Integer?
         Get
@@ -287,6 +312,7 @@ Partial Public Class WaitList
         End Set
     End Property
 
+    Private m_CertificationTerminationReason As CertificationTerminationReason
     ''' <summary>
     ''' Not a DataMember; only lkCertificationTerminationReasonID travels, and the receiver
     ''' resolves the reason again.
@@ -316,14 +342,13 @@ Partial Public Class WaitList
 #End Region
 
     ''' <summary>
-    ''' DateDiff by year counts calendar-year boundaries crossed, not birthdays passed. For
-    ''' example, someone born 31 December and checked on the following 1 January gets 1. Returns
-    ''' Nothing when DateOfBirth is unknown.
+    ''' Completed years of age as of today. Returns Nothing when DateOfBirth is unknown.
     ''' </summary>
     Public ReadOnly Property Age As Integer?
         Get
             If DateOfBirth IsNot Nothing Then
-                Return CType(DateDiff(DateInterval.Year, DateOfBirth.Value, TormevoDate.Today.Date), Integer)
+                Dim years = CType(DateDiff(DateInterval.Year, DateOfBirth.Value, TormevoDate.Today.Date), Integer)
+                Return If(DateOfBirth.Value.AddYears(years) > TormevoDate.Today.Date, years - 1, years)
             Else
                 Return Nothing
             End If

@@ -12,6 +12,7 @@ Partial Public Class WaitListCriteria
 
 #Region "Properties"
 
+    Private _WaitListCriteriaSettingID As Integer
     ''' <summary>
     ''' Not nullable, so criteria built without a setting save 0 here rather than Nothing.
     ''' </summary>
@@ -25,6 +26,7 @@ Partial Public Class WaitListCriteria
         End Set
     End Property
 
+    Private _EffectiveDate As Date
     ''' <summary>
     ''' Not nullable, so an unset effective date is Date.MinValue.
     ''' </summary>
@@ -38,6 +40,7 @@ Partial Public Class WaitListCriteria
         End Set
     End Property
 
+    Private _IsNoWaitList As Boolean
     <DataMember()>
     Public Property IsNoWaitList As Boolean
         Get
@@ -48,6 +51,7 @@ Partial Public Class WaitListCriteria
         End Set
     End Property
 
+    Private _PriorityLevelID As Integer?
     <DataMember()>
     Public Property PriorityLevelID As Integer?
         Get
@@ -58,6 +62,7 @@ Partial Public Class WaitListCriteria
         End Set
     End Property
 
+    Private _WICCategoryID As Integer?
     <DataMember()>
     Public Property WICCategoryID As Integer?
         Get
@@ -68,6 +73,7 @@ Partial Public Class WaitListCriteria
         End Set
     End Property
 
+    Private _RiskScore As Integer?
     <DataMember()>
     Public Property RiskScore As Integer?
         Get
@@ -78,6 +84,7 @@ Partial Public Class WaitListCriteria
         End Set
     End Property
 
+    Private _AgeInYear As Integer?
     ''' <summary>
     ''' Age is held as three separate nullable parts, and each is stored as given with no
     ''' conversion between them.
@@ -92,6 +99,7 @@ Partial Public Class WaitListCriteria
         End Set
     End Property
 
+    Private _AgeInMonth As Integer?
     <DataMember()>
     Public Property AgeInMonth As Integer?
         Get
@@ -102,6 +110,7 @@ Partial Public Class WaitListCriteria
         End Set
     End Property
 
+    Private _AgeInDay As Integer?
     <DataMember()>
     Public Property AgeInDay As Integer?
         Get
@@ -112,6 +121,7 @@ Partial Public Class WaitListCriteria
         End Set
     End Property
 
+    Private _HighRisk As Boolean?
     <DataMember()>
     Public Property HighRisk As Boolean?
         Get
@@ -122,6 +132,7 @@ Partial Public Class WaitListCriteria
         End Set
     End Property
 
+    Private _StateAgencyID As Integer?
     ''' <summary>
     ''' StateAgencyID, LocalAgencyID and ClinicID are all nullable. Together with EffectiveDate,
     ''' they are the values WaitListCriteriaRepeated is given.
@@ -136,6 +147,7 @@ Partial Public Class WaitListCriteria
         End Set
     End Property
 
+    Private _LocalAgencyID As Integer?
     <DataMember()>
     Public Property LocalAgencyID As Integer?
         Get
@@ -146,6 +158,7 @@ Partial Public Class WaitListCriteria
         End Set
     End Property
 
+    Private _ClinicID As Integer?
     <DataMember()>
     Public Property ClinicID As Integer?
         Get
@@ -156,6 +169,7 @@ Partial Public Class WaitListCriteria
         End Set
     End Property
 
+    Private _IsActive As Boolean
     <DataMember()>
     Public Property IsActive As Boolean
         Get

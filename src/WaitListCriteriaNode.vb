@@ -84,7 +84,7 @@ Public Class WaitListCriteriaNode
                 If setting.PriorityLevelActive Then
                     ' Levels are created highest DisplayOrder first. This child order is the order
                     ' the summing pass walks and stops in.
-                    For Each priorityLevel In Configuration.Current.PriorityLevels.OrderByDescending(Function(f) f.DisplayOrder)
+                    For Each priorityLevel As Lookup.PriorityLevel In Configuration.Current.PriorityLevels.OrderByDescending(Function(f) f.DisplayOrder)
                         ' Same pairing check as the category level, with the category taken from
                         ' the parent.
                         If parent.NodeType <> WaitListCriteria.NodeType.WICCategory OrElse AllowCategoryAndPriorityCombination(parent.NodeTypeValue, priorityLevel.ID) Then

@@ -12,6 +12,7 @@ Partial Public Class WaitListCriteriaSetting
 
 #Region "Properties"
 
+    Private _IsActive As Boolean
     <DataMember()>
     Public Property IsActive As Boolean
         Get
@@ -22,6 +23,7 @@ Partial Public Class WaitListCriteriaSetting
         End Set
     End Property
 
+    Private _EffectiveDate As Date
     ''' <summary>
     ''' Not nullable, so an unset effective date is Date.MinValue.
     ''' </summary>
@@ -35,6 +37,7 @@ Partial Public Class WaitListCriteriaSetting
         End Set
     End Property
 
+    Private _PriorityLevelActive As Boolean
     ''' <summary>
     ''' Each of the five factors pairs an Active flag with a nullable Priority. The setters
     ''' store them independently, so an active factor can carry no Priority.
@@ -49,6 +52,7 @@ Partial Public Class WaitListCriteriaSetting
         End Set
     End Property
 
+    Private _PriorityLevelPriority As Integer?
     <DataMember()>
     Public Property PriorityLevelPriority As Integer?
         Get
@@ -59,6 +63,7 @@ Partial Public Class WaitListCriteriaSetting
         End Set
     End Property
 
+    Private _WICCategoryActive As Boolean
     <DataMember()>
     Public Property WICCategoryActive As Boolean
         Get
@@ -69,6 +74,7 @@ Partial Public Class WaitListCriteriaSetting
         End Set
     End Property
 
+    Private _WICCategoryPriority As Integer?
     <DataMember()>
     Public Property WICCategoryPriority As Integer?
         Get
@@ -79,6 +85,7 @@ Partial Public Class WaitListCriteriaSetting
         End Set
     End Property
 
+    Private _RiskScoreActive As Boolean
     <DataMember()>
     Public Property RiskScoreActive As Boolean
         Get
@@ -89,6 +96,7 @@ Partial Public Class WaitListCriteriaSetting
         End Set
     End Property
 
+    Private _RiskScorePriority As Integer?
     <DataMember()>
     Public Property RiskScorePriority As Integer?
         Get
@@ -99,6 +107,7 @@ Partial Public Class WaitListCriteriaSetting
         End Set
     End Property
 
+    Private _AgeActive As Boolean
     <DataMember()>
     Public Property AgeActive As Boolean
         Get
@@ -109,6 +118,7 @@ Partial Public Class WaitListCriteriaSetting
         End Set
     End Property
 
+    Private _AgePriority As Integer?
     <DataMember()>
     Public Property AgePriority As Integer?
         Get
@@ -119,6 +129,7 @@ Partial Public Class WaitListCriteriaSetting
         End Set
     End Property
 
+    Private _HighRiskActive As Boolean
     <DataMember()>
     Public Property HighRiskActive As Boolean
         Get
@@ -129,6 +140,7 @@ Partial Public Class WaitListCriteriaSetting
         End Set
     End Property
 
+    Private _HighRiskPriority As Integer?
     <DataMember()>
     Public Property HighRiskPriority As Integer?
         Get

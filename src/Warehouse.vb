@@ -16,6 +16,7 @@ Partial Public Class Warehouse
     <DataMember()>
     Public Property StateAgencyID As Integer?
 
+    Private m_StateAgency As StateAgency
     Public ReadOnly Property StateAgency As StateAgency
         Get
             If m_StateAgency IsNot Nothing And StateAgencyID.HasValue Then
@@ -25,6 +26,7 @@ Partial Public Class Warehouse
         End Get
     End Property
 
+    Private m_LocalAgency As LocalAgency
     Public ReadOnly Property LocalAgency As LocalAgency
         Get
             ' Loaded once on first read. Changing the ID afterwards does not reload it.
@@ -35,6 +37,7 @@ Partial Public Class Warehouse
         End Get
     End Property
 
+    Private m_Clinic As Clinic
     Public ReadOnly Property Clinic As Clinic
         Get
             If m_Clinic Is Nothing And ClinicID.HasValue Then
@@ -44,6 +47,7 @@ Partial Public Class Warehouse
         End Get
     End Property
 
+    Private m_Name As String
     Public ReadOnly Property Name As String
         Get
             ' The clinic name wins over the local agency, which wins over the state agency,
@@ -63,6 +67,7 @@ Partial Public Class Warehouse
     End Property
 
 
+    Private m_ProductInventories As IList(Of ProductInventory)
     Public ReadOnly Property ProductInventories As IList(Of ProductInventory)
         Get
             ' Cached on first read, so transactions executed later through this instance are
@@ -207,8 +212,8 @@ Partial Public Class Warehouse
     Public Function FormulaReturn(ProductID As Integer, ItemID As Integer, quantity As Integer) As InventoryTransaction
         ' The Return is recorded before the Issue for the same item and quantity, and only the
         ' Issue result is returned. If the Issue throws, the Return stays recorded.
-        ExecuteInventoryTransaction(ProductID, ItemID, TransactionTypes.Return, quantity)
-        Return ExecuteInventoryTransaction(ProductID, ItemID, TransactionTypes.Issue, quantity)
+        ExecuteInventoryTransaction(ProductID, ItemID, TransactionTypes.Issue_Credit, quantity)
+        Return ExecuteInventoryTransaction(ProductID, ItemID, TransactionTypes.Issue_Debit, quantity)
     End Function
     ''' <summary>
     ''' Always uses the first item listed for the product. Returns False when the product has no
@@ -280,7 +285,7 @@ Partial Public Class Warehouse
             Case 2
 
                 ' IsIssued is passed in the DoNotModifyOnHand position of the reserve.
-                ReturnTransaction = ExecuteInventoryTransaction(BP.ProductID, ItemID, TransactionTypes.Reserve, Quantity, IsIssued)
+                ReturnTransaction = ExecuteInventoryTransaction(BP.ProductID, ItemID, TransactionTypes.Reserved, Quantity, IsIssued)
                 If Not ReturnTransaction Is Nothing Then
 
                     ' The issuance record is written only when the reserve returned a
@@ -317,7 +322,7 @@ Partial Public Class Warehouse
     ''' </summary>
     Public Function ReturnBreastPumpToInventory(Transactiontype As Lookup.TransactionType, Item As Item, Quantity As Integer, IsReturningToInventory As Boolean, ActualReturnDate As Nullable(Of Date)) As InventoryTransaction
 
-        ExecuteInventoryTransaction(Item.ProductID, Item.ID, TransactionTypes.Return, Quantity, IsReturningToInventory)
+        ExecuteInventoryTransaction(Item.ProductID, Item.ID, TransactionTypes.Issue_Credit, Quantity, IsReturningToInventory)
         If ActualReturnDate.HasValue Then
             ' The issuance is found by item ID alone, and its return date is set only when one
             ' exists with a positive ID.
@@ -330,9 +335,9 @@ Partial Public Class Warehouse
 
         Select Case Transactiontype.ID
             Case 7, 18 'Transaction was Reserve, then they want to Issue it.
-                Return ExecuteInventoryTransaction(Item.ProductID, Item.ID, TransactionTypes.Issue, Quantity)
+                Return ExecuteInventoryTransaction(Item.ProductID, Item.ID, TransactionTypes.Issue_Debit, Quantity)
             Case 2
-                Return ExecuteInventoryTransaction(Item.ProductID, Item.ID, TransactionTypes.Reserve, Quantity)
+                Return ExecuteInventoryTransaction(Item.ProductID, Item.ID, TransactionTypes.Reserved, Quantity)
             Case Else
                 Return Nothing
         End Select
@@ -344,20 +349,20 @@ Partial Public Class Warehouse
     Public Function ReturnItemFromIssuedToAvailable(ItemID As Integer, Quantity As Integer, ReturningToReserved As Boolean) As InventoryTransaction
         Dim ReturnInventoryTransaction As InventoryTransaction
         Dim returnedItem As Item = Item.GetItem(ItemID)
-        ReturnInventoryTransaction = ExecuteInventoryTransaction(returnedItem.ProductID, ItemID, TransactionTypes.Return, Quantity, ReturningToReserved)
+        ReturnInventoryTransaction = ExecuteInventoryTransaction(returnedItem.ProductID, ItemID, TransactionTypes.Issue_Credit, Quantity, ReturningToReserved)
         Return ReturnInventoryTransaction
     End Function
     Public Function CancelReservation(ItemID As Integer, Quantity As Integer, GoingBackToIssued As Boolean) As InventoryTransaction
         Dim CancelReservationTransaction As InventoryTransaction
         Dim reservedItem As Item = Item.GetItem(ItemID)
         Dim reservedProduct As Product = Product.GetProduct(reservedItem.ProductID)
-        CancelReservationTransaction = ExecuteInventoryTransaction(reservedItem.ProductID, ItemID, TransactionTypes.CancelReserve, Quantity, GoingBackToIssued)
+        CancelReservationTransaction = ExecuteInventoryTransaction(reservedItem.ProductID, ItemID, TransactionTypes.Reservation_Cancelled, Quantity, GoingBackToIssued)
 
         ' For non-serialized products, the cancel is followed by a type
-        ' AddItemToInventoryWithNoTransfer record that does not modify on-hand. Only the
+        ' Inventory_Debit record that does not modify on-hand. Only the
         ' cancel transaction is returned.
         If Not reservedProduct.ProductType.IsSerialized Then
-            ExecuteInventoryTransaction(reservedItem.ProductID, ItemID, TransactionTypes.AddItemToInventoryWithNoTransfer, Quantity, True)
+            ExecuteInventoryTransaction(reservedItem.ProductID, ItemID, TransactionTypes.Inventory_Debit, Quantity, True)
         End If
 
         Return CancelReservationTransaction
@@ -439,7 +444,7 @@ Partial Public Class Warehouse
         Dim cardItem As New Item
         cardItem = Item.GetItem(ItemID)
         Dim TransferInventoryTransaction As InventoryTransaction
-        TransferInventoryTransaction = ExecuteInventoryTransaction(cardItem.ProductID, ItemID, TransactionTypes.Transfer, 1)
+        TransferInventoryTransaction = ExecuteInventoryTransaction(cardItem.ProductID, ItemID, TransactionTypes.Transfer_Debit, 1)
         Return TransferInventoryTransaction
     End Function
 
@@ -452,7 +457,7 @@ Partial Public Class Warehouse
         Dim cardItem As New Item
         cardItem = Item.GetItem(ItemID)
         Dim DeactivateInventoryTransaction As InventoryTransaction
-        DeactivateInventoryTransaction = ExecuteInventoryTransaction(cardItem.ProductID, ItemID, TransactionTypes.Deactivate, 1)
+        DeactivateInventoryTransaction = ExecuteInventoryTransaction(cardItem.ProductID, ItemID, TransactionTypes.Deactivate_Debit, 1)
         Return DeactivateInventoryTransaction
     End Function
 
@@ -463,7 +468,7 @@ Partial Public Class Warehouse
     Public Function AddItemToInventoryFromNoWhere(ProductID As Integer, ItemID As Integer, Quantity As Integer) As InventoryTransaction
         If ID = 0 Then Throw New Exception("Warehouse ID cannot be 0 to add an item to its inventory.")
         If (Not CheckSerializedExistsInCurrentInventory(ProductID, ItemID, False)) Then
-            Return ExecuteInventoryTransaction(ProductID, ItemID, TransactionTypes.AddItemToInventoryWithNoTransfer, Quantity)
+            Return ExecuteInventoryTransaction(ProductID, ItemID, TransactionTypes.Inventory_Debit, Quantity)
         Else
             Throw New Exception("Item already exists in CURRENT inventory.")
         End If
@@ -476,7 +481,7 @@ Partial Public Class Warehouse
     Public Function AddSerializeCheckedItemToInventoryFromNoWhere(ProductID As Integer, ItemID As Integer, Quantity As Integer) As InventoryTransaction
         If ID = 0 Then Throw New Exception("Warehouse ID cannot be 0 to add an item to its inventory.")
         Try
-            Return ExecuteInventoryTransaction(ProductID, ItemID, TransactionTypes.AddItemToInventoryWithNoTransfer, Quantity)
+            Return ExecuteInventoryTransaction(ProductID, ItemID, TransactionTypes.Inventory_Debit, Quantity)
 
 
         Catch ex As Exception
@@ -515,7 +520,7 @@ Partial Public Class Warehouse
         ' transaction runs.
         If (Not CheckSerializedExistsInCurrentInventory(ProductID, ItemID)) Then
             DecrementProductInventory(ProductID, Quantity)
-            Return ExecuteInventoryTransaction(ProductID, ItemID, TransactionTypes.DropOrderFromDock, Quantity)
+            Return ExecuteInventoryTransaction(ProductID, ItemID, TransactionTypes.ReceivedAtDock_Debit, Quantity)
         Else
             Throw New Exception("Item already exists in CURRENT inventory.")
         End If
@@ -529,8 +534,8 @@ Partial Public Class Warehouse
         If ID = 0 Then Throw New Exception("Warehouse ID cannot be 0 to add an item to its inventory.")
 
         If (Not CheckSerializedExistsInCurrentInventory(ProductID, ItemID, False)) Then
-            ExecuteInventoryTransaction(ProductID, ItemID, TransactionTypes.DropAtDock, Quantity)
-            Return ExecuteInventoryTransaction(ProductID, ItemID, TransactionTypes.AddItemToInventoryWithNoTransfer, Quantity)
+            ExecuteInventoryTransaction(ProductID, ItemID, TransactionTypes.ReceivedAtDock_Credit, Quantity)
+            Return ExecuteInventoryTransaction(ProductID, ItemID, TransactionTypes.Inventory_Debit, Quantity)
         Else
             Throw New Exception("Item already exists in CURRENT inventory.")
         End If
@@ -583,7 +588,7 @@ Partial Public Class Warehouse
         If ProductType.Name.ToUpper.Contains("FORMULA IN LIEU") Then
             ' Find a FI to deduct a FIL 
             Dim AllFI As List(Of FoodInstrument) = DataServicesFactory.GetFoodDataService().GetAllFoodInstrumentsBySearchCriteria(FamilyID, Nothing, Nothing, Nothing, Nothing, Nothing)
-            Dim VerifiedFI As List(Of FoodInstrument) = AllFI.Where(Function(_FI) _FI.ctFICreationStatusID = CInt(ctFICreationStatusEnum.Verified)).ToList
+            Dim VerifiedFI As List(Of FoodInstrument) = AllFI.Where(Function(_FI) _FI.ctFICreationStatusID = CInt(Lookup.FICreationStatusEnum.Pending)).ToList
             For Each _FI As FoodInstrument In VerifiedFI
                 ' Details are loaded with one call per verified instrument, so the cost grows
                 ' with the family's instrument count.
@@ -600,7 +605,7 @@ Partial Public Class Warehouse
             If FIwithFormula IsNot Nothing Then
                 ' The instrument is saved as Issued before any inventory transaction runs. A
                 ' failure later in this method leaves it marked Issued.
-                FIwithFormula.ctFICreationStatusID = ctFICreationStatusEnum.Issued
+                FIwithFormula.ctFICreationStatusID = Lookup.FICreationStatusEnum.Issued
                 FIwithFormula.Save(0D)
             End If
         End If

@@ -6,6 +6,7 @@ Partial Public Class WeightToAge
 
 #Region " Interface "
 
+    Private _GenderValue As String
     ''' <summary>
     ''' Only GenderValue is serialized. Gender is derived from it on each read.
     ''' </summary>
@@ -37,6 +38,7 @@ Partial Public Class WeightToAge
         End Set
     End Property
 
+    Private m_AgeInMonths As Decimal
     <DataMember()>
     Public Property AgeInMonths() As Decimal
         Get

@@ -6,6 +6,7 @@ Partial Public Class WeightToGestation
 
 #Region " Interface "
 
+    Private m_Type As Integer
     <DataMember()>
     Public Property Type() As Integer
         Get
@@ -16,6 +17,7 @@ Partial Public Class WeightToGestation
         End Set
     End Property
 
+    Private m_GestationInWeeks As Decimal
     <DataMember()>
     Public Property GestationInWeeks() As Decimal
         Get
@@ -41,6 +43,7 @@ Partial Public Class WeightToGestation
 #End Region
 
 #Region " Functions "
+    Private m_WeightToGestationStatistics As IList(Of WeightToGestation)
     Sub GetWeightForWeekGestation(Type As Integer, WeeksGestation As Integer)
         ' The statistics are loaded on the first call and reused afterwards. Data changed
         ' later is not picked up.

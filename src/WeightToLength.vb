@@ -7,6 +7,7 @@ Partial Public Class WeightToLength
 
 #Region " Interface "
 
+    Private _GenderValue As String
     ''' <summary>
     ''' Only GenderValue is serialized. Gender is derived from it on each read.
     ''' </summary>
@@ -38,6 +39,7 @@ Partial Public Class WeightToLength
         End Set
     End Property
 
+    Private m_LengthInCms As Decimal
     <DataMember()>
     Public Property LengthInCms() As Decimal
         Get

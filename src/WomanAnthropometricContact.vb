@@ -9,6 +9,7 @@ Partial Public Class WomanAnthropometricContact
     Inherits AnthropometricContact
 
 
+    Private _WomanID As Integer
     ''' <summary>
     ''' Needs a woman for each of these contacts
     ''' </summary>
@@ -24,6 +25,7 @@ Partial Public Class WomanAnthropometricContact
     End Property
 
 #Region "Constructor"
+    Private m_NormalWeeksOfGestation As Integer
     Public Sub New()
         MyBase.New()
         ' This constructor sets neither Weight nor Height.
@@ -59,6 +61,8 @@ Partial Public Class WomanAnthropometricContact
 #End Region
 
 
+    Private m_PregnancyID As Integer
+    Private m_Pregnancy As Pregnancy
     ''' <summary>
     ''' Whilst there should only be one Pregnancy related to this Woman, use the pregnancy ID just as a reference, 
     ''' but use WomanID to find all Preg data 
@@ -96,6 +100,7 @@ Partial Public Class WomanAnthropometricContact
 
 
 
+    Private m_Woman As Woman
     Public Property Woman() As Woman
         Get
             ' A positive WomanID always wins over an assigned Woman, because the cache is read
@@ -433,6 +438,7 @@ Partial Public Class WomanAnthropometricContact
         End Get
     End Property
 
+    Private m_IsTotalWeightGainNegative As Boolean
     Public ReadOnly Property IsTotalWeightGainNegative() As Boolean
         Get
             ' Uses the backing field, so it only checks a pregnancy already loaded. This

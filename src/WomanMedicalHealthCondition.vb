@@ -6,6 +6,7 @@ Partial Public Class WomanMedicalHealthCondition
     Inherits ModelBase
 
 
+    Private _PregnancyID As Integer
     <System.Runtime.Serialization.DataMember()> _
     Public Property PregnancyID() As Integer
         Get
@@ -16,6 +17,7 @@ Partial Public Class WomanMedicalHealthCondition
         End Set
     End Property
 
+    Private _HealthConditionID As Integer
     <System.Runtime.Serialization.DataMember()> _
     Public Property HealthConditionID() As Integer
         Get
@@ -26,6 +28,7 @@ Partial Public Class WomanMedicalHealthCondition
         End Set
     End Property
 
+    Private m_Pregnancy As Pregnancy
     Public Property Pregnancy() As Pregnancy
         Get
 
@@ -53,6 +56,7 @@ Partial Public Class WomanMedicalHealthCondition
         End Set
     End Property
 
+    Private m_HealthCondition As HealthCondition
     Public Property HealthCondition As HealthCondition
         Get
 
@@ -83,6 +87,7 @@ Partial Public Class WomanMedicalHealthCondition
         End Set
     End Property
 
+    Private m_CommentThreadID As Nullable(Of Integer)
     <System.Runtime.Serialization.DataMember()>
     Public Property CommentThreadID() As Nullable(Of Integer)
         Get

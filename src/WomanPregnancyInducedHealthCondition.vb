@@ -5,6 +5,7 @@ Imports System.Runtime.Serialization
   <DataMember> Public Property PregnancyID As Integer
   <DataMember> Public Property HealthConditionID As Integer
 
+  Private m_Pregnancy As Pregnancy
   Public Property Pregnancy As Pregnancy
     Get
       ' ID 0 means no pregnancy, so Nothing is returned.
@@ -20,6 +21,7 @@ Imports System.Runtime.Serialization
       End If
     End Set
   End Property
+  Private m_HealthCondition As Lookup.HealthCondition
   Public Property HealthCondition As Lookup.HealthCondition
     Get
       ' Single throws unless exactly one configured condition has this ID.
@@ -35,6 +37,7 @@ Imports System.Runtime.Serialization
     End Set
   End Property
 
+  Private m_CommentThreadID As Integer?
   <DataMember> Public Property CommentThreadID As Integer?
     Get
       Return m_CommentThreadID

@@ -13,6 +13,7 @@ Partial Public Class WomanSocialContact
 		Me.ContactStaffAppUser = AppUser.LoggedInUser
 		Me.ContactDate = TormevoDate.Today
 	End Sub
+	Private m_WomanID As Integer
 	<DataMember()>
 	Public Property WomanID As Integer
 		Get
@@ -22,6 +23,7 @@ Partial Public Class WomanSocialContact
 			m_WomanID = value
 		End Set
 	End Property
+	Private m_IsDietarySupplementTakenDuringPregnancy As Boolean
 	<DataMember()>
 	Public Property IsDietarySupplementTakenDuringPregnancy As Boolean
 		Get
@@ -32,6 +34,7 @@ Partial Public Class WomanSocialContact
 		End Set
 	End Property
 
+	Private m_Woman As Woman
 	Public Property Woman As Woman
 		Get
 			' Nothing here means 0, so an ID of 0 skips the cache and returns whatever m_Woman

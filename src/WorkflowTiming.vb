@@ -6,6 +6,7 @@ Partial Public Class WorkflowTiming
 	Inherits ModelBase
 #Region " Properties "
 
+	Private m_FamilyID As Integer
 	<DataMember()>
 	Public Property FamilyID As Integer
 		Get
@@ -15,6 +16,7 @@ Partial Public Class WorkflowTiming
 			m_FamilyID = value
 		End Set
 	End Property
+	Private m_IndividualID As Integer
 	<DataMember()>
 	Public Property IndividualID As Integer
 		Get
@@ -24,6 +26,7 @@ Partial Public Class WorkflowTiming
 			m_IndividualID = value
 		End Set
 	End Property
+	Private m_ClinicID As Integer
 	<DataMember()>
 	Public Property ClinicID As Integer
 		Get
@@ -33,6 +36,7 @@ Partial Public Class WorkflowTiming
 			m_ClinicID = value
 		End Set
 	End Property
+	Private m_AppointmentID As Integer?
 	<DataMember()>
 	Public Property AppointmentID As Integer?
 		Get
@@ -42,6 +46,7 @@ Partial Public Class WorkflowTiming
 			m_AppointmentID = value
 		End Set
 	End Property
+	Private m_NavPageID As Integer
 	<DataMember()>
 	Public Property NavPageID As Integer
 		Get
@@ -51,6 +56,7 @@ Partial Public Class WorkflowTiming
 			m_NavPageID = value
 		End Set
 	End Property
+	Private m_NavPageName As String
 	<DataMember()>
 	Public Property NavPageName As String
 		Get
@@ -60,6 +66,7 @@ Partial Public Class WorkflowTiming
 			m_NavPageName = value
 		End Set
 	End Property
+	Private m_NavPageStartDateTime As Date
 	<DataMember()>
 	Public Property NavPageStartDateTime As Date
 		Get
@@ -71,6 +78,7 @@ Partial Public Class WorkflowTiming
 			m_NavPageStartDateTime = value
 		End Set
 	End Property
+	Private m_NavPageEndDateTime As Date
 	<DataMember()>
 	Public Property NavPageEndDateTime As Date
 		Get
@@ -80,6 +88,7 @@ Partial Public Class WorkflowTiming
 			m_NavPageEndDateTime = value
 		End Set
 	End Property
+	Private m_ServiceTime As Double?
 	<DataMember()>
 	Public Property ServiceTime As Double?
 		Get
@@ -89,6 +98,7 @@ Partial Public Class WorkflowTiming
 			m_ServiceTime = value
 		End Set
 	End Property
+	Private m_WaitTimeBetweenFunctions As TimeSpan
 	Public Property WaitTimeBetweenFunctions As TimeSpan
 		Get
 			Return m_WaitTimeBetweenFunctions
@@ -97,6 +107,7 @@ Partial Public Class WorkflowTiming
 			m_WaitTimeBetweenFunctions = value
 		End Set
 	End Property
+	Private m_FunctionExecutionCount As Integer
 	<DataMember()>
 	Public Property FunctionExecutionCount As Integer
 		Get
@@ -106,6 +117,7 @@ Partial Public Class WorkflowTiming
 			m_FunctionExecutionCount = value
 		End Set
 	End Property
+	Private m_FunctionExecutedByAppUserID As Integer
 	<DataMember()>
 	Public Property FunctionExecutedByAppUserID As Integer
 		Get
@@ -115,6 +127,7 @@ Partial Public Class WorkflowTiming
 			m_FunctionExecutedByAppUserID = value
 		End Set
 	End Property
+	Private m_FunctionExecutedByAppUser As String
 	<DataMember()>
 	Public Property FunctionExecutedByAppUser As String
 		Get
@@ -136,6 +149,7 @@ Partial Public Class WorkflowTiming
 
 #Region " Methods "
 
+	Private m_SecSvc As ISecurityDataService
 	''' <summary>
 	''' Fills this instance from the arguments, then saves it through the security data service.
 	''' AppointmentId is widened to Integer?, so AppointmentID always has a value on this path.

@@ -29,6 +29,7 @@ Partial Public Class ZipCode
 
 #Region " Public Functions and Properties "
 
+	Private m_State As Lookup.State
 	<DataMember()>
 	Public Property State As Lookup.State
 		Get
@@ -50,6 +51,7 @@ Partial Public Class ZipCode
 		End Set
 	End Property
 
+	Private m_County As County
 	<DataMember()>
 	Public Property County As County
 		Get

@@ -1,9 +1,11 @@
 Namespace Lookup
 ''' <summary>
-''' Only one reason exists, and any value other than 1 matches no member.
+''' Only one reason exists; NoRejectionReason (0) is what a transaction carries until it is
+''' rejected, and any other value matches no member.
 ''' </summary>
 <Serializable>
 Public Enum EBTRejectionReasonEnum
+    NoRejectionReason = 0
     NTEAdjustment = 1
 End Enum
 End Namespace

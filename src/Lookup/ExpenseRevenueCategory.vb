@@ -7,6 +7,14 @@ Namespace Lookup
         Inherits LookupBase
 
         ''' <summary>
+        ''' Expense/revenue category IDs that the model names. Report798 asks for the NSA fund by
+        ''' category 2.
+        ''' </summary>
+        Public Enum Category
+            FederalAward = 1
+        End Enum
+
+        ''' <summary>
         ''' The single stored flag; the class has no separate revenue flag, and False is the
         ''' default.
         ''' </summary>

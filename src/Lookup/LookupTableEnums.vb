@@ -11,6 +11,14 @@ Namespace Lookup
         CDPFIS = 3
         CSC = 4 ' CSC Global Payments
         Solutran = 5
+        Gilbarco = 6
+        DXC = 7
+        Auxilium = 8
+        Indiana = 9
+        SPIRIT = 10
+        TexasEPPICard = 11
+        EPPICard = 12
+        Florida = 13
     End Enum
 
     ''' <summary>
@@ -102,11 +110,17 @@ Namespace Lookup
         FMNPVendorBatchFile = 69
         InactivateFMNPEBTAccts = 70
 
-        ''' <summary>
-        ''' This is the highest value in use. Declaration order is not value order, because 67 sits
-        ''' among the 40s, so find the next free number from the largest value.
-        ''' </summary>
         AutoBenefitsProcess = 71
+        ''' <summary>
+        ''' The EBT scheme, participant account, instrument and cross-reference files that the EBT
+        ''' end-of-day run sends. EbtParticipantSchemeXrefFile is the highest value in use.
+        ''' Declaration order is not value order, because 67 sits among the 40s, so find the next
+        ''' free number from the largest value.
+        ''' </summary>
+        EbtSchemeFile = 72
+        EbtParticipantAccountFile = 73
+        EbtInstrumentFile = 74
+        EbtParticipantSchemeXrefFile = 75
     End Enum
 
 #End Region

@@ -18,6 +18,18 @@ Partial Public Class [Operator]
     Public Sub New()
     End Sub
 
+    ''' <summary>
+    ''' The comparisons Name selects. Values start at 1, so an operator whose Name matched none
+    ''' keeps 0 and GetOperator finds no comparison for it.
+    ''' </summary>
+    Public Enum OperatorName
+        LESS_THAN = 1
+        LESS_THAN_OR_EQUAL = 2
+        GREATER_THAN = 3
+        GREATER_THAN_OR_EQUAL = 4
+        EQUAL = 5
+    End Enum
+
 #Region "Properties"
 
     <DataMember()> _

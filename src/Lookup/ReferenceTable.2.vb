@@ -347,6 +347,15 @@ Namespace Lookup
 	Public Class AlgorithmDomain
 		Inherits LookupBase
 
+		''' <summary>
+		''' Algorithm domain IDs; Algorithm.Validate accepts 1 to 3.
+		''' </summary>
+		Public Enum Domain
+			Budget = 1
+			Rebate = 2
+			Caseload = 3
+		End Enum
+
 	End Class
 
 	<Serializable()> _
@@ -355,6 +364,18 @@ Namespace Lookup
 		Inherits LookupBase
 
 		Private _ParameterCount As Byte
+
+		''' <summary>
+		''' Algorithm function IDs that Algorithm.ExecuteFunction evaluates.
+		''' </summary>
+		Public Enum [Function]
+			ROUND = 1
+			UPPER = 2
+			LOWER = 3
+			MAX = 4
+			MIN = 5
+			COALESCE = 6
+		End Enum
 
 		<DataMemberAttribute()> _
 		Public Property ParameterCount As Byte
@@ -537,6 +558,87 @@ Namespace Lookup
 
 			ClinicCurrentYearMaxParticipation = 18
 
+			AgencyCurrentYearMaxParticipation = 19
+
+			AgencyCurrentYearCaseloadAssignment = 20
+
+			AgencyMostRecentAvg4QParticipation = 21
+
+			AgencyMostRecentAvg4Q1MParticipation = 22
+
+			AgencyMostRecentAvg1HParticipation = 23
+
+			AgencyMostRecentAvg2HParticipation = 24
+
+			AgencyMostRecentAvg2QParticipation = 25
+
+			AgencyMostRecentMax4Q1MParticipation = 26
+
+			AgencyMostRecentMax1HParticipation = 27
+
+			AgencyMostRecentMax4QParticipation = 28
+
+			AgencyMostRecentMax2HParticipation = 29
+
+			''' <summary>
+			''' 30 and 48 are the prior and current year values that the NC custom caseload rule
+			''' reads.
+			''' </summary>
+			StatePriorYearMaxParticipationByLocalAgency = 30
+
+			AgencyMostRecentMax2QParticipation = 31
+
+			AgencyMostRecentAvg2QPregnantParticipation = 32
+
+			AgencyMostRecentAvg4QPregnantParticipation = 33
+
+			AgencyMostRecentAvg1To3QPregnantParticipation = 34
+
+			AgencyPriorYearCaseloadAssignment = 35
+
+			StateCurrentYearMaxParticipationByLocalAgency = 48
+
+		End Enum
+
+		''' <summary>
+		''' Budget placeholder IDs that BudgetAlgorithm evaluates.
+		''' </summary>
+		Public Enum [Budget]
+			AgencyMostRecentAvgParticipation = 1
+			AgencyMostRecentMaxParticipation = 2
+			AgencyMostRecentAvg4QParticipation = 3
+			AgencyMostRecentAvg4Q1MParticipation = 4
+			AgencyMostRecentAvg1HParticipation = 5
+			AgencyMostRecentAvg2HParticipation = 6
+			AgencyMostRecentAvg2QParticipation = 7
+			AgencyMostRecentMax4Q1MParticipation = 8
+			AgencyMostRecentMax1HParticipation = 9
+			AgencyMostRecentMax4QParticipation = 10
+			AgencyMostRecentMax2HParticipation = 11
+			AgencyMostRecentMax2QParticipation = 12
+			AgencyCurrentTargetCaseload = 13
+			AgencyPriorYearTargetCaseload = 14
+			AgencyPriorYearNsaAllocation = 15
+			AgencyCurrentNsaAllocation = 16
+			AgencyPriorYearBfpcAllocation = 17
+			AgencyCurrentBfpcAllocation = 18
+			AgencyPriorYearFMAllocation = 19
+			AgencyCurrentFMAllocation = 20
+			StateCurrentYearMaxParticipationByLocalAgency = 21
+			StatePriorYearMaxParticipationByLocalAgency = 22
+		End Enum
+
+		''' <summary>
+		''' Rebate placeholder IDs that RebateAlgorithm evaluates. RebateAlgorithm.Execute tests for
+		''' 1, 2, 3 and 52 to decide which data to load.
+		''' </summary>
+		Public Enum [Rebate]
+			FIRedemptionAmount = 1
+			VendorItemPrice = 2
+			PeerGroupItemPrice = 3
+			IssuedCanCount = 52
+			ContractRebateAmount = 53
+			ContractWholesaleAmount = 54
 		End Enum
 
 		''' <summary>
@@ -555,8 +657,8 @@ Namespace Lookup
 
 		Public Shared ReadOnly Property CaseloadAgencyPlaceholders As Caseload()
 			Get
-				' The agency set is every Caseload value not listed as a clinic placeholder: 18
-				' values minus 6 gives 12. A new member counts as agency unless it is added above.
+				' The agency set is every Caseload value not listed as a clinic placeholder: 36
+				' values minus 6 gives 30. A new member counts as agency unless it is added above.
 				Return (System.[Enum].GetValues(GetType(AlgorithmPlaceholder.Caseload)).Cast(Of AlgorithmPlaceholder.Caseload)().Except(CaseloadClinicPlaceholders)).ToArray()
 			End Get
 		End Property
@@ -682,6 +784,15 @@ Namespace Lookup
 	Public Class ExpenseReportStatus
 		Inherits LookupBase
 
+		''' <summary>
+		''' Expense report status IDs: a report is saved as a draft, then submitted, then reviewed.
+		''' </summary>
+		Public Enum Status
+			Draft = 1
+			Submitted = 2
+			Reviewed = 3
+		End Enum
+
 	End Class
 
 	<Serializable()> _
@@ -700,6 +811,17 @@ Namespace Lookup
 	<Serializable()> _
 	Public Class MedicaidBillingDetailStatus
 		Inherits LookupBase
+
+		''' <summary>
+		''' Medicaid billing detail status IDs, following a detail from the 837 claim file to the
+		''' 835 advice.
+		''' </summary>
+		Public Enum Status
+			Pending = 1
+			Billed = 2
+			Paid = 3
+			Denied = 4
+		End Enum
 
 	End Class
 

@@ -31,5 +31,18 @@ Namespace Lookup
             Return Search(values.AsSafeQueryable)
         End Function
 
+        ''' <summary>
+        ''' Applies the criteria that are set to the query; Nothing gives Nothing.
+        ''' </summary>
+        Public Function Search(values As IQueryable(Of State)) As IQueryable(Of State)
+            If values Is Nothing Then Return Nothing
+            Dim result As IQueryable(Of State) = values
+            If IDs IsNot Nothing Then
+                Dim idList As List(Of Integer) = IDs.ToList()
+                result = result.Where(Function(a) idList.Contains(a.ID))
+            End If
+            Return result
+        End Function
+
     End Class
 End Namespace

@@ -14,6 +14,11 @@ Public Class WICCategory
     Public Property CategoryCode As String
 
     ''' <summary>
+    ''' The risk codes of this category, each with its dates (see WICCategoryRiskCode).
+    ''' </summary>
+    Public Property WICCategoryRiskCodes As List(Of WICCategoryRiskCode) = New List(Of WICCategoryRiskCode)
+
+    ''' <summary>
     ''' Queries the certification data service on every call; nothing is cached.
     ''' </summary>
     Public Shared Function GetInPriorityOrder() As List(Of WICCategory)

@@ -54,6 +54,13 @@ Namespace Global.Tormevo.Framework
 
         End Enum
 
+        ''' <summary>
+        ''' ctAlternateFundingSource IDs that food prescription details carry.
+        ''' </summary>
+        Public Enum AlternativeFundingSource
+            Medicaid = 1
+        End Enum
+
         Public Shared ConstVendorStoreType50Percent As String = "50%"
 
         Public Shared Function GetDescription(ByVal currentEnum As [Enum]) As String

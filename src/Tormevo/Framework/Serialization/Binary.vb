@@ -1,0 +1,25 @@
+Imports System.IO
+Imports System.Runtime.Serialization.Formatters.Binary
+
+Namespace Global.Tormevo.Framework.Serialization
+    ''' <summary>
+    ''' Binary serialization of <Serializable> objects (BinaryFormatter), for round trips such as
+    ''' SSO's encrypted pass key. Deserialize only data this application produced.
+    ''' </summary>
+    Public Class Binary
+        Public Shared Function SerializeToByteArray(ByVal value As Object) As Byte()
+            Using stream As New MemoryStream()
+                Dim formatter As New BinaryFormatter()
+                formatter.Serialize(stream, value)
+                Return stream.ToArray()
+            End Using
+        End Function
+
+        Public Shared Function Deserialize(ByVal bytes As Byte()) As Object
+            Using stream As New MemoryStream(bytes)
+                Dim formatter As New BinaryFormatter()
+                Return formatter.Deserialize(stream)
+            End Using
+        End Function
+    End Class
+End Namespace

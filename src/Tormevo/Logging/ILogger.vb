@@ -1,0 +1,5 @@
+Namespace Global.Tormevo.Logging
+    Public Interface ILogger
+        Sub Log(ByVal message As LogMessage)
+    End Interface
+End Namespace

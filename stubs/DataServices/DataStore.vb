@@ -1,0 +1,391 @@
+' Stand-in for the data-service back end (see InMemoryDataService.vb): the in-memory store that
+' answers the I*DataService operations in place of the server and its database. Written from the
+' callers in src/.
+Imports System.Collections
+Imports System.IO
+Imports System.Reflection
+Imports System.Runtime.Serialization.Formatters.Binary
+Imports System.Text.RegularExpressions
+Imports Tormevo.Model
+
+Namespace DataServices
+
+    ''' <summary>
+    ''' Save…/AddOrUpdate…/Update…/Insert… keep the objects passed in; Get…/Generate… find kept objects by
+    ''' ID or by the arguments' names; Delete…/Remove… drop them; any other call gets the empty
+    ''' value of its return type. Shared by every service object, so what one contract keeps,
+    ''' another finds.
+    ''' </summary>
+    Friend Module DataStore
+
+        Private ReadOnly m_Items As New List(Of Object)
+        ''' <summary>Plain values saved by an operation, under its name without the verb (SaveSystemConfiguration -> SystemConfiguration).</summary>
+        Private ReadOnly m_Values As New Dictionary(Of String, Object())(StringComparer.OrdinalIgnoreCase)
+        Private ReadOnly m_Lock As New Object
+
+        Private ReadOnly m_SaveVerbs As String() = {"SaveOrUpdate", "AddOrUpdate", "InsertOrUpdate", "Save", "Add", "Update", "Insert"}
+        Private ReadOnly m_DropVerbs As String() = {"Delete", "Remove"}
+        Private ReadOnly m_GetVerbs As String() = {"Get", "Generate"}
+
+        Public Sub KeepAll(items As Object())
+            SyncLock m_Lock
+                For Each item In Entities(items)
+                    Keep(item)
+                Next
+            End SyncLock
+        End Sub
+
+        Public Sub Clear()
+            SyncLock m_Lock
+                m_Items.Clear()
+                m_Values.Clear()
+            End SyncLock
+        End Sub
+
+        Public Function Answer(method As MethodInfo, args As Object()) As Object
+            Dim parameters = method.GetParameters()
+            Dim returnType = method.ReturnType
+            Dim verb As String
+            SyncLock m_Lock
+                verb = LeadingVerb(method.Name, m_SaveVerbs)
+                If verb IsNot Nothing Then Return Save(method.Name.Substring(verb.Length), args, returnType)
+                verb = LeadingVerb(method.Name, m_DropVerbs)
+                If verb IsNot Nothing Then Return Drop(method.Name.Substring(verb.Length), parameters, args, returnType)
+                verb = LeadingVerb(method.Name, m_GetVerbs)
+                If verb IsNot Nothing Then Return Find(method.Name.Substring(verb.Length), parameters, args, returnType)
+            End SyncLock
+            Return EmptyValue(returnType)
+        End Function
+
+#Region "Save, Get, Delete"
+
+        Private Function Save(subject As String, args As Object(), returnType As Type) As Object
+            Dim kept = Entities(args).ToList()
+            If kept.Count = 0 Then
+                m_Values(subject) = args
+                Return If(returnType Is GetType(Boolean), True, EmptyValue(returnType))
+            End If
+            For Each item In kept
+                Keep(item)
+            Next
+
+            Dim first = kept(0)
+            Dim elementType = ElementTypeOf(returnType)
+            If returnType IsNot GetType(Object) AndAlso returnType.IsInstanceOfType(first) Then Return first
+            If elementType IsNot Nothing Then Return MakeList(returnType, elementType, kept.Where(Function(o) elementType.IsInstanceOfType(o)))
+            If returnType Is GetType(Boolean) Then Return True
+            If IsNumberType(returnType) AndAlso TypeOf first Is ModelBase Then Return ChangeType(DirectCast(first, ModelBase).ID, returnType)
+            If returnType Is GetType(Object) Then Return first
+            Return EmptyValue(returnType)
+        End Function
+
+        Private Function Find(subject As String, parameters As ParameterInfo(), args As Object(), returnType As Type) As Object
+            If subject.Equals("ServerTime", StringComparison.OrdinalIgnoreCase) AndAlso returnType Is GetType(Date) Then Return Date.Now
+            If returnType Is GetType(Byte()) AndAlso subject.IndexOf("Lookup", StringComparison.OrdinalIgnoreCase) >= 0 Then Return LookupBytes(args)
+
+            Dim elementType = ElementTypeOf(returnType)
+            If elementType IsNot Nothing Then
+                Return MakeList(returnType, elementType, m_Items.Where(Function(o) elementType.IsInstanceOfType(o) AndAlso Matches(o, parameters, args, False)).ToList())
+            End If
+
+            If IsObjectType(returnType) Then
+                If IsByID(subject, parameters, returnType) Then
+                    Return m_Items.FirstOrDefault(Function(o) returnType.IsInstanceOfType(o) AndAlso HasID(o, args(0)))
+                End If
+                Return m_Items.FirstOrDefault(Function(o) returnType.IsInstanceOfType(o) AndAlso Matches(o, parameters, args, True))
+            End If
+
+            Dim values As Object() = Nothing
+            If m_Values.TryGetValue(subject, values) AndAlso values.Length = 1 AndAlso returnType.IsInstanceOfType(values(0)) Then Return values(0)
+            Return EmptyValue(returnType)
+        End Function
+
+        Private Function Drop(subject As String, parameters As ParameterInfo(), args As Object(), returnType As Type) As Object
+            Dim removed As Integer = 0
+            Dim passed = Entities(args).ToList()
+            For Each item In passed
+                removed += m_Items.RemoveAll(Function(o) o Is item OrElse SameEntity(o, item))
+            Next
+            If passed.Count = 0 Then
+                ' only IDs or values: the kind of object comes from the operation's name
+                Dim type = ModelType(subject)
+                If type IsNot Nothing Then
+                    If IsByID(subject, parameters, type) Then
+                        removed += m_Items.RemoveAll(Function(o) type.IsInstanceOfType(o) AndAlso HasID(o, args(0)))
+                    Else
+                        removed += m_Items.RemoveAll(Function(o) type.IsInstanceOfType(o) AndAlso Matches(o, parameters, args, True))
+                    End If
+                End If
+                If m_Values.Remove(subject) Then removed += 1
+            End If
+            If returnType Is GetType(Boolean) Then Return removed > 0
+            If IsNumberType(returnType) Then Return ChangeType(removed, returnType)
+            Return EmptyValue(returnType)
+        End Function
+
+        ''' <summary>
+        ''' The lookups behind Configuration.Current travel as a BinaryFormatter image of a list:
+        ''' by lookup name (a Configuration property or a model type) a List(Of T), by a type's
+        ''' assembly-qualified name a List(Of Object).
+        ''' </summary>
+        Private Function LookupBytes(args As Object()) As Byte()
+            Dim names = args.OfType(Of String)().ToList()
+            If names.Count = 0 Then Return Nothing
+            Dim list As Object = Nothing
+            For Each name In names
+                Dim namedType = Type.GetType(name, False)
+                If namedType IsNot Nothing Then
+                    list = New List(Of Object)(m_Items.Where(Function(o) namedType.IsInstanceOfType(o)))
+                    Exit For
+                End If
+            Next
+            If list Is Nothing Then
+                Dim elementType As Type = Nothing
+                Dim configurationProperty = GetType(Tormevo.Model.Configuration).GetProperty(names(0), BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.IgnoreCase)
+                If configurationProperty IsNot Nothing Then elementType = ElementTypeOf(configurationProperty.PropertyType)
+                If elementType Is Nothing Then elementType = ModelType(names(0))
+                If elementType Is Nothing Then Return Nothing
+                list = MakeList(GetType(List(Of )).MakeGenericType(elementType), elementType, m_Items.Where(Function(o) elementType.IsInstanceOfType(o)))
+            End If
+            Using stream As New MemoryStream
+                Dim formatter As New BinaryFormatter
+                formatter.Serialize(stream, list)
+                Return stream.ToArray()
+            End Using
+        End Function
+
+#End Region
+
+#Region "Keeping and matching"
+
+        ''' <summary>
+        ''' A new ModelBase (ID 0) gets the next ID of its kind; a known one replaces the kept copy
+        ''' with the same ID.
+        ''' </summary>
+        Private Sub Keep(item As Object)
+            Dim entity = TryCast(item, ModelBase)
+            If entity IsNot Nothing Then
+                If entity.ID = 0 Then
+                    entity.ID = NextID(IDKind(item.GetType()))
+                Else
+                    m_Items.RemoveAll(Function(o) o IsNot item AndAlso SameEntity(o, entity))
+                End If
+            End If
+            If Not m_Items.Any(Function(o) o Is item) Then m_Items.Add(item)
+        End Sub
+
+        ''' <summary>The objects among the arguments, the items of a list argument included.</summary>
+        Private Function Entities(args As IEnumerable) As IEnumerable(Of Object)
+            Dim found As New List(Of Object)
+            For Each arg In args
+                If IsObjectValue(arg) Then
+                    found.Add(arg)
+                ElseIf TypeOf arg Is IEnumerable AndAlso Not TypeOf arg Is String Then
+                    found.AddRange(DirectCast(arg, IEnumerable).Cast(Of Object)().Where(AddressOf IsObjectValue))
+                End If
+            Next
+            Return found
+        End Function
+
+        Private Function IsObjectValue(value As Object) As Boolean
+            Return value IsNot Nothing AndAlso IsObjectType(value.GetType()) AndAlso Not TypeOf value Is IEnumerable
+        End Function
+
+        Private Function IsObjectType(type As Type) As Boolean
+            Return Not type.IsValueType AndAlso type IsNot GetType(String) AndAlso type IsNot GetType(Object) AndAlso Not GetType(Type).IsAssignableFrom(type) AndAlso ElementTypeOf(type) Is Nothing
+        End Function
+
+        ''' <summary>
+        ''' IDs are counted per kind: the topmost base class below ModelBase that is not a mere
+        ''' base (…Base), so a Child and a Woman, both Individuals, never share an ID, while each
+        ''' lookup counts on its own.
+        ''' </summary>
+        Private Function IDKind(type As Type) As Type
+            Dim kind = type
+            Dim current = type.BaseType
+            While current IsNot Nothing AndAlso current IsNot GetType(ModelBase)
+                If Not current.Name.EndsWith("Base", StringComparison.Ordinal) Then kind = current
+                current = current.BaseType
+            End While
+            Return kind
+        End Function
+
+        Private Function NextID(kind As Type) As Integer
+            Dim last As Integer = 0
+            For Each o In m_Items
+                If kind.IsInstanceOfType(o) AndAlso DirectCast(o, ModelBase).ID > last Then last = DirectCast(o, ModelBase).ID
+            Next
+            Return last + 1
+        End Function
+
+        Private Function SameEntity(kept As Object, item As Object) As Boolean
+            If Not TypeOf kept Is ModelBase OrElse Not TypeOf item Is ModelBase Then Return False
+            Return IDKind(kept.GetType()) Is IDKind(item.GetType()) AndAlso DirectCast(kept, ModelBase).ID = DirectCast(item, ModelBase).ID
+        End Function
+
+        Private Function HasID(o As Object, id As Object) As Boolean
+            Return TypeOf o Is ModelBase AndAlso id IsNot Nothing AndAlso SameValue(DirectCast(o, ModelBase).ID, id)
+        End Function
+
+        ''' <summary>
+        ''' Get…ByID, or one argument named ID or &lt;Type&gt;ID, asks for an object by its ID.
+        ''' </summary>
+        Private Function IsByID(subject As String, parameters As ParameterInfo(), type As Type) As Boolean
+            If parameters.Length = 0 OrElse Not IsNumberType(parameters(0).ParameterType) Then Return False
+            If subject.EndsWith("ByID", StringComparison.OrdinalIgnoreCase) Then Return True
+            Dim name = ParameterName(parameters(0))
+            Return parameters.Length = 1 AndAlso (name.Equals("ID", StringComparison.OrdinalIgnoreCase) OrElse name.Equals(type.Name & "ID", StringComparison.OrdinalIgnoreCase))
+        End Function
+
+        ''' <summary>
+        ''' Each argument that names a property of the object (case aside; a list argument such as
+        ''' ClinicIDs names ClinicID and matches any of its items) must equal it; arguments that are
+        ''' Nothing or name no property leave the match open. With requireOne, at least one must
+        ''' name a property.
+        ''' </summary>
+        Private Function Matches(o As Object, parameters As ParameterInfo(), args As Object(), requireOne As Boolean) As Boolean
+            Dim matched As Integer = 0
+            For i = 0 To parameters.Length - 1
+                Dim value = args(i)
+                If value Is Nothing OrElse parameters(i).ParameterType.IsByRef Then Continue For
+                Dim name = ParameterName(parameters(i))
+                Dim isMany = TypeOf value Is IEnumerable AndAlso Not TypeOf value Is String
+                Dim prop As PropertyInfo = Nothing
+                If isMany Then
+                    For Each singular In {Regex.Replace(name, "(List|Collection)$", ""), Regex.Replace(name, "s?(List|Collection)?$", "")}
+                        prop = FindProperty(o.GetType(), singular)
+                        If prop IsNot Nothing Then Exit For
+                    Next
+                Else
+                    prop = FindProperty(o.GetType(), name)
+                End If
+                If prop Is Nothing Then Continue For
+                Dim actual = prop.GetValue(o, Nothing)
+                If isMany Then
+                    If Not DirectCast(value, IEnumerable).Cast(Of Object)().Any(Function(v) SameValue(actual, v)) Then Return False
+                ElseIf Not SameValue(actual, value) Then
+                    Return False
+                End If
+                matched += 1
+            Next
+            Return matched > 0 OrElse Not requireOne
+        End Function
+
+        Private Function ParameterName(parameter As ParameterInfo) As String
+            Return Regex.Replace(parameter.Name, "^(_|p(?=[A-Z]))", "")
+        End Function
+
+        Private Function FindProperty(type As Type, name As String) As PropertyInfo
+            Return type.GetProperties(BindingFlags.Public Or BindingFlags.Instance).FirstOrDefault(Function(p) p.CanRead AndAlso p.GetIndexParameters().Length = 0 AndAlso p.Name.Equals(name, StringComparison.OrdinalIgnoreCase))
+        End Function
+
+        Private Function SameValue(actual As Object, wanted As Object) As Boolean
+            If actual Is Nothing OrElse wanted Is Nothing Then Return actual Is wanted
+            If TypeOf actual Is String AndAlso TypeOf wanted Is String Then Return String.Equals(actual, wanted, StringComparison.OrdinalIgnoreCase)
+            If IsNumberType(actual.GetType()) AndAlso IsNumberType(wanted.GetType()) Then Return Convert.ToDecimal(actual) = Convert.ToDecimal(wanted)
+            Return actual.Equals(wanted)
+        End Function
+
+#End Region
+
+#Region "Types and values"
+
+        Private Function LeadingVerb(name As String, verbs As String()) As String
+            For Each verb In verbs
+                If name.StartsWith(verb, StringComparison.OrdinalIgnoreCase) AndAlso (name.Length = verb.Length OrElse Not Char.IsLower(name(verb.Length))) Then Return verb
+            Next
+            Return Nothing
+        End Function
+
+        Private m_ModelTypes As Type()
+
+        ''' <summary>The model class an operation's subject names: CaseInvestigators, AlgorithmByID …</summary>
+        Private Function ModelType(subject As String) As Type
+            If m_ModelTypes Is Nothing Then
+                Dim types As Type()
+                Try
+                    types = GetType(ModelBase).Assembly.GetTypes()
+                Catch ex As ReflectionTypeLoadException
+                    types = ex.Types.Where(Function(t) t IsNot Nothing).ToArray()
+                End Try
+                m_ModelTypes = types.Where(Function(t) t.IsClass AndAlso Not t.IsAbstract).ToArray()
+            End If
+            Dim name = Regex.Replace(subject, "By[A-Z].*$", "")
+            For Each candidate In {name, Regex.Replace(name, "s$", ""), Regex.Replace(name, "es$", ""), Regex.Replace(name, "ies$", "y")}
+                Dim found = m_ModelTypes.FirstOrDefault(Function(t) t.Name.Equals(candidate, StringComparison.OrdinalIgnoreCase))
+                If found IsNot Nothing Then Return found
+            Next
+            Return Nothing
+        End Function
+
+        ''' <summary>The element type of a list, array or other collection; Nothing for a String or a single value.</summary>
+        Private Function ElementTypeOf(type As Type) As Type
+            If type Is GetType(String) Then Return Nothing
+            If type.IsArray Then Return type.GetElementType()
+            If type.IsGenericType AndAlso type.GetGenericTypeDefinition() Is GetType(IEnumerable(Of )) Then Return type.GetGenericArguments()(0)
+            Dim enumerable = type.GetInterfaces().FirstOrDefault(Function(i) i.IsGenericType AndAlso i.GetGenericTypeDefinition() Is GetType(IEnumerable(Of )))
+            If enumerable IsNot Nothing Then Return enumerable.GetGenericArguments()(0)
+            If GetType(IEnumerable).IsAssignableFrom(type) Then Return GetType(Object)
+            Return Nothing
+        End Function
+
+        ''' <summary>A collection of the type the operation returns, holding the items.</summary>
+        Private Function MakeList(listType As Type, elementType As Type, items As IEnumerable(Of Object)) As Object
+            Dim all = items.ToList()
+            If listType.IsArray Then
+                Dim array = System.Array.CreateInstance(elementType, all.Count)
+                For i = 0 To all.Count - 1
+                    array.SetValue(all(i), i)
+                Next
+                Return array
+            End If
+            Dim list As Object
+            If listType.IsInterface OrElse listType.IsAbstract Then
+                Dim genericList = GetType(List(Of )).MakeGenericType(elementType)
+                If listType.IsAssignableFrom(genericList) Then
+                    list = Activator.CreateInstance(genericList)
+                ElseIf listType.IsAssignableFrom(GetType(ArrayList)) Then
+                    list = New ArrayList
+                Else
+                    Return Nothing
+                End If
+            Else
+                list = Activator.CreateInstance(listType)
+            End If
+            Dim add = list.GetType().GetMethod("Add", {elementType})
+            For Each item In all
+                If add IsNot Nothing Then add.Invoke(list, {item}) Else DirectCast(list, IList).Add(item)
+            Next
+            Return list
+        End Function
+
+        Private Function EmptyValue(type As Type) As Object
+            If type Is GetType(Void) Then Return Nothing
+            If type.IsValueType Then Return Activator.CreateInstance(type)
+            Dim elementType = ElementTypeOf(type)
+            If elementType IsNot Nothing Then Return MakeList(type, elementType, Enumerable.Empty(Of Object)())
+            Return Nothing
+        End Function
+
+        Private Function IsNumberType(valueType As Type) As Boolean
+            valueType = If(Nullable.GetUnderlyingType(valueType), valueType)
+            If valueType.IsEnum Then Return True
+            Select Case System.Type.GetTypeCode(valueType)
+                Case TypeCode.Byte, TypeCode.SByte, TypeCode.Int16, TypeCode.UInt16, TypeCode.Int32, TypeCode.UInt32,
+                     TypeCode.Int64, TypeCode.UInt64, TypeCode.Decimal, TypeCode.Single, TypeCode.Double
+                    Return True
+            End Select
+            Return False
+        End Function
+
+        Private Function ChangeType(value As Object, type As Type) As Object
+            Dim target = If(Nullable.GetUnderlyingType(type), type)
+            If target.IsEnum Then Return [Enum].ToObject(target, value)
+            Return Convert.ChangeType(value, target)
+        End Function
+
+#End Region
+
+    End Module
+
+End Namespace

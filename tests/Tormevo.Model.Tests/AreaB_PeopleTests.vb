@@ -1,0 +1,126 @@
+Imports System.Reflection
+
+''' <summary>Area B helpers: keep objects in the data-service stand-in (InMemoryDataService.Keep).</summary>
+Friend Module AreaBData
+
+    ''' <summary>Keeps lookups and other objects that no contract operation saves.</summary>
+    Public Sub Keep(ParamArray items As Object())
+        Dim asm = AppDomain.CurrentDomain.GetAssemblies().FirstOrDefault(Function(a) a.GetName().Name = "DataServices")
+        If asm Is Nothing Then asm = Assembly.LoadFrom(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "DataServices.dll"))
+        asm.GetType("DataServices.InMemoryDataService").GetMethod("Keep").Invoke(Nothing, New Object() {items})
+    End Sub
+
+    Public Function Freq(id As Integer, factor As Short) As Lookup.IncomeFrequency
+        Return New Lookup.IncomeFrequency With {.ID = id, .CalculationFactor = factor}
+    End Function
+
+    Public Function Detail(freqID As Integer, factor As Short, amount As Decimal, duration As Integer) As IncomeDetail
+        Return New IncomeDetail With {.IncomeFrequency = Freq(freqID, factor), .Amount = amount, .Duration = duration}
+    End Function
+
+End Module
+
+''' <summary>Area B: names, status codes, CNDS codes, phones and family contact data (pure jobs).</summary>
+Public Class AreaB_PeopleTests
+
+    ' B22
+    <Fact>
+    Public Sub FormatNameUsesTheMiddleInitialWhenThereIsOne()
+        Assert.Equal("Ann M. Lee", Individual.FormatName("Ann", "M", "Lee"))
+        Assert.Equal("Ann Lee", Individual.FormatName("Ann", "", "Lee"))
+        Assert.Equal("Ann M.", Individual.FormatFirstNameAndMiddleInitial("Ann", "M"))
+        Assert.Equal("Ann", Individual.FormatFirstNameAndMiddleInitial("Ann", Nothing))
+    End Sub
+
+    ' B23
+    <Theory>
+    <InlineData("N", "Applicant")>
+    <InlineData("X", "Certification Expired")>
+    <InlineData("X1", "Application Expired")>
+    <InlineData("DQ", "Disqualified")>
+    <InlineData("Q", Nothing)>
+    Public Sub WicStatusCodeGivesItsName(code As String, name As String)
+        Assert.Equal(name, Individual.GetWICStatusName(code))
+    End Sub
+
+    <Fact>
+    Public Sub WicCategoryCodeGivesItsName()
+        Assert.Equal("Non-Breastfeeding Woman", Individual.GetWICCategoryName("N"))
+        Assert.Equal("Infant", Individual.GetWICCategoryName("I"))
+        Assert.Null(Individual.GetWICCategoryName("Z"))
+    End Sub
+
+    ' B33
+    <Fact>
+    Public Sub CndsLanguageCodesMapBothWaysAndUnknownIsOther()
+        Assert.Equal("SP", CndsPersonHelper.GetLanguageCodeFromNameForCnds("Spanish"))
+        Assert.Equal("French Creole", CndsPersonHelper.GetLanguageNameFromCodeForCnds("FR"))
+        Assert.Equal("OT", CndsPersonHelper.GetLanguageCodeFromNameForCnds("Klingon"))
+        Assert.Equal("Other", CndsPersonHelper.GetLanguageNameFromCodeForCnds("ZZ"))
+    End Sub
+
+    ' B35
+    <Fact>
+    Public Sub AddingAPrimaryPhoneDemotesThePreviousOne()
+        Dim f As New Family
+        Dim first = f.AddTelephoneObject("6175550100", Nothing, False, False, True)
+        Dim second = f.AddTelephoneObject("6175550111", Nothing, False, False, True)
+        Assert.False(first.IsPrimary)
+        Assert.True(second.IsPrimary)
+        Assert.Same(second, f.PrimaryTelephone)
+        Assert.Equal(2, f.Telephones.Count)
+    End Sub
+
+    <Fact>
+    Public Sub RemovingAnEqualCopyOfAPhoneRemovesTheFamilysPhone()
+        Dim f As New Family
+        Dim kept = f.AddTelephoneObject("6175550122", Nothing, True, False, True)
+        Dim copy As Phone = Nothing
+        Phone.CopyObject(kept, copy)
+        f.RemoveTelephoneObject(copy)
+        Assert.Empty(f.Telephones)
+        Assert.Null(f.PrimaryTelephone)
+    End Sub
+
+    <Fact>
+    Public Sub AMailingAddressMarksItDifferentAndTheSameTextKeepsTheObject()
+        Dim f As New Family
+        Assert.False(f.IsMailingAddressDifferent)
+        Dim a As New Address With {.StreetAddress1 = "1 Elm St", .City = "Boston", .ZipCode = "02101"}
+        f.AddMailingAddressObject(a)
+        Assert.True(f.IsMailingAddressDifferent)
+        f.AddMailingAddressObject(New Address With {.StreetAddress1 = "1 ELM ST", .City = "Boston", .ZipCode = "02101"})
+        Assert.Same(a, f.MailingAddress)
+    End Sub
+
+    ' B50
+    <Fact>
+    Public Sub PhonesFormatAsUsNumbersAndCopiesCompareEqual()
+        Dim p As New Phone With {.ID = 4, .Number = "1-617-555-0100", .IsDoNotCall = True}
+        Assert.Equal("(617) 555-0100", p.FormattedPhoneNumber())
+        Assert.Equal("12345", New Phone With {.Number = " 12345 "}.FormattedPhoneNumber())
+        Dim copy As Phone = Nothing
+        Phone.CopyObject(p, copy)
+        Assert.True(copy.IsValueSameAs(p))
+        copy.IsDoNotCall = False
+        Assert.False(copy.IsValueSameAs(p))
+        Phone.CopyObject(Nothing, copy)
+        Assert.Null(copy)
+    End Sub
+
+    <Fact>
+    Public Sub ProxyFullNameAndMockParticipantGuardian()
+        Assert.Equal("Rita J. Moss", New Proxy With {.FirstName = "Rita", .MiddleName = "J", .LastName = "Moss"}.FullName())
+        Dim g = MockParticipant.CreateParentGuardian(New MockParticipant With {.FirstName = "Tom", .LastName = "Ray", .DateOfBirth = #3/4/1990#})
+        Assert.Equal("Tom", g.FirstName)
+        Assert.Equal("Ray", g.LastName)
+        Assert.Equal(#3/4/1990#, CDate(g.DateOfBirth))
+    End Sub
+
+    ' B25
+    <Fact>
+    Public Sub AnUnsavedPersonWasNeverCertified()
+        Assert.False(New Child().IsEverCertified)
+    End Sub
+
+End Class

@@ -1,0 +1,78 @@
+''' <summary>Area B: records kept through the data services (wait and call lists, income, case files, participations).</summary>
+Public Class AreaB_RecordsTests
+
+    ' B19
+    <Fact>
+    Public Sub AWaitListEntryIsSavedAndFoundAgain()
+        Dim w As New WaitList With {.IndividualID = 82001, .ClinicID = 8201, .IndividualName = "AreaB Wait"}
+        Dim id = w.Save()
+        Assert.True(id > 0)
+        Assert.Equal(id, w.ID)
+        Assert.Equal("AreaB Wait", WaitList.GetByID(id).IndividualName)
+    End Sub
+
+    <Fact>
+    Public Sub WaitListAgeCountsBirthdaysNotCalendarYears()
+        Dim today = TormevoDate.Today
+        Dim w As New WaitList With {.DateOfBirth = today.AddYears(-3).AddDays(1)}
+        Assert.Equal(2, w.Age)
+        w.DateOfBirth = today.AddYears(-3)
+        Assert.Equal(3, w.Age)
+        w.DateOfBirth = Nothing
+        Assert.Null(w.Age)
+    End Sub
+
+    ' B18
+    <Fact>
+    Public Sub CallListEntriesAreFoundByClinic()
+        Keep(New CallList With {.IndividualID = 82002, .ClinicID = 8202, .IndividualName = "AreaB Call"})
+        Dim found = CallList.GetAllWithExtendedProperties(8202, Nothing, Nothing, Nothing)
+        Assert.Equal("AreaB Call", Assert.Single(found).IndividualName)
+    End Sub
+
+    <Fact>
+    Public Sub TheCallListIsActiveOnlyWhenTheServiceSaysSo()
+        ' nothing in the store makes clinic 8209's call list active
+        Assert.False(CallListCriteria.IsCallListActive(8209))
+    End Sub
+
+    ' B20
+    <Fact>
+    Public Sub WaitListCriteriaAreSavedAndFoundByID()
+        Dim c As New WaitListCriteria With {.ClinicID = 8201, .RiskScore = 17, .EffectiveDate = #1/1/2091#}
+        Dim id = c.Save()
+        Assert.True(id > 0)
+        Assert.Equal(17, WaitListCriteria.GetWaitListCriteriaByID(id).RiskScore)
+    End Sub
+
+    ' B16
+    <Fact>
+    Public Sub AnIncomeContactIsSavedAndLoadedWithItsLines()
+        Dim c As New IncomeContact With {.FamilyID = 82003, .FamilyCount = 3}
+        c.AddIncomeDetail(Detail(3, 4, 400D, 4))
+        c.SaveIncomeContact()
+        Assert.True(c.ID > 0)
+        Dim loaded = c.GetIncomeContact()
+        Assert.Equal(82003, loaded.FamilyID)
+        Assert.Equal(400D, loaded.TotalIncome)
+    End Sub
+
+    ' B8
+    <Fact>
+    Public Sub ACertificationSignatureIsSavedAndFoundByID()
+        Dim s As New CertificationSignature With {.FamilyID = 82004}
+        s.Save()
+        Assert.True(s.ID > 0)
+        Assert.Equal(82004, CertificationSignature.GetCertificationSignaturebyId(s.ID).FamilyID)
+    End Sub
+
+    ' B60
+    <Fact>
+    Public Sub InsertedParticipationsGetIDsAndAreFoundByPerson()
+        Dim list As New List(Of Participation) From {New Participation With {.IndividualID = 82005, .ParticipationMonthID = 1}, New Participation With {.IndividualID = 82005, .ParticipationMonthID = 2}}
+        Participation.InsertParticipations(list)
+        Assert.All(list, Sub(p) Assert.True(p.ID > 0))
+        Assert.Equal(2, Participation.GetParticipationsbyIndividualID(82005).Count)
+    End Sub
+
+End Class

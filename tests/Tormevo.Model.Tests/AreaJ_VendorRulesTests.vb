@@ -1,0 +1,157 @@
+''' <summary>Area J: vendor rules computed in memory (sorting, display text, audits, survey lines, hours).</summary>
+Public Class AreaJ_VendorRulesTests
+
+    ' J2
+    <Fact>
+    Public Sub VendorResultsSortByTheChosenKeyAndShowNameWicIDAndAddress()
+        Dim a As New VendorSearchResult With {.ID = 2, .WicID = "V200", .Name = "Zed Market", .Address1 = "1 Elm St", .City = "Salem", .StateName = "Oregon", .ZipCode = "97301"}
+        Dim b As New VendorSearchResult With {.ID = 9, .WicID = "V100", .Name = "Acme Foods", .Address1 = "", .City = "Bend", .StateName = "Oregon", .ZipCode = ""}
+        Dim list As New List(Of VendorSearchResult) From {a, b}
+        VendorSearchResult.SortOrder = VendorSortMethod.WicID
+        list.Sort()
+        Assert.Same(b, list(0))
+        VendorSearchResult.SortOrder = VendorSortMethod.VendorID
+        list.Sort()
+        Assert.Same(a, list(0))
+        Assert.Equal("Zed Market (V200)", a.NamePlusWicID)
+        b.WicID = " "
+        Assert.Equal("Acme Foods", b.NamePlusWicID)
+        Assert.Equal("1 Elm St, Salem, Oregon 97301", a.FullAddress)
+        Assert.Equal("Bend, Oregon", b.FullAddress)
+    End Sub
+
+    ' J14
+    <Fact>
+    Public Sub AVendorBundleListsEveryAddressItHoldsAndItsAnsweredQuestions()
+        Dim parentHome As New Address With {.StreetAddress1 = "parent owner"}
+        Dim ownerHome As New Address With {.StreetAddress1 = "vendor owner"}
+        Dim shop As New Address With {.StreetAddress1 = "shop"}
+        Dim info As New VendorInformation With {
+            .VendorPhysicalAddress = shop,
+            .VendorParentOwners = {New VendorParentOwner With {.ResidentialAddress = parentHome}, New VendorParentOwner()},
+            .VendorOwners = {New VendorToVendorOwner With {.VendorOwner = New VendorOwner With {.Address = ownerHome}}, New VendorToVendorOwner()},
+            .VendorAuthorizationQuestionAnswers = {New AssessmentAnswer With {.AssessmentQuestionID = 41}, New AssessmentAnswer With {.AssessmentQuestionID = 43}}}
+        Assert.Equal({shop, parentHome, ownerHome}, info.GetAddresses().ToArray())
+        Assert.Equal({41, 43}, info.GetAssessmentQuestionIDs().ToArray())
+        Assert.Empty(New VendorInformation().GetAddresses())
+    End Sub
+
+    ' J18 (slip: the bodies closed with </html></body>)
+    <Fact>
+    Public Sub PortalEmailBodiesNameTheUserAndCloseTheBodyBeforeTheHtml()
+        Dim setup = VendorPortalAppUser.GetNewUserSetupEmailBody("Ann Lee", "alee", "Pw-1")
+        Dim reset = VendorPortalAppUser.GetResetPasswordEmailBody("Ann Lee", "alee", "Pw-2")
+        Assert.StartsWith("<html><body>Dear Ann Lee,", setup)
+        Assert.Contains("Username: alee", setup)
+        Assert.Contains("Password: Pw-1", setup)
+        Assert.Contains("user account 'alee' was generated", reset)
+        Assert.EndsWith("</body></html>", setup)
+        Assert.EndsWith("</body></html>", reset)
+    End Sub
+
+    ' J28
+    <Theory>
+    <InlineData(1, 7, "F007")>
+    <InlineData(2, 7, "S007")>
+    <InlineData(1, 1234, "F1234")>
+    Public Sub MandatoryTrainingViolationsAreFederalOrStateWithThreeDigits(typeID As Integer, violationID As Integer, expected As String)
+        Assert.Equal(expected, New MandatoryTrainingVendor With {.ViolationTypeID = typeID, .ViolationID = violationID}.ViolationIdentifier)
+    End Sub
+
+    ' J45
+    <Fact>
+    Public Sub ASurveyLineScalesPricesByUnitsAndPackageAndBackSolvesTheUnitPrice()
+        Dim item As New PriceSurveyItemVM With {.UnitCount = 2D, .PackageSize = 16D, .UnitPrice = 0.1D, .NTEUnitPrice = 0.125D, .BaseUnitOfMeasureID = 3, .AlternateUnitOfMeasureID = 3}
+        Assert.Equal(32D, item.AdjustedPackageSize)
+        Assert.Equal(3.2D, item.AdjustedSurveyPrice)
+        Assert.Equal(4D, item.AbsoluteNTEPrice)
+        item.AdjustedSurveyPrice = 4.8D
+        Assert.Equal(0.15D, item.UnitPrice)
+        item.AlternateUnitOfMeasureID = 5
+        Assert.Equal(16D, item.AdjustedPackageSize)
+        item.NTEUnitPrice = Nothing
+        Assert.Equal(999.99D, item.AbsoluteNTEPrice)
+    End Sub
+
+    <Fact>
+    Public Sub ASurveyPriceIsRequiredWhenAskedForAndCappedAt999Dollars99()
+        Dim item As New PriceSurveyItemVM With {.UpcCode = "0001", .UpcDescription = "Milk", .IsRequired = True, .UnitCount = 1D}
+        item.Validate()
+        Assert.Equal("0001 - Milk price is a required field.", item.ValidationString)
+        item.UnitPrice = 1000D
+        Assert.Equal("0001 - Milk price must be less than or equal to $999.99.", item.ValidationString)
+        item.UnitPrice = 999.99D
+        Assert.True(item.IsValid)
+    End Sub
+
+    ' J53
+    <Fact>
+    Public Sub AuditSummariesMayChangeOnlyWhileOpenWithBothDatesSourceAndLevel()
+        Dim audit As New InventoryAudit With {.Date1 = #1/2/2091#, .Date2 = #2/2/2091#, .lkInventoryAuditDataSourceID = InventoryAuditDataSourceEnum.PriceSurvey, .lkInventoryAuditPriceFactorLevelID = InventoryAuditPriceFactorLevelEnum.Low}
+        Assert.True(audit.CanUpdateSummaryFields())
+        audit.lkInventoryAuditPriceFactorLevelID = 0
+        Assert.False(audit.CanUpdateSummaryFields())
+        audit.lkInventoryAuditPriceFactorLevelID = InventoryAuditPriceFactorLevelEnum.High
+        audit.CompletedDate = #3/2/2091#
+        Assert.False(audit.CanUpdateSummaryFields())
+    End Sub
+
+    <Fact>
+    Public Sub InvoiceSummariesCountRowsAndSumQuantitiesAndReportAChange()
+        Dim d As New InventoryAuditDetail With {.InvoiceQuantity = 0D, .InvoicedTotal = 0D}
+        d.InventoryAuditInvoices.Add(New InventoryAuditInvoice With {.QuantityReceived = 12D})
+        d.InventoryAuditInvoices.Add(New InventoryAuditInvoice With {.QuantityReceived = 8D})
+        Dim audit As New InventoryAudit With {.InventoryAuditDetails = New List(Of InventoryAuditDetail) From {d}}
+        Assert.True(audit.UpdateInvoiceSummaryFields())
+        Assert.Equal(2D, d.InvoiceQuantity)
+        Assert.Equal(20D, d.InvoicedTotal)
+        Assert.False(audit.UpdateInvoiceSummaryFields())
+    End Sub
+
+    <Fact>
+    Public Sub AUpcMayBeAddedOnlyWithAPositiveIDNotAlreadyListed()
+        Dim items As New List(Of UPCSummaryItem) From {New UPCSummaryItem With {.UPC = New UPC With {.ID = 71}}}
+        Assert.True(InventoryAudit.CanAddUpcByID(72, items))
+        Assert.False(InventoryAudit.CanAddUpcByID(71, items))
+        Assert.False(InventoryAudit.CanAddUpcByID(Nothing, Nothing))
+    End Sub
+
+    ' J54 and J53 (TotalOverRedeemedPrice)
+    <Fact>
+    Public Sub AuditLinesNetStockAndInvoicesAgainstRedemptionsAtThePriceFactor()
+        Dim over As New InventoryAuditDetail With {.PriceFactor = 2.5D, .ShelfQuantity1 = 10D, .StorageQuantity1 = 5D, .InvoicedTotal = 20D, .ShelfQuantity2 = 8D, .StorageQuantity2 = 2D, .RedeemedTotal = 30D}
+        Dim fine As New InventoryAuditDetail With {.PriceFactor = 1D, .ShelfQuantity1 = 4D, .RedeemedTotal = 3D}
+        Assert.Equal(15D, over.TotalQuantity1())
+        Assert.Equal(37.5D, over.TotalPrice1())
+        Assert.Equal(50D, over.InvoicedPrice())
+        Assert.Equal(75D, over.RedeemedPrice())
+        Assert.Equal(-5D, over.NetAmount())
+        Assert.True(over.IsOverRedeemed())
+        Assert.False(fine.IsOverRedeemed())
+        Dim audit As New InventoryAudit With {.InventoryAuditDetails = New List(Of InventoryAuditDetail) From {over, fine}}
+        Assert.Equal(12.5D, audit.TotalOverRedeemedPrice())
+    End Sub
+
+    ' J59
+    <Theory>
+    <InlineData(True, True, 570S, 1020S, "Closed")>
+    <InlineData(False, True, 570S, 1020S, "24 Hours")>
+    <InlineData(False, False, 570S, 1020S, "09:30 AM - 05:00 PM")>
+    <InlineData(False, False, 570S, Nothing, "09:30 AM - ")>
+    <InlineData(False, False, Nothing, Nothing, "")>
+    Public Sub OpeningHoursReadAsClosedAllDayOrAFromToRange(closed As Boolean, allDay As Boolean, start As Short?, finish As Short?, expected As String)
+        Dim h As New HoursOfOperation With {.Closed = closed, .TwentyFourHour = allDay, .StartTime = start, .EndTime = finish}
+        Assert.Equal(expected, h.GetTimeSpanString())
+    End Sub
+
+    ' J59 (slip: the VendorOperation setter never ran its fixup)
+    <Fact>
+    Public Sub HoursSetOnAnOperationJoinItsListAndTakeItsID()
+        Dim op As New VendorOperation With {.ID = 7301}
+        Dim h As New HoursOfOperation With {.DayOfWeek = 2}
+        h.VendorOperation = op
+        Assert.Equal(7301, h.VendorOperationID)
+        Assert.Contains(h, op.HoursOfOperations)
+    End Sub
+
+End Class
