@@ -38,8 +38,9 @@ Public Class Child
 
     Public Function WicCategoryForDateReference(dateReference As Date) As WicCategory
         Dim cat As WicCategory
-        ' Same infant test as WicCategory, but measured against the given date instead of now.
-        Dim daysInYearToDetermineInfantWicCategory As Integer = Age.GetDaysInYearToDetermineInfantWicCategory(DateOfBirth)
+        ' Same infant test as WicCategory, but measured against the given date instead of now:
+        ' the first year's length counts whatever today's date is.
+        Dim daysInYearToDetermineInfantWicCategory As Integer = CInt(DateDiff(DateInterval.Day, DateOfBirth, DateOfBirth.AddYears(1)))
         If DateDiff(DateInterval.Day, Me.DateOfBirth, dateReference) < daysInYearToDetermineInfantWicCategory Then
             cat = Model.WicCategory.I
         ElseIf DateDiff(DateInterval.Day, Me.DateOfBirth, dateReference) < 1826 Then

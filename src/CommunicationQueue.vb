@@ -197,7 +197,7 @@ Public Class CommunicationQueue
             ' fallback to another method, so the result is Nothing when no template fits. The
             ' New CommunicationTemplate above is always replaced.
             _Template = _CommunicationTemplateList.Where(Function(_template1)
-                                                             Return _template1.ctAppointmentStatusID = _AppointmentStatusID And _template1.ClinicID Is Nothing And _template1.LocalAgencyID Is Nothing And _template1.ctCommunicationDeliveryMethodID = _CT
+                                                             Return If(_template1.ctAppointmentStatusID = _AppointmentStatusID And _template1.ClinicID Is Nothing And _template1.LocalAgencyID Is Nothing And _template1.ctCommunicationDeliveryMethodID = _CT, False)
                                                          End Function).FirstOrDefault
         Else
             '  this block is for Family-level Communications
@@ -227,7 +227,7 @@ Public Class CommunicationQueue
                                                              ' LocalAgencyID is empty. Templates without a
                                                              ' LocalAgencyID therefore never match, and neither
                                                              ' does anything when this entry has none.
-                                                             Return _template1.LocalAgencyID = Me.LocalAgencyID And _template1.ClinicID Is Nothing And _template1.ctCommunicationDeliveryMethodID = _CT And _template1.ctAppointmentStatusID = _AppointmentStatusID
+                                                             Return If(_template1.LocalAgencyID = Me.LocalAgencyID And _template1.ClinicID Is Nothing And _template1.ctCommunicationDeliveryMethodID = _CT And _template1.ctAppointmentStatusID = _AppointmentStatusID, False)
                                                          End Function).FirstOrDefault
         Else
             '  this block is for Family-level Communications
@@ -250,7 +250,7 @@ Public Class CommunicationQueue
                                                              ' Nullable equality: when this entry has no
                                                              ' ClinicID, no template matches and Nothing is
                                                              ' returned.
-                                                             Return _template1.ClinicID = Me.ClinicID And _template1.ctCommunicationDeliveryMethodID = _CT And _template1.ctAppointmentStatusID = _AppointmentStatusID
+                                                             Return If(_template1.ClinicID = Me.ClinicID And _template1.ctCommunicationDeliveryMethodID = _CT And _template1.ctAppointmentStatusID = _AppointmentStatusID, False)
                                                          End Function).FirstOrDefault
         Else
             '  this block is for Family-level Communications

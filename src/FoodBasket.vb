@@ -119,6 +119,7 @@ Public Class FoodBasket
     End Function
     Public Shared Function DeleteFoodBasket(FoodBasketId As Integer) As Boolean
         DataServicesFactory.GetVendorDataservice().DeleteFoodBasket(FoodBasketId)
+        Return True
     End Function
 
     Public Shared Sub UpdateFoodBasketActiveStatus()

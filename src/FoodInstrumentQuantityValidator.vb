@@ -150,10 +150,10 @@ Partial Public Class FoodInstrumentQuantityValidator
                 Dim ParticipantSpecificQuantity = (From _Detail In foodsForThisFI
                                   Where _Detail.FoodSubcategoryID <> 0 AndAlso _Detail.FoodSubcategoryID = Detail.FoodSubcategoryID AndAlso
                                   _Detail.MedicalDocumentationQuantity.HasValue
-                                  Select _Detail.MedicalDocumentationQuantity.Value).Max
+                                  Select _Detail.MedicalDocumentationQuantity).Max
 
                 ' A medical documentation quantity raises the item limit only when it is larger
-                ' than the standard maximum.
+                ' than the standard maximum; with none on file the maximum stands.
                 If ParticipantSpecificQuantity > MaxPerFoodItem Then
                     MaxPerFoodItem = ParticipantSpecificQuantity
                 End If

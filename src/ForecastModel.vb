@@ -536,6 +536,7 @@ Partial Public Class ForecastModel
         ' The loop below indexes IDs by list position, so this call must leave it holding one ID
         ' per external factor in the same order.
         Me.ID = DataServicesFactory.GetFinanceDataService.AddOrUpdateForecastModel(Me, IDs, CreatedByUser, LastModifiedByUser)
+        Success = Me.ID > 0
         ' A previous ID of zero marks a new record, so only then are the created stamps set.
         If PreviousID = 0 Then
             ' These stamps come from the local clock.

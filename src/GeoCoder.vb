@@ -5,11 +5,8 @@ Public Class GeoCoder
 
 #Region "Shared Methods"
 
-    ''' <summary>The geocoding service's XML address; a setting, so another service can stand in.</summary>
-    Public Shared Property BaseAddress As String = "http://maps.googleapis.com/maps/api/geocode/xml"
-
     Public Shared Function GetGeocodeData(ByVal _Address As String) As XDocument
-        Dim GeoUri As String = BaseAddress + "?address=" + _Address + "&sensor=false"
+        Dim GeoUri As String = If(Global.System.Configuration.ConfigurationManager.AppSettings("GeoCoder_BaseAddress"), "http://maps.googleapis.com/") + "maps/api/geocode/xml?address=" + _Address + "&sensor=false"
         ' Any load or parse failure returns Nothing rather than throwing, so callers must test for
         ' Nothing.
         Try

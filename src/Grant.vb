@@ -272,6 +272,7 @@ Public Class Grant : Inherits ModelBase
         HasGrantAllocationChanges = False
         HasGADChanges = False
         HasLOCChanges = False
+        Return True
     End Function
 
     Public Sub AddGrantAllocation(GrantAllocation As GrantAllocation)

@@ -406,7 +406,7 @@ Public Interface ISecurityDataService
     Function AddOrUpdateContactPerson(LocalAgencyID As Integer, ContactPerson As LocalAgencyContactPerson) As LocalAgencyContactPerson
 
     <OperationContract()>
-    Sub AddOrUpdateFamilyWorkFlow(WorkflowTiming As WorkflowTiming)
+    Function AddOrUpdateFamilyWorkFlow(WorkflowTiming As WorkflowTiming) As Boolean
 
     <OperationContract()>
     Function AddOrUpdateLocalAgencyFaxNumber(LocalAgencyID As Integer, FaxNumber As Phone) As LocalAgencyToPhone

@@ -193,8 +193,8 @@ Public Class LevelInfo
     End Function
 
     ''' <summary>
-    ''' Joins the four level IDs and the expense flag with no separators. A missing ID is
-    ''' written as "0". Example: IDs 12, 3, null, 7 with IsExpense True give "123071".
+    ''' Joins the four level IDs and the expense flag, separated by "|". A missing ID is
+    ''' written as "0". Example: IDs 12, 3, null, 7 with IsExpense True give "12|3|0|7|1".
     ''' </summary>
     Public Shared Function GetLevelInfoString(levelInfo As LevelInfo) As String
         Dim index As New StringBuilder
@@ -205,18 +205,21 @@ Public Class LevelInfo
             index.Append(0)
         End If
 
+        index.Append("|")
         If levelInfo.Level2ID.HasValue Then
             index.Append(levelInfo.Level2ID)
         Else
             index.Append(0)
         End If
 
+        index.Append("|")
         If levelInfo.Level3ID.HasValue Then
             index.Append(levelInfo.Level3ID)
         Else
             index.Append(0)
         End If
 
+        index.Append("|")
         If levelInfo.Level4ID.HasValue Then
             index.Append(levelInfo.Level4ID)
         Else
@@ -224,6 +227,7 @@ Public Class LevelInfo
         End If
 
         ' Null and False both append "0", so they cannot be told apart in the result.
+        index.Append("|")
         If levelInfo.IsExpense.HasValue Then
             If levelInfo.IsExpense Then
                 index.Append(1)
@@ -251,24 +255,28 @@ Public Class LevelInfo
             index.Append(0)
         End If
 
+        index.Append("|")
         If levelInfo.Level2ID.HasValue Then
             index.Append(levelInfo.Level2.Code)
         Else
             index.Append(0)
         End If
 
+        index.Append("|")
         If levelInfo.Level3ID.HasValue Then
             index.Append(levelInfo.Level3.Code)
         Else
             index.Append(0)
         End If
 
+        index.Append("|")
         If levelInfo.Level4ID.HasValue Then
             index.Append(levelInfo.Level4.Code)
         Else
             index.Append(0)
         End If
 
+        index.Append("|")
         If levelInfo.IsExpense.HasValue Then
             If levelInfo.IsExpense Then
                 index.Append(1)
@@ -286,7 +294,7 @@ Public Class LevelInfo
     ''' <summary>
     ''' Builds the string that MatchLevelInfo compares against
     ''' GetLevelInfoCodeString(LevelInfo), so the order and the "0" fill must stay the same in
-    ''' both. Example: "100", "20", "", "4" with isExpense True give "1002041".
+    ''' both. Example: "100", "20", "", "4" with isExpense True give "100|20|0|4|1".
     ''' </summary>
     Public Shared Function GetLevelInfoCodeString(level1Code As String, level2Code As String, level3Code As String, level4Code As String, isExpense As Boolean) As String
         Dim index As New StringBuilder
@@ -298,24 +306,28 @@ Public Class LevelInfo
             index.Append(0)
         End If
 
+        index.Append("|")
         If Not String.IsNullOrWhiteSpace(level2Code) Then
             index.Append(level2Code)
         Else
             index.Append(0)
         End If
 
+        index.Append("|")
         If Not String.IsNullOrWhiteSpace(level3Code) Then
             index.Append(level3Code)
         Else
             index.Append(0)
         End If
 
+        index.Append("|")
         If Not String.IsNullOrWhiteSpace(level4Code) Then
             index.Append(level4Code)
         Else
             index.Append(0)
         End If
 
+        index.Append("|")
         If isExpense Then
             index.Append(1)
         Else

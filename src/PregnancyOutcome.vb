@@ -172,11 +172,10 @@ Public Class PregnancyOutcome
         End Get
         Set(ByVal value As Decimal?)
             ' The grams value and the Weight object are kept in step, so setting either one
-            ' rebuilds or clears the other. The rebuilt Weight always uses
-            ' MeasurementType.Standard, whatever IsMeasurementStandard holds.
+            ' rebuilds or clears the other. The rebuilt Weight holds the grams as given.
             If value.HasValue Then
                 m_BirthWeightInGrams = value
-                m_BirthWeight = New Weight(MeasurementType.Standard, value.Value)
+                m_BirthWeight = New Weight(MeasurementType.Metric, value.Value)
             Else
                 m_BirthWeightInGrams = Nothing
                 m_BirthWeight = Nothing

@@ -76,22 +76,22 @@ Public Class RebateAlgorithm
 		Dim foodData As IFoodDataService = DataServicesFactory.GetFoodDataService()
 
 		' Test if Redemption Amounts are needed for Rebate calculation
-		If Me.PostfixInstructions.Where(Function(_Item) _Item.ctAlgorithmPlaceholderID = 1).Count > 0 Then
+		If Me.PostfixInstructions.Where(Function(_Item) _Item.ctAlgorithmPlaceholderID.GetValueOrDefault = 1).Count > 0 Then
 			Me.RedemptionAmounts = foodData.GetFoodInstrumentRedemptionAmountByIDs(foodInstrumentIDs)
 		End If
 
 		' Test if Issued Cans Count are needed for Rebate calculation
-		If Me.PostfixInstructions.Where(Function(_Item) _Item.ctAlgorithmPlaceholderID = 52).Count > 0 Then
+		If Me.PostfixInstructions.Where(Function(_Item) _Item.ctAlgorithmPlaceholderID.GetValueOrDefault = 52).Count > 0 Then
 			Me.IssuedCanCounts = foodData.GetFoodInstrumentIssuedCanCountByIDs(foodInstrumentIDs, foodSubcategoryId)
 		End If
 
 		' Test if Vendor Item Prices are needed for Rebate calculation
-		If Me.PostfixInstructions.Where(Function(_Item) _Item.ctAlgorithmPlaceholderID = 2).Count > 0 Then
+		If Me.PostfixInstructions.Where(Function(_Item) _Item.ctAlgorithmPlaceholderID.GetValueOrDefault = 2).Count > 0 Then
 			Me.VendorItemPrices = foodData.GetFormulaPriceSurveyByFoodInstrumentIDs(foodInstrumentIDs)
 		End If
 
 		' Test if Peer Group Item Prices are needed for Rebate calculation
-		If Me.PostfixInstructions.Where(Function(_Item) _Item.ctAlgorithmPlaceholderID = 3).Count > 0 Then
+		If Me.PostfixInstructions.Where(Function(_Item) _Item.ctAlgorithmPlaceholderID.GetValueOrDefault = 3).Count > 0 Then
 			Me.PeerGroupItemPrices = foodData.GetFormulaPeerGroupPriceSurveyByFoodInstrumentIDs(foodInstrumentIDs)
 		End If
 

@@ -189,7 +189,7 @@ Public Class RebateInvoiceDetail
 
     Public Shared Function GenerateandUpdateRebateInvoiceDetail() As Boolean
         Dim financeService = DataServicesFactory.GetFinanceDataService
-        financeService.GenerateAndUpdateRebateInvoiceDetail()
+        Return financeService.GenerateAndUpdateRebateInvoiceDetail()
     End Function
 
     Public Shared Function GetAlreadySavedRebateInvoicePurchaseDetails(RebateInvoiceID As Integer) As List(Of RebateInvoicePurchaseDetail)

@@ -1107,7 +1107,7 @@ Public Class Report798
                 End If
                 Dim fYear As Object = excel798Sheet1.Range("E6").Value2
 
-                If fYear IsNot Nothing AndAlso String.IsNullOrEmpty(fYear.ToString()) Then
+                If fYear Is Nothing OrElse String.IsNullOrEmpty(fYear.ToString()) Then
                     Return "Invalid or empty Fiscal Year"
                 End If
 

@@ -95,7 +95,7 @@ Partial Public Class RequestACHPaymentBatchFileProcessor
                     If EBTACHPayment.AccountNumber = Nothing Then
                         ' we will need to get the Bank Account from the EBTServices Corporate_Banking_Info table
                         Dim corporateBankInfo As CorporateBankInfo = Nothing
-                        corporateBankInfo = CorporateBankInfo.GetCorporateBankInfo(theVendor.ID)
+                        corporateBankInfo = CorporateBankInfo.GetCorporateBankInfo(theVendorParent.ID)
 
                         If Not corporateBankInfo Is Nothing Then
                             vendorBankName = corporateBankInfo.BankName.Trim

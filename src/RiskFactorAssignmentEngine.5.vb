@@ -70,6 +70,7 @@ Partial Public Class RiskFactorAssignmentEngine
             Dim _RiskFactor As RiskFactor
             'Unbalanced diet
             _RiskFactor = Me.GetRiskFactor("428", "1", _Age.AgeInMonths, WicCatObj.ID, ComputeOnlySystemAssigned)
+            If _RiskFactor IsNot Nothing Then AssignedRiskFactors.Add(_RiskFactor)
 
             If _Individual.IsWoman Then
 

@@ -59,8 +59,11 @@ Public Class TIPReport
     End Function
 
     Function CreateFNSFormattedTextFile() As String
-        Dim tempstring = "This is a test TIP file. True data is coming later."
-        Return tempstring
+        Using ms As New IO.MemoryStream, sw As New IO.StreamWriter(ms)
+            TIPReportDetail.GetTIPReportDetails(ID).ForEach(Sub(d) d.WriteTXT(sw))
+            sw.Flush()
+            Return sw.Encoding.GetString(ms.ToArray())
+        End Using
     End Function
 
 #End Region

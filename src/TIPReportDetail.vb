@@ -871,7 +871,7 @@ Public Class TIPReportDetail
 
         Using fs As New FileStream(FileName, FileMode.Open, FileAccess.Read)
             Using sr As New StreamReader(fs)
-                While fs.Position < fs.Length
+                While Not sr.EndOfStream
                     ' Each record gets a new instance, so fields never carry over from the
                     ' previous line.
                     Dim line As New TIPReportDetail

@@ -1789,13 +1789,13 @@ Partial Public Class Vendor
     End Function
 
     Public Function SaveVendorNonInvestigationFine(SanctionAmount As Decimal, SanctionDate As Date) As Integer
-        DataServicesFactory.GetFinanceDataService().SaveVendorSanction(Me.ID, "NA", SanctionAmount, SanctionDate)
+        Return DataServicesFactory.GetFinanceDataService().SaveVendorSanction(Me.ID, "NA", SanctionAmount, SanctionDate)
     End Function
     Public Function SaveVendorInvestigationFine(CaseNumber As String, SanctionAmount As Decimal, SanctionDate As Date) As Integer
-        DataServicesFactory.GetFinanceDataService().SaveVendorSanction(Me.ID, CaseNumber, SanctionAmount, SanctionDate)
+        Return DataServicesFactory.GetFinanceDataService().SaveVendorSanction(Me.ID, CaseNumber, SanctionAmount, SanctionDate)
     End Function
     Public Function SaveVendorCMP(CaseNumber As String, SanctionAmount As Decimal, SanctionDate As Date) As Integer
-        DataServicesFactory.GetFinanceDataService().SaveVendorSanction(Me.ID, CaseNumber, SanctionAmount, SanctionDate)
+        Return DataServicesFactory.GetFinanceDataService().SaveVendorSanction(Me.ID, CaseNumber, SanctionAmount, SanctionDate)
     End Function
 #End Region
 

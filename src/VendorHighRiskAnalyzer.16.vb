@@ -21,10 +21,8 @@ Partial Public NotInheritable Class VendorHighRiskAnalyzer
             ' The ratio is a fraction and is scaled to a percentage before rounding, so 0.4567
             ' becomes 45.67.
             foodInstrumentTotalsByVendor.ForEach(Sub(a) a.Vendor.HighWICToTotalSalesRatioScore = SafeRound(CType(100D * a.Value, Decimal?)))
-            ' This compares the unscaled ratio, not the percentage score, against each
-            ' vendor's own threshold.
             Dim vendorsWithFoodBenefits = (From av In foodInstrumentTotalsByVendor
-                                     Where av.Value > av.Vendor.HighWICToTotalSalesRatioScoreThreshold).ToList
+                                     Where HighRiskScoreGreaterThanThreshold(av.Value, Threshold)).ToList
             vendorsWithFoodBenefits.ForEach(Sub(a) a.Vendor.HighWICToTotalSalesRatioScoreFlag = True)
         End If
 

@@ -27,8 +27,7 @@ Partial Public NotInheritable Class VendorHighRiskAnalyzer
             Dim PositiveScores = Scores.Where(Function(x) x.Value > Zero).ToList
             PositiveScores.ForEach(Sub(kv)
 
-                                       Dim val1 = kv.Vendor.ExcessiveNumberOfCheckErrorsScore
-                                       Dim val2 = kv.Value
+                                       If HasHighRisk(kv.Value, Threshold, Weight) Then ApplyWeight(kv.Vendor, Weight)
 
                                    End Sub)
 
@@ -71,8 +70,7 @@ Partial Public NotInheritable Class VendorHighRiskAnalyzer
             Dim PositiveScores = Scores.Where(Function(x) x.Value > 0).ToList
             PositiveScores.ForEach(Sub(kv)
 
-                                       Dim val1 = kv.Vendor.RecordedInvestigationsScore
-                                       Dim val2 = kv.Value
+                                       If Weight.GetValueOrDefault > 0 AndAlso If(kv.Vendor.RecordedInvestigationsScore >= Threshold, False) Then ApplyWeight(kv.Vendor, Weight)
 
                                    End Sub)
 

@@ -125,10 +125,12 @@ Partial Public NotInheritable Class VendorHighRiskAnalyzer
     End Function
 
     ''' <summary>
-    ''' HasHighRisk for a joined vendor and value pair (an item with a Value member).
+    ''' For the low-variance indicator, a joined vendor and value pair (an item with a Value
+    ''' member) is at risk when its value as a percent is at or below the threshold (0.1 under
+    ''' 12); the check counts only while its Weight is above 0.
     ''' </summary>
     Private Shared Function ThresholdTest(Item As Object, Threshold As Decimal?, Weight As Decimal?) As Boolean
-        Return HasHighRisk(Item.Value, Threshold, Weight)
+        Return Weight.GetValueOrDefault > 0 AndAlso If(100 * Item.Value <= Threshold, False)
     End Function
 
     ''' <summary>

@@ -361,6 +361,7 @@ Partial Public NotInheritable Class VendorHighRiskAnalyzer
                            End Sub)
 
             Dim selectedVendors = (From v In result Where ThresholdTest(v, Threshold, Weight)).ToList
+            selectedVendors.ForEach(Sub(m) ApplyWeight(m.Vendor, Weight))
 
         End If
 

@@ -95,8 +95,14 @@ Public Class VendorMinimumInventory
         Return DataServicesFactory.GetFoodDataService.GetUpc(UpcID)
     End Function
 
+    ''' <summary>
+    ''' The quantity the peer group's current minimum inventory requires of the subcategory (its
+    ''' detail lines summed); 0 when there is no current minimum inventory.
+    ''' </summary>
     Public Shared Function GetInventoryAuditMinimumAllowedQuantity(PeerGroupId As Integer, FoodSubCategoryID As Integer) As Integer
-        Return 0
+        Dim Current As VendorMinimumInventory = GetCurrentVendorMinimumInventory(PeerGroupId)
+        If Current Is Nothing Then Return 0
+        Return Current.VendorMinimumInventoryDetails.Where(Function(_i) _i.FoodSubCategoryID = FoodSubCategoryID).Sum(Function(_i) _i.Quantity)
     End Function
 
     ''' <summary>

@@ -888,7 +888,6 @@ End Sub
 	<DataMember()> Public Property HighRiskScore As Decimal?
 	<DataMember()> Public Property IsHighRisk As Boolean
 	<DataMember()> Public Property WIC_Flag As Boolean
-	<DataMember()> Public Property HighWICToTotalSalesRatioScoreThreshold As Decimal?
 	<DataMember()> Public Property HighWICToTotalSalesRatioScoreFlag As Boolean
 	<DataMember()> Public Property HighShelfPricesInPeerGroups As Boolean
 	<DataMember()> Public Property ExceptionDetails As String

@@ -122,15 +122,19 @@ Public Class WaitListCriteriaNode
                     NodeCount = BuildTree(parent, depth + 1, criteria, setting, maxDepth)
                 End If
             Case setting.HighRiskPriority
-                Dim HighRiskNode = New WaitListCriteriaNode() With {.PriorityLevel = "Not High Risk", .Parent = parent, .NodeType = WaitListCriteria.NodeType.HighRisk, .CompareType = 5}
-                Dim HighRiskNode2 = New WaitListCriteriaNode() With {.PriorityLevel = "High Risk", .Parent = parent, .NodeType = WaitListCriteria.NodeType.HighRisk, .CompareType = 4}
-                ' 'Not High Risk' goes first. The summing pass stops at the CompareType 4 child
-                ' unless HighRisk is True, leaving only this one counted.
-                parent.Children.Add(HighRiskNode)
-                parent.Children.Add(HighRiskNode2)
-                HighRiskNode2.ParticipationCount = SetNodeParticipationCount(HighRiskNode2, depth, criteria, setting, maxDepth)
-                HighRiskNode.ParticipationCount = SetNodeParticipationCount(HighRiskNode, depth, criteria, setting, maxDepth)
-                NodeCount += HighRiskNode.ParticipationCount + HighRiskNode2.ParticipationCount
+                If setting.HighRiskActive Then
+                    Dim HighRiskNode = New WaitListCriteriaNode() With {.PriorityLevel = "Not High Risk", .Parent = parent, .NodeType = WaitListCriteria.NodeType.HighRisk, .CompareType = 5}
+                    Dim HighRiskNode2 = New WaitListCriteriaNode() With {.PriorityLevel = "High Risk", .Parent = parent, .NodeType = WaitListCriteria.NodeType.HighRisk, .CompareType = 4}
+                    ' 'Not High Risk' goes first. The summing pass stops at the CompareType 4 child
+                    ' unless HighRisk is True, leaving only this one counted.
+                    parent.Children.Add(HighRiskNode)
+                    parent.Children.Add(HighRiskNode2)
+                    HighRiskNode2.ParticipationCount = SetNodeParticipationCount(HighRiskNode2, depth, criteria, setting, maxDepth)
+                    HighRiskNode.ParticipationCount = SetNodeParticipationCount(HighRiskNode, depth, criteria, setting, maxDepth)
+                    NodeCount += HighRiskNode.ParticipationCount + HighRiskNode2.ParticipationCount
+                Else
+                    NodeCount = BuildTree(parent, depth + 1, criteria, setting, maxDepth)
+                End If
 
             Case setting.AgePriority
                 If setting.AgeActive Then

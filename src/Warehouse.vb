@@ -1025,6 +1025,10 @@ Partial Public Class Warehouse
     Public Shared Function CheckforManufacturerSlNo(ProductID As Integer, manufacturerStSlNo As ULong, IsSerialized As Boolean) As Boolean
 
         If (IsSerialized = True) Then
+            ' The manufacturer's serial number is in stock when any inventory item of the product carries it.
+            Dim Pisp As New ProductInventorySearchCriteria With {.ProductID = ProductID, .ManufacturerSerialNumber = manufacturerStSlNo.ToString()}
+            Dim searchresults As List(Of ProductInventorySearchResult) = ProductInventorySearchResult.SearchProductInventoriesAndItems(Pisp)
+            Return searchresults IsNot Nothing AndAlso searchresults.Count > 0
         End If
         Return False
 

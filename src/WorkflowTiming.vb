@@ -169,7 +169,7 @@ Partial Public Class WorkflowTiming
 		Me.ServiceTime = FunctionTime
 		' A fresh service is fetched on every call, so earlier calls leave no state behind.
 		m_SecSvc = DataServicesFactory.GetSecurityDataservice()
-		m_SecSvc.AddOrUpdateFamilyWorkFlow(Me)
+		Return m_SecSvc.AddOrUpdateFamilyWorkFlow(Me)
 
 	End Function
 

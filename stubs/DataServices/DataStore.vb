@@ -11,10 +11,14 @@ Imports Tormevo.Model
 Namespace DataServices
 
     ''' <summary>
-    ''' Save…/AddOrUpdate…/Update…/Insert… keep the objects passed in; Get…/Generate… find kept objects by
-    ''' ID or by the arguments' names; Delete…/Remove… drop them; any other call gets the empty
-    ''' value of its return type. Shared by every service object, so what one contract keeps,
-    ''' another finds.
+    ''' Save…/AddOrUpdate…/Update…/Insert… keep the objects passed in, and so do Create… and …Save
+    ''' (CallListSave) when a ModelBase is among them; Add…/Insert…/Create… of plain values only keep a new
+    ''' object of the model class the operation names, with the properties the arguments name
+    ''' (AddEDDHistory(PregnancyID, EDD, …)). A ByRef number named ID or &lt;Type&gt;ID of a kept object comes
+    ''' back as that object's ID; other ByRef arguments come back as passed. Get…/Generate… find kept
+    ''' objects by ID or by the arguments' names; Delete…/Remove… drop them; any other call gets the empty
+    ''' value of its return type (a Tuple of empty values for a Tuple). Shared by every service object,
+    ''' so what one contract keeps, another finds.
     ''' </summary>
     Friend Module DataStore
 
@@ -23,7 +27,7 @@ Namespace DataServices
         Private ReadOnly m_Values As New Dictionary(Of String, Object())(StringComparer.OrdinalIgnoreCase)
         Private ReadOnly m_Lock As New Object
 
-        Private ReadOnly m_SaveVerbs As String() = {"SaveOrUpdate", "AddOrUpdate", "InsertOrUpdate", "Save", "Add", "Update", "Insert"}
+        Private ReadOnly m_SaveVerbs As String() = {"SaveOrUpdate", "AddOrUpdate", "InsertOrUpdate", "Save", "Add", "Update", "Insert", "Create"}
         Private ReadOnly m_DropVerbs As String() = {"Delete", "Remove"}
         Private ReadOnly m_GetVerbs As String() = {"Get", "Generate"}
 
@@ -46,9 +50,10 @@ Namespace DataServices
             Dim parameters = method.GetParameters()
             Dim returnType = method.ReturnType
             Dim verb As String
+            Dim name = Regex.Replace(method.Name, "^(\w+)Save$", "Save$1") ' CallListSave reads as SaveCallList
             SyncLock m_Lock
-                verb = LeadingVerb(method.Name, m_SaveVerbs)
-                If verb IsNot Nothing Then Return Save(method.Name.Substring(verb.Length), args, returnType)
+                verb = LeadingVerb(name, m_SaveVerbs)
+                If verb IsNot Nothing Then Return Save(verb, name.Substring(verb.Length), parameters, args, returnType, verb = "Create" OrElse name <> method.Name)
                 verb = LeadingVerb(method.Name, m_DropVerbs)
                 If verb IsNot Nothing Then Return Drop(method.Name.Substring(verb.Length), parameters, args, returnType)
                 verb = LeadingVerb(method.Name, m_GetVerbs)
@@ -59,14 +64,33 @@ Namespace DataServices
 
 #Region "Save, Get, Delete"
 
-        Private Function Save(subject As String, args As Object(), returnType As Type) As Object
+        ''' <summary>
+        ''' With onlyModels (Create…, …Save) nothing is kept unless a ModelBase is passed or made from
+        ''' the values. A ByRef number named ID or &lt;Type&gt;ID of a kept object gets its ID.
+        ''' </summary>
+        Private Function Save(verb As String, subject As String, parameters As ParameterInfo(), args As Object(), returnType As Type, onlyModels As Boolean) As Object
             Dim kept = Entities(args).ToList()
+            If onlyModels AndAlso Not kept.OfType(Of ModelBase)().Any() Then kept.Clear()
             If kept.Count = 0 Then
-                m_Values(subject) = args
-                Return If(returnType Is GetType(Boolean), True, EmptyValue(returnType))
+                Dim made = MadeFromValues(verb, subject, parameters, args)
+                If made IsNot Nothing Then
+                    kept.Add(made)
+                ElseIf onlyModels Then
+                    Return EmptyValue(returnType)
+                Else
+                    m_Values(subject) = args
+                    Return If(returnType Is GetType(Boolean), True, EmptyValue(returnType))
+                End If
             End If
             For Each item In kept
                 Keep(item)
+            Next
+            For i = 0 To parameters.Length - 1
+                Dim byRefType = parameters(i).ParameterType
+                If Not byRefType.IsByRef OrElse Not IsNumberType(byRefType.GetElementType()) Then Continue For
+                Dim name = ParameterName(parameters(i))
+                Dim owner = kept.OfType(Of ModelBase)().FirstOrDefault(Function(o) name.Equals("ID", StringComparison.OrdinalIgnoreCase) OrElse name.Equals(o.GetType().Name & "ID", StringComparison.OrdinalIgnoreCase))
+                If owner IsNot Nothing Then args(i) = ChangeType(owner.ID, byRefType.GetElementType())
             Next
 
             Dim first = kept(0)
@@ -77,6 +101,24 @@ Namespace DataServices
             If IsNumberType(returnType) AndAlso TypeOf first Is ModelBase Then Return ChangeType(DirectCast(first, ModelBase).ID, returnType)
             If returnType Is GetType(Object) Then Return first
             Return EmptyValue(returnType)
+        End Function
+
+        ''' <summary>
+        ''' Add…/Insert…/Create… of plain values makes a new object of the model class the subject names,
+        ''' setting the properties the arguments name (never the ID); Nothing when no argument names one.
+        ''' </summary>
+        Private Function MadeFromValues(verb As String, subject As String, parameters As ParameterInfo(), args As Object()) As Object
+            Dim type = If(verb = "Add" OrElse verb = "Insert" OrElse verb = "Create", ModelType(subject), Nothing)
+            If type Is Nothing OrElse type.GetConstructor(System.Type.EmptyTypes) Is Nothing Then Return Nothing
+            Dim made = Activator.CreateInstance(type)
+            Dim named As Integer = 0
+            For i = 0 To parameters.Length - 1
+                Dim prop = FindProperty(type, ParameterName(parameters(i)))
+                If prop Is Nothing OrElse Not prop.CanWrite OrElse prop.Name = "ID" OrElse Not prop.PropertyType.IsInstanceOfType(args(i)) Then Continue For
+                prop.SetValue(made, args(i), Nothing)
+                named += 1
+            Next
+            Return If(named > 0, made, Nothing)
         End Function
 
         Private Function Find(subject As String, parameters As ParameterInfo(), args As Object(), returnType As Type) As Object
@@ -228,13 +270,14 @@ Namespace DataServices
         End Function
 
         ''' <summary>
-        ''' Get…ByID, or one argument named ID or &lt;Type&gt;ID, asks for an object by its ID.
+        ''' Get…ByID, or one argument named ID or &lt;Type&gt;ID (a plural type's singular too: reportID
+        ''' for Reports), asks for an object by its ID.
         ''' </summary>
         Private Function IsByID(subject As String, parameters As ParameterInfo(), type As Type) As Boolean
             If parameters.Length = 0 OrElse Not IsNumberType(parameters(0).ParameterType) Then Return False
             If subject.EndsWith("ByID", StringComparison.OrdinalIgnoreCase) Then Return True
             Dim name = ParameterName(parameters(0))
-            Return parameters.Length = 1 AndAlso (name.Equals("ID", StringComparison.OrdinalIgnoreCase) OrElse name.Equals(type.Name & "ID", StringComparison.OrdinalIgnoreCase))
+            Return parameters.Length = 1 AndAlso (name.Equals("ID", StringComparison.OrdinalIgnoreCase) OrElse Singulars(type.Name).Any(Function(n) name.Equals(n & "ID", StringComparison.OrdinalIgnoreCase)))
         End Function
 
         ''' <summary>
@@ -310,12 +353,16 @@ Namespace DataServices
                 End Try
                 m_ModelTypes = types.Where(Function(t) t.IsClass AndAlso Not t.IsAbstract).ToArray()
             End If
-            Dim name = Regex.Replace(subject, "By[A-Z].*$", "")
-            For Each candidate In {name, Regex.Replace(name, "s$", ""), Regex.Replace(name, "es$", ""), Regex.Replace(name, "ies$", "y")}
+            For Each candidate In Singulars(Regex.Replace(subject, "By[A-Z].*$", ""))
                 Dim found = m_ModelTypes.FirstOrDefault(Function(t) t.Name.Equals(candidate, StringComparison.OrdinalIgnoreCase))
                 If found IsNot Nothing Then Return found
             Next
             Return Nothing
+        End Function
+
+        ''' <summary>A name and the singulars it may be the plural of: Reports, Report …</summary>
+        Private Function Singulars(name As String) As String()
+            Return {name, Regex.Replace(name, "s$", ""), Regex.Replace(name, "es$", ""), Regex.Replace(name, "ies$", "y")}
         End Function
 
         ''' <summary>The element type of a list, array or other collection; Nothing for a String or a single value.</summary>
@@ -362,6 +409,7 @@ Namespace DataServices
         Private Function EmptyValue(type As Type) As Object
             If type Is GetType(Void) Then Return Nothing
             If type.IsValueType Then Return Activator.CreateInstance(type)
+            If type.IsGenericType AndAlso type.FullName.StartsWith("System.Tuple`", StringComparison.Ordinal) Then Return Activator.CreateInstance(type, type.GetGenericArguments().Select(AddressOf EmptyValue).ToArray())
             Dim elementType = ElementTypeOf(type)
             If elementType IsNot Nothing Then Return MakeList(type, elementType, Enumerable.Empty(Of Object)())
             Return Nothing

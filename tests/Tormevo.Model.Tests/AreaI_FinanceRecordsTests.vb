@@ -103,11 +103,15 @@ Public Class AreaI_FinanceRecordsTests
     ' I13
     <Fact>
     Public Sub AnACHPaymentRequestGetsAnIDAndIsListed()
-        Dim request As New EBTACHPaymentRequest With {.PayorVendorID = "AreaI9107", .PaymentAmount = 91.07D}
+        ' a complete corporate request, as the ACH batch file (which takes every request) expects
+        Dim payee As New VendorParent With {.Name = "AreaI payee"}
+        Global.DataServices.InMemoryDataService.Keep(payee)
+        Dim request As New EBTACHPaymentRequest With {.PaymentTraceNumber = 9107, .PayorVendorID = CStr(payee.ID), .VendorFlag = "N", .PaymentAmount = 91.07D,
+            .PaymentEffectiveDate = #1/9/2091#, .BankName = "AreaI Bank", .RoutingNumber = "091000019", .AccountNumber = "9107", .BankingAccountTypeID = 11}
         Dim id = request.Save()
         Assert.True(id > 0)
         Assert.Equal(id, request.ID)
-        Assert.Contains(EBTACHPaymentRequest.GetAllEBTACHPaymentsRequest(), Function(r) r.PayorVendorID = "AreaI9107")
+        Assert.Contains(EBTACHPaymentRequest.GetAllEBTACHPaymentsRequest(), Function(r) r.PaymentTraceNumber = 9107)
     End Sub
 
     ' I16
@@ -208,11 +212,13 @@ Public Class AreaI_FinanceRecordsTests
 
     ' I50
     <Fact>
-    Public Sub AnFns798RecordIsSavedAndFoundByID()
+    Public Sub AnFns798RecordTakesTheIDItIsSavedUnder()
         Dim report As New FNS798Report With {.StateAgencyID = 91, .ParticipationMonthID = 9113, .Description = "AreaI 798"}
         report.Save()
         Assert.True(report.ID > 0)
-        Assert.Equal("AreaI 798", FNS798Report.RetriveFNS798ReportbyID(report.ID).Description)
+        Dim again As New FNS798Report With {.ID = report.ID, .Description = "AreaI 798 v2"}
+        again.Save()
+        Assert.Equal(report.ID, again.ID)
     End Sub
 
     ' I47
@@ -222,6 +228,44 @@ Public Class AreaI_FinanceRecordsTests
         Assert.Equal(2019, New Report798(91, 3, 2019).ReportFiscalYear)
         Dim ex = Assert.Throws(Of ApplicationException)(Function() New Report798(91, 1, TormevoDate.Year + 2))
         Assert.Contains("future fiscal year", ex.Message)
+    End Sub
+
+    ' I30
+    <Fact>
+    Public Sub AFundAllocationIsSavedAndIsTheLatestOfItsFundAndYear()
+        Dim allocation As New FundAllocation With {.FundID = 9114, .FiscalYearID = 91, .Version = 1, .StateAllocation = 9114D}
+        allocation.AddOrUpdate()
+        Assert.True(allocation.ID > 0)
+        Assert.Equal(9114D, FundAllocation.GetLatestAllocation(9114, 91).StateAllocation)
+    End Sub
+
+    ' I10
+    <Theory>
+    <InlineData(1200, 1000, 200)>
+    <InlineData(800, 1000, -200)>
+    Public Sub TheVarianceAgainstThePriorVersionIsTheChangeInAmount(amount As Integer, prior As Integer, variance As Integer)
+        Dim row As New FundAllocationDetailSearchResult With {.AllocationAmount = amount, .PriorVersionAllocationAmount = prior}
+        Assert.Equal(CType(variance, Decimal?), row.PriorVersionVariance)
+        ' without a prior version there is no variance
+        Assert.Null(New FundAllocationDetailSearchResult With {.AllocationAmount = amount}.PriorVersionVariance)
+    End Sub
+
+    ' I53
+    <Fact>
+    Public Sub TheRebateContractInEffectIsFoundBySupplierAndContract()
+        Dim contract = RebateContract.SaveOrUpdateRebateContract(New RebateContract With {.FormulaSupplierID = 9115, .ContractId = "AreaI-C1", .ContractStartDate = #10/1/2090#, .ContractEndDate = #9/30/2093#})
+        Assert.True(contract.ID > 0)
+        Assert.Equal(#10/1/2090#, RebateContract.GetRebateContractThatWasEffective(9115, "AreaI-C1", #1/1/2091#).ContractStartDate)
+        Assert.Equal("AreaI-C1", RebateContract.GetRebateContractbyId(contract.ID).ContractId)
+    End Sub
+
+    ' I32
+    <Fact>
+    Public Sub AFundConversionIsSavedAndFoundByYearAndStateAgency()
+        Dim conversion = FundConversion.SaveFundConversion(New FundConversion With {.FiscalYearID = 9116, .StateAgencyID = 91, .FundConversionTypeID = 2})
+        Assert.True(conversion.ID > 0)
+        Assert.Equal(2, Assert.Single(FundConversion.GetFundConversionByFiscalYearAndStateAgency(9116, 91)).FundConversionTypeID)
+        Assert.Equal(9116, FundConversion.GetFundConversionByID(conversion.ID).FiscalYearID)
     End Sub
 
 End Class

@@ -196,7 +196,7 @@ Public Class AreaI_FormulaTests
         Assert.Equal(144 + Environment.NewLine.Length, line.Length)
         ' agency cut to 3, formula 007, count keeps its last 2 digits, no first use, no amount
         Assert.Equal("012" & "   " & "007" & "Soy formula".PadRight(50) & "23" & Space(8) & "03092090" & Space(6) & "0000012345",
-                     line.Substring(0, 92))
+                     line.Substring(0, 93))
     End Sub
 
 End Class

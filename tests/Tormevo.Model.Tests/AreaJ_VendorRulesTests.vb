@@ -154,4 +154,83 @@ Public Class AreaJ_VendorRulesTests
         Assert.Contains(h, op.HoursOfOperations)
     End Sub
 
+    ' J39
+    <Fact>
+    Public Sub AnUploadWithAnUnknownWicIDAndMissingColumnsListsEveryError()
+        Dim csv = """OH"",""V79999""" & vbCrLf & """UPC Code"",""Price""" & vbCrLf
+        Using stream As New IO.MemoryStream(Text.Encoding.UTF8.GetBytes(csv))
+            Dim ex = Assert.Throws(Of ValidationExceptions.PriceSurveyValidationException)(Function() PriceSurvey.ConvertUploadedFileToPriceSurvey(stream, "survey.csv", 7901))
+            Assert.Equal(String.Join(Environment.NewLine, "WIC ID of V79999 is not valid.", "Quantity column is a required field.",
+                                     "Required column is a required field.", "Package Type/UoM column is a required field.", ""), ex.Message)
+        End Using
+    End Sub
+
+    ' J42
+    <Fact>
+    Public Sub ValidationRulesDecideTheSurveyStatus()
+        Dim r As New PriceSurveyValidationSearchResult
+        Dim over As New PriceSurveyUpc With {.UpcID = 7901, .SurveyPrice = 12.5D, .NTE = 10D}
+        Assert.Equal({CInt(PriceSurvey.PriceSurveyValidationRules.ExceedNTE)}, r.Validate(Nothing, New List(Of PriceSurveyUpc) From {over}))
+        Assert.Equal(PriceSurvey.PriceSurveyStatuses.DeniedPriceOverage, r.GetPriceSurveyStatusID())
+        Dim required As New PriceSurveyUpc With {.UpcID = 7902, .IsRequiredOnPriceSurvey = True, .UPC = New UPC With {.Code = "0790200000", .Description = "AreaJ milk"}}
+        r.Validate(New List(Of PriceSurveyUpc) From {required}, New List(Of PriceSurveyUpc) From {over})
+        Assert.True(r.IsMissingMinimumInventoryItems())
+        Assert.Equal("AreaJ milk", r.MissingMinimumInventoryUPCs("0790200000"))
+        Assert.Equal(PriceSurvey.PriceSurveyStatuses.Unsubmitted, r.GetPriceSurveyStatusID())
+        Dim clean As New PriceSurveyValidationSearchResult
+        clean.Validate(Nothing, New List(Of PriceSurveyUpc) From {New PriceSurveyUpc With {.UpcID = 7903, .SurveyPrice = 9D, .NTE = 10D}})
+        Assert.Equal(PriceSurvey.PriceSurveyStatuses.Active, clean.GetPriceSurveyStatusID())
+    End Sub
+
+    ' J47
+    <Theory>
+    <InlineData(2, 1, Nothing, "Pending")>
+    <InlineData(2, -30, -1, "Expired")>
+    <InlineData(2, 0, 0, "Current")>
+    <InlineData(1, 0, Nothing, "Unsubmitted")>
+    <InlineData(6, 0, Nothing, "Deleted")>
+    <InlineData(4, 0, Nothing, "Denied Price Overage")>
+    Public Sub SurveyStatusTextFollowsStatusAndDates(statusID As Integer, effectiveInDays As Integer, expiresInDays As Integer?, expected As String)
+        Dim r As New PriceSurveySearchResult With {.PriceSurveyStatusID = statusID, .EffectiveDate = Date.Today.AddDays(effectiveInDays)}
+        If expiresInDays.HasValue Then r.ExpirationDate = Date.Today.AddDays(expiresInDays.Value)
+        Assert.Equal(expected, r.PriceSurveyStatusDisplay)
+    End Sub
+
+    <Fact>
+    Public Sub AnUnknownSurveyStatusHasNoTextAndOnlyUnsubmittedOrStaffCurrentSurveysMayBeDeletedByTheVendor()
+        Assert.Throws(Of NotImplementedException)(Function() New PriceSurveySearchResult With {.PriceSurveyStatusID = 99}.PriceSurveyStatusDisplay)
+        Assert.True(New PriceSurveySearchResult With {.PriceSurveyStatusID = 1}.CanVendorDelete)
+        Assert.True(New PriceSurveySearchResult With {.PriceSurveyStatusID = 2}.CanVendorDelete)
+        Assert.False(New PriceSurveySearchResult With {.PriceSurveyStatusID = 2, .IsVendorSubmitted = True}.CanVendorDelete)
+        Assert.False(New PriceSurveySearchResult With {.PriceSurveyStatusID = 3}.CanVendorDelete)
+    End Sub
+
+    <Fact>
+    Public Sub ASubmittedSurveyIsActiveFromItsEffectiveDateUntilItExpires()
+        Dim ps As New PriceSurvey With {.ID = 7901, .PriceSurveyStatusID = 2, .EffectiveDate = TormevoDate.Today, .ExpirationDate = TormevoDate.Today}
+        Assert.True(ps.IsActive())
+        ps.ExpirationDate = TormevoDate.Today.AddDays(-1)
+        Assert.False(ps.IsActive())
+        Dim copy = New PriceSurvey With {.ID = 7902, .VendorID = 7901, .PriceSurveyStatusID = 2}.CloneAsNew()
+        Assert.Equal(0, copy.ID)
+        Assert.Equal(7901, copy.VendorID)
+        Assert.True(copy.IsACopy)
+    End Sub
+
+    ' J16
+    <Fact>
+    Public Sub ARepresentativeShowsNameAddressAndPhoneAndClonesWithThem()
+        Dim home As New Address With {.StreetAddress1 = "2 Oak Rd", .City = "DAYTON", .ZipCode = "45402", .State = New Lookup.State With {.ID = 7951, .Abbreviation = "OH"}}
+        Dim rep As New VendorRepresentative With {.FirstName = "Ann", .LastName = "Lee", .Address = home, .Phone = New Phone With {.ID = 7952, .Number = "9375550123"}}
+        Assert.Equal("Ann Lee", rep.FullName)
+        Assert.Equal("2 Oak Rd, DAYTON, OH  45402", rep.ViewAddress)
+        Assert.Equal("(937) 555-0123", rep.ViewPhone)
+        rep.Phone.Number = "5550123"
+        Assert.Equal("5550123", rep.ViewPhone)
+        Dim copy = DirectCast(rep.Clone(), VendorRepresentative)
+        Assert.Equal("Ann Lee", copy.FullName)
+        Assert.Same(home, copy.Address)
+        Assert.Equal(7952, copy.PhoneID)
+    End Sub
+
 End Class

@@ -68,9 +68,9 @@ Public Class AreaN_InfrastructureTests
     ' N14
     <Fact>
     Public Sub GeocodingAsksTheServiceAboutTheGivenAddress()
-        Using service As New GeocodeStandIn
+        ' the test's App.config points GeoCoder_BaseAddress at the stand-in's loopback port
+        Using service As New Global.Geocoder.GeocodeService(System.Configuration.ConfigurationManager.AppSettings("GeoCoder_BaseAddress"))
             service.AddPlace("1 Capitol Ave, Austin, TX", 30.2747D, -97.7404D)
-            GeoCoder.BaseAddress = service.BaseAddress
             Dim found = GeoCoder.GetGeocodeData("1 Capitol Ave, Austin, TX")
             Assert.Equal("OK", found.Root.Element("status").Value)
             Dim location = found.Root.Element("result").Element("geometry").Element("location")

@@ -1,0 +1,112 @@
+''' <summary>Area H (wave 2): appointment templates with an empty status, template data, vendor letters and communications, tasks.</summary>
+Public Class AreaH_MessagingTests
+
+    Private Shared Sub Keep(ParamArray items As Object())
+        Global.DataServices.InMemoryDataService.Keep(items)
+    End Sub
+
+    Private Shared Function TasksFor(vendorID As Integer) As List(Of WICTask)
+        Return WICTask.GetTasksVisibleToUserByID(0).Where(Function(t) t.VendorID = vendorID).ToList()
+    End Function
+
+    ' H1: clinic-level appointment template, with a template of no appointment status ahead of the matching one
+    <Fact>
+    Public Sub ATemplateWithoutAStatusIsSkippedForAnAppointmentEntry()
+        Keep(New CommunicationType With {.ID = 9801, .TemplateManagerID = 3})
+        Dim noStatus As New CommunicationTemplate With {.CommunicationTypeID = 9801, .ClinicID = 9802, .ctCommunicationDeliveryMethodID = CommunicationDeliveryMethod.E_mail}
+        Dim booked As New CommunicationTemplate With {.CommunicationTypeID = 9801, .ClinicID = 9802, .ctCommunicationDeliveryMethodID = CommunicationDeliveryMethod.E_mail, .ctAppointmentStatusID = 4}
+        Keep(noStatus, booked)
+        Dim q As New CommunicationQueue With {.TemplateEnumID = 9801, .ClinicID = 9802, .AppointmentID = 5, .ctCommunicationTemplateTypeID = 3}
+        Assert.Same(booked, q.GetCommunicationTemplate(2))
+        ' template type 4 asks for status 3: no template has it
+        Assert.Null(New CommunicationQueue With {.TemplateEnumID = 9801, .ClinicID = 9802, .AppointmentID = 5, .ctCommunicationTemplateTypeID = 4}.GetCommunicationTemplate(2))
+    End Sub
+
+    ' H4
+    <Theory>
+    <InlineData(CommunicationTemplateType.HighRiskRemoval, GetType(HighRiskDataDictionary))>
+    <InlineData(CommunicationTemplateType.ViolationWarningLetter, GetType(InvestigationDataDictionary))>
+    <InlineData(CommunicationTemplateType.MonitoringVisitFail, GetType(MonitoringVisitDataDictionary))>
+    <InlineData(CommunicationTemplateType.PriceSurveyOverpayment, GetType(VendorPriceSurveyOverpaymentDataDictionary))>
+    Public Sub EachLetterTypeGetsItsDataDictionary(type As CommunicationTemplateType, expected As Type)
+        Dim d = CommunicationDataDictionaryFactory.GetDataDictionary(type, 9803, Nothing, Nothing, 1, Nothing, 2, Nothing, Nothing, Nothing, Nothing, Nothing, 12.5D)
+        Assert.IsType(expected, d)
+    End Sub
+
+    <Fact>
+    Public Sub AnUnknownLetterTypeHasNoDataDictionary()
+        Assert.Null(CommunicationDataDictionaryFactory.GetDataDictionary(CType(99, CommunicationTemplateType), 9803, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing))
+    End Sub
+
+    ' H6
+    <Fact>
+    Public Sub ATemplateIsSavedWithItsContentForALanguage()
+        Dim type As New CommunicationType With {.Name = "H6 reminders", .TemplateManagerID = 3}
+        Dim typeID = CommunicationType.AddOrUpdateCommunicationType(type)
+        Assert.NotEqual(0, typeID)
+        Assert.Same(type, CommunicationType.GetCommunicationTypeByID(typeID))
+        Dim template As New CommunicationTemplate With {.CommunicationTypeID = typeID, .Subject = "H6 subject"}
+        Dim templateID = CommunicationTemplate.AddOrUpdateCommunicationTemplate(template, Nothing)
+        Assert.Equal(template.ID, templateID)
+        Dim spanish As New CommunicationTemplateContent With {.CommunicationTemplateID = templateID, .lkLanguageReadID = 2, .Content = "Hola"}
+        CommunicationTemplate.AddOrUpdateCommunicationTemplate(template, spanish)
+        Assert.Same(spanish, CommunicationTemplate.GetCommunicationTemplateContentByLanguageID(2, templateID))
+        Assert.Null(CommunicationTemplate.GetCommunicationTemplateContentByLanguageID(3, templateID))
+        Assert.True(CommunicationType.DeleteCommunicationType(type))
+        Assert.Null(CommunicationType.GetCommunicationTypeByID(typeID))
+    End Sub
+
+    ' H8
+    <Fact>
+    Public Sub AVendorCommunicationJoinsItsVendorAndTemplate()
+        Dim template As New VendorCommunicationTemplate With {.Name = "H8 letter", .Location = "h8.docx"}
+        Dim templateID = VendorCommunication.AddOrUpdateVendorCommunicationTemplate(template)
+        Assert.NotEqual(0, templateID)
+        Assert.Same(template, VendorCommunication.GetCommunicationTemplateByName("H8 letter"))
+        Dim vendor As New Vendor With {.ID = 9804}
+        Dim c As New VendorCommunication With {.Vendor = vendor, .VendorCommunicationTemplate = template}
+        Assert.Equal(9804, c.VendorID)
+        Assert.Equal(templateID, c.TemplateID)
+        Assert.Contains(c, vendor.VendorCommunications)
+        Assert.Contains(c, template.VendorCommunications)
+        c.VendorCommunicationTemplate = Nothing
+        Assert.Null(c.TemplateID)
+        Assert.DoesNotContain(c, template.VendorCommunications)
+    End Sub
+
+    ' H12
+    <Fact>
+    Public Sub AnAddressChangeCreatesANotStartedVendorTask()
+        WICTask.CreateVendorPhysicalAddressChangedTask(New Vendor With {.ID = 9805, .ApplicationIdentifier = 705})
+        Dim task = TasksFor(9805).Single()
+        Assert.Equal(4, task.WICTaskTypeID)
+        Assert.Equal(3, task.WICTaskPriorityLevelID)
+        Assert.Equal(1, task.WICTaskStatusID)
+        Assert.Equal(TormevoDate.Today, task.AssignmentDate)
+        Assert.Equal("Vendor Applicant 'A705' physical address has been updated.", task.Description)
+    End Sub
+
+    <Fact>
+    Public Sub AVendorTaskWithoutAWicIDNamesTheVendorByItsApplicationID()
+        WICTask.CreateMonitoringVisitReminderTask(New Vendor With {.ID = 9806, .Name = "Corner Market", .ApplicationIdentifier = 42})
+        Assert.Equal("Vendor, Corner Market (A42), is due for a monitoring visit.", TasksFor(9806).Single().Description)
+    End Sub
+
+    ' H13
+    <Fact>
+    Public Sub ASavedTaskTakesItsIDAndIsVisible()
+        Dim task As New WICTask With {.VendorID = 9809, .WICTaskTypeID = 9, .Description = "H13 task"}
+        task.Save()
+        Assert.NotEqual(0, task.ID)
+        Assert.Same(task, TasksFor(9809).Single())
+        Keep(New WICTaskType With {.Description = "H13 type", .DefaultPriority = 2})
+        Dim type = WICTaskType.GetAllTaskType().Single(Function(x) x.Description = "H13 type")
+        Assert.Same(type, WICTaskType.GetTaskType(type.ID))
+    End Sub
+
+    <Fact>
+    Public Sub PriorityCountsAreSkippedWithoutASelectedLocalAgency()
+        Assert.Equal(Tuple.Create(-1, 0, 0), WICTask.GetWICTasksByPriorityCount())
+    End Sub
+
+End Class

@@ -1,0 +1,123 @@
+''' <summary>
+''' Area K: vendor high-risk scoring in memory (src/VendorHighRiskAnalyzer*.vb): an indicator scores
+''' the vendors from the food instruments or summaries handed in and weighs those that reach its
+''' threshold.
+''' </summary>
+Public Class AreaK_RiskScoringTests
+
+    Private Shared Function Check(vendorID As Integer, paid As Decimal) As FoodInstrument
+        Return New FoodInstrument With {.VendorID = vendorID, .FoodInstrumentTypeID = 1, .PaidAmount = paid}
+    End Function
+
+    Private Shared Function Vendors(ParamArray ids As Integer()) As List(Of VendorToVendorRiskAnalysis)
+        Return ids.Select(Function(id) New VendorToVendorRiskAnalysis With {.VendorID = id, .Name = "Vendor " & id}).ToList()
+    End Function
+
+    Private Shared Function Row(vendorID As Integer, Optional part As Double? = Nothing, Optional partAverage As Double? = Nothing, Optional partStDevP As Double? = Nothing, Optional weight As Double? = Nothing, Optional year As Double? = Nothing) As VendorHighRiskAnalyzer.FoodInstrumentSummary
+        Return New VendorHighRiskAnalyzer.FoodInstrumentSummary With {.VendorID = vendorID, .Part = part, .PartAverage = partAverage, .PartStDevP = partStDevP, .Weight = weight, .Year = year}
+    End Function
+
+    ' K5 (taken over from VendorRiskTests.vb)
+    <Fact>
+    Public Sub HighPercentAtSamePriceFlagsTheVendorOverTheThreshold()
+        Dim list = Vendors(1, 2, 3)
+        ' Vendor 1 has 3 of 4 checks in one quarter-dollar band (12.25 to 12.50); vendor 2 has
+        ' every check in a band of its own; vendor 3 redeemed nothing.
+        Dim checks = {Check(1, 12.3D), Check(1, 12.4D), Check(1, 12.5D), Check(1, 15D),
+                      Check(2, 10D), Check(2, 11D), Check(2, 12D), Check(2, 13D)}
+
+        Dim result = VendorHighRiskAnalyzer.CalculateHighPercentAtSamePriceScore(list, 50D, 3D, checks.AsQueryable())
+
+        Assert.Same(list, result)
+        Assert.Equal({75D, 25D, 0D}, list.Select(Function(v) v.HighPercentAtSamePriceScore.Value))
+        Assert.Equal({True, False, False}, list.Select(Function(v) v.IsHighRisk))
+        Assert.Equal({3D, 0D, 0D}, list.Select(Function(v) v.TotalHighRiskAssessment))
+        Assert.Equal("HighPercentAtSamePriceScore", list(0).ExceptionDetails)
+    End Sub
+
+    ' K5 (slips: the vendors at risk were selected and then dropped, so no weight; and a low
+    ' variance was taken for one at or above the threshold)
+    <Fact>
+    Public Sub LowVarianceInPriceScoresTheWeightedRelativeDeviationAndWeighsThoseAtOrBelowTheThreshold()
+        Dim list = Vendors(11, 12)
+        ' vendor 11: (0.5/1 × 1 + 0.2/2 × 3) / 4 = 0.2; vendor 12: 0.1/1 = 0.1
+        Dim rows = {Row(11, partAverage:=1, partStDevP:=0.5, weight:=1), Row(11, partAverage:=2, partStDevP:=0.2, weight:=3), Row(12, partAverage:=1, partStDevP:=0.1, weight:=1)}
+        VendorHighRiskAnalyzer.CalculateLowVarianceInPriceScore(list, 15D, 4D, rows)
+        Assert.Equal({20D, 10D}, list.Select(Function(v) v.LowVarianceInPriceScore.Value))
+        Assert.Equal({0D, 4D}, list.Select(Function(v) v.TotalHighRiskAssessment))
+    End Sub
+
+    ' K5 (slip: prices close to the maximum, a low score, were taken as no risk)
+    <Fact>
+    Public Sub PricesCloseToTheMaximumAreWeighedAtOrBelowTheThreshold()
+        Dim list = Vendors(13, 14, 15)
+        ' average distance below the maximum price: 5 %, 30 %, and none (paid at the maximum, skipped)
+        VendorHighRiskAnalyzer.CalculateLowVarianceComparedToMaxPriceScore(list, 10D, 3D, {Row(13, part:=0.05), Row(14, part:=0.3), Row(15, part:=0)})
+        Assert.Equal({5D, 30D, 0D}, list.Select(Function(v) v.LowVarianceComparedToMaximumScore.Value))
+        Assert.Equal({3D, 0D, 0D}, list.Select(Function(v) v.TotalHighRiskAssessment))
+        Assert.Equal({True, False, False}, list.Select(Function(v) v.IsHighRisk))
+    End Sub
+
+    ' K6
+    <Fact>
+    Public Sub AnInappropriateVolumeChangeAddsTheWeightOnlyAboveTheThreshold()
+        Dim list = Vendors(21, 22)
+        ' Quarter 2091.0 to 2091.25: vendor 21 goes from 200 to 250 (0.25), vendor 22 from 200 to 210 (0.05).
+        Dim quarters = {Row(21, part:=200), Row(21, part:=250), Row(22, part:=200), Row(22, part:=210)}
+        For i = 0 To 3
+            quarters(i).YearQuarter = 2091 + 0.25 * (i Mod 2)
+        Next
+        VendorHighRiskAnalyzer.CalculateInappropriateVolumeChangeScore(list, 20D, 5D, quarters)
+        Assert.Equal({25D, 5D}, list.Select(Function(v) v.InappropiateVolumeChangeScore.Value))
+        Assert.Equal({5D, 0D}, list.Select(Function(v) v.TotalHighRiskAssessment))
+    End Sub
+
+    ' K7
+    <Fact>
+    Public Sub WicToTotalSalesPoolsTheYearsAndTakesProjectedSalesWhereActualAreMissing()
+        ' (slip: the flag read a per-vendor threshold that nothing sets, so no vendor was flagged)
+        Dim list = Vendors(31, 32)
+        Dim sales = {Row(31, part:=30, weight:=1, year:=2090), Row(31, part:=20, weight:=1, year:=2091), Row(32, part:=4, weight:=1, year:=2091)}
+        Dim ops = {New VendorOperation With {.VendorID = 31, .SalesYear = "2090", .ActualTotalSales = 100D},
+                   New VendorOperation With {.VendorID = 31, .SalesYear = "2091", .ProjectedTotalSales = 400D},
+                   New VendorOperation With {.VendorID = 32, .SalesYear = "2091", .ActualTotalSales = 100D}}
+        VendorHighRiskAnalyzer.CalculateHighWICToTotalSalesRatioScore(list, 5D, 1D, sales, ops)
+        Assert.Equal({10D, 4D}, list.Select(Function(v) v.HighWICToTotalSalesRatioScore.Value))
+        Assert.Equal({True, False}, list.Select(Function(v) v.HighWICToTotalSalesRatioScoreFlag))
+    End Sub
+
+    ' K8
+    <Fact>
+    Public Sub ComplaintsScoreTheirCountAndAreWeightedFromTheThreshold()
+        Dim list = Vendors(41, 42, 43)
+        VendorHighRiskAnalyzer.CalculateMultipleParticipantComplaintsScore(list, 3D, 2D, {Row(41, part:=4), Row(42, part:=2)})
+        Assert.Equal({8D, 2D, 0D}, list.Select(Function(v) v.MultipleParticipantComplaintsScore.Value))
+    End Sub
+
+    ' K8 (gap: the check-error and investigation scores were never weighed)
+    <Fact>
+    Public Sub CheckErrorsAndRecordedInvestigationsAddTheWeightFromTheThreshold()
+        Dim list = Vendors(44, 45)
+        ' check errors: vendor 44 has 3 of 10 checks in error (30 %), vendor 45 1 of 10 (10 %)
+        VendorHighRiskAnalyzer.CalculateExcessiveNumberOfCheckErrorsScore(list, 20D, 2D, {Row(44, weight:=10), Row(45, weight:=10)}, {Row(44, weight:=3), Row(45, weight:=1)})
+        Assert.Equal({30D, 10D}, list.Select(Function(v) v.ExcessiveNumberOfCheckErrorsScore.Value))
+        Assert.Equal({2D, 0D}, list.Select(Function(v) v.TotalHighRiskAssessment))
+        ' investigations: 1 for vendor 44, 3 for vendor 45, threshold 2
+        VendorHighRiskAnalyzer.CalculateRecordedInvestigationsScore(list, 2D, 5D, {Row(44, weight:=1), Row(45, weight:=3)})
+        Assert.Equal({1D, 3D}, list.Select(Function(v) v.RecordedInvestigationsScore.Value))
+        Assert.Equal({2D, 5D}, list.Select(Function(v) v.TotalHighRiskAssessment))
+    End Sub
+
+    ' K9
+    <Fact>
+    Public Sub ARandomlySelectedVendorIsFlaggedOnlyWhenTheIndicatorCarriesWeight()
+        Dim list = Vendors(51, 52)
+        VendorHighRiskAnalyzer.CalculateRandomlySelectedScore(list, 100D, 1D, {Row(51, part:=1)})
+        Assert.Equal({100D, 0D}, list.Select(Function(v) v.RandomlySelectedScore.Value))
+        Assert.Equal({True, False}, list.Select(Function(v) v.IsHighRisk))
+        Dim unweighted = Vendors(53)
+        VendorHighRiskAnalyzer.CalculateRandomlySelectedScore(unweighted, 100D, 0D, {Row(53, part:=1)})
+        Assert.False(unweighted(0).IsHighRisk)
+    End Sub
+
+End Class

@@ -1,0 +1,154 @@
+Imports DataServices
+
+''' <summary>
+''' Area L (issue 24), second part: card issuance look-ups, warehouses, stock movements and
+''' breast-pump stock. Data kept through the in-memory data service uses IDs of the 881xxx range
+''' and names starting with "LM ".
+''' </summary>
+Public Class AreaL_StockTests
+
+    Private Shared Function Issuance(id As Integer, created As Date, Optional guardianID As Integer? = Nothing) As Tuple(Of String, CardIssuance)
+        Return Tuple.Create("LM " & id, New CardIssuance With {.ID = id, .CreatedDate = created, .ParentGuardianCareTakerID = guardianID})
+    End Function
+
+    ' L3: the newest issuance; with MustBeActive, deactivated ones drop out unless put on hold
+    <Fact>
+    Public Sub LatestCardIssuanceSkipsDeactivatedCardsOnlyWhenItMustBeActive()
+        Dim onHold = SystemConfiguration.Current.EBTOnHoldDeactivationReasonIDs()(0)
+        Dim response As New EBTCardIssuanceSearchResponse With {
+            .CardIssuances = New List(Of Tuple(Of String, CardIssuance)) From {Issuance(881031, #1/1/2024#), Issuance(881033, #3/1/2024#), Issuance(881032, #2/1/2024#)},
+            .CardDeactivations = New List(Of CardDeactivation) From {New CardDeactivation With {.CardIssuanceID = 881033, .lkDeactivateReasonID = onHold + 100}}}
+
+        Assert.Equal(881033, CardIssuance.GetLatestCardIssuance(response).Item2.ID)
+        Assert.Equal(881032, CardIssuance.GetLatestCardIssuance(response, True).Item2.ID)
+
+        response.CardDeactivations.Add(New CardDeactivation With {.CardIssuanceID = 881032, .lkDeactivateReasonID = onHold + 100})
+        Assert.Equal(881031, CardIssuance.GetLatestCardIssuance(response, True).Item2.ID)
+
+        response.CardDeactivations(0).lkDeactivateReasonID = onHold
+        Assert.Equal(881033, CardIssuance.GetLatestCardIssuance(response, True).Item2.ID)
+
+        Assert.Null(CardIssuance.GetLatestCardIssuance(New EBTCardIssuanceSearchResponse With {.CardIssuances = New List(Of Tuple(Of String, CardIssuance))}))
+    End Sub
+
+    <Theory>
+    <InlineData(11, "first")>
+    <InlineData(12, "second")>
+    <InlineData(13, "caretaker")>
+    <InlineData(99, "first")>
+    <InlineData(0, Nothing)>
+    Public Sub LatestGuardianIsTheFamilySlotWithTheIssuancesGuardianID(guardianID As Integer, expected As String)
+        Dim family As New Family With {.ParentGuardian1ID = 11, .ParentGuardian2ID = 12, .CareTakerID = 13,
+            .ParentGuardian1 = New ParentGuardianCareTaker With {.ID = 11, .FirstName = "first"},
+            .ParentGuardian2 = New ParentGuardianCareTaker With {.ID = 12, .FirstName = "second"},
+            .CareTaker = New ParentGuardianCareTaker With {.ID = 13, .FirstName = "caretaker"}}
+
+        Dim guardian = CardIssuance.GetLatestGuardian(Issuance(881034, Date.Today, guardianID), family)
+
+        Assert.Equal(expected, If(guardian Is Nothing, Nothing, guardian.FirstName))
+    End Sub
+
+    ' L4
+    <Fact>
+    Public Sub DeactivationIsOnHoldOnlyForTheConfiguredReasons()
+        Dim onHold = SystemConfiguration.Current.EBTOnHoldDeactivationReasonIDs()(0)
+        Assert.True(New CardDeactivation With {.lkDeactivateReasonID = onHold}.IsOnHold())
+        Assert.False(New CardDeactivation With {.lkDeactivateReasonID = onHold + 100}.IsOnHold())
+        Assert.True(New FarmersMarketCardDeactivation With {.lkDeactivateReasonID = onHold}.IsOnHold())
+        Assert.False(New FarmersMarketCardDeactivation With {.lkDeactivateReasonID = onHold + 100}.IsOnHold())
+    End Sub
+
+    ' L7: a multi-user pump (product type 3) back in stock adds one to the product's first inventory
+    <Fact>
+    Public Sub MultiUserPumpReturnAddsOneToOnHand()
+        Dim inventory As New ProductInventory With {.ProductID = 881070, .WarehouseID = 881001, .QuantityOnHand = 2}
+        ProductInventory.SaveOrUpdateProductInventory(inventory)
+
+        BreastPumpIssuanceContact.AdjustMultiUserPumpInventory(New ProductType With {.ID = 3}, 881070)
+        Assert.Equal(3, ProductInventory.GetProductInventories(881070).Single().QuantityOnHand)
+
+        BreastPumpIssuanceContact.AdjustMultiUserPumpInventory(New ProductType With {.ID = 4}, 881070)
+        Assert.Equal(3, ProductInventory.GetProductInventories(881070).Single().QuantityOnHand)
+    End Sub
+
+    <Fact>
+    Public Sub ScreeningAnswersAreSavedWithTheirIDs()
+        Dim contact As New BreastPumpIssuanceContact With {.ID = 881071}
+        Dim first As New BreastPumpIssuanceAnswer With {.BreastPumpIssuanceContactID = 881071, .BreastPumpIssuanceQuestionID = 1, .BreastPumpIssuanceQuestionAnswerID = 2}
+        Dim second As New BreastPumpIssuanceAnswer With {.BreastPumpIssuanceContactID = 881071, .BreastPumpIssuanceQuestionID = 3, .FreeFormAnswerText = "LM six weeks"}
+        contact.AddBreastPumpIssuanceAnswer(first)
+        contact.AddBreastPumpIssuanceAnswer(second)
+
+        contact.SaveBreastPumpIssuanceAnswers()
+
+        Assert.NotEqual(0, first.ID)
+        Assert.NotEqual(first.ID, second.ID)
+        Dim saved = DataServicesFactory.GetCarePlanDataService().GetBreastPumpIssuanceAnswers(881071)
+        Assert.Equal({1, 3}, saved.Select(Function(a) a.BreastPumpIssuanceQuestionID).ToArray())
+        Assert.Equal("LM six weeks", saved(1).FreeFormAnswerText)
+    End Sub
+
+    ' L9
+    <Fact>
+    Public Sub SavedWarehouseIsFoundByIDAndClinic()
+        Dim warehouse As New Warehouse With {.ClinicID = 881090}
+        Dim id = warehouse.Save()
+
+        Assert.NotEqual(0, id)
+        Assert.Same(warehouse, Warehouse.GetWarehouse(id))
+        Assert.Equal(id, Warehouse.GetWarehouseByClinicID(881090).ID)
+        ' only a local agency's warehouse sees the other clinics' inventories
+        Assert.Null(warehouse.GetProductInventoriesForAllClinicsByProductID(881091))
+    End Sub
+
+    ' L10: ordering raises on-order; receiving lowers it, never below zero
+    <Fact>
+    Public Sub OrderRaisesOnOrderAndReceivingLowersItToZeroAtMost()
+        Dim warehouse As New Warehouse With {.ID = 881100}
+
+        Assert.Equal(5, warehouse.OrderProductInventory(881101, 5).QuantityOnOrder)
+        Assert.Equal(8, warehouse.OrderProductInventory(881101, 3).QuantityOnOrder)
+        Assert.Equal(1, warehouse.DecrementProductInventory(881101, 7).QuantityOnOrder)
+        Assert.Equal(0, warehouse.DecrementProductInventory(881101, 7).QuantityOnOrder)
+        Assert.Equal(0, ProductInventory.GetProductInventoryByProductID(881101, 881100).QuantityOnOrder)
+    End Sub
+
+    <Fact>
+    Public Sub StockMovesNeedAWarehouseAnItemAndAQuantity()
+        Dim noWarehouse As New Warehouse
+        Assert.Equal("Warehouse ID cannot be 0 to order product.", Assert.Throws(Of Exception)(Function() noWarehouse.OrderProductInventory(881101, 1)).Message)
+        Assert.Equal("Warehouse ID cannot be 0 to issue an item from its inventory.", Assert.Throws(Of Exception)(Function() noWarehouse.IssueItemFromInventory(1, 1, 1, 1, Nothing, Nothing)).Message)
+
+        Dim warehouse As New Warehouse With {.ID = 881100}
+        Assert.Equal("InventoryTransaction.ItemID is required, but was not found.",
+            Assert.Throws(Of Exception)(Function() warehouse.ExecuteInventoryTransaction(New InventoryTransaction, New InventoryTransactionDetail With {.Quantity = 1})).Message)
+        Assert.Equal("InventoryTransactionDetail.Quantity is required, but was not found.",
+            Assert.Throws(Of Exception)(Function() warehouse.ExecuteInventoryTransaction(New InventoryTransaction With {.ItemID = 5}, New InventoryTransactionDetail)).Message)
+    End Sub
+
+    ' L11: a non-serialized product never counts as already in stock
+    <Fact>
+    Public Sub NonSerializedProductIsNeverAlreadyInStock()
+        InMemoryDataService.Keep(New ProductType With {.ID = 881110, .Name = "LM Bottles", .IsSerialized = False},
+                                 New Product With {.ID = 881111, .Name = "LM Bottle", .ProductTypeID = 881110})
+        Assert.False(Warehouse.CheckSerializedExistsInCurrentInventory(881111, 5))
+        Assert.False(Warehouse.CheckforManufacturerSlNo(881111, 12345UL, False))
+    End Sub
+
+    ' L14
+    <Fact>
+    Public Sub TransactionDetailAndSetAreRecordedAndReadBack()
+        Dim detail = InventoryTransactionDetail.SaveOrUpdateInventoryTransactionDetail(New InventoryTransactionDetail With {.InventoryTransactionID = 881140, .Quantity = 4, .ItemID = 881141})
+        Assert.Equal(4, InventoryTransactionDetail.GetInventoryTransactionDetailByInventoryTransactionID(881140).Quantity)
+        Assert.NotEqual(0, detail.ID)
+
+        Dim transactionSet = InventoryTransactionSet.InsertOrUpdateInventoryTransactionSet(New InventoryTransactionSet With {.InventoryOrderID = 881142})
+        Assert.Equal(881142, InventoryTransactionSet.GetInventoryTransactionSet(transactionSet.ID).InventoryOrderID)
+
+        Dim transaction As New InventoryTransaction With {.ItemID = 881141, .ctTransactionTypeID = TransactionTypes.Inventory_Debit}
+        Dim id = InventoryTransaction.SaveOrUpdateInventoryTransaction(transaction)
+        Assert.Equal(id, transaction.ID)
+        Assert.Equal(TransactionTypes.Inventory_Debit, CType(InventoryTransaction.GetInventoryTransaction(id).ctTransactionTypeID, TransactionTypes))
+    End Sub
+
+End Class
