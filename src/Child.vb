@@ -81,7 +81,7 @@ Public Class Child
             ' service call.
             If m_PregnancyOutcomeID.HasValue AndAlso m_PregnancyOutcomeID > 0 Then
                 ' The id has been set, resolve it from cache
-                m_PregnancyOutcome = Cache.Retrieve(Of PregnancyOutcome)(m_PregnancyOutcome.ID)
+                m_PregnancyOutcome = Cache.Retrieve(Of PregnancyOutcome)(m_PregnancyOutcomeID.Value)
             Else
                 Dim dataSvc = DataServicesFactory.GetFamilyDataservice()
                 m_PregnancyOutcome = dataSvc.GetPregnancyOutcome(ID)

@@ -3496,6 +3496,9 @@ Partial Public Class Configuration
 
         'make sure what we just returned is not a reference to our lookup
         If HealthConditionsToReturn.Any Then
+            Dim ms As New System.IO.MemoryStream
+            Call New Runtime.Serialization.Formatters.Binary.BinaryFormatter().Serialize(ms, HealthConditionsToReturn)
+            HealthConditionsToReturn = DeserializeLookup(Of List(Of HealthCondition))(ms.ToArray())
             HealthConditionsToReturn.ForEach(Sub(x) x.CommentThreadID = Nothing)
         End If
 

@@ -24,13 +24,18 @@ Public Class FarmersMarketFIAndParticipation
 
         'Assign Participation IDs
         Dim iIndex As Integer = 0
+        Dim pIndex As Integer = 0
         ' Links take IDs in sequence across all participations, so their order must follow the
         ' instrument list; more links than IDs throws.
         For Each itempParticipation In listOfParticipation
             With itempParticipation
+                ' Each participation takes its returned ID in order, and its links point back to it.
+                .ID = ReturnObject.ParticipationIDs(pIndex)
+                pIndex += 1
                 For Each itempParticipationToInstruments In .ParticipationToFarmersMarketFoodInstruments
                     With itempParticipationToInstruments
                         .FarmersMarketFoodInstrumentID = ReturnObject.FMFoodInstrumentIDs(iIndex)
+                        .FarmersMarketParticipationID = itempParticipation.ID
                         iIndex += 1
                     End With
                 Next

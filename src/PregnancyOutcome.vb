@@ -476,6 +476,7 @@ Public Class PregnancyOutcome
 #Region "Business Methods"
     ''' <summary>
     ''' Looks for a single mother and links the child to her only unlinked outcome.
+    ''' True when the child was linked.
     ''' </summary>
     Public Shared Function ConnectChild(ByVal Child As Child, ByVal Family As Family) As Boolean
         If Not Child.IsFosterChild Then
@@ -491,6 +492,7 @@ Public Class PregnancyOutcome
                     ' or several, the match would be ambiguous, so nothing happens.
                     If _PregnancyOutcomes.Count = 1 Then
                         Child.LinkPregnancyOutcome(_PregnancyOutcomes(0))
+                        Return True
                     End If
                 End If
             End If

@@ -66,10 +66,10 @@ Partial Public Class RequestACHPaymentBatchFileProcessor
                     If EBTACHPayment.AccountNumber = Nothing Then
                         ' we will need to get the Bank Account from the EBTServices Vendor_Banking_Info table
                         Dim vendorBankInfo As VendorBankInfo = Nothing
-                        vendorBankInfo = VendorBankInfo.GetVendorBankInfo(theVendor.ID)
+                        If theVendor IsNot Nothing Then vendorBankInfo = VendorBankInfo.GetVendorBankInfo(theVendor.ID)
 
-                        ' If no bank record is found, the account stays Nothing and the request is
-                        ' skipped below.
+                        ' If the vendor or its bank record is not found, the account stays Nothing
+                        ' and the request is skipped below.
                         If Not vendorBankInfo Is Nothing Then
                             vendorBankName = vendorBankInfo.BankName.Trim
                             vendorRoutingNumber = vendorBankInfo.BankRoutingNumber.Trim
@@ -126,7 +126,7 @@ Partial Public Class RequestACHPaymentBatchFileProcessor
                         If (Not theVendor Is Nothing) AndAlso Not (theVendor.Name Is Nothing) AndAlso theVendor.Name.Length > 22 Then
                             vendorName = theVendor.Name.Substring(0, 22)
                         Else
-                            vendorName = theVendor.Name
+                            vendorName = theVendor?.Name
                         End If
                     Else
                         trimmedCorporateID = EBTACHPayment.PayorVendorID

@@ -85,7 +85,7 @@ Partial Public Class RiskFactorAssignmentEngine
                                 ' value first and the configured threshold second. Keep that order
                                 ' when adding checks.
                                 Dim BirthWeightCHK As Func(Of Decimal, Decimal, Boolean) = GetOperator(_Pregnancy1.AssignmentThreshold.Operator.OperatorNameEnum)
-                                If ((_Pregnancy1.AssignmentThreshold.UnitOfMeasureID = UnitOfMeasureTypeEnum.Pounds) AndAlso (BirthWeightCHK.Invoke(item.BirthWeight.TotalWeightInOunces, _Pregnancy1.AssignmentThreshold.Value))) OrElse ((_Pregnancy1.AssignmentThreshold.UnitOfMeasureID = UnitOfMeasureTypeEnum.Ounces) AndAlso BirthWeightCHK.Invoke(item.BirthWeight.TotalWeightInOunces, _Pregnancy1.AssignmentThreshold.Value * 16)) Then
+                                If ((_Pregnancy1.AssignmentThreshold.UnitOfMeasureID = UnitOfMeasureTypeEnum.Ounces) AndAlso (BirthWeightCHK.Invoke(item.BirthWeight.TotalWeightInOunces, _Pregnancy1.AssignmentThreshold.Value))) OrElse ((_Pregnancy1.AssignmentThreshold.UnitOfMeasureID = UnitOfMeasureTypeEnum.Pounds) AndAlso BirthWeightCHK.Invoke(item.BirthWeight.TotalWeightInOunces, _Pregnancy1.AssignmentThreshold.Value * 16)) Then
                                     _RiskFactorsAssigned.Add(_Pregnancy1)
                                 End If
                             End If

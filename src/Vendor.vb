@@ -1682,6 +1682,7 @@ Partial Public Class Vendor
     ''' </summary>
     Public Shared Function GetVendor(ByVal ID As Integer) As Vendor
         Dim _Result As Vendor = DataServicesFactory.GetVendorDataservice().GetVendor(ID)
+        If _Result Is Nothing Then Return Nothing
 
         _Result.VendorAppeals = DataServicesFactory.GetVendorDataservice().GetVendorAppeals(ID)
         _Result.VendorDisqualifications = DataServicesFactory.GetVendorDataservice().GetDisqualifications(ID)

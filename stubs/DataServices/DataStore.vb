@@ -16,7 +16,9 @@ Namespace DataServices
     ''' object of the model class the operation names, with the properties the arguments name
     ''' (AddEDDHistory(PregnancyID, EDD, …)). A ByRef number named ID or &lt;Type&gt;ID of a kept object comes
     ''' back as that object's ID; other ByRef arguments come back as passed. Get…/Generate… find kept
-    ''' objects by ID or by the arguments' names; Delete…/Remove… drop them; any other call gets the empty
+    ''' objects by ID or by the arguments' names (with no arguments, the first kept one; Food lists by a
+    ''' typeID argument: the food type of their category), a Tuple as the last one of its type kept (else a
+    ''' Tuple of empty values); Delete…/Remove… drop them; any other call gets the empty
     ''' value of its return type (a Tuple of empty values for a Tuple). Shared by every service object,
     ''' so what one contract keeps, another finds.
     ''' </summary>
@@ -126,15 +128,20 @@ Namespace DataServices
             If returnType Is GetType(Byte()) AndAlso subject.IndexOf("Lookup", StringComparison.OrdinalIgnoreCase) >= 0 Then Return LookupBytes(args)
 
             Dim elementType = ElementTypeOf(returnType)
+            If elementType Is GetType(Food) AndAlso parameters.Length > 0 AndAlso ParameterName(parameters(0)).Equals("typeID", StringComparison.OrdinalIgnoreCase) Then
+                ' GetFoodListFor…(typeID, …): a food's type is worked out from its category (FoodCategory.DetermineFoodTypeID)
+                Return MakeList(returnType, elementType, m_Items.Where(Function(o) TypeOf o Is Food AndAlso FoodCategory.DetermineFoodTypeID(DirectCast(o, Food).FoodCategoryID) = CInt(args(0))).ToList())
+            End If
             If elementType IsNot Nothing Then
                 Return MakeList(returnType, elementType, m_Items.Where(Function(o) elementType.IsInstanceOfType(o) AndAlso Matches(o, parameters, args, False)).ToList())
             End If
 
+            If IsTupleType(returnType) Then Return If(m_Items.LastOrDefault(Function(o) returnType.IsInstanceOfType(o)), EmptyValue(returnType))
             If IsObjectType(returnType) Then
                 If IsByID(subject, parameters, returnType) Then
                     Return m_Items.FirstOrDefault(Function(o) returnType.IsInstanceOfType(o) AndAlso HasID(o, args(0)))
                 End If
-                Return m_Items.FirstOrDefault(Function(o) returnType.IsInstanceOfType(o) AndAlso Matches(o, parameters, args, True))
+                Return m_Items.FirstOrDefault(Function(o) returnType.IsInstanceOfType(o) AndAlso Matches(o, parameters, args, parameters.Length > 0))
             End If
 
             Dim values As Object() = Nothing
@@ -409,10 +416,14 @@ Namespace DataServices
         Private Function EmptyValue(type As Type) As Object
             If type Is GetType(Void) Then Return Nothing
             If type.IsValueType Then Return Activator.CreateInstance(type)
-            If type.IsGenericType AndAlso type.FullName.StartsWith("System.Tuple`", StringComparison.Ordinal) Then Return Activator.CreateInstance(type, type.GetGenericArguments().Select(AddressOf EmptyValue).ToArray())
+            If IsTupleType(type) Then Return Activator.CreateInstance(type, type.GetGenericArguments().Select(AddressOf EmptyValue).ToArray())
             Dim elementType = ElementTypeOf(type)
             If elementType IsNot Nothing Then Return MakeList(type, elementType, Enumerable.Empty(Of Object)())
             Return Nothing
+        End Function
+
+        Private Function IsTupleType(type As Type) As Boolean
+            Return type.IsGenericType AndAlso type.FullName.StartsWith("System.Tuple`", StringComparison.Ordinal)
         End Function
 
         Private Function IsNumberType(valueType As Type) As Boolean

@@ -158,7 +158,9 @@ Public Class AreaA_GrowthTests
         Keep(New WeightToAge With {.GenderValue = "F", .AgeInMonths = 5.5D, .L = 1D, .M = 7D, .S = 0.1D},
              New WeightToAge With {.GenderValue = "F", .AgeInMonths = 6.5D, .L = 1D, .M = 7D, .S = 0.1D})
         Cache.RemoveList(GetType(WeightToAge), 0)
-        Dim girl As New Child With {.DateOfBirth = #1/1/2024#, .GenderValue = "F"}
+        ' An unsaved child looks up her birth outcome and hangs it on her application.
+        RiskSetup.Ensure()
+        Dim girl As New Child With {.DateOfBirth = #1/1/2024#, .GenderValue = "F", .Application = New Application}
         Dim c As New ChildAnthropometricContact With {.Child = girl, .MeasurementDate = #1/1/2024#.AddDays(183), .Weight = New Weight(MeasurementType.Metric, 7700D)}
         Assert.Equal(84.1D, c.WeightToAgePercentile)
         ' No weight: no percentile.

@@ -61,6 +61,39 @@ Public Class AreaA_RiskTests
         Assert.Throws(Of ArgumentException)(Function() Engine().AssignBioChemicalRiskFactors(Nothing, False))
     End Sub
 
+    ' ---- A41/A18 low Hct or Hb of a pregnant woman within the cutoff days ----
+
+    <Fact>
+    Public Sub LowHematocritOfAPregnantWomanCountsOnlyWithinTheCutoffDays()
+        ' Cut-off row for P at 1-14 weeks: Hct 33 + altitude 1 = 34. A Hct of 33.5 is low.
+        Dim woman = RiskSetup.PregnantWomanAtTheAltitudeClinic()
+        woman.Application.BloodworkContact = New BloodworkContact With {.Hematocrit = 33.5D, .CollectedDate = Today()}
+        Assert.Equal({"201"}, Codes(Engine().AssignBioChemicalRiskFactors(woman, False)))
+        ' Blood work older than the cutoff days no longer counts.
+        woman.Application.BloodworkContact = New BloodworkContact With {.Hematocrit = 33.5D, .CollectedDate = Today().AddDays(-(RiskCatalogue.BioChemicalCutOffDays + 1))}
+        Assert.Empty(Engine().AssignBioChemicalRiskFactors(woman, False))
+        ' A normal Hct gives nothing.
+        woman.Application.BloodworkContact = New BloodworkContact With {.Hematocrit = 34D, .CollectedDate = Today()}
+        Assert.Empty(Engine().AssignBioChemicalRiskFactors(woman, False))
+    End Sub
+
+    ' ---- A42 stillbirth by birth weight (pounds and ounces) ----
+
+    <Theory>
+    <InlineData(5, 0, True)>
+    <InlineData(5, 8, False)>
+    <InlineData(6, 0, False)>
+    Public Sub StillbirthFactorFromAPoundThreshold(pounds As Integer, ounces As Integer, expected As Boolean)
+        ' 321.2 for category N: a past outcome under 5.5 lb (88 oz), weighed in lb/oz.
+        Dim id = 93900 + pounds * 16 + ounces
+        Dim woman As New Woman With {.ID = id, .WicCategory = WicCategory.N, .DateOfBirth = Today().AddYears(-28), .Family = New Family}
+        Dim past As New Pregnancy With {.WomanID = id, .DeliveryDate = Today().AddYears(-2)}
+        past.PregnancyOutcomes.Add(New PregnancyOutcome With {.IsMeasurementStandard = True, .BirthWeight = New Weight(MeasurementType.Standard, pounds, ounces)})
+        ' A saved woman's application is found by her ID.
+        DataServices.InMemoryDataService.Keep(past, New Application With {.IndividualID = id})
+        Assert.Equal(expected, Codes(Engine().AssignClinicalOrMedicalRiskFactors(woman, False)).Contains("321"))
+    End Sub
+
     ' ---- A42 clinical and obstetric history ----
 
     <Fact>
@@ -187,6 +220,29 @@ Friend Module RiskSetup
         Return m_Factors.Single(Function(f) f.ID = id)
     End Function
 
+    ''' <summary>
+    ''' A pregnant woman (LMP 10 weeks ago) of a family whose clinic has altitude adjustment 9401
+    ''' (Hct +1, Hb +0.5); anemia cut-off 9402 for P at 1-14 weeks: Hct 33, Hb 11, high risk 30, 10.
+    ''' </summary>
+    Public Function PregnantWomanAtTheAltitudeClinic() As Woman
+        Ensure()
+        SyncLock m_Lock
+            If Not Lookup.AnemiaCutOff.AnemiaCutOffs.Any(Function(c) c.ID = 9402) Then
+                Dim adjustment As New Lookup.AltitudeBloodWorkAdjustment With {.ID = 9401, .HematocritThreshold = 1D, .HemoglobinThreshold = 0.5D}
+                DataServices.InMemoryDataService.Keep(adjustment,
+                    New Lookup.AnemiaCutOff With {.ID = 9402, .WICCategoryID = 1, .RiskAgeCategoryID = 9301, .WeeksInGestationLowValue = 1, .WeeksInGestationHighValue = 14,
+                                                  .HematocritThreshold = 33D, .HemoglobinThreshold = 11D, .HighRiskHematocritThreshold = 30D, .HighRiskHemoglobinThreshold = 10D})
+                Dim adjustments = Lookup.AltitudeBloodWorkAdjustment.AltitudeBloodWorkAdjustments
+                If Not adjustments.Any(Function(a) a.ID = 9401) Then adjustments.Add(adjustment)
+                Cache.RemoveList(GetType(Lookup.AnemiaCutOff), 0)
+            End If
+        End SyncLock
+        Dim woman As New Woman With {.WicCategory = WicCategory.P, .DateOfBirth = TormevoDate.Today.Date.AddYears(-30),
+                                     .Family = New Family With {.Clinic = New Clinic With {.AltitudeBloodWorkAdjustmentID = 9401}}}
+        woman.Application = New Application With {.Pregnancy = New Pregnancy With {.LMP = TormevoDate.Today.Date.AddDays(-70), .Woman = woman}}
+        Return woman
+    End Function
+
     Public Sub Ensure()
         SyncLock m_Lock
             If m_Done Then Return
@@ -242,6 +298,9 @@ Friend Module RiskSetup
             Dim c335 = Code(9327, "335", "1", False)
             Add(9381, c335, 2, 9301, Threshold(9328, "Greater Than", 2D, 0), True, 1)
             Add(9382, c335, 3, 9301, Threshold(9329, "Greater Than", 2D, 0), True, 2)
+            ' 201 low Hct/Hb (pregnant women); 321.2 stillbirth weight (category N): < 5.5 lb.
+            Add(9383, Code(9330, "201", "1", True), 1, 9301, Nothing, True, 1)
+            Add(9384, Code(9331, "321", "2", False), 3, 9301, Threshold(9332, "Less Than", 5.5D, UnitOfMeasureTypeEnum.Pounds), True, 1)
             Dim condition As New Lookup.HealthCondition With {.ID = 9361, .RiskCodeID = 9324}
             DataServices.InMemoryDataService.Keep(condition)
             If Not Configuration.Current.HealthConditions.Any(Function(h) h.ID = 9361) Then Configuration.Current.HealthConditions.Add(condition)

@@ -40,7 +40,10 @@ Public Class AreaB_ContactsTests
     ' B56
     <Fact>
     Public Sub ParticipationPrecedesARecentCertificationOnlyWhenThePersonWasNotCertifiedInTheWindow()
-        Keep(New ParticipationMonth With {.Year = 2093, .Month = 3})
+        Dim march As New ParticipationMonth With {.Year = 2093, .Month = 3}
+        Keep(march)
+        ' the configuration may have read its months before this test kept one
+        If Not Configuration.Current.ParticipationMonths.Any(Function(m) m.Year = 2093 AndAlso m.Month = 3) Then Configuration.Current.ParticipationMonths.Add(march)
         Dim person As New Woman With {.ID = 87006}
         Dim early As New Certification With {.StartDate = #2/20/2093#}
         Assert.False(Participation.DetermineIfParticipationPreceedsCertification(person, early, #3/31/2093#))
@@ -78,7 +81,9 @@ Public Class AreaB_ContactsTests
     ' B32
     <Fact>
     Public Sub ARegistryRefreshKeepsNamesThatDifferOnlyInPunctuationAndTakesTheBirthDate()
-        Keep(New Lookup.LanguageRead With {.ID = 87908, .Name = "French Creole"})
+        Dim creole As New Lookup.LanguageRead With {.ID = 87908, .Name = "French Creole"}
+        Keep(creole)
+        If Not Configuration.Current.LanguagesRead.Any(Function(l) l.ID = 87908) Then Configuration.Current.LanguagesRead.Add(creole)
         Dim kid As New Child With {.FirstName = "Ann", .LastName = "O'Brien", .DateOfBirth = #1/1/2090#, .GenderValue = "F"}
         kid.Family = New Family
         Dim person As New CndsPerson With {.Identifier = "87008", .CheckDigit = "4", .FirstName = "ANNA", .LastName = "OBRIEN", .MiddleInitial = "",

@@ -102,6 +102,21 @@ Public Class AreaF_TemplatesTests
         Assert.Null(New NutritionEducationClassAttendee().Individual)
     End Sub
 
+    ' F16
+    <Fact>
+    Public Sub ClassTopicsAreTheTopicsTaughtInGroups()
+        Dim group As New NutritionEducationTopic With {.Description = "F16 group topic", .NutritionEducationTopicMethods = New List(Of NutritionEducationTopicMethod) From {New NutritionEducationTopicMethod With {.MethodID = 1}, New NutritionEducationTopicMethod With {.MethodID = 3}}}
+        Dim oneToOne As New NutritionEducationTopic With {.Description = "F16 one-to-one topic", .NutritionEducationTopicMethods = New List(Of NutritionEducationTopicMethod) From {New NutritionEducationTopicMethod With {.MethodID = 1}}}
+        Keep(group, oneToOne)
+        Cache.RemoveList(GetType(NutritionEducationTopic), 0)
+        Try
+            Dim topics = AppointmentModule.GetNutritionEducationTopicsByClassType().Where(Function(x) x.Description.StartsWith("F16")).ToList()
+            Assert.Same(group, topics.Single())
+        Finally
+            Cache.RemoveList(GetType(NutritionEducationTopic), 0)
+        End Try
+    End Sub
+
     ' F19
     <Fact>
     Public Sub ACopiedClassTemplateOwnsNewSlotsAndAssets()

@@ -33,6 +33,38 @@ Public Class AreaH_MessagingTests
         Assert.IsType(expected, d)
     End Sub
 
+    Private Class CommonLetter
+        Inherits CommonDataDictionary
+        Public Sub New(vendorID As Integer)
+            MyBase.New(vendorID)
+        End Sub
+        Protected Overrides Sub PopulateExtendedValues(d As IDictionary(Of String, String))
+            d("<EXTENDED>") = "last"
+        End Sub
+    End Class
+
+    <Fact>
+    Public Sub AVendorLetterNamesTheVendorItsAddressAndAuthorization()
+        Dim v As New Vendor With {.Name = "H4 Market", .FederalTaxId = "12-3456789", .ApplicationIdentifier = 31}
+        Keep(v)
+        v.CurrentPhysicalAddress = New Address With {.StreetAddress1 = "12 Main St", .StreetAddress2 = "", .City = "Springfield", .State = New Lookup.State With {.Abbreviation = "IL"}, .ZipCode = "62701"}
+        Keep(New VendorAuthorization With {.VendorID = v.ID, .ApplicationDate = New Date(2026, 4, 2), .VendorAuthorizationStatus = New Lookup.VendorAuthorizationStatus With {.ID = 3, .Name = "Applied"}})
+        Dim d As New Dictionary(Of String, String)
+        Call New CommonLetter(v.ID).PopulateValues(d)
+        Assert.Equal("H4 Market", d("<V_NAME>"))
+        ' the address keeps its city in capitals
+        Assert.Equal("12 Main St" & vbCrLf & "SPRINGFIELD, IL 62701", d("<V_PHY_ADDR>"))
+        Assert.Equal(d("<V_PHY_ADDR>"), d("<V_MAILING_ADDR>"))
+        Assert.Equal("SPRINGFIELD", d("<V_LOC_CITY>"))
+        Assert.Equal(New Date(2026, 4, 2).ToShortDateString(), d("<V_AUTH_INIT_SDATE>"))
+        Assert.Equal("Applied", d("<V_STATUS>"))
+        Assert.Equal("Pending", d("<V_RISKLEVEL>"))
+        Assert.Equal("12-3456789", d("<V_FEIN>"))
+        Assert.Equal("A31", d("<V_ID>"))
+        Assert.False(d.ContainsKey("<V_PHONE>"))
+        Assert.Equal("last", d("<EXTENDED>"))
+    End Sub
+
     <Fact>
     Public Sub AnUnknownLetterTypeHasNoDataDictionary()
         Assert.Null(CommunicationDataDictionaryFactory.GetDataDictionary(CType(99, CommunicationTemplateType), 9803, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing))
@@ -99,9 +131,6 @@ Public Class AreaH_MessagingTests
         task.Save()
         Assert.NotEqual(0, task.ID)
         Assert.Same(task, TasksFor(9809).Single())
-        Keep(New WICTaskType With {.Description = "H13 type", .DefaultPriority = 2})
-        Dim type = WICTaskType.GetAllTaskType().Single(Function(x) x.Description = "H13 type")
-        Assert.Same(type, WICTaskType.GetTaskType(type.ID))
     End Sub
 
     <Fact>

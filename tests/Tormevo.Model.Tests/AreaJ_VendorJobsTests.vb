@@ -22,7 +22,7 @@ Public Class AreaJ_VendorJobsTests
         Assert.Equal("AreaJ closed", VendorTermination.GetVendorTermination(id).Comment)
         Dim d = VendorDisqualification.Save(New VendorDisqualification With {.VendorID = 7803, .ReapplyDate = #1/1/2092#}, True)
         Assert.True(d.ID > 0)
-        Assert.Equal(CType(#1/1/2092#, Date?), VendorDisqualification.GetDisqualification(d.ID).ReapplyDate)
+        Assert.Equal(CType(#1/1/2092#, Date?), VendorDisqualification.GetLatestDisqualification(7803).ReapplyDate)
     End Sub
 
     ' J10
@@ -41,7 +41,7 @@ Public Class AreaJ_VendorJobsTests
         Dim info As New CorporateBankInfo With {.VendorParentID = 7807}
         Dim id = info.InsertOrUpdateCorporateBankInfo()
         Assert.True(id > 0)
-        Assert.Equal(id, CorporateBankInfo.GetCorporateBankInfo(7807).ID)
+        Assert.Same(info, CorporateBankInfo.GetCorporateBankInfo(7807))
         Assert.True(CorporateBankInfo.DeleteCorporateBankInfo(id))
         Assert.Null(CorporateBankInfo.GetCorporateBankInfo(7807))
     End Sub
@@ -117,7 +117,7 @@ Public Class AreaJ_VendorJobsTests
         Dim p As New MockParticipant With {.FirstName = "Ann", .MiddleName = "B", .LastName = "Mock", .DateOfBirth = #3/4/1990#}
         Dim parent = MockParticipant.CreateParentGuardian(p)
         Assert.Equal({"Ann", "B", "Mock"}, {parent.FirstName, parent.MiddleName, parent.LastName})
-        Assert.Equal(#3/4/1990#, parent.DateOfBirth)
+        Assert.Equal(CType(#3/4/1990#, Date?), parent.DateOfBirth)
     End Sub
 
     ' J35
@@ -172,6 +172,27 @@ Public Class AreaJ_VendorJobsTests
         Assert.True(survey.ID > 0)
         Assert.Equal(survey.ID, InventorySurvey.GetCurrentInventorySurvey(7820).ID)
         Assert.Equal(String.Empty, New InventorySurveyDetail().GetUnitOfMeasureString())
+    End Sub
+
+    ' J20
+    <Fact>
+    Public Sub ATerminationEventTellsWhetherItHasTakenEffect()
+        Dim past = New VendorEvent(New VendorTermination With {.ID = 7821, .EffectiveTerminationDate = Date.Today})
+        Dim future = New VendorEvent(New VendorTermination With {.ID = 7822, .EffectiveTerminationDate = Date.Today.AddDays(1)})
+        Assert.Equal(VendorEventType.VendorTermination, past.EventType)
+        Assert.Equal("Termination", past.ShortDescription)
+        Assert.Equal($"This vendor has been terminated effective {Date.Today.ToShortDateString}.", past.LongDescription)
+        Assert.Equal($"This vendor will be terminated effective {Date.Today.AddDays(1).ToShortDateString}.", future.LongDescription)
+    End Sub
+
+    ' J40
+    <Fact>
+    Public Sub ThePriceSurveyTemplateStartsWithTheWicIDAndTheColumnHeadings()
+        KeepJ(New Vendor With {.ID = 7823, .Name = "AreaJ Template Mart"})
+        Dim text = System.Text.Encoding.UTF8.GetString(PriceSurvey.DownloadTemplate(7823))
+        Dim lines = text.Split({vbCrLf}, StringSplitOptions.None)
+        Assert.Equal(""""",""" & New Vendor With {.ID = 7823}.WicId & """", lines(0))
+        Assert.Equal("""Food Category"",""Food Subcategory"",""Product"",""UPC Code"",""Price"",""Required"",""Quantity"",""Package Type/UOM""", lines(1))
     End Sub
 
 End Class

@@ -151,4 +151,50 @@ Public Class AreaL_StockTests
         Assert.Equal(TransactionTypes.Inventory_Debit, CType(InventoryTransaction.GetInventoryTransaction(id).ctTransactionTypeID, TransactionTypes))
     End Sub
 
+    ' L20: products, on-hand counts, issuances, manufacturers, bulk items
+    <Fact>
+    Public Sub ProductCatalogueKeepsProductsStockAndIssuances()
+        Dim product As New Product With {.Name = "LM Pump Kit", .ProductTypeID = 881200}
+        Assert.NotEqual(0, product.Save())
+        Assert.Equal({"LM Pump Kit"}, Product.GetProducts(881200).Select(Function(p) p.Name).ToArray())
+
+        ProductInventory.SaveOrUpdateProductInventory(New ProductInventory With {.ProductID = product.ID, .WarehouseID = 881201, .QuantityOnHand = 9})
+        Assert.Equal(4, ProductInventory.UpdateOnHand(product.ID, 881201, 4))
+        Assert.Equal(4, ProductInventory.GetProductInventoryByProductID(product.ID, 881201).QuantityOnHand)
+
+        ProductItemIssuance.InsertOrUpdateProductItemIssuance(New ProductItemIssuance With {.ItemID = 881202, .FamilyID = 881203, .Quantity = 2})
+        Assert.Equal(2, ProductItemIssuance.GetProductItemIssuanceByItemID(881202).Quantity)
+
+        Dim manufacturer As New Manufacturer With {.Name = "LM Pumps Inc"}
+        Assert.NotEqual(0, Manufacturer.InsertOrUpdateManufacturer(manufacturer))
+        Assert.Contains(Manufacturer.GetAllManufacturers(), Function(m) m.Name = "LM Pumps Inc")
+
+        Dim items = New MultipleItems().AddMultipleItem(New List(Of Item) From {New Item With {.ProductID = product.ID, .WICSerialNumber = "LM-1"}, New Item With {.ProductID = product.ID, .WICSerialNumber = "LM-2"}})
+        Assert.Equal(2, items.Count)
+        Assert.Equal({"LM-1", "LM-2"}, Item.GetItems(product.ID).Select(Function(i) i.WICSerialNumber).ToArray())
+    End Sub
+
+    ' L23: a UPC saved with its authorization, then found by ID and subcategory
+    <Fact>
+    Public Sub UpcIsSavedWithItsAuthorizationAndFoundBySubcategory()
+        ' complete enough for the UPC download file, which lists every kept UPC
+        Dim subcategory As New FoodSubcategory With {.ID = 881230, .SubcategoryCode = "002", .Description = "LM Cereal",
+            .FoodCategory = New FoodCategory With {.CategoryCode = "05", .Description = "LM Grains"}}
+        Dim upc As New UPC With {.Code = "000008812301", .CodeLength = 12, .Description = "LM Oats", .ShortDescription = "LM OATS",
+            .FoodSubcategory = subcategory, .UpcAuthorization = New UpcAuthorization With {.StartDate = #6/1/2024#}}
+        Assert.True(upc.AddOrUpdateUpc())
+        Assert.NotEqual(0, upc.ID)
+        Assert.Equal("LM Oats", UPC.GetUpc(upc.ID).Description)
+        Assert.Equal({upc.ID}, UPC.GetBySubcategoryID(881230).Select(Function(u) u.ID).ToArray())
+
+        Dim authorization As New UpcAuthorization With {.StartDate = #6/1/2024#}
+        Assert.True(upc.AddOrUpdateAuthorization(authorization))
+        Assert.NotEqual(0, authorization.ID)
+        Assert.Same(upc, authorization.Upc)
+
+        Dim question As New UpcNutritionAssessmentQuestion With {.FoodCategory = New FoodCategory With {.ID = 881231}}
+        Assert.True(UPC.AddOrUpdateNutritionAssessmentQuestion(question))
+        Assert.NotEqual(0, question.ID)
+    End Sub
+
 End Class
