@@ -147,16 +147,6 @@ Public Class Certification
     End Property
 
     <DataMember()>
-    Public Property AnthropometricContactID As Integer?
-        Get
-            Return m_AnthropometricContactID
-        End Get
-        Set(value As Integer?)
-            m_AnthropometricContactID = value
-        End Set
-    End Property
-
-    <DataMember()>
     Public Property BloodworkContactID As Integer?
         Get
             Return m_BloodworkContactID
@@ -167,32 +157,12 @@ Public Class Certification
     End Property
 
     <DataMember()>
-    Public Property LeadTestContactID As Integer?
-        Get
-            Return m_LeadTestContactID
-        End Get
-        Set(value As Integer?)
-            m_LeadTestContactID = value
-        End Set
-    End Property
-
-    <DataMember()>
     Public Property RiskContactID As Integer?
         Get
             Return m_RiskContactID
         End Get
         Set(value As Integer?)
             m_RiskContactID = value
-        End Set
-    End Property
-
-    <DataMember()>
-    Public Property IncomeContactID As Integer?
-        Get
-            Return m_IncomeContactID
-        End Get
-        Set(value As Integer?)
-            m_IncomeContactID = value
         End Set
     End Property
 

@@ -334,11 +334,12 @@ Partial Public Class UpdateParticipantPrescriptions
 
                 For Each aggr As FoodIssuanceAggregation In FilteredList
                     If remain > 0 Then
-                        actualDeduct = Math.Min(Math.Min(aggr.Quantity, remain), GetCurrentAmount(aggr.FoodSubCategory.ID))
-                        DeductQuantityFromBalances(aggr.FoodSubCategory.ID, actualDeduct, FamilyBalances)
-                        DeductQuantityFromBalances(aggr.FoodSubCategory.ID, actualDeduct, IndividualBalances)
-                        remain -= actualDeduct
-                        groupToDeduct += actualDeduct
+                        ' Kept apart from actualDeduct, the same-subcategory deduction the item adds below.
+                        Dim groupDeduct As Decimal = Math.Min(Math.Min(aggr.Quantity, remain), GetCurrentAmount(aggr.FoodSubCategory.ID))
+                        DeductQuantityFromBalances(aggr.FoodSubCategory.ID, groupDeduct, FamilyBalances)
+                        DeductQuantityFromBalances(aggr.FoodSubCategory.ID, groupDeduct, IndividualBalances)
+                        remain -= groupDeduct
+                        groupToDeduct += groupDeduct
                     End If
                 Next
             End If

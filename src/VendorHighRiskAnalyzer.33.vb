@@ -541,7 +541,7 @@ Partial Public NotInheritable Class VendorHighRiskAnalyzer
 
     ''' <summary>
     ''' The context and the yearly food instrument summaries that PerformRiskAnalysesForAllVendors
-    ''' reads; both are set before it runs.
+    ''' reads. Nothing calls that method, so nothing sets them yet.
     ''' </summary>
     Private Shared Property DbContext As VendorContext
     Private Shared Property DataSource As FoodInstrumentSummarySource

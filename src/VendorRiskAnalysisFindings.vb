@@ -1,8 +1,7 @@
 ''' <summary>
-''' The finding a risk analysis check records for a vendor; [Nothing] means no finding.
+''' The finding a risk analysis check records for a vendor.
 ''' </summary>
 Public Enum VendorRiskAnalysisFindings
-    [Nothing] = 0
     HighVarianceInFormulaPriceScore = 1
     LowVarianceComparedToMaximumScore = 2
     HighPercentAtSamePriceScore = 3

@@ -41,13 +41,6 @@ Namespace DataServices
             End SyncLock
         End Sub
 
-        Public Sub Clear()
-            SyncLock m_Lock
-                m_Items.Clear()
-                m_Values.Clear()
-            End SyncLock
-        End Sub
-
         Public Function Answer(method As MethodInfo, args As Object()) As Object
             Dim parameters = method.GetParameters()
             Dim returnType = method.ReturnType

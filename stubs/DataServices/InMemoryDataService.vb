@@ -28,11 +28,6 @@ Namespace DataServices
         Public Shared Sub Keep(ParamArray items As Object())
             DataStore.KeepAll(items)
         End Sub
-
-        ''' <summary>Forgets everything kept.</summary>
-        Public Shared Sub Clear()
-            DataStore.Clear()
-        End Sub
     End Class
 
     <AttributeUsage(AttributeTargets.Class)>

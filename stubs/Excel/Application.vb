@@ -11,11 +11,7 @@ Namespace Microsoft.Office.Interop.Excel
   <ProgId("Excel.Application")>
   Public Class Application
 
-    Private ReadOnly m_Workbooks As Workbooks
-
-    Public Sub New()
-      m_Workbooks = New Workbooks(Me)
-    End Sub
+    Private ReadOnly m_Workbooks As New Workbooks
 
     Public ReadOnly Property Workbooks As Workbooks
       Get
@@ -56,13 +52,8 @@ Namespace Microsoft.Office.Interop.Excel
   Public Class Workbooks
     Implements IEnumerable
 
-    Private ReadOnly m_Application As Application
     Private ReadOnly m_Books As New List(Of Workbook)
     Private m_BookNumber As Integer
-
-    Friend Sub New(application As Application)
-      m_Application = application
-    End Sub
 
     ''' <summary>
     ''' A new workbook "BookN" with one empty sheet "Sheet1".

@@ -75,7 +75,7 @@ Namespace ADODB
     End Sub
 
     Public Sub Append(Name As String, Type As Object, Optional DefinedSize As Object = Nothing, Optional Attrib As Object = Nothing, Optional FieldValue As Object = Nothing)
-      m_List.Add(New Field(m_Recordset, m_List.Count, Name))
+      m_List.Add(New Field(m_Recordset, m_List.Count))
     End Sub
 
     Public ReadOnly Property Count As Integer
@@ -93,20 +93,17 @@ Namespace ADODB
   End Class
 
   ''' <summary>
-  ''' One field: its name and its value in the current row. The callers' type, size and attributes are not kept.
+  ''' One field: its value in the current row. The callers' name, type, size and attributes are not kept.
   ''' </summary>
   Public Class Field
 
     Private ReadOnly m_Recordset As Recordset
     Private ReadOnly m_Index As Integer
 
-    Friend Sub New(recordset As Recordset, index As Integer, name As String)
+    Friend Sub New(recordset As Recordset, index As Integer)
       m_Recordset = recordset
       m_Index = index
-      Me.Name = name
     End Sub
-
-    Public ReadOnly Property Name As String
 
     Public Property Value As Object
       Get

@@ -93,13 +93,9 @@ Namespace PdfSharp.Wrapper
     Friend Class ElementParagraphStyle
         Inherits ElementStyle
 
-        Friend Sub New(id As String, anchor As ElementAnchor, isHeaderElement As Boolean, isFooterElement As Boolean, isFirstPageOnlyElement As Boolean,
-                       fontFamily As String, fontSize As Double?, fontStyle As ElementFontStyle, foregroundColor As Drawing.Color?, margin As ElementThickness)
+        Friend Sub New(id As String, anchor As ElementAnchor, fontFamily As String, fontSize As Double?, fontStyle As ElementFontStyle, foregroundColor As Drawing.Color?, margin As ElementThickness)
             MyBase.New(id)
             Me.Anchor = anchor
-            Me.IsHeaderElement = isHeaderElement
-            Me.IsFooterElement = isFooterElement
-            Me.IsFirstPageOnlyElement = isFirstPageOnlyElement
             Me.FontFamily = fontFamily
             Me.FontSize = fontSize
             Me.FontStyle = fontStyle
@@ -108,9 +104,6 @@ Namespace PdfSharp.Wrapper
         End Sub
 
         Friend ReadOnly Property Anchor As ElementAnchor
-        Friend ReadOnly Property IsHeaderElement As Boolean
-        Friend ReadOnly Property IsFooterElement As Boolean
-        Friend ReadOnly Property IsFirstPageOnlyElement As Boolean
         Friend ReadOnly Property FontFamily As String
         Friend ReadOnly Property FontSize As Double?
         Friend ReadOnly Property FontStyle As ElementFontStyle
@@ -183,7 +176,7 @@ Namespace PdfSharp.Wrapper
     End Class
 
     ''' <summary>
-    ''' Page style: paper, orientation and margins, plus the heights kept free above and below the body for
+    ''' Page style: orientation and margins on Letter paper, plus the heights kept free above and below the body for
     ''' page headers and footers (measured from the header and footer tables when not given).
     ''' </summary>
     <Serializable>
@@ -191,16 +184,14 @@ Namespace PdfSharp.Wrapper
         Inherits ElementStyle
         Implements IElementPageStyle
 
-        Friend Sub New(id As String, paperKind As ElementPaperKind, landscape As Boolean, margin As ElementThickness, headerHeight As Double?, footerHeight As Double?)
+        Friend Sub New(id As String, landscape As Boolean, margin As ElementThickness, headerHeight As Double?, footerHeight As Double?)
             MyBase.New(id)
-            Me.PaperKind = paperKind
             Me.Landscape = landscape
             Me.Margin = If(margin, New ElementThickness(0))
             Me.HeaderHeight = headerHeight
             Me.FooterHeight = footerHeight
         End Sub
 
-        Friend ReadOnly Property PaperKind As ElementPaperKind
         Friend ReadOnly Property Landscape As Boolean
         Friend ReadOnly Property Margin As ElementThickness
         Friend ReadOnly Property HeaderHeight As Double?

@@ -35,7 +35,7 @@ Namespace PdfSharp.Wrapper
 
         Public ReadOnly Property CurrentPageStyle As IElementPageStyle Implements IFlowDocument.CurrentPageStyle
             Get
-                If m_PageStyle Is Nothing Then m_PageStyle = New ElementPageStyle(NewStyleID(), ElementPaperKind.Letter, False, New ElementThickness(72), Nothing, Nothing)
+                If m_PageStyle Is Nothing Then m_PageStyle = New ElementPageStyle(NewStyleID(), False, New ElementThickness(72), Nothing, Nothing)
                 Return m_PageStyle
             End Get
         End Property
@@ -59,7 +59,7 @@ Namespace PdfSharp.Wrapper
         End Function
 
         Public Function CreatePageStyle(paperKind As ElementPaperKind, landscape As Boolean, margin As ElementThickness, Optional headerHeight As Double? = Nothing, Optional footerHeight As Double? = Nothing) As ElementStyle Implements IFlowDocument.CreatePageStyle
-            Return New ElementPageStyle(NewStyleID(), paperKind, landscape, margin, headerHeight, footerHeight)
+            Return New ElementPageStyle(NewStyleID(), landscape, margin, headerHeight, footerHeight)
         End Function
 
         Public Function CreateTableStyle(anchor As ElementAnchor, isHeaderElement As Boolean, isFooterElement As Boolean, isFirstPageOnlyElement As Boolean, Optional width As Double? = Nothing, Optional keepTogether As Boolean = False) As ElementStyle Implements IFlowDocument.CreateTableStyle
@@ -75,7 +75,7 @@ Namespace PdfSharp.Wrapper
         End Function
 
         Public Function CreateParagraphStyle(anchor As ElementAnchor, isHeaderElement As Boolean, isFooterElement As Boolean, isFirstPageOnlyElement As Boolean, fontFamily As String, fontSize As Double?, fontStyle As ElementFontStyle, foregroundColor As Drawing.Color?, margin As ElementThickness) As ElementStyle Implements IFlowDocument.CreateParagraphStyle
-            Return New ElementParagraphStyle(NewStyleID(), anchor, isHeaderElement, isFooterElement, isFirstPageOnlyElement, fontFamily, fontSize, fontStyle, foregroundColor, margin)
+            Return New ElementParagraphStyle(NewStyleID(), anchor, fontFamily, fontSize, fontStyle, foregroundColor, margin)
         End Function
 
         Public Sub Add(style As ElementStyle) Implements IFlowDocument.Add

@@ -8,9 +8,6 @@ Namespace PdfSharp.Wrapper
 
     Public NotInheritable Class MediumHelper
 
-        Private Sub New()
-        End Sub
-
         ''' <summary>Writes the document to the stream, which is left open.</summary>
         Public Shared Sub Save(flowDocument As IFlowDocument, mimeType As FlowDocumentMimeType, stream As Stream)
             Dim renderer As New FlowDocumentRenderer(DirectCast(flowDocument, FlowDocument))
