@@ -587,7 +587,7 @@ Partial Public Class AppUser
 
         Dim Security As SecurityConfiguration = GetSecurityConfiguration(ApplicationUser.AppUserTypeID)
 
-        strResetPasswordID = GenerateResetPasswordID(20, Security.PasswordMinimumSpecial, Security.PasswordMinimumNumeric, Security.PasswordMinimumUppercase, Security.PasswordMinimumCharacters)
+        strResetPasswordID = GenerateResetPasswordID(20, Security.PasswordMinimumSpecial, Security.PasswordMinimumNumeric, Security.PasswordMinimumUppercase, 1)
 
         ApplicationUser.ResetPasswordExpiryDate = Now.AddDays(3)
         ApplicationUser.ResetPasswordID = strResetPasswordID

@@ -862,15 +862,13 @@ Partial Public Class Application
                                     For Each _Contact As BloodworkContact In oldBWContacts
 
                                         If Certifications.Count > 0 Then
-                                            For Each _Certification As Certification In Certifications
-                                                If _Certification.BloodworkContactID.HasValue AndAlso _Contact.ID = _Certification.BloodworkContactID Then
-                                                    _contactStatus = Contact_Status.Required
-                                                    Exit For
-                                                End If
+                                            ' A sample that any earlier certification used needs a new one.
+                                            If Certifications.Any(Function(_Certification) _Certification.BloodworkContactID.HasValue AndAlso _Contact.ID = _Certification.BloodworkContactID) Then
+                                                _contactStatus = Contact_Status.Required
+                                            Else
                                                 Application.ClearInValidBloodworkContact()
                                                 _contactStatus = Contact_Status.NotRequired
-                                                Exit For
-                                            Next
+                                            End If
                                         Else
                                             _contactStatus = Contact_Status.Valid
                                             Exit For

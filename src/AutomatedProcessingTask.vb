@@ -307,7 +307,7 @@ Public Class AutomatedProcessingTask
     ''' </summary>
     Private Function GetLastDayInMonth(ByVal dDate As Date) As Integer
         dDate = DateAdd(DateInterval.Month, 1, dDate)
-        dDate = Convert.ToDateTime(Month(dDate).ToString & "/1/" & Year(dDate).ToString)
+        dDate = New Date(Year(dDate), Month(dDate), 1)
         dDate = DateAdd(DateInterval.Day, -1, dDate)
         Return dDate.Day
     End Function
@@ -339,16 +339,16 @@ Public Class AutomatedProcessingTask
             If Me.LastExecutionDate.Month = ExecutionTime.Month AndAlso Me.LastExecutionDate.Year = ExecutionTime.Year Then
                 Return False
             End If
-            Dim DaysInMonth As Integer = System.DateTime.DaysInMonth(TormevoDate.Year, TormevoDate.Month)
+            Dim DaysInMonth As Integer = System.DateTime.DaysInMonth(ExecutionTime.Year, ExecutionTime.Month)
             ' DayOfMonth must have a value when IsOnlyExecuteOnceAMonth is set, because .Value
             ' throws otherwise. Example: DayOfMonth 31 in a 30-day month runs on the 30th.
             If DaysInMonth < Me.DayOfMonth.Value Then
                 'If days in month is less then ExecutionDay, then run on last Day of month
-                If GetLastDayInMonth(Date.Now) <> Date.Today.Day Then
+                If GetLastDayInMonth(ExecutionTime) <> ExecutionTime.Day Then
                     OkToExecute = False
                 End If
             Else
-                If Date.Today.Day <> Me.DayOfMonth.Value Then
+                If ExecutionTime.Day <> Me.DayOfMonth.Value Then
                     OkToExecute = False
                 End If
             End If

@@ -1288,7 +1288,7 @@ Partial Public Class Family
                                         If l_pregnancy.DeliveryDate.HasValue Then
                                             l_DeliveryDate = Format(l_pregnancy.DeliveryDate, "yyyy-MM-dd")
                                         End If
-                                        If l_DeliveryDate IsNot Nothing And CDate(l_DeliveryDate) <= l_Cert.EndDate Then
+                                        If l_DeliveryDate <> String.Empty AndAlso CDate(l_DeliveryDate) <= l_Cert.EndDate Then
                                             Dim l_PostpartumElement As XmlElement = xmlDoc.CreateElement("PostPartum")
                                             l_PostpartumElement.SetAttribute("ADD", l_DeliveryDate)
                                             l_PostpartumElement.SetAttribute("WeeksGestation", l_pregnancy.CurrentWeeksInGestation.ToString)

@@ -80,11 +80,12 @@ Public Class LocalAgencyHoursOfOperation
             Return Me._LocalAgency
         End Get
         Set(value As LocalAgency)
-            ' Only the reference is stored. LocalAgencyID and the agency's HoursOfOperations
-            ' are not updated by this setter.
+            ' FixupLocalAgency then moves this record to the new agency's HoursOfOperations
+            ' and takes its ID.
             If Not (Object.ReferenceEquals(Me._LocalAgency, value)) Then
                 Dim _previousValue As LocalAgency = Me._LocalAgency
                 Me._LocalAgency = value
+                FixupLocalAgency(_previousValue)
             End If
         End Set
     End Property

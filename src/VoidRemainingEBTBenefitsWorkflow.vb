@@ -38,8 +38,8 @@ Public Class VoidRemainingEBTBenefitsWorkflow
                     EBTVoid = EBTVoid.CreateEBTVoid(FamilyID.Value, ClinicID.Value, FoodInstrument.FirstUseDate.Value, FoodInstrument.LastUseDate.Value, ParticipationMonthID, FoodSubcategoryAggregations)
                     EBTVoid.AddOrUpdate()
                 End If
-                ' Only a saved void (ID > 0) gets a transaction.
-                If EBTVoid.ID > 0 Then
+                ' Only a saved void (ID > 0) gets a transaction; with neither ID none was made.
+                If EBTVoid IsNot Nothing AndAlso EBTVoid.ID > 0 Then
                     ' The transaction starts as not communicated, with the success error code,
                     ' and is saved before any request is sent.
                     Dim Transaction As New EBTVoidTransaction() With {

@@ -1,0 +1,17 @@
+''' <summary>Area D slips confirmed by a test: remaining balances voided without a family or an individual (src/VoidRemainingEBTBenefitsWorkflow.vb).</summary>
+Public Class AreaD_SlipTests
+
+    ' D20: with neither a family nor an individual no void is made, so none is recorded or sent
+    <Fact>
+    Public Sub ABalanceWithNeitherFamilyNorIndividualMakesNoVoid()
+        SyncLock Configuration.Current.ParticipationMonths
+            If Not Configuration.Current.ParticipationMonths.Any(Function(m) m.Year = 2094 AndAlso m.Month = 5) Then Configuration.Current.ParticipationMonths.Add(New ParticipationMonth With {.ID = 2405, .Year = 2094, .Month = 5})
+        End SyncLock
+        Dim balance As New FoodInstrument With {.FirstUseDate = #5/1/2094#, .LastUseDate = #5/31/2094#,
+            .FoodInstrumentDetails = New List(Of FoodInstrumentDetail) From {New FoodInstrumentDetail With {.FoodSubcategoryID = 2441, .Quantity = 2D}}}
+        Dim workflow As New VoidRemainingEBTBenefitsWorkflow(Nothing, Nothing, 0, Nothing)
+        Assert.Empty(workflow.VoidEBTBalances(24, Nothing, Nothing, New List(Of FoodInstrument) From {balance}))
+        Assert.Empty(workflow.VoidEBTBalances(24, 0, 0, New List(Of FoodInstrument) From {balance}))
+    End Sub
+
+End Class

@@ -1,0 +1,30 @@
+Imports System.Text.RegularExpressions
+
+''' <summary>Area G slips confirmed by a test: reset IDs (src/AppUser.vb) and agency hours (src/LocalAgencyHoursOfOperation.vb).</summary>
+Public Class AreaG_SlipTests
+
+    ' G4: a minimum length of 16 with 3 digits and 3 capitals is a valid setting; the 20-character
+    ' reset ID must still be made
+    <Fact>
+    Public Sub AResetIDIsMadeForALongMinimumPasswordLength()
+        Global.DataServices.InMemoryDataService.Keep(New SecurityConfiguration With {.AppUserTypeID = 9741, .PasswordMinimumCharacters = 16, .PasswordMinimumNumeric = 3, .PasswordMinimumSpecial = 2, .PasswordMinimumUppercase = 3})
+        Global.DataServices.InMemoryDataService.Keep(New AppUser With {.UserName = "areag.slip.reset", .AppUserTypeID = 9741})
+        Dim id = AppUser.PasswordResetRequest("areag.slip.reset", "slip@example.org").ResetPasswordID
+        Assert.Matches("^[A-Za-z0-9]{20}$", id)
+        Assert.True(Regex.Matches(id, "[0-9]").Count >= 3)
+        Assert.True(Regex.Matches(id, "[A-Z]").Count >= 3)
+    End Sub
+
+    ' G31: hours and their agency stay joined from either side
+    <Fact>
+    Public Sub HoursJoinTheirAgencyFromEitherSide()
+        Dim agency As New LocalAgency With {.ID = 9742}
+        Dim monday As New LocalAgencyHoursOfOperation With {.DayOfWeek = 1}
+        agency.HoursOfOperations.Add(monday)
+        Assert.Equal(9742, monday.LocalAgencyID)
+        Dim tuesday As New LocalAgencyHoursOfOperation With {.DayOfWeek = 2, .LocalAgency = agency}
+        Assert.Equal(9742, tuesday.LocalAgencyID)
+        Assert.Equal({monday, tuesday}, agency.HoursOfOperations.ToArray())
+    End Sub
+
+End Class
