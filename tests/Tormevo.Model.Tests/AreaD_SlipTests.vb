@@ -5,9 +5,9 @@ Public Class AreaD_SlipTests
     <Fact>
     Public Sub ABalanceWithNeitherFamilyNorIndividualMakesNoVoid()
         SyncLock Configuration.Current.ParticipationMonths
-            If Not Configuration.Current.ParticipationMonths.Any(Function(m) m.Year = 2094 AndAlso m.Month = 5) Then Configuration.Current.ParticipationMonths.Add(New ParticipationMonth With {.ID = 2405, .Year = 2094, .Month = 5})
+            If Not Configuration.Current.ParticipationMonths.Any(Function(m) m.Year = 2098 AndAlso m.Month = 5) Then Configuration.Current.ParticipationMonths.Add(New ParticipationMonth With {.ID = 2405, .Year = 2098, .Month = 5})
         End SyncLock
-        Dim balance As New FoodInstrument With {.FirstUseDate = #5/1/2094#, .LastUseDate = #5/31/2094#,
+        Dim balance As New FoodInstrument With {.FirstUseDate = #5/1/2098#, .LastUseDate = #5/31/2098#,
             .FoodInstrumentDetails = New List(Of FoodInstrumentDetail) From {New FoodInstrumentDetail With {.FoodSubcategoryID = 2441, .Quantity = 2D}}}
         Dim workflow As New VoidRemainingEBTBenefitsWorkflow(Nothing, Nothing, 0, Nothing)
         Assert.Empty(workflow.VoidEBTBalances(24, Nothing, Nothing, New List(Of FoodInstrument) From {balance}))
