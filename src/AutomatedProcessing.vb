@@ -1,7 +1,6 @@
 Imports System.Data.SqlClient
 Imports System.Data.OleDb
 Imports Tormevo.Utilities
-Imports Tormevo.Framework.Utilities
 
 
 

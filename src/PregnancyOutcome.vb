@@ -1,7 +1,6 @@
 Imports System.Runtime.Serialization
 Imports Tormevo.Framework.Exceptions
 Imports Tormevo.Model.Lookup
-Imports Tormevo.Framework
 
 <Serializable()>
 <DataContract()>

@@ -1,5 +1,4 @@
 Imports System.IO
-Imports Tormevo.Common.Services
 
 Partial Public Class RequestACHPaymentBatchFileProcessor
     Inherits EbtBatchFileProcessor

@@ -3,7 +3,6 @@ Imports Tormevo.Framework.Data
 Imports Tormevo.Framework.Serialization
 Imports Tormevo.Model.Lookup
 Imports Tormevo.Framework.Logging
-Imports Tormevo.Framework.Utilities
 
 Partial Public Class RiskFactorAssignmentEngine
     Inherits ModelBase

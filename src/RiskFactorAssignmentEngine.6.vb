@@ -1,4 +1,3 @@
-Imports Tormevo.Framework.Utilities
 Partial Public Class RiskFactorAssignmentEngine
     Inherits ModelBase
 

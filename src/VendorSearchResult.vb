@@ -1,7 +1,6 @@
 Imports Tormevo.Model.Lookup
 Imports Tormevo.Framework.Security
 Imports Tormevo.Framework.Model.Caching
-Imports Tormevo.Framework
 
 Public Class VendorSearchResult
     Inherits ModelBase
