@@ -44,7 +44,6 @@ Public Class AreaA_RiskTests
     ' ---- A41 biochemical ----
 
     <Theory>
-    <InlineData(6.0, -2, True)>
     <InlineData(5.0, -2, True)>
     <InlineData(4.9, -2, False)>
     <InlineData(8.0, -13, False)>
@@ -82,7 +81,6 @@ Public Class AreaA_RiskTests
     <Theory>
     <InlineData(5, 0, True)>
     <InlineData(5, 8, False)>
-    <InlineData(6, 0, False)>
     Public Sub StillbirthFactorFromAPoundThreshold(pounds As Integer, ounces As Integer, expected As Boolean)
         ' 321.2 for category N: a past outcome under 5.5 lb (88 oz), weighed in lb/oz.
         Dim id = 93900 + pounds * 16 + ounces

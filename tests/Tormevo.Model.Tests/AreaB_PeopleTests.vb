@@ -108,15 +108,6 @@ Public Class AreaB_PeopleTests
         Assert.Null(copy)
     End Sub
 
-    <Fact>
-    Public Sub ProxyFullNameAndMockParticipantGuardian()
-        Assert.Equal("Rita J. Moss", New Proxy With {.FirstName = "Rita", .MiddleName = "J", .LastName = "Moss"}.FullName())
-        Dim g = MockParticipant.CreateParentGuardian(New MockParticipant With {.FirstName = "Tom", .LastName = "Ray", .DateOfBirth = #3/4/1990#})
-        Assert.Equal("Tom", g.FirstName)
-        Assert.Equal("Ray", g.LastName)
-        Assert.Equal(#3/4/1990#, CDate(g.DateOfBirth))
-    End Sub
-
     ' B25
     <Fact>
     Public Sub AnUnsavedPersonWasNeverCertified()

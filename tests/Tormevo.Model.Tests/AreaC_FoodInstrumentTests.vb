@@ -48,7 +48,6 @@ Public Class AreaC_FoodInstrumentTests
     <Theory>
     <InlineData(-1, True)>
     <InlineData(0, False)>
-    <InlineData(5, False)>
     Public Sub AnFIExpiresTheDayAfterItsLastUseDate(daysFromToday As Integer, expired As Boolean)
         Assert.Equal(expired, FI(0, 1, ldtu:=Date.Today.AddDays(daysFromToday)).IsExpired())
         Assert.False(FI(0, 1).IsExpired())

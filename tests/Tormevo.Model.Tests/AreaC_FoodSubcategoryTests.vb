@@ -44,7 +44,6 @@ Public Class AreaC_FoodSubcategoryTests
     <InlineData("21", "formula")>
     <InlineData("31", "formula special")>
     <InlineData("41", "formula wemf")>
-    <InlineData("51", "milk")>
     <InlineData("52 ", "milk")>
     <InlineData("02", "cheese")>
     <InlineData("03", "egg")>

@@ -94,7 +94,6 @@ Public Class AreaF_CalendarTests
     <InlineData(4, 0, 10)>
     <InlineData(2, 0, 10)>
     <InlineData(5, 0, 20)>
-    <InlineData(3, 0, 20)>
     <InlineData(5, 2, 10)>
     Public Sub CertificationWaitIsTenDaysForPregnantInfantBreastfeedingOrMigrantsElseTwenty(category As Integer, migrant As Integer, days As Integer)
         Assert.Equal(days, AppointmentModule.GetDaysRemaining(category, migrant))

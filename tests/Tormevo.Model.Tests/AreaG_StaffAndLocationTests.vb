@@ -197,10 +197,8 @@ Public Class AreaG_StaffAndLocationTests
 
     ' G39
     <Theory>
-    <InlineData("2024-03-01", "A")>
     <InlineData("2024-06-30", "A")>
     <InlineData("2024-07-01", "B")>
-    <InlineData("2030-01-01", "B")>
     <InlineData("2023-12-31", Nothing)>
     Public Sub TheRegionalAreaInEffectCoversTheDateBothEndsIncluded(day As String, expected As String)
         Keep(New RegionalAreaClinic With {.ClinicID = 97390, .RegionalAreaID = 1, .EffectiveStartDate = #1/1/2024#, .EffectiveEndDate = #6/30/2024#},

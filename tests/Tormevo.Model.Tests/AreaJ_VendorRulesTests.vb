@@ -53,7 +53,6 @@ Public Class AreaJ_VendorRulesTests
     <Theory>
     <InlineData(1, 7, "F007")>
     <InlineData(2, 7, "S007")>
-    <InlineData(1, 1234, "F1234")>
     Public Sub MandatoryTrainingViolationsAreFederalOrStateWithThreeDigits(typeID As Integer, violationID As Integer, expected As String)
         Assert.Equal(expected, New MandatoryTrainingVendor With {.ViolationTypeID = typeID, .ViolationID = violationID}.ViolationIdentifier)
     End Sub

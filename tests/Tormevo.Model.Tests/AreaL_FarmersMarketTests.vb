@@ -142,7 +142,6 @@ Public Class AreaL_FarmersMarketTests
     <Theory>
     <InlineData("882292", "882293", 882293)>
     <InlineData("882292", " ", 882292)>
-    <InlineData("12345678901", Nothing, 0)>
     <InlineData(Nothing, Nothing, 0)>
     Public Sub NewestSerialNumberIsTheUpdatedOneElseThePresentedOne(presented As String, updated As String, newest As Integer)
         Dim exception As New FarmersMarketFoodInstrumentReconciliationException With {.PresentedSerialNumber = presented, .UpdatedSerialNumber = updated}

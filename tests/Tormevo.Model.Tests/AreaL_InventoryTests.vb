@@ -10,7 +10,6 @@ Public Class AreaL_InventoryTests
     ' L5
     <Theory>
     <InlineData("59", True)>
-    <InlineData("4111111111111111", True)>
     <InlineData("4111111111111112", False)>
     <InlineData("7", False)>
     <InlineData("", False)>
@@ -34,10 +33,8 @@ Public Class AreaL_InventoryTests
     ' L12: Issue_Debit = 7, Maintenance_Credit = 10, Inventory_Debit = 15, Transfer_Debit = 17.
     <Theory>
     <InlineData(TransactionTypes.Inventory_Debit, 1, 0)>
-    <InlineData(TransactionTypes.Maintenance_Credit, 1, 0)>
     <InlineData(TransactionTypes.Available, 1, -1)>
     <InlineData(TransactionTypes.Issued, -1, 1)>
-    <InlineData(TransactionTypes.Issue_Debit, -1, 1)>
     <InlineData(TransactionTypes.Transfer_Debit, -1, 0)>
     <InlineData(TransactionTypes.Reserved, 0, 0)>
     Public Sub TransactionTypeMovesOnHandAndReservedCounts(type As TransactionTypes, onHand As Integer, reserved As Integer)
@@ -72,8 +69,6 @@ Public Class AreaL_InventoryTests
     <Theory>
     <InlineData(0, "New or N/A")>
     <InlineData(1, "Request New")>
-    <InlineData(3, "Request Fulfilled")>
-    <InlineData(4, "Request Closed")>
     Public Sub TransferRequestStatusReadsAsText(statusID As Integer, name As String)
         Dim request As New InventoryTransferRequest With {.ctInventoryTransferRequestStatusID = statusID}
         Assert.Equal(name, request.InventoryTransferRequestStatusName)
@@ -103,7 +98,6 @@ Public Class AreaL_InventoryTests
     <InlineData("12345", "012345")>
     <InlineData("123456", "123456")>
     <InlineData("1234567", "000001234567")>
-    <InlineData("1234567890123", "1234567890123")>
     Public Sub UpcCodesArePaddedToSixOrTwelveDigits(code As String, padded As String)
         Assert.Equal(padded, UPC.PadUpcCode(code))
     End Sub

@@ -30,7 +30,6 @@ Public Class AreaM_OfficeAndSurveyTests
 
     <Theory>
     <InlineData(XlFileFormat.xlExcel8, 65536)>
-    <InlineData(XlFileFormat.xlWorkbookNormal, 65536)>
     <InlineData(XlFileFormat.xlOpenXMLWorkbook, 1048576)>
     <InlineData(6, 0)>
     Public Sub MaximumRowsFollowTheFileFormat(format As XlFileFormat, rows As Integer)

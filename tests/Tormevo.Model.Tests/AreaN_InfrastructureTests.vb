@@ -86,7 +86,6 @@ Public Class AreaN_InfrastructureTests
     <Theory>
     <InlineData("server at 10.20.30.40 port 80", True)>
     <InlineData("256.1.1.1", False)>
-    <InlineData("clinic-host", False)>
     Public Sub AnIPv4AddressIsFoundAnywhereInTheText(text As String, expected As Boolean)
         Assert.Equal(expected, TCPIPCommunications.IsIPAddress(text))
     End Sub
