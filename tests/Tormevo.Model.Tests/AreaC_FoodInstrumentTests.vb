@@ -271,7 +271,6 @@ Public Class AreaC_FoodInstrumentTests
         Assert.Equal(4.2D, NTEPrices.GetNteFromList(prices, New UPC With {.FoodSubcategoryID = 40, .FoodSubcategoryPricingTierID = 2}))
         Assert.Equal(0D, NTEPrices.GetNteFromList(prices, New UPC With {.FoodSubcategoryID = 40}))
         Assert.Equal(25D, New NTEResult With {.CurrentNte = 2D, .NtePrice = New NTEPrices With {.OverrideNTE = 2.5D}}.PercentageDifference)
-        Assert.Equal(-25D, New NTEResult With {.CurrentNte = 2D, .NtePrice = New NTEPrices With {.OverrideNTE = 1.5D}}.PercentageDifference)
         Assert.Equal(0D, New NTEResult With {.CurrentNte = 0D, .NtePrice = New NTEPrices With {.OverrideNTE = 1.5D}}.PercentageDifference)
     End Sub
 

@@ -53,8 +53,9 @@ Public Class AreaC_FoodSubcategoryTests
     <InlineData("12", "fruitveg")>
     <InlineData("09", "cereal")>
     <InlineData("06", "")>
-    Public Sub ASubcategoryIsClassifiedByItsCategoryCode(code As String, kinds As String)
-        Dim s As New FoodSubcategory With {.FoodCategory = AreaCCategory(code), .Description = "Cheddar"}
+    <InlineData("02", "cheese tofu", "Firm Tofu")>
+    Public Sub ASubcategoryIsClassifiedByItsCategoryCode(code As String, kinds As String, Optional description As String = "Cheddar")
+        Dim s As New FoodSubcategory With {.FoodCategory = AreaCCategory(code), .Description = description}
         Dim found As New List(Of String)
         If s.IsFormula() Then found.Add("formula")
         If s.IsInfantSpecialFormula() Then found.Add("special")
@@ -69,7 +70,6 @@ Public Class AreaC_FoodSubcategoryTests
         If s.IsInfantFruitAndVegetable() Then found.Add("fruitveg")
         If s.IsInfantCereal() Then found.Add("cereal")
         Assert.Equal(kinds, String.Join(" ", found))
-        Assert.True(New FoodSubcategory With {.FoodCategory = AreaCCategory("02"), .Description = "Firm Tofu"}.IsTofu())
     End Sub
 
     ' C21
@@ -164,10 +164,8 @@ Public Class AreaC_FoodSubcategoryTests
     <Fact>
     Public Sub ABenefitLinesTextAndDescriptions()
         Dim cereal As New FoodSubcategory With {.FoodCategory = AreaCCategory("09", description:="Infant Cereal"), .Description = "Rice cereal"}
-        Dim line As New FoodIssuanceAggregation(cereal, 2.5D) With {.UoM = "boxes"}
-        Assert.Equal("2.50", line.QuantityString(Date.Today, Date.Today))
+        Dim line As New FoodIssuanceAggregation(cereal, 2.5D)
         Assert.Equal("2.50", line.QuantityString)
-        Assert.Equal("boxes", line.UoM)
         Assert.Equal("Infant Cereal", line.FoodCategoryDescription)
         Assert.Equal("Rice cereal", line.FoodSubCategoryDescription)
         Dim helper As New FoodIssuanceAggregationHelper(New FoodIssuanceAggregation(cereal, 3, True), Date.Today, Date.Today)

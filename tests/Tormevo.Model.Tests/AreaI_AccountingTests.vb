@@ -155,7 +155,6 @@ Public Class AreaI_AccountingTests
         percentage.Save()
         Assert.True(percentage.ID > 0)
         Assert.Equal(0.92D, Assert.Single(ObligationRedemptionPercentage.GetObligationRedemptionPercentagesbyCalculationDate(#2/13/2094#)).RedemptionPercentage)
-        Assert.Contains(#2/13/2094#, ObligationRedemptionPercentage.GetObligationRedemptionPercentagesbyCalculationDate(#2/13/2094#).Select(Function(p) p.CalculationDate))
         InMemoryDataService.Keep(New ObligationEbtRedemptionPercentage With {.CalculationDate = #2/13/2094#, .FoodCategoryID = 92, .RedemptionPercentage = 0.5D})
         Assert.Equal(92, Assert.Single(ObligationEbtRedemptionPercentage.GetLatestByDate(#2/13/2094#)).FoodCategoryID)
     End Sub

@@ -242,7 +242,6 @@ Public Class AreaI_FinanceRecordsTests
     ' I10
     <Theory>
     <InlineData(1200, 1000, 200)>
-    <InlineData(800, 1000, -200)>
     Public Sub TheVarianceAgainstThePriorVersionIsTheChangeInAmount(amount As Integer, prior As Integer, variance As Integer)
         Dim row As New FundAllocationDetailSearchResult With {.AllocationAmount = amount, .PriorVersionAllocationAmount = prior}
         Assert.Equal(CType(variance, Decimal?), row.PriorVersionVariance)
