@@ -16,13 +16,13 @@ Partial Public MustInherit Class AnthropometricContactHistoryItem
             IncrementalWeightGain = New Weight
         Else
             Dim weightDiff As Decimal
-            weightDiff = m_CurrentContact.Weight.Pounds - PreviousAnthropometricContact.Weight.Pounds
+            weightDiff = m_CurrentContact.Weight.TotalWeightInGrams - PreviousAnthropometricContact.Weight.TotalWeightInGrams
             If weightDiff < Decimal.Zero Then IsIncrementalWeightGainNegative = True
             ' The gain is kept as a magnitude and the sign goes in the flag. For example, 12.5 lb
-            ' falling to 11.0 lb gives 1.5 with the flag True, and equal weights give 0 with the
+            ' falling to 11.0 lb gives 1.5 lb with the flag True, and equal weights give 0 with the
             ' flag False.
             weightDiff = Math.Abs(weightDiff)
-            IncrementalWeightGain = New Weight(MeasurementType.Pounds, weightDiff)
+            IncrementalWeightGain = New Weight(MeasurementType.Actual, weightDiff)
         End If
     End Sub
 

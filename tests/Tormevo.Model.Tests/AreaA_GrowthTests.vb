@@ -220,6 +220,21 @@ Public Class AreaA_GrowthTests
         Assert.Equal(86D, item.ExpectedWeightGain.TotalWeightInGrams)
     End Sub
 
+    ' A10 (slip: the change subtracted whole pounds, so 12.5 lb to 11.0 lb gave 1 lb and 60 kg to 62.5 kg gave 2268 g)
+    <Fact>
+    Public Sub WeightChangeBetweenContactsTakesTheTotalWeights()
+        Dim loss As New ChildAnthropometricContactHistoryItem(
+            New ChildAnthropometricContact With {.Weight = New Weight(MeasurementType.Pounds, 11D)},
+            New ChildAnthropometricContact With {.Weight = New Weight(MeasurementType.Pounds, 12.5D)})
+        Assert.Equal(24D, loss.IncrementalWeightGain.TotalWeightInOunces)
+        Assert.True(loss.IsIncrementalWeightGainNegative)
+        Dim gain As New ChildAnthropometricContactHistoryItem(
+            New ChildAnthropometricContact With {.Weight = New Weight(MeasurementType.Metric, 62, 500)},
+            New ChildAnthropometricContact With {.Weight = New Weight(MeasurementType.Metric, 60, 0)})
+        Assert.Equal(2.5D, gain.IncrementalWeightGain.TotalWeightInKiloGrams)
+        Assert.False(gain.IsIncrementalWeightGainNegative)
+    End Sub
+
     ' ---- A11 growth percentile ----
 
     <Theory>

@@ -116,6 +116,14 @@ Public Class AreaI_FormulaTests
         Assert.Equal(CDec(expected), Decimal.Round(r, 6))
     End Sub
 
+    <Fact>
+    Public Sub LinearModelFitsAStraightLine()
+        Dim m As New LinearModel(New List(Of System.Windows.Point) From {New System.Windows.Point(0, 1), New System.Windows.Point(1, 3), New System.Windows.Point(2, 5), New System.Windows.Point(3, 7)})
+        Assert.Equal(1.0, m.LinearCorrelationCoefficient(), 6)
+        Dim fit = m.QuadraticLeastSquaresRegression()
+        Assert.Equal({0.0F, 2.0F, 1.0F}, {fit.XSquaredCoefficient, fit.XCoefficient, fit.YIntercept})
+    End Sub
+
     ' I28
     <Fact>
     Public Sub AProjectionWorksOutTheFundsLeftToReachTheTarget()
