@@ -100,6 +100,12 @@ Partial Public NotInheritable Class Queries
         Return GetVendorByID(ID, values.AsSafeQueryable())
     End Function
 
+    Public Overloads Shared Function GetVendorByID(ID As Integer?, values As IQueryable(Of Vendor)) As Vendor
+        If values Is Nothing Then Return Nothing
+        Dim fID As Integer = ID.GetValueOrDefault(Integer.MinValue)
+        Return values.FirstOrDefault(Function(x) x.ID = fID)
+    End Function
+
     Public Overloads Shared Function GetVendorWicID(VendorID As Integer?, StartDate As Date?, EndDate As Date?, ParamArray values As VendorWICIdHistory()) As VendorWICIdHistory
         Return GetVendorWicID(VendorID, StartDate, EndDate, values.AsSafeQueryable())
     End Function
@@ -114,6 +120,12 @@ Partial Public NotInheritable Class Queries
 
     Public Overloads Shared Function GetVendorAuthorizationByID(ID As Integer?, values As IEnumerable(Of VendorAuthorization)) As VendorAuthorization
         Return GetVendorAuthorizationByID(ID, values.AsSafeQueryable())
+    End Function
+
+    Public Overloads Shared Function GetVendorAuthorizationByID(ID As Integer?, values As IQueryable(Of VendorAuthorization)) As VendorAuthorization
+        If values Is Nothing Then Return Nothing
+        Dim fID As Integer = ID.GetValueOrDefault(Integer.MinValue)
+        Return values.FirstOrDefault(Function(x) x.ID = fID)
     End Function
 
 
@@ -164,12 +176,24 @@ Partial Public NotInheritable Class Queries
         Return GetVendorAuthorizationStatusByID(ID, values.AsSafeQueryable())
     End Function
 
+    Public Overloads Shared Function GetVendorAuthorizationStatusByID(ID As Integer?, values As IQueryable(Of Lookup.VendorAuthorizationStatus)) As Lookup.VendorAuthorizationStatus
+        If values Is Nothing Then Return Nothing
+        Dim fID As Integer = ID.GetValueOrDefault(Integer.MinValue)
+        Return values.FirstOrDefault(Function(x) x.ID = fID)
+    End Function
+
     Public Overloads Shared Function GetVendorOwnershipTypeByID(ID As Integer?, ParamArray values As Lookup.VendorOwnershipType()) As Lookup.VendorOwnershipType
         Return GetVendorOwnershipTypeByID(ID, values.AsSafeQueryable())
     End Function
 
     Public Overloads Shared Function GetVendorOwnershipTypeByID(ID As Integer?, values As IEnumerable(Of Lookup.VendorOwnershipType)) As Lookup.VendorOwnershipType
         Return GetVendorOwnershipTypeByID(ID, values.AsSafeQueryable())
+    End Function
+
+    Public Overloads Shared Function GetVendorOwnershipTypeByID(ID As Integer?, values As IQueryable(Of Lookup.VendorOwnershipType)) As Lookup.VendorOwnershipType
+        If values Is Nothing Then Return Nothing
+        Dim fID As Integer = ID.GetValueOrDefault(Integer.MinValue)
+        Return values.FirstOrDefault(Function(x) x.ID = fID)
     End Function
 
 
@@ -181,12 +205,23 @@ Partial Public NotInheritable Class Queries
         Return GetVendorStoreTypeByID(ID, values.AsSafeQueryable())
     End Function
 
+    Public Overloads Shared Function GetVendorStoreTypeByID(ID As Integer?, values As IQueryable(Of Lookup.VendorStoreType)) As Lookup.VendorStoreType
+        If values Is Nothing Then Return Nothing
+        Dim fID As Integer = ID.GetValueOrDefault(Integer.MinValue)
+        Return values.FirstOrDefault(Function(x) x.ID = fID)
+    End Function
+
 
     Public Overloads Shared Function GetLocalAgencyByID(ID As Integer?, ParamArray values As LocalAgency()) As LocalAgency
         Return GetLocalAgencyByID(ID, values.AsSafeQueryable())
     End Function
     Public Overloads Shared Function GetLocalAgencyByID(ID As Integer?, values As IEnumerable(Of LocalAgency)) As LocalAgency
         Return GetLocalAgencyByID(ID, values.AsSafeQueryable())
+    End Function
+    Public Overloads Shared Function GetLocalAgencyByID(ID As Integer?, values As IQueryable(Of LocalAgency)) As LocalAgency
+        If values Is Nothing Then Return Nothing
+        Dim fID As Integer = ID.GetValueOrDefault(Integer.MinValue)
+        Return values.FirstOrDefault(Function(x) x.ID = fID)
     End Function
 
 #End Region
@@ -251,6 +286,11 @@ Partial Public NotInheritable Class Queries
     Public Overloads Shared Function GetZipCodeByID(ID As Integer?, values As IEnumerable(Of ZipCode)) As ZipCode
         Return GetZipCodeByID(ID, values.AsSafeQueryable())
     End Function
+    Public Overloads Shared Function GetZipCodeByID(ID As Integer?, values As IQueryable(Of ZipCode)) As ZipCode
+        If values Is Nothing Then Return Nothing
+        Dim fID As Integer = ID.GetValueOrDefault(Integer.MinValue)
+        Return values.FirstOrDefault(Function(x) x.ID = fID)
+    End Function
 #End Region
 
 #End Region
@@ -264,6 +304,11 @@ Partial Public NotInheritable Class Queries
     Public Overloads Shared Function GetVendorParentByID(ID As Integer?, values As IEnumerable(Of VendorParent)) As VendorParent
         Return GetVendorParentByID(ID, values.AsSafeQueryable())
     End Function
+    Public Overloads Shared Function GetVendorParentByID(ID As Integer?, values As IQueryable(Of VendorParent)) As VendorParent
+        If values Is Nothing Then Return Nothing
+        Dim fID As Integer = ID.GetValueOrDefault(Integer.MinValue)
+        Return values.FirstOrDefault(Function(x) x.ID = fID)
+    End Function
 #End Region
 
 
@@ -272,6 +317,11 @@ Partial Public NotInheritable Class Queries
     End Function
     Public Overloads Shared Function GetCommunicationPreferenceByID(ID As Integer?, values As IEnumerable(Of Lookup.CommunicationPreference)) As Lookup.CommunicationPreference
         Return GetCommunicationPreferenceByID(ID, values.AsSafeQueryable())
+    End Function
+    Public Overloads Shared Function GetCommunicationPreferenceByID(ID As Integer?, values As IQueryable(Of Lookup.CommunicationPreference)) As Lookup.CommunicationPreference
+        If values Is Nothing Then Return Nothing
+        Dim fID As Integer = ID.GetValueOrDefault(Integer.MinValue)
+        Return values.FirstOrDefault(Function(x) x.ID = fID)
     End Function
 
     Public Overloads Shared Function GetCountyByID(ID As Integer?, ParamArray values As County()) As County

@@ -151,6 +151,25 @@ Public Class AreaN_InfrastructureTests
         Assert.Same(b, Queries.GetCountyByID(9812, New List(Of County) From {a, b, c}))
     End Sub
 
+    ' N27 (slip: these nine had no IQueryable overload, so their IEnumerable overload called itself until the stack overflowed)
+    <Fact>
+    Public Sub EachKindIsFoundByIDAmongTheGivenItemsAndNothingInNothing()
+        Assert.True(FoundByID(Of Vendor)(AddressOf Queries.GetVendorByID))
+        Assert.True(FoundByID(Of VendorAuthorization)(AddressOf Queries.GetVendorAuthorizationByID))
+        Assert.True(FoundByID(Of Lookup.VendorAuthorizationStatus)(AddressOf Queries.GetVendorAuthorizationStatusByID))
+        Assert.True(FoundByID(Of Lookup.VendorOwnershipType)(AddressOf Queries.GetVendorOwnershipTypeByID))
+        Assert.True(FoundByID(Of Lookup.VendorStoreType)(AddressOf Queries.GetVendorStoreTypeByID))
+        Assert.True(FoundByID(Of LocalAgency)(AddressOf Queries.GetLocalAgencyByID))
+        Assert.True(FoundByID(Of ZipCode)(AddressOf Queries.GetZipCodeByID))
+        Assert.True(FoundByID(Of VendorParent)(AddressOf Queries.GetVendorParentByID))
+        Assert.True(FoundByID(Of Lookup.CommunicationPreference)(AddressOf Queries.GetCommunicationPreferenceByID))
+    End Sub
+
+    Private Shared Function FoundByID(Of T As {ModelBase, New})(find As Func(Of Integer?, IEnumerable(Of T), T)) As Boolean
+        Dim wanted As New T With {.ID = 9822}
+        Return find(9822, {New T With {.ID = 9821}, wanted}) Is wanted AndAlso find(9822, Nothing) Is Nothing
+    End Function
+
     ' N28
     <Fact>
     Public Sub EntitiesCompareByIDAndTheFixupCollectionIgnoresDuplicates()
