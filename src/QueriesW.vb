@@ -112,6 +112,16 @@ Partial Public NotInheritable Class Queries
     Public Overloads Shared Function GetVendorWicID(VendorID As Integer?, StartDate As Date?, EndDate As Date?, values As IEnumerable(Of VendorWICIdHistory)) As VendorWICIdHistory
         Return GetVendorWicID(VendorID, StartDate, EndDate, values.AsSafeQueryable())
     End Function
+    Public Overloads Shared Function GetVendorWicID(VendorID As Integer?, StartDate As Date?, EndDate As Date?, values As IQueryable(Of VendorWICIdHistory)) As VendorWICIdHistory
+        If values Is Nothing Then Return Nothing
+
+        Dim filter As New VendorWicIDHistoryFilter() With {
+            .VendorIDs = {VendorID.GetValueOrDefault(Integer.MinValue)},
+            .StartDate = StartDate,
+            .EndDate = EndDate
+        }
+        Return filter.Search(values).FirstOrDefault()
+    End Function
 
 
     Public Overloads Shared Function GetVendorAuthorizationByID(ID As Integer?, ParamArray values As VendorAuthorization()) As VendorAuthorization

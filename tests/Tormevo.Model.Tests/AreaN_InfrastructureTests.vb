@@ -151,7 +151,7 @@ Public Class AreaN_InfrastructureTests
         Assert.Same(b, Queries.GetCountyByID(9812, New List(Of County) From {a, b, c}))
     End Sub
 
-    ' N27 (slip: these nine had no IQueryable overload, so their IEnumerable overload called itself until the stack overflowed)
+    ' N27 (slip: these ten had no IQueryable overload, so their IEnumerable overload called itself until the stack overflowed)
     <Fact>
     Public Sub EachKindIsFoundByIDAmongTheGivenItemsAndNothingInNothing()
         Assert.True(FoundByID(Of Vendor)(AddressOf Queries.GetVendorByID))
@@ -163,6 +163,9 @@ Public Class AreaN_InfrastructureTests
         Assert.True(FoundByID(Of ZipCode)(AddressOf Queries.GetZipCodeByID))
         Assert.True(FoundByID(Of VendorParent)(AddressOf Queries.GetVendorParentByID))
         Assert.True(FoundByID(Of Lookup.CommunicationPreference)(AddressOf Queries.GetCommunicationPreferenceByID))
+        Dim current As New VendorWICIdHistory With {.VendorID = 7, .VendorWICId = "V2", .StartDate = #1/1/2020#}
+        Dim history As New List(Of VendorWICIdHistory) From {New VendorWICIdHistory With {.VendorID = 7, .VendorWICId = "V1", .StartDate = #1/1/2019#, .EndDate = #12/31/2019#}, current}
+        Assert.Same(current, Queries.GetVendorWicID(7, #6/1/2024#, #6/30/2024#, history))
     End Sub
 
     Private Shared Function FoundByID(Of T As {ModelBase, New})(find As Func(Of Integer?, IEnumerable(Of T), T)) As Boolean
