@@ -744,7 +744,7 @@ Partial Public Class AppUser
 
     Public Shared Function VerifyUser(ByVal UserName As String) As Boolean
 
-        Return IIf(IsNothing(DataServicesFactory.GetSecurityDataservice.VerifyUserByUserName(UserName)), False, True)
+        Return DataServicesFactory.GetSecurityDataservice.VerifyUserByUserName(UserName)
 
     End Function
 

@@ -1066,7 +1066,6 @@ Partial Public Class Clinic
         ' This slim copy carries only the ID, AlternateId and ClinicName to the EBT save
         ' further down. The full clinic goes to AddOrUpdateClinic.
         Dim _clinic As Clinic = New Clinic()
-        _clinic.ID = ID
         Dim _phoneTypeIDs As New List(Of Integer)
         Dim _phoneNumbers As New List(Of Integer)
         Dim _phoneHasExts As New List(Of Integer)
@@ -1094,6 +1093,7 @@ Partial Public Class Clinic
             ClinicOperationalPeriods = .ClinicOperationalPeriods
         End With
 
+        _clinic.ID = ID
         _clinic.AlternateId = AlternateId
         _clinic.ClinicName = ClinicName
 

@@ -52,6 +52,7 @@ Public Class EBTFile
         Dim EBTFileID = DataServicesFactory.GetRedemptionDataService().SaveEBTFile(Me)
         ' Copies the ID returned by the service onto this object.
         Me.ID = EBTFileID
+        Return EBTFileID > 0
     End Function
 
 #End Region

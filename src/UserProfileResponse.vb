@@ -52,14 +52,10 @@ Public Class UserProfileResponse
         ' The null check is needed because the public setter can replace the list with Nothing. An
         ' empty or null list writes nothing.
         If Division IsNot Nothing AndAlso Division.Count > 0 Then
-            For Each div In Division
-                strbuild.AppendFormat("Division={0},", String.Join(",", Division.ToArray()))
-            Next
+            strbuild.AppendFormat("Division={0},", String.Join(",", Division.ToArray()))
         End If
         If Department IsNot Nothing AndAlso Department.Count > 0 Then
-            For Each dep In Department
-                strbuild.AppendFormat("Department={0},", String.Join(",", Department.ToArray()))
-            Next
+            strbuild.AppendFormat("Department={0},", String.Join(",", Department.ToArray()))
         End If
         Return strbuild.ToString()
     End Function

@@ -226,7 +226,7 @@ Partial Public Class VendorAuthorization
 
     Public Shared Function CreateNewVendorAuthorization(VendorID As Integer, VendorOperationID As Integer, AssessmentAnswers As List(Of AssessmentAnswer), IsReAuthorization As Boolean, SlotOverrideRequired As Boolean, SlotOverrideAuthorized As Boolean, Address As Address) As VendorAuthorization
         Dim DataService = DataServicesFactory.GetVendorDataservice()
-        Return DataService.CreateNewVendorAuthorization(VendorID, VendorOperationID, AssessmentAnswers, False, SlotOverrideRequired, SlotOverrideAuthorized, Address)
+        Return DataService.CreateNewVendorAuthorization(VendorID, VendorOperationID, AssessmentAnswers, IsReAuthorization, SlotOverrideRequired, SlotOverrideAuthorized, Address)
     End Function
 
     Public Shared Function GetVendorAuthorization(VendorAuthorizationID As Integer) As VendorAuthorization

@@ -256,8 +256,7 @@ Namespace Lookup
 
 		Public Shared Function GetErrorCode(ByVal errorCodeID As Integer) As String
 
-			' This returns the Name, not the ErrorCode, for the given ID.
-			Return Configuration.Current.EBTErrorCodes.Where(Function(o) o.ID = errorCodeID).Select(Function(o) o.Name).SingleOrDefault()
+			Return Configuration.Current.EBTErrorCodes.Where(Function(o) o.ID = errorCodeID).Select(Function(o) o.ErrorCode).SingleOrDefault()
 
 		End Function
 

@@ -1,6 +1,6 @@
 Imports System.Text.RegularExpressions
 
-''' <summary>Area G slips confirmed by a test: reset IDs (src/AppUser.vb) and agency hours (src/LocalAgencyHoursOfOperation.vb).</summary>
+''' <summary>Area G slips confirmed by a test: reset IDs and verified users (src/AppUser.vb), agency hours (src/LocalAgencyHoursOfOperation.vb), profiles as text (src/UserProfileResponse.vb) and a new clinic's EBT save (src/Clinic.vb).</summary>
 Public Class AreaG_SlipTests
 
     ' G4: a minimum length of 16 with 3 digits and 3 capitals is a valid setting; the 20-character
@@ -25,6 +25,31 @@ Public Class AreaG_SlipTests
         Dim tuesday As New LocalAgencyHoursOfOperation With {.DayOfWeek = 2, .LocalAgency = agency}
         Assert.Equal(9742, tuesday.LocalAgencyID)
         Assert.Equal({monday, tuesday}, agency.HoursOfOperations.ToArray())
+    End Sub
+
+
+    ' G6: the service's answer stands; a name it does not verify is not verified
+    <Fact>
+    Public Sub AUserNameTheServiceDoesNotVerifyIsNotVerified()
+        Assert.False(AppUser.VerifyUser("areag.slip.nobody"))
+    End Sub
+
+    ' G17: each list is written once, not once per item
+    <Fact>
+    Public Sub AProfileWritesEachListOnce()
+        Dim profile As New UserProfileResponse
+        profile.Division.AddRange({"North", "South"})
+        profile.Department.AddRange({"Nutrition", "Clinic"})
+        Assert.EndsWith(",Division=North,South,Department=Nutrition,Clinic,", profile.ToString())
+    End Sub
+
+    ' G27: a new clinic reaches the EBT save with the ID its save gave it, so no second clinic is made
+    <Fact>
+    Public Sub ANewClinicReachesTheEbtSaveWithItsNewID()
+        Dim clinic As New Clinic With {.ClinicName = "AreaG slip clinic", .ClinicContactPerson = New ClinicContactPerson With {.Person = New Person}, .ClinicToAddresses = New List(Of ClinicToAddress)}
+        clinic.UpdatePhysicalAndMailingAddress(New Address With {.City = "Austin"}, New Address With {.City = "Austin"})
+        clinic.SaveInfo(False)
+        Assert.Equal({clinic.ID}, Clinic.GetAllClinics().Where(Function(c) c.ClinicName = "AreaG slip clinic").Select(Function(c) c.ID))
     End Sub
 
 End Class
