@@ -346,7 +346,7 @@ Partial Public Class ClinicMonitoring
     ''' Saves the document's file information through the common data service.
     ''' </summary>
     Public Shared Function SaveScannedFileInformation(ScannedDocument As ClinicMonitoringToScannedDocument) As Integer
-        DataServicesFactory.GetCommonDataservice.SaveClinicMonitoringScannedFileInformation(ScannedDocument)
+        Return DataServicesFactory.GetCommonDataservice.SaveClinicMonitoringScannedFileInformation(ScannedDocument)
     End Function
 
     Public Shared Function GetClinicMonitoringToScannedDocumentByClinicMonitoringID(ClinicMonitoringID As Integer) As List(Of ClinicMonitoringToScannedDocument)

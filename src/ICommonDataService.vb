@@ -568,6 +568,6 @@ Public Interface ICommonDataService
     Function GetClinicMonitoringToScannedDocumentByClinicMonitoringID(ByVal clinicMonitoringID As Integer) As List(Of ClinicMonitoringToScannedDocument)
 
     <OperationContract()>
-    Sub SaveClinicMonitoringScannedFileInformation(ByVal scannedDocument As ClinicMonitoringToScannedDocument)
+    Function SaveClinicMonitoringScannedFileInformation(ByVal scannedDocument As ClinicMonitoringToScannedDocument) As Integer
 
 End Interface

@@ -1,6 +1,6 @@
 Imports System.Text.RegularExpressions
 
-''' <summary>Area G slips confirmed by a test: reset IDs and verified users (src/AppUser.vb), agency hours (src/LocalAgencyHoursOfOperation.vb), profiles as text (src/UserProfileResponse.vb) and a new clinic's EBT save (src/Clinic.vb).</summary>
+''' <summary>Area G slips confirmed by a test: reset IDs and verified users (src/AppUser.vb), monitoring scans (src/ClinicMonitoring.vb), agency hours (src/LocalAgencyHoursOfOperation.vb), profiles as text (src/UserProfileResponse.vb) and a new clinic's EBT save (src/Clinic.vb).</summary>
 Public Class AreaG_SlipTests
 
     ' G4: a minimum length of 16 with 3 digits and 3 capitals is a valid setting; the 20-character
@@ -27,6 +27,14 @@ Public Class AreaG_SlipTests
         Assert.Equal({monday, tuesday}, agency.HoursOfOperations.ToArray())
     End Sub
 
+    ' G34: a monitoring visit's scanned file is saved and the ID the service gave it handed back
+    <Fact>
+    Public Sub AMonitoringScanSaveHandsBackItsID()
+        Dim doc As New ClinicMonitoringToScannedDocument
+        Dim id = ClinicMonitoring.SaveScannedFileInformation(doc)
+        Assert.NotEqual(0, id)
+        Assert.Equal(doc.ID, id)
+    End Sub
 
     ' G6: the service's answer stands; a name it does not verify is not verified
     <Fact>
