@@ -11,11 +11,15 @@ Imports Tormevo.Model
 Namespace DataServices
 
     ''' <summary>
-    ''' Save…/AddOrUpdate…/Update…/Insert… keep the objects passed in, and so do Create… and …Save
-    ''' (CallListSave) when a ModelBase is among them; Add…/Insert…/Create… of plain values only keep a new
-    ''' object of the model class the operation names, with the properties the arguments name
-    ''' (AddEDDHistory(PregnancyID, EDD, …)). A ByRef number named ID or &lt;Type&gt;ID of a kept object comes
-    ''' back as that object's ID; other ByRef arguments come back as passed. Get…/Generate… find kept
+    ''' Save…/AddOrUpdate…/Update…/Insert… keep the objects passed in, and so do Create… and …Save…
+    ''' (CallListSave, FundAllocationSaveClinics) when a ModelBase is among them; Add…/Insert…/Create…
+    ''' of plain values only keep a new object of the model class the operation names, with the
+    ''' properties the arguments name (AddEDDHistory(PregnancyID, EDD, …)). A ByRef number named ID or
+    ''' &lt;Type&gt;ID of a kept object comes back as that object's ID; a ByRef list of IDs as the IDs of
+    ''' the child list of a kept object it stands for, whose children are kept too (those
+    ''' MarkedForDelete dropped); a ByRef string named …Path as the folder\file path the bytes passed
+    ''' are kept under (a file under the temp folder); other ByRef arguments come back as passed.
+    ''' Get…/Generate… find kept
     ''' objects by ID or by the arguments' names (with no arguments, the first kept one; Food lists by a
     ''' typeID argument: the food type of their category), a Tuple as the last one of its type kept (else a
     ''' Tuple of empty values); Delete…/Remove… drop them; any other call gets the empty
@@ -45,7 +49,7 @@ Namespace DataServices
             Dim parameters = method.GetParameters()
             Dim returnType = method.ReturnType
             Dim verb As String
-            Dim name = Regex.Replace(method.Name, "^(\w+)Save$", "Save$1") ' CallListSave reads as SaveCallList
+            Dim name = If(LeadingVerb(method.Name, m_SaveVerbs) Is Nothing, Regex.Replace(method.Name, "^(\w+?)Save([A-Z]\w*)?$", "Save$1$2"), method.Name) ' CallListSave, FundAllocationSaveClinics read as SaveCallList, SaveFundAllocationClinics
             SyncLock m_Lock
                 verb = LeadingVerb(name, m_SaveVerbs)
                 If verb IsNot Nothing Then Return Save(verb, name.Substring(verb.Length), parameters, args, returnType, verb = "Create" OrElse name <> method.Name)
@@ -60,8 +64,10 @@ Namespace DataServices
 #Region "Save, Get, Delete"
 
         ''' <summary>
-        ''' With onlyModels (Create…, …Save) nothing is kept unless a ModelBase is passed or made from
-        ''' the values. A ByRef number named ID or &lt;Type&gt;ID of a kept object gets its ID.
+        ''' With onlyModels (Create…, …Save…) nothing is kept unless a ModelBase is passed or made from
+        ''' the values. A ByRef number named ID or &lt;Type&gt;ID of a kept object gets its ID, a ByRef
+        ''' list of IDs those of the children it stands for (ChildList), a ByRef …Path string the path
+        ''' of the bytes passed (KeptFile).
         ''' </summary>
         Private Function Save(verb As String, subject As String, parameters As ParameterInfo(), args As Object(), returnType As Type, onlyModels As Boolean) As Object
             Dim kept = Entities(args).ToList()
@@ -80,10 +86,24 @@ Namespace DataServices
             For Each item In kept
                 Keep(item)
             Next
+            Dim idLists = parameters.Count(Function(p) p.ParameterType Is GetType(List(Of Integer)).MakeByRefType())
             For i = 0 To parameters.Length - 1
                 Dim byRefType = parameters(i).ParameterType
-                If Not byRefType.IsByRef OrElse Not IsNumberType(byRefType.GetElementType()) Then Continue For
                 Dim name = ParameterName(parameters(i))
+                Dim children = If(byRefType Is GetType(List(Of Integer)).MakeByRefType(), ChildList(kept, name, idLists = 1), Nothing)
+                If children IsNot Nothing Then
+                    ' the IDs of the children kept, in list order; a child MarkedForDelete is dropped instead
+                    Dim dropped = children.Where(Function(c) True.Equals(FindProperty(c.GetType(), "MarkedForDelete")?.GetValue(c, Nothing))).ToList()
+                    m_Items.RemoveAll(Function(o) dropped.Any(Function(c) SameEntity(o, c)))
+                    children = children.Except(dropped).ToList()
+                    For Each child In children.OrderBy(Function(c) c.ID = 0) ' known ones first, so a new one never takes a passed ID
+                        Keep(child)
+                    Next
+                    args(i) = children.Select(Function(c) c.ID).ToList()
+                ElseIf byRefType Is GetType(String).MakeByRefType() AndAlso name.EndsWith("Path", StringComparison.OrdinalIgnoreCase) Then
+                    args(i) = If(KeptFile(kept(0), args), args(i))
+                End If
+                If Not byRefType.IsByRef OrElse Not IsNumberType(byRefType.GetElementType()) Then Continue For
                 Dim owner = kept.OfType(Of ModelBase)().FirstOrDefault(Function(o) name.Equals("ID", StringComparison.OrdinalIgnoreCase) OrElse name.Equals(o.GetType().Name & "ID", StringComparison.OrdinalIgnoreCase))
                 If owner IsNot Nothing Then args(i) = ChangeType(owner.ID, byRefType.GetElementType())
             Next
@@ -114,6 +134,38 @@ Namespace DataServices
                 named += 1
             Next
             Return If(named > 0, made, Nothing)
+        End Function
+
+        ''' <summary>
+        ''' The child list that a ByRef list of IDs stands for: a list of ModelBase items that a kept
+        ''' object sends along (DataMember) and the parameter names, by its name (ScannedDocumentIDs,
+        ''' fundAllocationDetailClinicsIDs) or initials (GAD_IDs: GrantAwardDocuments), or, for the
+        ''' only such parameter, the object's only such list (IDs). Nothing when none fits.
+        ''' </summary>
+        Private Function ChildList(kept As List(Of Object), name As String, onlyOne As Boolean) As List(Of ModelBase)
+            Dim stem = Regex.Replace(name, "_?IDs$", "", RegexOptions.IgnoreCase)
+            For Each owner In kept.OfType(Of ModelBase)()
+                Dim lists = owner.GetType().GetProperties(BindingFlags.Public Or BindingFlags.Instance).Where(Function(p) Attribute.IsDefined(p, GetType(System.Runtime.Serialization.DataMemberAttribute)) AndAlso GetType(ModelBase).IsAssignableFrom(If(ElementTypeOf(p.PropertyType), GetType(Object)))).ToList()
+                Dim named = lists.Where(Function(p) Singulars(p.Name).Contains(stem, StringComparer.OrdinalIgnoreCase) OrElse Regex.Replace(p.Name, "[^A-Z]", "") = stem).ToList()
+                If named.Count = 0 AndAlso onlyOne Then named = lists
+                If named.Count = 1 Then Return If(TryCast(named(0).GetValue(owner, Nothing), IEnumerable), New Object() {}).Cast(Of ModelBase)().ToList()
+            Next
+            Return Nothing
+        End Function
+
+        ''' <summary>
+        ''' The bytes passed to a save (Byte() or List(Of Byte)) kept in a file under the temp folder,
+        ''' in a folder named by the saved object's type and named by its ID; the path in the form
+        ''' folder\file. Nothing when no bytes or no saved object are passed.
+        ''' </summary>
+        Private Function KeptFile(saved As Object, args As Object()) As String
+            Dim bytes = args.OfType(Of IEnumerable(Of Byte))().FirstOrDefault()
+            Dim entity = TryCast(saved, ModelBase)
+            If bytes Is Nothing OrElse entity Is Nothing Then Return Nothing
+            Dim folder = Path.Combine(Path.GetTempPath(), "DataServices", saved.GetType().Name)
+            Directory.CreateDirectory(folder)
+            System.IO.File.WriteAllBytes(Path.Combine(folder, CStr(entity.ID)), bytes.ToArray())
+            Return folder & "\" & entity.ID
         End Function
 
         Private Function Find(subject As String, parameters As ParameterInfo(), args As Object(), returnType As Type) As Object

@@ -30,10 +30,14 @@ Public Class AreaA_PregnancyTests
         Dim outcome As New PregnancyOutcome With {.WeeksGestation = 38}
         current.AddPregnancyLaborMedication(medication, False)
         current.AddPregnancyOutcome(outcome, False)
+        Dim scans = {New PregnancyScannedDocument, New PregnancyScannedDocument}
+        current.AddScannedDocument(scans(0))
+        current.AddScannedDocument(scans(1))
         Assert.Equal(0, outcome.ID) ' an unsaved pregnancy writes nothing yet
         woman.AddPregnancy(delivered)
         woman.AddPregnancy(current)
         Assert.True(current.ID > 0)
+        Assert.True(scans(0).ID > 0 AndAlso scans(1).ID > scans(0).ID) ' each scan gets its own ID
         Assert.Equal(44501, current.WomanID)
         Assert.True(medication.ID > 0)
         Assert.True(outcome.ID > 0)
@@ -53,9 +57,14 @@ Public Class AreaA_PregnancyTests
         Assert.True(first.ID > 0)
         Dim added As New PregnancyOutcome With {.WeeksGestation = 30}
         pregnancy.PregnancyOutcomes.Add(added)
+        Dim scans = {New PregnancyScannedDocument With {.ID = 44512}, New PregnancyScannedDocument}
+        pregnancy.AddScannedDocument(scans(0))
+        pregnancy.AddScannedDocument(scans(1))
         pregnancy.WomanID = 0
         woman.UpdatePregnancy(pregnancy)
         Assert.Equal(44511, pregnancy.WomanID)
+        Assert.Equal(44512, scans(0).ID) ' a scan with an ID keeps it, a new one gets a new one
+        Assert.True(scans(1).ID > 44512)
         Assert.True(added.ID > 0)
         Assert.Equal(IDs({first, added}), IDs(PregnancyOutcome.GetPregnancyOutcomesByPregnancyID(pregnancy.ID)))
     End Sub

@@ -38,4 +38,14 @@ Public Class AreaD_EbtVoidTests
         Assert.NotSame(family.EBTVoidDetails(1), copy.EBTVoidDetails(1))
     End Sub
 
+    <Fact>
+    Public Sub ASavedVoidGivesEachDetailItsID()
+        Dim void As New EBTVoid With {.FamilyID = 2330, .EBTVoidDetails = New List(Of EBTVoidDetail) From {
+            New EBTVoidDetail With {.ID = 2331, .FoodSubcategoryID = 2301}, New EBTVoidDetail With {.FoodSubcategoryID = 2302}}}
+        void.AddOrUpdate()
+        Assert.True(void.ID > 0)
+        Assert.Equal(2331, void.EBTVoidDetails(0).ID)
+        Assert.True(void.EBTVoidDetails(1).ID > 2331)
+    End Sub
+
 End Class

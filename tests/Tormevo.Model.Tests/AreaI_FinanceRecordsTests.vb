@@ -160,10 +160,20 @@ Public Class AreaI_FinanceRecordsTests
 
     ' I34
     <Fact>
-    Public Sub SavingAGrantReportsSuccess()
+    Public Sub ASavedGrantGivesEachChildItsID()
         Dim grant As New Grant With {.GrantTypeID = 1}
+        Dim allocations = {New GrantAllocation With {.ID = 9120}, New GrantAllocation}
+        Dim documents = {New GrantAwardDocument With {.ID = 9121, .EffectiveDate = #10/1/2024#}, New GrantAwardDocument With {.EffectiveDate = #1/1/2025#}}
+        For Each a In allocations : grant.AddGrantAllocation(a) : Next
+        For Each d In documents : grant.AddGrantAwardDocument(d) : Next ' the newest document comes first
+        grant.AddLetterOfCredit(New LetterOfCredit)
+        grant.AddLetterOfCredit(New LetterOfCredit)
         Assert.True(grant.AddorUpdate())
         Assert.False(grant.HasGrantAllocationChanges)
+        Assert.Equal({9120, 9121}, {allocations(0).ID, documents(0).ID})
+        Assert.True(allocations(1).ID > 9120 AndAlso documents(1).ID > 9121)
+        Assert.Equal(grant.ID, documents(1).GrantID)
+        Assert.True(grant.LetterOfCredits(1).ID > grant.LetterOfCredits(0).ID)
     End Sub
 
     ' I35
@@ -183,8 +193,13 @@ Public Class AreaI_FinanceRecordsTests
     <Fact>
     Public Sub AForecastModelIsSavedAndFoundAgain()
         Dim model As New ForecastModel With {.StateAgencyID = 9110, .Name = "AreaI forecast"}
+        Dim factors = {New ForecastModelForecastComponentExternalFactor With {.ID = 9115}, New ForecastModelForecastComponentExternalFactor}
+        model.ForecastModelForecastComponentExternalFactors.AddRange(factors)
         Assert.True(model.AddOrUpdate())
         Assert.True(model.ID > 0)
+        Assert.Equal(9115, factors(0).ID) ' each factor row keeps or gets its ID
+        Assert.True(factors(1).ID > 9115)
+        Assert.Equal(model.ID, factors(1).ForecastModelID)
         Assert.Equal("AreaI forecast", ForecastModel.GetByID(model.ID).Name)
         Assert.Equal("AreaI forecast", Assert.Single(ForecastModel.GetAllForecastModels(9110)).Name)
     End Sub
@@ -212,13 +227,15 @@ Public Class AreaI_FinanceRecordsTests
 
     ' I50
     <Fact>
-    Public Sub AnFns798RecordTakesTheIDItIsSavedUnder()
+    Public Sub AnFns798RecordTakesTheIDItIsSavedUnderAndItsFileAPath()
         Dim report As New FNS798Report With {.StateAgencyID = 91, .ParticipationMonthID = 9113, .Description = "AreaI 798"}
         report.Save()
         Assert.True(report.ID > 0)
         Dim again As New FNS798Report With {.ID = report.ID, .Description = "AreaI 798 v2"}
-        again.Save()
+        again.Save(New Byte() {9, 1, 3})
         Assert.Equal(report.ID, again.ID)
+        Assert.Equal(CStr(report.ID), again.Filename)
+        Assert.Equal({9, 1, 3}, IO.File.ReadAllBytes(IO.Path.Combine(again.PathName, again.Filename)).Select(Function(b) CInt(b)))
     End Sub
 
     ' I47
@@ -234,8 +251,16 @@ Public Class AreaI_FinanceRecordsTests
     <Fact>
     Public Sub AFundAllocationIsSavedAndIsTheLatestOfItsFundAndYear()
         Dim allocation As New FundAllocation With {.FundID = 9114, .FiscalYearID = 91, .Version = 1, .StateAllocation = 9114D}
+        allocation.FundAllocationDetails.AddRange({New FundAllocationDetail With {.ID = 9116}, New FundAllocationDetail})
+        allocation.FundAllocationDetailClinics.AddRange({New FundAllocationDetailClinic, New FundAllocationDetailClinic With {.ID = 9117}})
         allocation.AddOrUpdate()
         Assert.True(allocation.ID > 0)
+        Assert.Equal(9116, allocation.FundAllocationDetails(0).ID) ' the details and clinic rows keep or get their IDs
+        Assert.True(allocation.FundAllocationDetails(1).ID > 9116)
+        allocation.SaveClinics()
+        Assert.Equal(9117, allocation.FundAllocationDetailClinics(1).ID)
+        Assert.True(allocation.FundAllocationDetailClinics(0).ID > 9117)
+        Assert.Equal(allocation.ID, allocation.FundAllocationDetailClinics(0).FundAllocationID)
         Assert.Equal(9114D, FundAllocation.GetLatestAllocation(9114, 91).StateAllocation)
     End Sub
 
