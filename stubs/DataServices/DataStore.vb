@@ -21,6 +21,8 @@ Namespace DataServices
     ''' Tuple of empty values); Delete…/Remove… drop them; any other call gets the empty
     ''' value of its return type (a Tuple of empty values for a Tuple). Shared by every service object,
     ''' so what one contract keeps, another finds.
+    ''' Upload… reads as Save… and Retrive… (the contracts' spelling) as Get…; the items of a list
+    ''' passed in are kept, and so are those of a list of lists.
     ''' </summary>
     Friend Module DataStore
 
@@ -29,9 +31,9 @@ Namespace DataServices
         Private ReadOnly m_Values As New Dictionary(Of String, Object())(StringComparer.OrdinalIgnoreCase)
         Private ReadOnly m_Lock As New Object
 
-        Private ReadOnly m_SaveVerbs As String() = {"SaveOrUpdate", "AddOrUpdate", "InsertOrUpdate", "Save", "Add", "Update", "Insert", "Create"}
+        Private ReadOnly m_SaveVerbs As String() = {"SaveOrUpdate", "AddOrUpdate", "InsertOrUpdate", "Save", "Add", "Update", "Insert", "Create", "Upload"}
         Private ReadOnly m_DropVerbs As String() = {"Delete", "Remove"}
-        Private ReadOnly m_GetVerbs As String() = {"Get", "Generate"}
+        Private ReadOnly m_GetVerbs As String() = {"Get", "Generate", "Retrive"}
 
         Public Sub KeepAll(items As Object())
             SyncLock m_Lock
@@ -167,8 +169,9 @@ Namespace DataServices
 
         ''' <summary>
         ''' The lookups behind Configuration.Current travel as a BinaryFormatter image of a list:
-        ''' by lookup name (a Configuration property or a model type) a List(Of T), by a type's
-        ''' assembly-qualified name a List(Of Object).
+        ''' by lookup name a List(Of T): of a Configuration property or a model type so named, else of
+        ''' the Configuration property whose getter asks (FoodDistributionRuleMaximumQuantityPerFIs asks for
+        ''' "FoodDistributionRuleToctMaximumQuantityPerFIs"); by a type's assembly-qualified name a List(Of Object).
         ''' </summary>
         Private Function LookupBytes(args As Object()) As Byte()
             Dim names = args.OfType(Of String)().ToList()
@@ -186,6 +189,11 @@ Namespace DataServices
                 Dim configurationProperty = GetType(Tormevo.Model.Configuration).GetProperty(names(0), BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.IgnoreCase)
                 If configurationProperty IsNot Nothing Then elementType = ElementTypeOf(configurationProperty.PropertyType)
                 If elementType Is Nothing Then elementType = ModelType(names(0))
+                If elementType Is Nothing Then
+                    ' the caller on this thread's stack: Configuration's getter that called GetConfigurationLookup
+                    Dim getter = New StackTrace().GetFrames().Select(Function(f) f.GetMethod()).OfType(Of MethodInfo)().FirstOrDefault(Function(m) m.DeclaringType Is GetType(Tormevo.Model.Configuration) AndAlso m.IsSpecialName AndAlso m.Name.StartsWith("get_", StringComparison.Ordinal))
+                    If getter IsNot Nothing Then elementType = ElementTypeOf(getter.ReturnType)
+                End If
                 If elementType Is Nothing Then Return Nothing
                 list = MakeList(GetType(List(Of )).MakeGenericType(elementType), elementType, m_Items.Where(Function(o) elementType.IsInstanceOfType(o)))
             End If
@@ -216,14 +224,14 @@ Namespace DataServices
             If Not m_Items.Any(Function(o) o Is item) Then m_Items.Add(item)
         End Sub
 
-        ''' <summary>The objects among the arguments, the items of a list argument included.</summary>
+        ''' <summary>The objects among the arguments, the items of a list argument (and of its lists) included.</summary>
         Private Function Entities(args As IEnumerable) As IEnumerable(Of Object)
             Dim found As New List(Of Object)
             For Each arg In args
                 If IsObjectValue(arg) Then
                     found.Add(arg)
                 ElseIf TypeOf arg Is IEnumerable AndAlso Not TypeOf arg Is String Then
-                    found.AddRange(DirectCast(arg, IEnumerable).Cast(Of Object)().Where(AddressOf IsObjectValue))
+                    found.AddRange(Entities(DirectCast(arg, IEnumerable)))
                 End If
             Next
             Return found

@@ -213,6 +213,18 @@ Public Class AreaC_FoodSubcategoryTests
         Assert.Equal(2D, small.GetFoodPrescriptionDetails()(0).Quantity)
     End Sub
 
+    ' C23
+    <Fact>
+    Public Sub ASubcategoryHasTheMaximumQuantityPerFIOfItsRule()
+        Dim three As New Lookup.MaximumQuantityPerFI With {.MaximumQuantity = 3D}, five As New Lookup.MaximumQuantityPerFI With {.MaximumQuantity = 5D}
+        InMemoryDataService.Keep(three, five)
+        Dim rules = {New FoodDistributionRuleMaximumQuantityPerFI With {.MaximumQuantityPerFIID = three.ID}, New FoodDistributionRuleMaximumQuantityPerFI With {.MaximumQuantityPerFIID = five.ID}}
+        InMemoryDataService.Keep(rules)
+        Configuration.Current.MaximumQuantityPerFIs = Nothing
+        Configuration.Current.FoodDistributionRuleMaximumQuantityPerFIs = Nothing
+        Assert.Equal(5D, New FoodSubcategory With {.FoodDistributionRuleMaximumQuantityPerFIID = rules(1).ID}.MaximumQuantityPerFI)
+    End Sub
+
     ' C70
     <Fact>
     Public Sub AnFIOverrideIsKeptAndFoundByItsFI()
