@@ -74,6 +74,8 @@ Namespace DataServices
         Private Function Save(verb As String, subject As String, parameters As ParameterInfo(), args As Object(), returnType As Type, onlyModels As Boolean) As Object
             Dim kept = Entities(args).ToList()
             If onlyModels AndAlso Not kept.OfType(Of ModelBase)().Any() Then kept.Clear()
+            ' …InEBT hands a copy to the EBT host: a record the store already holds stays as it is
+            If subject.EndsWith("InEBT", StringComparison.OrdinalIgnoreCase) Then kept.RemoveAll(Function(o) m_Items.Any(Function(k) SameEntity(k, o)))
             If kept.Count = 0 Then
                 Dim made = MadeFromValues(verb, subject, parameters, args)
                 If made IsNot Nothing Then

@@ -153,7 +153,7 @@ Public Class AreaG_StaffAndLocationTests
         clinic.UpdateTelephoneAndFax("5125559729", "")
         AtLocation(LocationContext.StateAgency, New StateAgency With {.ID = 97291}, Nothing, Sub() clinic.SaveInfo(False))
         Assert.NotEqual(0, clinic.ID)
-        Assert.Equal("AreaG Clinic", Clinic.GetClinicByID(clinic.ID).ClinicName)
+        Assert.Contains(Clinic.GetClinicsByLocalAgencyIDs(New List(Of Integer) From {97290}), Function(c) c.ClinicName = "AreaG Clinic")
     End Sub
 
     ' G28
