@@ -18,9 +18,9 @@ Namespace DataServices
     ''' &lt;Type&gt;ID of a kept object comes back as that object's ID; a ByRef list of IDs as the IDs of
     ''' the child list of a kept object it stands for, whose children are kept too (those
     ''' MarkedForDelete dropped); a ByRef string named …Path as the folder\file path the bytes passed
-    ''' are kept under (a file under the temp folder); other ByRef arguments come back as passed.
-    ''' Get…/Generate… find kept
-    ''' objects by ID or by the arguments' names (with no arguments, the first kept one; Food lists by a
+    ''' are kept under (a file under the temp folder); other ByRef arguments come back as passed. A
+    ''' …InEBT push leaves a record already kept as it is. Get…/Generate… find kept objects by ID or
+    ''' by the arguments' names (with no arguments, the first kept one; Food lists by a
     ''' typeID argument: the food type of their category), a Tuple as the last one of its type kept (else a
     ''' Tuple of empty values); Delete…/Remove… drop them; any other call gets the empty
     ''' value of its return type (a Tuple of empty values for a Tuple). Shared by every service object,
@@ -90,11 +90,12 @@ Namespace DataServices
             For Each item In kept
                 Keep(item)
             Next
-            Dim idLists = parameters.Count(Function(p) p.ParameterType Is GetType(List(Of Integer)).MakeByRefType())
+            Dim idListType = GetType(List(Of Integer)).MakeByRefType()
+            Dim idLists = parameters.Count(Function(p) p.ParameterType Is idListType)
             For i = 0 To parameters.Length - 1
                 Dim byRefType = parameters(i).ParameterType
                 Dim name = ParameterName(parameters(i))
-                Dim children = If(byRefType Is GetType(List(Of Integer)).MakeByRefType(), ChildList(kept, name, idLists = 1), Nothing)
+                Dim children = If(byRefType Is idListType, ChildList(kept, name, idLists = 1), Nothing)
                 If children IsNot Nothing Then
                     ' the IDs of the children kept, in list order; a child MarkedForDelete is dropped instead
                     Dim dropped = children.Where(Function(c) True.Equals(FindProperty(c.GetType(), "MarkedForDelete")?.GetValue(c, Nothing))).ToList()
