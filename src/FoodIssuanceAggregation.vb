@@ -129,6 +129,7 @@ Partial Public Class FoodIssuanceAggregation
 			Me.m_UoM = source.UoM
 			Me.m_IsOrOptionSelected = source.IsOrOptionSelected
 			Me.m_ConversionFactor = source.m_ConversionFactor
+			Me.AlternateFundingSourceID = source.AlternateFundingSourceID
 		End If
 	End Sub
 

@@ -218,7 +218,7 @@ Public Class AreaC_FamilyGridTests
         Dim eggs = Subcat("03")
         Dim adult As New Woman With {.ID = 63011, .DateOfBirth = #1/1/1990#}
         KeptRx(adult.ID, AreaCRxDetail(eggs, 2))
-        Dim current As New List(Of FoodIssuanceAggregation) From {New FoodIssuanceAggregation(eggs, 1)}
+        Dim current As New List(Of FoodIssuanceAggregation) From {New FoodIssuanceAggregation(eggs, 1, False, 5)}
 
         Dim update As New UpdateParticipantPrescriptions(current, New List(Of Individual) From {adult}, #5/1/2024#, True, Nothing, Nothing, False, True)
 
@@ -226,6 +226,7 @@ Public Class AreaC_FamilyGridTests
         Assert.Equal(1, update.UpdatedFoodBenefits.Count)
         Assert.NotSame(current(0), update.UpdatedFoodBenefits(0))
         Assert.Equal(1D, update.UpdatedFoodBenefits(0).Quantity)
+        Assert.Equal(CType(5, Integer?), update.UpdatedFoodBenefits(0).AlternateFundingSourceID)
     End Sub
 
     ' C35: prorating a prescription by a rule (package sizes, formula in whole cases, tiny amounts dropped)
