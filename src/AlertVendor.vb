@@ -5,7 +5,7 @@ Public Class AlertVendor
   Public Overrides ReadOnly Property CreatedBy As String
     Get
       If Me.CreatedByAppUser IsNot Nothing Then
-
+        Return Me.CreatedByAppUser.UserName
       ElseIf Me.CreatedByAppUser Is Nothing AndAlso Me.CreatedByAppUserID > 0 Then
         ' The user is fetched only when it is not loaded and the ID is above zero; an ID of zero
         ' or below gives an empty string.
