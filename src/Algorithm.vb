@@ -722,7 +722,7 @@ Partial Public Class Algorithm
                     ' rounds the digit count to even, so a count of 1.5 becomes 2. A digit
                     ' count outside 0 to 28 makes Math.Round throw
                     ' ArgumentOutOfRangeException.
-                    Return Math.Round(arguments(0).Value, Convert.ToInt32(arguments(1).Value))
+                    Return Math.Round(arguments(0).GetValueOrDefault(), Convert.ToInt32(arguments(1).GetValueOrDefault()))
                 End If
             Case lookup.AlgorithmFunction.Function.UPPER
                 If arguments.Length <> 1 Then
@@ -730,7 +730,7 @@ Partial Public Class Algorithm
                 Else
                     ' Ceiling rounds toward positive infinity: UPPER(2.1) is 3 and UPPER(-2.5)
                     ' is -2.
-                    Return Math.Ceiling(arguments(0).Value)
+                    Return Math.Ceiling(arguments(0).GetValueOrDefault())
                 End If
             Case lookup.AlgorithmFunction.Function.LOWER
                 If arguments.Length <> 1 Then
@@ -738,19 +738,19 @@ Partial Public Class Algorithm
                 Else
                     ' Floor rounds toward negative infinity: LOWER(2.9) is 2 and LOWER(-2.5)
                     ' is -3.
-                    Return Math.Floor(arguments(0).Value)
+                    Return Math.Floor(arguments(0).GetValueOrDefault())
                 End If
             Case lookup.AlgorithmFunction.Function.MAX
                 If arguments.Length <> 2 Then
                     Throw New ArgumentException("Invalid number of arguments to MAX: " & arguments.ToString())
                 Else
-                    Return Math.Max(arguments(0).Value, arguments(1).Value)
+                    Return Math.Max(arguments(0).GetValueOrDefault(), arguments(1).GetValueOrDefault())
                 End If
             Case lookup.AlgorithmFunction.Function.MIN
                 If arguments.Length <> 2 Then
                     Throw New ArgumentException("Invalid number of arguments to MIN: " & arguments.ToString())
                 Else
-                    Return Math.Min(arguments(0).Value, arguments(1).Value)
+                    Return Math.Min(arguments(0).GetValueOrDefault(), arguments(1).GetValueOrDefault())
                 End If
             Case lookup.AlgorithmFunction.Function.COALESCE
                 If arguments.Length <> 2 Then
