@@ -117,6 +117,7 @@ Partial Public MustInherit Class AnthropometricContact
             Return m_ReferralSource
         End Get
         Set(value As Model.Lookup.LengthWeightReferralSource)
+            m_ReferralSource = value
             If value Is Nothing Then
                 Me.LengthWeightReferralSourceID = Nothing
             Else
