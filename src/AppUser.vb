@@ -694,7 +694,7 @@ Partial Public Class AppUser
 
         If Not ApplicationUser Is Nothing Then
 
-            If (ApplicationUser.SecurityQuestionID.Value = SecurityQuestionID And ApplicationUser.SecurityQuestionAnswer = SecurityQuestionAnswer) Then
+            If (ApplicationUser.SecurityQuestionID.HasValue AndAlso ApplicationUser.SecurityQuestionID.Value = SecurityQuestionID And ApplicationUser.SecurityQuestionAnswer = SecurityQuestionAnswer) Then
 
                 Reset = True
 
@@ -871,6 +871,7 @@ Partial Public Class AppUser
         Dim ApplicationUser As AppUser = DataServicesFactory.GetSecurityDataservice.AuthenticateUserBySecurityGuid(UserName, SecurityGuid, Key, ReturnStatus, ClinicStatus, Security)
         m_SecurityConfiguration = Security
         If ((ReturnStatus = ReturnCode.LoginSuccess) Or (ReturnStatus = ReturnCode.FirstTimeLogin) Or (ReturnStatus = ReturnCode.PasswordReset) Or (ReturnStatus = ReturnCode.PasswordExpiryNotification) Or (ReturnStatus = ReturnCode.PasswordAlreadyExpiredOrExpiringToday)) Then
+            SetCredential(ApplicationUser.UserName, Security.SessionToken)
             m_LoggedInUser = ApplicationUser
         End If
 
@@ -883,6 +884,7 @@ Partial Public Class AppUser
         Dim ApplicationUser As AppUser = DataServicesFactory.GetSecurityDataservice.AuthenticateUserBySecurityValue(UserName, SecurityValue, Key, ReturnStatus, ClinicStatus, Security)
         m_SecurityConfiguration = Security
         If ((ReturnStatus = ReturnCode.LoginSuccess) Or (ReturnStatus = ReturnCode.FirstTimeLogin) Or (ReturnStatus = ReturnCode.PasswordReset) Or (ReturnStatus = ReturnCode.PasswordExpiryNotification) Or (ReturnStatus = ReturnCode.PasswordAlreadyExpiredOrExpiringToday)) Then
+            SetCredential(ApplicationUser.UserName, Security.SessionToken)
             m_LoggedInUser = ApplicationUser
         End If
 
@@ -1088,6 +1090,9 @@ Partial Public Class AppUser
         Else
             SelectedStateAgency = Nothing
         End If
+
+        Success = True
+        Return Success
 
     End Function
 
@@ -1330,6 +1335,7 @@ Partial Public Class AppUser
         Try
             Reset = DataServicesFactory.GetSecurityDataservice.GetUserByResetPasswordID(resetPasswordID)
         Catch
+            Reset = Nothing
         End Try
         Return Reset
     End Function
@@ -2001,6 +2007,16 @@ Partial Public Class AppUser
     Public Sub LogOut()
 
         m_LoggedInUser = Nothing
+        SetCredential(Nothing, Nothing)
+        m_AppUserPermissions = Nothing
+        m_AppUserPermissionsLastRetrievedDateStamp = Nothing
+        m_WorkingHoursAppPermissionAccessLevels = Nothing
+        m_WorkingHoursAppPermissionAccessLevelsLastRetrievedDateStamp = Nothing
+        m_AfterHoursAppPermissionAccessLevels = Nothing
+        m_AfterHoursAppPermissionAccessLevelsLastRetrievedDateStamp = Nothing
+        m_SelectedClinicLocation = Nothing
+        m_SelectedLocalAgency = Nothing
+        m_SelectedStateAgency = Nothing
         LocationContext = LocationContext.None
     End Sub
 
