@@ -228,6 +228,7 @@ Public Class AppUserAppRoleClinicApproval
             DeleteAppUserAppRoleClinicApprovals(AppUserAppRoleClinicApprovals.ToList())
 
         Catch ex As Exception
+            Throw
         End Try
 
     End Sub
