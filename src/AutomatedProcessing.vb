@@ -519,7 +519,7 @@ Partial Public Class AutomatedProcessing
         If fsap Is Nothing Then
             Return False
         Else
-            Return DataServicesFactory.GetFinanceDataService().GenerateAndUploadRebateFile(String.Empty, New Date(Today.Year, Today.Month, 1), TormevoDate.Today.Date, fsap.FormulaSupplierID)
+            Return DataServicesFactory.GetFinanceDataService().GenerateAndUploadRebateFile(String.Empty, New Date(TormevoDate.Today.Year, TormevoDate.Today.Month, 1), TormevoDate.Today.Date, fsap.FormulaSupplierID)
         End If
 
     End Function

@@ -426,7 +426,7 @@ Partial Public Class BatchProcessGroup
                 Case Lookup.BatchGroups.RebateInvoice
                     ' The period runs from the first of the current month to today. On the
                     ' 17th it covers the 1st to the 17th.
-                    Dim firstdayofthecurrentmonth As New DateTime(Today.Year, Today.Month, 1)
+                    Dim firstdayofthecurrentmonth As New DateTime(TormevoDate.Today.Year, TormevoDate.Today.Month, 1)
                     Dim prevmonthdate As DateTime = TormevoDate.Today.Date
                     Dim selectedLocalAgencyName As String = ""
                     ' An empty local agency name is passed, and the supplier ID is 0 when
