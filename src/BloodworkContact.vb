@@ -416,9 +416,8 @@ Imports System.Runtime.Serialization
                 aChild = CType(Individual, Child)
             ElseIf Individual.IsWoman Then
                 aWoman = CType(Individual, Woman)
-                ' A woman must have a non-Nothing Application here, since its Pregnancy is
-                ' read without a check.
-                Pregnancy = aWoman.Application.Pregnancy
+                ' A woman with no Application is treated as having no pregnancy.
+                If aWoman.Application IsNot Nothing Then Pregnancy = aWoman.Application.Pregnancy
             End If
         End If
         ' This assumes category enum value n sits at index n - 1 of WICCategories, in code
@@ -436,16 +435,14 @@ Imports System.Runtime.Serialization
                     Case "P"
                         If Pregnancy.LMP IsNot Nothing Then
 
-                            ' Gestation is measured from LMP to today, not to the collection
-                            ' date. DateInterval.WeekOfYear counts week starts crossed rather
-                            ' than whole 7-day spans. For example, LMP on a Saturday and today
-                            ' the next Sunday gives 1 after only 2 days. Math.Abs turns an LMP
-                            ' in the future into a positive count.
-                            Dim GestationWeeks As Integer = CInt(Math.Abs(DateDiff(Microsoft.VisualBasic.DateInterval.WeekOfYear, Pregnancy.LMP.Value, TormevoDate.Today.Date)))
+                            ' Gestation is measured in whole 7-day spans from LMP to the
+                            ' collection date, or to today when no collection date is set.
+                            ' Math.Abs turns an LMP in the future into a positive count.
+                            Dim GestationWeeks As Integer = CInt(Math.Abs(DateDiff(Microsoft.VisualBasic.DateInterval.Day, Pregnancy.LMP.Value, If(Me.CollectedDate, TormevoDate.Today).Date) \ 7))
 
                             ' Bands are 28 or more weeks (last trimester smoking), 15 to 27
                             ' (second trimester) and 1 to 14 (first trimester). A count of 0,
-                            ' with LMP in the current week, matches no band, so no lookup runs
+                            ' with LMP fewer than 7 days earlier, matches no band, so no lookup runs
                             ' and the zero fallback below applies.
                             If GestationWeeks > 27 Then
                                 ' When a cigarette count is recorded, it must fall inside the

@@ -179,6 +179,16 @@ Public Class AreaA_MeasureTests
     End Sub
 
     <Fact>
+    Public Sub AnemiaCutOffOfAPregnantWomanTakesTheGestationAtCollection()
+        ' LMP 20 weeks ago, blood collected 10 weeks ago: week 10 of gestation, row 9402 (1-14 weeks).
+        Dim woman = RiskSetup.PregnantWomanAtTheAltitudeClinic()
+        woman.Application.Pregnancy.LMP = Today().AddDays(-140)
+        Dim blood As New BloodworkContact With {.Individual = woman, .CollectedDate = Today().AddDays(-70)}
+        Assert.Equal(34D, blood.CutOff.HematocritThreshold)
+        Assert.Equal(10.5D, blood.CutOff.HighRiskHemoglobinThreshold)
+    End Sub
+
+    <Fact>
     Public Sub AnemiaCutOffOfAPregnantWomanWithoutLMPIsFixed()
         ' No row for a pregnant woman without an LMP: fixed 33/11 and 30/10, plus the adjustment.
         Dim woman = RiskSetup.PregnantWomanAtTheAltitudeClinic()
