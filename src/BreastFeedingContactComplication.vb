@@ -44,9 +44,9 @@ Public Class BreastFeedingContactComplication
     End Sub
 
     Public Sub New(ByVal complication As Lookup.BreastFeedingComplication)
-        ' Unlike the property setter, this leaves BreastFeedingComplicationID as Nothing, so the
-        ' complication does not survive serialization.
-        m_Complication = complication
+        ' Like the property setter, this also sets BreastFeedingComplicationID, so the
+        ' complication survives serialization.
+        Me.Complication = complication
     End Sub
 
 End Class
