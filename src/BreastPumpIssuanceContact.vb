@@ -278,6 +278,9 @@ Public Class BreastPumpIssuanceContact
         ' answer twice lists it twice.
         BreastPumpIssuanceAnswer.BreastPumpIssuanceContact = Me
         Me.LocalBreastPumpIssuanceAnswers.Add(BreastPumpIssuanceAnswer)
+        If m_RemovedBreastPumpIssuanceAnswerIDs IsNot Nothing Then
+            m_RemovedBreastPumpIssuanceAnswerIDs.Remove(BreastPumpIssuanceAnswer.ID)
+        End If
     End Sub
 
     Public Sub RemoveBreastPumpIssuanceAnswer(ByVal BreastPumpIssuanceAnswer As BreastPumpIssuanceAnswer)
@@ -344,9 +347,10 @@ Public Class BreastPumpIssuanceContact
             ' The new ID lands on the list item. Reassigning Answer below does not change the
             ' list.
             Answer.ID = DataServicesFactory.GetCarePlanDataService.AddOrUpdateBreastPumpIssuanceAnswer(Me.ID, Answer)
-            ' From here on, Answer is the last answer the service returns for this contact, not
-            ' the list item. If none comes back, the comparison below throws.
-            Answer = DataServicesFactory.GetCarePlanDataService().GetBreastPumpIssuanceAnswers(Me.ID).LastOrDefault()
+            Dim SavedAnswerID As Integer = Answer.ID
+            ' From here on, Answer is the stored answer with the saved ID, not the list item. If
+            ' none comes back, the comparison below throws.
+            Answer = DataServicesFactory.GetCarePlanDataService().GetBreastPumpIssuanceAnswers(Me.ID).FirstOrDefault(Function(_Item) _Item.ID = SavedAnswerID)
 
             ' When the stored question or answer ID differs from what was sent, the sent IDs are
             ' written back. Then the stored question and every question answer under it are
