@@ -179,13 +179,13 @@ Public Class BreastPumpIssuanceQuestion
             Dim BreastPumpIssuanceQuestionID = DataServicesFactory.GetCarePlanDataService.AddOrUpdateBreastPumpIssuanceQuestion(BreastPumpIssuanceQuestion)
             UserIDList.Add(BreastPumpIssuanceQuestionID)
             BreastPumpIssuanceQuestion.ID = BreastPumpIssuanceQuestionID
-            ' When any deleted answers are passed in, they are appended to every question's
-            ' answer list, so each one runs through the save loop below once per question and
-            ' takes that question's ID. DeletedBreastPumpIssuanceQuestionAnswers must not be
+            ' When any deleted answers are passed in, each one is appended only to the answer
+            ' list of the question whose ID it already holds, so it runs through the save loop
+            ' below once. DeletedBreastPumpIssuanceQuestionAnswers must not be
             ' Nothing, because Count is read on every pass.
             If DeletedBreastPumpIssuanceQuestionAnswers.Count > 0 Then
                 Dim NewItems = New List(Of BreastPumpIssuanceQuestionAnswer)
-                NewItems = BreastPumpIssuanceQuestion.BreastPumpIssuanceQuestionAnswers.Concat(DeletedBreastPumpIssuanceQuestionAnswers).ToList
+                NewItems = BreastPumpIssuanceQuestion.BreastPumpIssuanceQuestionAnswers.Concat(DeletedBreastPumpIssuanceQuestionAnswers.Where(Function(_answer) _answer.BreastPumpIssuanceQuestionID = BreastPumpIssuanceQuestionID)).ToList
                 BreastPumpIssuanceQuestion.BreastPumpIssuanceQuestionAnswers = NewItems
             End If
             ' Each answer gets the ID returned for its question before it is saved. Answers of
