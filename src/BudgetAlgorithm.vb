@@ -26,7 +26,7 @@ Public Class BudgetAlgorithm
 	''' </summary>
 	Private ReadOnly Property PriorYear As FiscalYear
 		Get
-			' This is cached on first use for the life of the instance. The prior year is the
+			' This is cached on first use until Execute sets a new Year. The prior year is the
 			' fiscal year of the same year type, numbered by the calendar year of the day
 			' before Year starts.
 			If Me.m_PriorYear Is Nothing Then
@@ -62,6 +62,7 @@ Public Class BudgetAlgorithm
 	''' </summary>
 	Public Function Execute(fiscalYearID As Integer, localAgencyID As Integer) As Decimal
 		Me.Year = FiscalYear.GetByID(fiscalYearID)
+		Me.m_PriorYear = Nothing
 		Me.LocalAgencyID = localAgencyID
 
 		Return Me.PerformCalculation
