@@ -492,10 +492,12 @@ Public Class Length
     Public Shared ReadOnly Property AvailableFractionLengthStdValues() As List(Of DictionaryEntry)
         Get
             ' Built on first read, then shared by all instances.
-            If m_FractionLengthStdValues Is Nothing Then
-                InitializeStandardValues()
-            End If
-            Return m_FractionLengthStdValues
+            SyncLock m_FractionLengthStdValuesLock
+                If m_FractionLengthStdValues Is Nothing Then
+                    InitializeStandardValues()
+                End If
+                Return m_FractionLengthStdValues
+            End SyncLock
         End Get
     End Property
 
@@ -568,6 +570,7 @@ Public Class Length
 
 #Region "Declarations"
     Private Shared m_FractionLengthStdValues As List(Of DictionaryEntry)
+    Private Shared ReadOnly m_FractionLengthStdValuesLock As New Object()
 #End Region
 
 End Class
