@@ -332,11 +332,13 @@ Partial Public Class CallList
     ''' <remarks></remarks>
     Public ReadOnly Property Age() As Integer?
         Get
-            ' DateDiff by year counts calendar-year boundaries crossed, not completed birthdays.
-            ' Someone born December 31 reads as 1 on the following January 1. Age is Nothing when
-            ' DateOfBirth is unknown.
+            ' Counts completed birthdays, so a year is added only once this year's birthday has
+            ' been reached. Age is Nothing when DateOfBirth is unknown.
             If (Me.DateOfBirth.HasValue) Then
-                Age = CInt(DateDiff(DateInterval.Year, Me.DateOfBirth.Value, TormevoDate.Today.Date))
+                Dim today As Date = TormevoDate.Today.Date
+                Dim years As Integer = today.Year - Me.DateOfBirth.Value.Year
+                If Me.DateOfBirth.Value.Date > today.AddYears(-years) Then years -= 1
+                Age = years
             Else
                 Age = Nothing
             End If
