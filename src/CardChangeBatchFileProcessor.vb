@@ -27,6 +27,9 @@ Public Class CardChangeBatchFileProcessor
             Me.BatchData.CardChangeBatchFile.ReadXml(Me.FileName)
         Catch ex As Exception
             Me.InnerException = ex.ToString()
+            SetErrorValues()
+            Me.RecordCount = 0
+            Return False
         End Try
 
         'Adding sequence of WicId into list to use for showing data into xml error file.
@@ -129,7 +132,13 @@ Public Class CardChangeBatchFileProcessor
                     End If
 
                     If Not String.IsNullOrEmpty(datarow.CardStatusReasonID) Then
-                        changeRequest.CardStatusReasonID = CType(datarow.CardStatusReasonID, Short)
+                        Try
+                            changeRequest.CardStatusReasonID = CType(datarow.CardStatusReasonID, Short)
+                        Catch ex As Exception
+                            BatchData.BatchConfirmationRejectedDetail.AddBatchConfirmationRejectedDetailRow(CType(RecordCnt, Long), "1404")
+                            wicIDs.Add(datarow.CardStatusReasonID)
+                            HasError = True
+                        End Try
                     Else
                         BatchData.BatchConfirmationRejectedDetail.AddBatchConfirmationRejectedDetailRow(CType(RecordCnt, Long), "1404")
                         wicIDs.Add("")
@@ -218,8 +227,7 @@ Public Class CardChangeBatchFileProcessor
                 Return False
             End If
         Else
-            ' An empty table, including when the read above failed and left no rows, is reported
-            ' as successful with zero records.
+            ' An empty table is reported as successful with zero records.
             Me.BatchProcessError = BatchError.InvalidFileHeader
             Me.IsSuccessful = True
             Me.RecordCount = 0

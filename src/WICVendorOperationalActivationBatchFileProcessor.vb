@@ -46,9 +46,10 @@ Partial Public Class WICVendorOperationalActivationBatchFileProcessor
             BatchData.WICVendorOperationalActivationBatchFile.ReadXml(FileName)
 
         Catch ex As Exception
-            ' Load errors are only recorded. If no rows were read, the empty-file path below
-            ' returns success with this text kept.
+            ' A file that cannot be read is rejected as an input file error.
             InnerException = ex.ToString
+            SetErrorValues()
+            Return False
         End Try
 
         Try

@@ -107,6 +107,33 @@ Public Class AreaD_BatchFileTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub CardChangeFileThatCannotBeReadOrHasAnUnknownReasonIsRejected()
+        Dim batchFile = Path.GetTempFileName()
+        Try
+            ' The file breaks off inside its first row.
+            File.WriteAllText(batchFile, "<MIStoEBTBatchFile xmlns=""http://tempuri.org/MIStoEBTBatchFile.xsd""><CardChangeBatchFile><HouseholdID>")
+            Using reader As New CardChangeFileReader()
+                Assert.False(reader.Read(batchFile))
+                Assert.False(reader.IsSuccessful)
+                Assert.Equal(CInt(BatchError.NoMatchFound), reader.BatchProcessError)
+            End Using
+
+            ' A status reason that is not a number is a 1404 rejection of its row.
+            File.WriteAllText(batchFile,
+                "<MIStoEBTBatchFile xmlns=""http://tempuri.org/MIStoEBTBatchFile.xsd"">" &
+                "<CardChangeBatchFile><CardStatusID>2</CardStatusID><CardStatusReasonID>lost</CardStatusReasonID></CardChangeBatchFile>" &
+                "</MIStoEBTBatchFile>")
+            Using reader As New CardChangeFileReader()
+                Assert.False(reader.Read(batchFile))
+                Assert.Contains("1:1404", reader.Data.BatchConfirmationRejectedDetail.Select(Function(r) r.OriginalRowCount & ":" & r.FunctionReturnCode))
+                Assert.Contains("Row 1 had error code 1404, the value in the file was 'lost'", reader.InnerException)
+            End Using
+        Finally
+            File.Delete(batchFile)
+        End Try
+    End Sub
+
     ' D30
     <Fact>
     Public Sub BatchFileIsNamedPerProcessorAndHeaderCarriesTheTIGAgencyCode()
