@@ -87,7 +87,8 @@ Partial Public Class CardIssuance
         Get
 
             ' The name is rebuilt on every read, so any value assigned through the setter is
-            ' replaced. Family cards use the guardian when one is set and the proxy otherwise;
+            ' replaced, unless the card has neither a FamilyID nor a foster individual.
+            ' Family cards use the guardian when one is set and the proxy otherwise;
             ' cards without a FamilyID use the foster individual. The two-space separator is
             ' part of the output.
             If (FamilyID.HasValue) Then
@@ -96,7 +97,7 @@ Partial Public Class CardIssuance
                 Else
                     m_CardHolderName = Me.ParentGuardianCareTaker.FirstName & "  " & Me.ParentGuardianCareTaker.LastName
                 End If
-            Else
+            ElseIf FosterIndividual IsNot Nothing Then
                 m_CardHolderName = FosterIndividual.FullName
             End If
             Return m_CardHolderName
@@ -375,9 +376,9 @@ Partial Public Class CardIssuance
     End Function
 
     Public Shared Function IsValidLuhnCheckDigit(number As String) As Boolean
-        ' Null, empty, single-character and non-numeric input is rejected before any digit is
-        ' summed.
-        If String.IsNullOrEmpty(number) OrElse number.Length < 2 OrElse Not IsNumeric(number) Then Return False
+        ' Null, empty, single-character and input that is not all digits 0-9 is rejected
+        ' before any digit is summed.
+        If String.IsNullOrEmpty(number) OrElse number.Length < 2 OrElse Not number.All(Function(ch) ch >= "0"c AndAlso ch <= "9"c) Then Return False
         'Implementation of the Luhn formula (check digit algorithm) 
         'Also known as mod-10 for account number validation
         'If number is valid then the returned number % 10 should be 0
