@@ -240,10 +240,13 @@ Public Class CarePlanGoalAssigned
         NewCarePlanGoalAssigned.CreatedByAppUser = CreatedByAppUser
         NewCarePlanGoalAssigned.CreatedDate = CreatedDate
         NewCarePlanGoalAssigned.CarePlanGoal = CarePlanGoal
-        ' Throws DataElementRequired when this record has no outcome (CarePlanGoalOutcomeID is
-        ' 0 and none was assigned), and Single can throw for an ID not in the configured
-        ' outcomes.
-        NewCarePlanGoalAssigned.CarePlanGoalOutcome = CarePlanGoalOutcome
+        ' The outcome object is copied only when this record has one (CarePlanGoalOutcomeID is
+        ' 0 and none was assigned means no outcome), and Single can throw for an ID not in the
+        ' configured outcomes.
+        Dim Outcome As Lookup.CarePlanGoalOutcome = CarePlanGoalOutcome
+        If Outcome IsNot Nothing Then
+            NewCarePlanGoalAssigned.CarePlanGoalOutcome = Outcome
+        End If
         NewCarePlanGoalAssigned.Family = Family
         ' Reading Individual may call the data service; when it is Nothing the copy's
         ' IndividualID is not touched here.

@@ -114,6 +114,16 @@ Public Class AreaB_CareAndCaseTests
 
     End Sub
 
+    <Fact>
+    Public Sub AGoalWithoutAnOutcomeIsCopied()
+        Dim assigned As New CarePlanGoalAssigned With {.ID = 84015, .IndividualID = 84016, .Description = "Area84015 in progress"}
+        Dim copy As CarePlanGoalAssigned = Nothing
+        assigned.CopyValuesTo(copy)
+        Assert.Equal("Area84015 in progress", copy.Description)
+        Assert.Equal(84016, copy.IndividualID)
+        Assert.Equal(0, copy.CarePlanGoalOutcomeID)
+    End Sub
+
     ' B69
     <Fact>
     Public Sub PeerCounselingContactsAreSavedAndListedByPerson()
