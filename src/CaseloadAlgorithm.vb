@@ -65,7 +65,7 @@ Public Class CaseloadAlgorithm
     Private m_PriorYear As FiscalYear
     ''' <summary>
     ''' This is the fiscal year of the same type that contains the day before Year starts. It is
-    ''' looked up on first use and kept for the life of the instance.
+    ''' looked up on first use and kept until Execute sets Year again.
     ''' </summary>
     Private ReadOnly Property PriorYear As FiscalYear
         Get
@@ -106,6 +106,7 @@ Public Class CaseloadAlgorithm
     ''' </summary>
     Public Function Execute(fiscalYearID As Integer, localAgencyID As Integer?, clinicID As Integer?) As Decimal
         Year = FiscalYear.GetByID(fiscalYearID)
+        m_PriorYear = Nothing
         Me.LocalAgencyID = localAgencyID
         Me.ClinicID = clinicID
 
@@ -337,8 +338,8 @@ Public Class CaseloadAlgorithm
             Case AlgorithmPlaceholder.Caseload.AgencyMostRecentAvg1To3QPregnantParticipation
                 If LocalAgencyID.HasValue Then
                     Dim startDate = Year.StartDate.AddYears(-1)
-                    ' This covers ten months beginning one year before the start.
-                    Dim endDate = startDate.AddMonths(10).AddDays(-1)
+                    ' This covers nine months beginning one year before the start.
+                    Dim endDate = startDate.AddMonths(9).AddDays(-1)
                     Return Participation.GetLocalAgencyAverageParticipationCountClosedMonthsByCategory(LocalAgencyID.Value, WicCategory.P, startDate, endDate)
                 End If
 
