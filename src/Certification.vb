@@ -98,12 +98,15 @@ Public Class AssessmentQuestion
         End Set
     End Property
     ''' <summary>
-    ''' Starts as Nothing, so Add and Remove throw until a list has been assigned.
+    ''' Starts as Nothing, so Remove throws until a list has been assigned or an answer added.
     ''' </summary>
     Private m_AssessmentQuestionAnswers As List(Of AssessmentQuestionAnswer)
 
     Public Sub AddAssessmentQuestionAnswer(ByVal AssessmentQuestionAnswer As AssessmentQuestionAnswer)
         AssessmentQuestionAnswer.AssessmentQuestion = Me
+        If m_AssessmentQuestionAnswers Is Nothing Then
+            m_AssessmentQuestionAnswers = New List(Of AssessmentQuestionAnswer)
+        End If
         AssessmentQuestionAnswers.Add(AssessmentQuestionAnswer)
     End Sub
 
