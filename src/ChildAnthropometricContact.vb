@@ -262,6 +262,11 @@ Partial Public Class ChildAnthropometricContact
 
             Else
                 Me.m_HeadCircumferenceInCentimeters = Nothing
+
+                'synchronize the measurement object.
+                If Not Me.m_HeadCircumference Is Nothing Then
+                    Me.m_HeadCircumference = New Length(MeasurementType.Metric, 0)
+                End If
             End If
 
         End Set
@@ -373,6 +378,9 @@ Partial Public Class ChildAnthropometricContact
 
             Else
                 Me.m_Parental1WeightInGrams = Nothing
+                If Not Me.m_Parent1Weight Is Nothing Then
+                    Me.m_Parent1Weight = New Weight(MeasurementType.Metric, 0)
+                End If
             End If
         End Set
     End Property
@@ -428,6 +436,9 @@ Partial Public Class ChildAnthropometricContact
 
             Else
                 Me.m_Parental1HeightInCentimeters = Nothing
+                If Not Me.m_Parent1Height Is Nothing Then
+                    Me.m_Parent1Height = New Length(MeasurementType.Metric, 0)
+                End If
             End If
         End Set
     End Property
@@ -478,6 +489,9 @@ Partial Public Class ChildAnthropometricContact
 
             Else
                 Me.m_Parental2WeightInGrams = Nothing
+                If Not Me.m_Parent2Weight Is Nothing Then
+                    Me.m_Parent2Weight = New Weight(MeasurementType.Metric, 0)
+                End If
             End If
         End Set
     End Property
@@ -528,6 +542,9 @@ Partial Public Class ChildAnthropometricContact
 
             Else
                 Me.m_Parental2HeightInCentimeters = Nothing
+                If Not Me.m_Parent2Height Is Nothing Then
+                    Me.m_Parent2Height = New Length(MeasurementType.Metric, 0)
+                End If
             End If
         End Set
     End Property
