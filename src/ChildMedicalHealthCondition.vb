@@ -44,9 +44,10 @@ Public Class ChildMedicalHealthCondition
       Return m_PregnancyOutcome
     End Get
     Set(value As PregnancyOutcome)
-      ' Nothing is rejected with ArgumentException. Only the ID is recorded.
+      ' Nothing is rejected with ArgumentException. The ID is recorded and the outcome is cached.
       If value IsNot Nothing Then
         PregnancyOutcomeID = value.ID
+        m_PregnancyOutcome = value
       Else
         Throw New ArgumentException
       End If
@@ -65,6 +66,7 @@ Public Class ChildMedicalHealthCondition
     Set(value As Lookup.HealthCondition)
       If value IsNot Nothing Then
         HealthConditionID = value.ID
+        m_HealthCondition = value
       Else
         Throw New ArgumentException
       End If
