@@ -24,6 +24,7 @@ Public Class ChildSocialContact
             Return m_lkTVVideoViewingID
         End Get
         Set(ByVal value As Integer)
+            If m_lkTVVideoViewingID <> value Then m_TVVideoViewing = Nothing
             m_lkTVVideoViewingID = value
         End Set
     End Property
@@ -56,6 +57,7 @@ Public Class ChildSocialContact
             Return m_lkPhysicalActivityID
         End Get
         Set(ByVal value As Integer)
+            If m_lkPhysicalActivityID <> value Then m_PhysicalActivity = Nothing
             m_lkPhysicalActivityID = value
         End Set
     End Property
@@ -265,10 +267,12 @@ Public Class ChildSocialContact
             .IsParticipantInDayCare = Me.IsParticipantInDayCare
             .DidMotherUseAlcoholDrugAbuseDuringRecentPregnancy = Me.DidMotherUseAlcoholDrugAbuseDuringRecentPregnancy
             ' These go through the lookup getters, so the target's IDs are set from the resolved
-            ' objects. When the source ID is 0, the object is Nothing and the target keeps its own
-            ' ID.
+            ' objects. The IDs are then copied as well, so a source ID of 0 clears the target's
+            ' selection.
             .TVVideoViewing = Me.TVVideoViewing
             .PhysicalActivity = Me.PhysicalActivity
+            .lkTVVideoViewingID = Me.lkTVVideoViewingID
+            .lkPhysicalActivityID = Me.lkPhysicalActivityID
             .WasMotherWICEligibleButDidNotParticipate = Me.WasMotherWICEligibleButDidNotParticipate
             .WasMotherWICParticipantDuringPregnancy = Me.WasMotherWICParticipantDuringPregnancy
             ' IsLockedAfterCertification was copied above, so this check reflects the source's
