@@ -747,7 +747,7 @@ Partial Public Class Clinic
             ' returned pair is kept.
             _selectedDates.Add(TormevoDate.Today.Date)
 
-            m_MasterCalendarDayClinicHours = MasterCalendarDayClinicHour.GetMasterCalendarDayClinicHoursForSelectedDates(Clinic.Current.ID, _selectedDates).FirstOrDefault
+            m_MasterCalendarDayClinicHours = MasterCalendarDayClinicHour.GetMasterCalendarDayClinicHoursForSelectedDates(ID, _selectedDates).FirstOrDefault
         Else
             m_MasterCalendarDayClinicHours = Nothing
         End If
