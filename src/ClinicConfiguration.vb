@@ -67,6 +67,7 @@ Partial Public Class ClinicConfiguration
 			Else
 				' A blank or whitespace value clears the stored bytes, and the getter then returns
 				' "".
+				m_PrinterPassword = Nothing
 				PrinterPasswordE = Nothing
 			End If
 		End Set

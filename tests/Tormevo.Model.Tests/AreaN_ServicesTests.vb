@@ -152,6 +152,17 @@ Public Class AreaN_ServicesTests
         Assert.Equal("", configuration.PrinterPassword)
     End Sub
 
+    ' G33: a printer password set again after it was cleared is stored again
+    <Fact>
+    Public Sub APrinterPasswordSetAgainAfterClearingIsStored()
+        Dim configuration As New ClinicConfiguration
+        configuration.PrinterPassword = "G33 secret"
+        configuration.PrinterPassword = ""
+        Assert.Null(configuration.PrinterPasswordE)
+        configuration.PrinterPassword = "G33 secret"
+        Assert.NotNull(configuration.PrinterPasswordE)
+    End Sub
+
     ' G38
     <Fact>
     Public Sub MonitoringAreasAreListedPerClinicMonitoring()
