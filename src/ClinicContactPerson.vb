@@ -58,7 +58,7 @@ Partial Public Class ClinicContactPerson
             ' this one. The entry whose ID equals PrimaryTelephoneID gets its phone flagged as
             ' primary. PrimaryTelephoneID therefore has to be set before this list is
             ' assigned, and that entry's Phone must not be Nothing.
-            m_Telephones = value.ToList
+            m_Telephones = If(value Is Nothing, Nothing, value.ToList)
             If m_Telephones IsNot Nothing AndAlso m_Telephones.Count > 0 Then
                 Dim primaryPhone = m_Telephones.Where(Function(x) x.ID = PrimaryTelephoneID).FirstOrDefault
                 If primaryPhone IsNot Nothing Then
