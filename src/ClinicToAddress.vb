@@ -59,6 +59,7 @@ Partial Public Class ClinicToAddress : Inherits ModelBase
             If Not (m_Clinic Is value) Then
                 Dim previousValue As Clinic = m_Clinic
                 m_Clinic = value
+                FixupClinic(previousValue)
             End If
         End Set
     End Property
@@ -75,12 +76,12 @@ Partial Public Class ClinicToAddress : Inherits ModelBase
 
 
     Private Sub FixupClinic(previousValue As Clinic)
-        If previousValue IsNot Nothing AndAlso previousValue.ClinicToAddresses.Contains(Me) Then
+        If previousValue IsNot Nothing AndAlso previousValue.ClinicToAddresses IsNot Nothing AndAlso previousValue.ClinicToAddresses.Contains(Me) Then
             previousValue.ClinicToAddresses.Remove(Me)
         End If
 
         If Me.Clinic IsNot Nothing Then
-            If Not Me.Clinic.ClinicToAddresses.Contains(Me) Then
+            If Me.Clinic.ClinicToAddresses IsNot Nothing AndAlso Not Me.Clinic.ClinicToAddresses.Contains(Me) Then
                 Me.Clinic.ClinicToAddresses.Add(Me)
             End If
             If Not Object.Equals(ClinicID, Me.Clinic.ID) Then
