@@ -5,6 +5,7 @@ Public Class CndsRace
     Public Shared Function AllCndsRaces() As List(Of CndsRace)
         ' Filled on the first call only; every caller gets this same shared list, so adding or
         ' removing entries changes it for all later callers.
+        SyncLock m_AllRaces
         If m_AllRaces.Count > 0 Then Return m_AllRaces
         ' Entries come back in the order added here.
         Dim r As New CndsRace
@@ -28,6 +29,7 @@ Public Class CndsRace
         r.RaceName = "Native Hawaiian Or Pacific Islander"
         m_AllRaces.Add(r)
         Return m_AllRaces
+        End SyncLock
     End Function
 
 End Class
