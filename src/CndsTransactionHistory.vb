@@ -172,7 +172,10 @@ Public Class CndsTransactionHistory
                 End If
 
                 'lkLanguageReadIDAfter
-                transaction.lkLanguageReadIDAfter = Configuration.Current.LanguagesRead.Where(Function(L) L.Name = CndsPersonHelper.GetLanguageNameFromCodeForCnds(person.LanguagePreference)).Single().ID
+                If Not String.IsNullOrEmpty(person.LanguagePreference) Then
+                    Dim languageRead = Configuration.Current.LanguagesRead.Where(Function(L) L.Name = CndsPersonHelper.GetLanguageNameFromCodeForCnds(person.LanguagePreference)).FirstOrDefault()
+                    If Not languageRead Is Nothing Then transaction.lkLanguageReadIDAfter = languageRead.ID
+                End If
 
                 'RaceAfter
                 Dim singleRaceCodes = person.RaceCodes.ToCharArray()

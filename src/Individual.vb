@@ -1301,9 +1301,11 @@ Public MustInherit Class Individual
                 DirectCast(Me, Child).GenderValue = m_person.SexCode
             End If
         End If
-        ' Family must be loaded. Single throws InvalidOperationException when the CNDS
-        ' language code maps to a name that is not exactly one configured LanguagesRead entry.
-        Me.Family.LanguageRead = Configuration.Current.LanguagesRead.Single(Function(L) L.Name = CndsPersonHelper.GetLanguageNameFromCodeForCnds(m_person.LanguagePreference))
+        ' Family must be loaded. An empty CNDS language code, or one that maps to no configured
+        ' LanguagesRead entry, leaves the family's language as it was.
+        If Not String.IsNullOrEmpty(m_person.LanguagePreference) Then
+            Me.Family.LanguageRead = Configuration.Current.LanguagesRead.FirstOrDefault(Function(L) L.Name = CndsPersonHelper.GetLanguageNameFromCodeForCnds(m_person.LanguagePreference))
+        End If
         ' The SSN is copied only when the system shows SSNs. A blank CNDS SSN then clears both
         ' the plain and the encrypted SSN through the SSN setter.
         If SystemConfiguration.Current.IsSSNVisible Then

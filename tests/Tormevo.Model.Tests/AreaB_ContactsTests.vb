@@ -78,6 +78,20 @@ Public Class AreaB_ContactsTests
         Assert.Equal("N87007", t.TargetCndsID)
     End Sub
 
+    ' B34: a person update from a registry record that gives no language
+    <Fact>
+    Public Sub APersonUpdateWithoutALanguagePreferenceLeavesOnlyTheLanguageEmpty()
+        Dim creole As New Lookup.LanguageRead With {.ID = 87908, .Name = "French Creole"}
+        Keep(creole)
+        If Not Configuration.Current.LanguagesRead.Any(Function(l) l.ID = 87908) Then Configuration.Current.LanguagesRead.Add(creole)
+        Dim t = CndsTransactionHistory.SetCndsTransactionDefaultStatus(New CndsTransactionHistory, "PERS")
+        Dim person As New CndsPerson With {.Identifier = "87009", .CheckDigit = "1", .FirstName = "Bea", .LastName = "Ng", .SexCode = "F", .RaceCodes = "", .LanguagePreference = ""}
+        CndsTransactionHistory.PopulateCndsValues(t, person)
+        Assert.Equal("Bea", t.FNameAfter)
+        Assert.Equal(person.ParticipantId, t.TargetCndsID)
+        Assert.Null(t.lkLanguageReadIDAfter)
+    End Sub
+
     ' B32
     <Fact>
     Public Sub ARegistryRefreshKeepsNamesThatDifferOnlyInPunctuationAndTakesTheBirthDate()
