@@ -90,11 +90,13 @@ Imports System.Runtime.Serialization
 				' b) Else, the passed comments collection is already marked with appropriate states for a save into the database.
 				' c) Therefor our assignments here are what reflects our post Update new state.
 
-				For cinx As Integer = 0 To comments.Count - 1
-					comments(cinx).CommentThreadID = Me.ID
-					comments(cinx).ID = commentids(cinx)
-					comments(cinx).CommentTrackingID = commenttrackingids(cinx)
-				Next
+				If comments IsNot Nothing Then
+					For cinx As Integer = 0 To comments.Count - 1
+						comments(cinx).CommentThreadID = Me.ID
+						comments(cinx).ID = commentids(cinx)
+						comments(cinx).CommentTrackingID = commenttrackingids(cinx)
+					Next
+				End If
 			End If
 		End If
 		Return added
