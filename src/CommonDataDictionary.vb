@@ -35,13 +35,16 @@ Public MustInherit Class CommonDataDictionary
 
         ' Address layout is "Street1", then "Street2" only when it is non-empty, then "City,
         ' ST Zip", joined by CRLF. For example: "12 Main St" CRLF "Springfield, IL 62701".
-        Dim VendorPhysicalAddress = Vendor.CurrentPhysicalAddress.StreetAddress1
-        If Not Vendor.CurrentPhysicalAddress.StreetAddress2 Is Nothing AndAlso Vendor.CurrentPhysicalAddress.StreetAddress2.Length > 0 Then
-            VendorPhysicalAddress &= vbCrLf & Vendor.CurrentPhysicalAddress.StreetAddress2
-        End If
-        VendorPhysicalAddress &= vbCrLf & Vendor.CurrentPhysicalAddress.City & ", " & Vendor.CurrentPhysicalAddress.State.Abbreviation & " " & Vendor.CurrentPhysicalAddress.ZipCode
+        Dim VendorPhysicalAddress As String = Nothing
+        If Not Vendor.CurrentPhysicalAddress Is Nothing Then
+            VendorPhysicalAddress = Vendor.CurrentPhysicalAddress.StreetAddress1
+            If Not Vendor.CurrentPhysicalAddress.StreetAddress2 Is Nothing AndAlso Vendor.CurrentPhysicalAddress.StreetAddress2.Length > 0 Then
+                VendorPhysicalAddress &= vbCrLf & Vendor.CurrentPhysicalAddress.StreetAddress2
+            End If
+            VendorPhysicalAddress &= vbCrLf & Vendor.CurrentPhysicalAddress.City & ", " & Vendor.CurrentPhysicalAddress.State.Abbreviation & " " & Vendor.CurrentPhysicalAddress.ZipCode
 
-        Dictionary("<V_PHY_ADDR>") = VendorPhysicalAddress
+            Dictionary("<V_PHY_ADDR>") = VendorPhysicalAddress
+        End If
 
 
         If Not Vendor.MailingAddress Is Nothing Then
@@ -105,9 +108,9 @@ Public MustInherit Class CommonDataDictionary
             Dictionary.Add("<V_AUTH_INIT_SDATE>", Vendor.CurrentVendorAuthorization.ApplicationDate.ToShortDateString)
 
             If Vendor.CurrentVendorAuthorization.EffectiveDate.HasValue Then
-                ' Nullable(Of Date).ToString gives the full date and time, unlike the
+                ' The value is unwrapped so this key uses the short-date format, like the
                 ' short-date keys around it.
-                Dictionary.Add("<V_AUTH_CURR_SDATE>", Vendor.CurrentVendorAuthorization.EffectiveDate.ToString)
+                Dictionary.Add("<V_AUTH_CURR_SDATE>", Vendor.CurrentVendorAuthorization.EffectiveDate.Value.ToShortDateString)
             End If
 
             If Vendor.CurrentVendorAuthorization.ExpirationDate.HasValue Then
@@ -148,7 +151,7 @@ Public MustInherit Class CommonDataDictionary
 
             End If
 
-            Dim ParentContact = Vendor.VendorParent.VendorContactPersons.Where(Function(pc) pc.IsPrimary = True).FirstOrDefault
+            Dim ParentContact = If(Vendor.VendorParent.VendorContactPersons Is Nothing, Nothing, Vendor.VendorParent.VendorContactPersons.Where(Function(pc) pc.IsPrimary = True).FirstOrDefault)
 
             If Not ParentContact Is Nothing Then
                 If Not ParentContact.Person Is Nothing Then
@@ -184,7 +187,7 @@ Public MustInherit Class CommonDataDictionary
 
         ' Geographic area is worked out from both the county and the ZIP code of the physical
         ' address.
-        Dim VendorGeographicArea = GeographicArea.DetermineGeographicArea(Vendor.CurrentPhysicalAddress.CountyID, Vendor.CurrentPhysicalAddress.ZipCode)
+        Dim VendorGeographicArea = If(Vendor.CurrentPhysicalAddress Is Nothing, Nothing, GeographicArea.DetermineGeographicArea(Vendor.CurrentPhysicalAddress.CountyID, Vendor.CurrentPhysicalAddress.ZipCode))
 
         If Not VendorGeographicArea Is Nothing Then
             Dictionary.Add("<V_GEO_AREA>", VendorGeographicArea.Name)
@@ -296,9 +299,8 @@ Public MustInherit Class CommonDataDictionary
         End If
 
         ' Risk level depends only on the authorization status ID: status 3 gives "Pending" and
-        ' every other status gives the literal "4". This line reads CurrentVendorAuthorization
-        ' without the null check used above.
-        If Vendor.CurrentVendorAuthorization.VendorAuthorizationStatusID = 3 Then
+        ' every other status, or no current authorization, gives the literal "4".
+        If Not Vendor.CurrentVendorAuthorization Is Nothing AndAlso Vendor.CurrentVendorAuthorization.VendorAuthorizationStatusID = 3 Then
             Dictionary.Add("<V_RISKLEVEL>", "Pending")
         Else
             Dictionary.Add("<V_RISKLEVEL>", "4")

@@ -65,6 +65,19 @@ Public Class AreaH_MessagingTests
         Assert.Equal("last", d("<EXTENDED>"))
     End Sub
 
+    ' H4: a vendor with no current authorization and no physical address still gets its letter
+    <Fact>
+    Public Sub AVendorLetterIsBuiltWithoutAnAuthorizationOrAPhysicalAddress()
+        Dim v As New Vendor With {.Name = "H4 Kiosk"}
+        Keep(v)
+        Dim d As New Dictionary(Of String, String)
+        Call New CommonLetter(v.ID).PopulateValues(d)
+        Assert.Equal("H4 Kiosk", d("<V_NAME>"))
+        Assert.False(d.ContainsKey("<V_STATUS>"))
+        Assert.Equal("4", d("<V_RISKLEVEL>"))
+        Assert.Equal("last", d("<EXTENDED>"))
+    End Sub
+
     <Fact>
     Public Sub AnUnknownLetterTypeHasNoDataDictionary()
         Assert.Null(CommunicationDataDictionaryFactory.GetDataDictionary(CType(99, CommunicationTemplateType), 9803, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing))
