@@ -391,7 +391,7 @@ Public Module ComparisonExtensions
 
                 For Each V As String In Values
 
-                    If V.ToUpper() = Value Then
+                    If V IsNot Nothing AndAlso V.ToUpper() = Value Then
 
                         Return True
 
