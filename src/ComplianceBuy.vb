@@ -538,6 +538,7 @@ Public Class ComplianceBuy : Inherits ModelBase : Implements IViolationTriggerin
   Public Sub DeleteUnassessedVendorViolations(VendorViolations As List(Of VendorViolation))
     ' Deletes every unassessed violation recorded under this buy's ID.
     VendorViolation.DeleteUnassessedVendorViolationsForComplianceBuy(Me.ID)
+    m_UnassessedVendorViolations = Nothing
   End Sub
 
 #End Region
@@ -555,7 +556,7 @@ Public Class ComplianceBuy : Inherits ModelBase : Implements IViolationTriggerin
   End Property
 
   ''' <summary>
-  ''' Queried once and then cached; only SaveViolations clears the cache.
+  ''' Queried once and then cached; only SaveViolations and DeleteUnassessedVendorViolations clear the cache.
   ''' GetUnassessedVendorViolations queries every time and leaves this cache alone.
   ''' </summary>
   Public ReadOnly Property UnassessedVendorViolations As List(Of VendorViolation)

@@ -220,7 +220,8 @@ Public Class InventoryAudit
         MyBase.ClearModelFields(TreatAsNew)
         Me.m_ScannedDocuments = New List(Of InventoryAuditToScannedDocument)
         ' Resetting to an empty list, not Nothing, means UnassessedVendorViolations returns this
-        ' empty list and does not reload until SaveViolations clears it.
+        ' empty list and does not reload until SaveViolations or DeleteUnassessedVendorViolations
+        ' clears it.
         Me.m_UnassessedVendorViolations = New List(Of VendorViolation)
         Me.m_InventoryAuditDetails = New Generic.List(Of InventoryAuditDetail)
         Me.m_InventoryAuditReports = New Generic.List(Of InventoryAuditReport)
@@ -493,6 +494,7 @@ Public Class InventoryAudit
     Public Sub DeleteUnassessedVendorViolations(VendorViolations As List(Of VendorViolation))
         ' Deletion is by this audit's ID.
         VendorViolation.DeleteUnassessedVendorViolationsForInventoryAudit(Me.ID)
+        Me.m_UnassessedVendorViolations = Nothing
     End Sub
 
 #End Region
@@ -514,8 +516,8 @@ Public Class InventoryAudit
 
     Public ReadOnly Property UnassessedVendorViolations As List(Of VendorViolation)
         Get
-            ' Loaded once per instance. Only SaveViolations resets the cache, so changes made
-            ' elsewhere are not seen until then.
+            ' Loaded once per instance. Only SaveViolations and DeleteUnassessedVendorViolations
+            ' reset the cache, so changes made elsewhere are not seen until then.
             If m_UnassessedVendorViolations Is Nothing Then
                 m_UnassessedVendorViolations = VendorViolation.GetUnassessedVendorViolationsForInventoryAudit(Me.ID)
             End If

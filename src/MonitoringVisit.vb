@@ -441,6 +441,7 @@ Public Class MonitoringVisit
     Public Sub DeleteUnassessedVendorViolations(VendorViolations As List(Of VendorViolation))
         ' Deletes by this visit's ID.
         VendorViolation.DeleteUnassessedVendorViolationsForMonitorVisit(ID)
+        m_UnassessedVendorViolations = Nothing
     End Sub
 
 
@@ -474,7 +475,8 @@ Public Class MonitoringVisit
             'Only retrieve VendorViolations if they haven't already been retrieved, and are 
             'not cached. This is similar to a lazy loaded EDM navigation property. 
             If m_UnassessedVendorViolations Is Nothing Then
-                ' The cache is tied to the ID at first read. Only SaveViolations clears it.
+                ' The cache is tied to the ID at first read. Only SaveViolations and
+                ' DeleteUnassessedVendorViolations clear it.
                 m_UnassessedVendorViolations = VendorViolation.GetUnassessedVendorViolationsForMonitorVisit(ID)
             End If
             Return m_UnassessedVendorViolations
