@@ -52,7 +52,7 @@ Public Class CorrelationCalculation
         If (Denominator = 0) Then
             ' If either list has no spread, the numerator is also zero in exact arithmetic. This
             ' returns 0 instead of dividing by zero, and empty lists take this path too.
-            Return Numerator
+            Return 0D
 
         Else
             Return Numerator / CDec(Denominator)
