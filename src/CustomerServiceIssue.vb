@@ -615,10 +615,13 @@ Public Class CustomerServiceIssue
             Return m_CustomerServiceIssueResolutionType
         End Get
         Set(value As CustomerServiceIssueResolutionType)
-            ' A Nothing value clears the cache and then throws at value.ID, leaving the ID
-            ' unchanged.
+            ' A Nothing value clears both the cache and the ID.
             m_CustomerServiceIssueResolutionType = value
-            lkCustomerServiceIssueResolutionTypeID = value.ID
+            If value Is Nothing Then
+                lkCustomerServiceIssueResolutionTypeID = Nothing
+            Else
+                lkCustomerServiceIssueResolutionTypeID = value.ID
+            End If
         End Set
     End Property
 
