@@ -473,6 +473,11 @@ ORDER BY E.RowID, E.[Rank]
             fileDoc.Load(Me.FileName())
         Catch ex As Exception
             InnerException = ex.ToString
+            SetErrorValues()
+            RecordCount = 0
+            RejectedCount = 0
+            GenerateHeaderRecord(m_MessageType)
+            Return False
         End Try
 
         Dim colNames As New List(Of String)
