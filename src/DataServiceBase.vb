@@ -11,7 +11,7 @@ Public Class DataServiceBase
     Private Shared EncryptedPassword As String = String.Empty
     Private Shared appConfigPublicKey As String = "<APP_CONFIG_KEY>"
     Private Shared transferPublicKey As String = "<TRANSFER_KEY>"
-    Private m_synclock As New Object
+    Private Shared m_synclock As New Object
 
     Public Shared Function CreateSessionToken(param1 As String, param2 As String) As String
         Dim sessionTokenString = String.Format("{0},{1},{2}", DateTime.UtcNow, param1, param2)
