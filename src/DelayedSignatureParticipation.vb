@@ -164,17 +164,17 @@ Partial Public Class DelayedSignatureParticipation
         ' IDs are written back by position, and only when the service returned exactly one
         ' entry per participation. On any count mismatch nothing is assigned here, and FIPs
         ' stays empty.
-        If delayedSignatureFoodInstrumentParticipationIds IsNot Nothing AndAlso delayedSignatureFoodInstrumentParticipationIds.Count = Participations.Count Then
-            For i As Integer = 0 To delayedSignatureFoodInstrumentParticipationIds.Count - 1
-                Participations(i).ID = delayedSignatureFoodInstrumentParticipationIds(i)
+        If delayedSignatureParticipationIds IsNot Nothing AndAlso delayedSignatureParticipationIds.Count = Participations.Count Then
+            For i As Integer = 0 To delayedSignatureParticipationIds.Count - 1
+                Participations(i).ID = delayedSignatureParticipationIds(i)
                 FIPs.AddRange(Participations(i).ParticipationToFoodInstruments)
             Next
         End If
         ' This pass depends on FIPs being filled above. If the first check failed, FIPs is
         ' empty, so IDs are assigned here only when the service also returned an empty list.
-        If delayedSignatureParticipationIds IsNot Nothing AndAlso delayedSignatureParticipationIds.Count = FIPs.Count Then
-            For j As Integer = 0 To delayedSignatureParticipationIds.Count - 1
-                FIPs(j).ID = delayedSignatureParticipationIds(j)
+        If delayedSignatureFoodInstrumentParticipationIds IsNot Nothing AndAlso delayedSignatureFoodInstrumentParticipationIds.Count = FIPs.Count Then
+            For j As Integer = 0 To delayedSignatureFoodInstrumentParticipationIds.Count - 1
+                FIPs(j).ID = delayedSignatureFoodInstrumentParticipationIds(j)
             Next
         End If
 
