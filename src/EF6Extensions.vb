@@ -50,7 +50,7 @@ Public Module EF6Extensions
 		' Narrows the update to the listed columns. Example: modified {Title, Comment}, list
 		' {Title, Status} gives Comment reverted, Status marked and Title kept. Key properties are
 		' never reverted or marked.
-		If stateEntry IsNot Nothing AndAlso propertyNames IsNot Nothing Then
+		If stateEntry IsNot Nothing AndAlso propertyNames IsNot Nothing AndAlso stateEntry.State <> EntityState.Added Then
 			Dim keyNames = stateEntry.EntityKey.EntityKeyValues.Select(Function(k) k.Key).ToList()
 			Dim modPropertyNames = stateEntry.GetModifiedProperties().ToList()
 			For Each availPropName In modPropertyNames
@@ -230,7 +230,7 @@ Public Module EF6Extensions
 
 	<Extension()>
 	Public Function ExecuteSQLQuery(Of T)(ByVal Context As ContextBase, ByVal SQLQuery As String, Optional ByVal Parameters As ObjectParameters = Nothing) As List(Of T)
-		Return Context.ExecuteStoredProcedure(Of T)(SQLQuery, Parameters)
+		Return Context.ExecuteStoredProcedure(Of T)(SQLQuery, Parameters, True)
 	End Function
 
 	<Extension()>
