@@ -151,11 +151,11 @@ Public MustInherit Class EbtBatchFileProcessor
         ' StateAgencyCodeDefinedByTIG instead of WICStateAgencyID.
         If SystemConfiguration.Current.TransmitEBTStateAgencyIDInBatchFileHeaders Then
             Me.BatchData.BatchFileHeader.
-                AddBatchFileHeaderRow(WicEbtSystemID, MessageType, MessageVersion, WICStateAgencyID, 3S,
+                AddBatchFileHeaderRow(WicEbtSystemID, MessageType, MessageVersion, WICStateAgencyID, WICMISSystemID,
                                       TormevoMessageDatetime.ToString("O"), FileSequenceNumber, RecordCount)
         Else
             Me.BatchData.BatchFileHeader.
-                AddBatchFileHeaderRow(WicEbtSystemID, MessageType, MessageVersion, StateAgencyCodeDefinedByTIG(), 3S,
+                AddBatchFileHeaderRow(WicEbtSystemID, MessageType, MessageVersion, StateAgencyCodeDefinedByTIG(), WICMISSystemID,
                           TormevoMessageDatetime.ToString("O"), FileSequenceNumber, RecordCount)
         End If
     End Sub
