@@ -110,11 +110,12 @@ Public MustInherit Class EbtMessageProcessor
 
                         End If
                     End If
-                    ' Both tables must be cleared for each file. GenerateHeaderRecord adds a
+                    ' These tables must be cleared for each file. GenerateHeaderRecord adds a
                     ' header only when the table is empty, and rejected rows would otherwise carry
                     ' over to the next file.
                     BatchData.BatchConfirmationRejectedDetail.Clear()
                     BatchData.BatchConfirmationFileHeader.Clear()
+                    BatchData.BatchFileHeader.Clear()
 
                 Next strFileName
             End If
@@ -136,6 +137,7 @@ Public MustInherit Class EbtMessageProcessor
     ''' </summary>
     Protected Function IsFileAlreadyProcessed() As Boolean
         Dim blnIsFileCurrentlyExecuting As Boolean = False
+        EBTInterfaceFile = Nothing
         Try
             ' Any failure to infer the schema or read the header counts as an unreadable file.
             BatchData.InferXmlSchema(FileName, {"http://tempuri.org/MIStoEBTBatchFile.xsd"})
@@ -234,7 +236,7 @@ Public MustInherit Class EbtMessageProcessor
                     SaveFile()
                     SendFile()
                     DeleteLocalFiles()
-                    If EBTInterfaceFile IsNot Nothing Then EBTInterfaceFile.IsSuccessful = True
+                    If EBTInterfaceFile IsNot Nothing Then EBTInterfaceFile.IsSuccessful = False
                 End If
             End If
         Catch ex As Exception
