@@ -35,7 +35,6 @@ Public Module ElementTableRowExtensions
             ' The middle cell holds a page-number paragraph, centered with the middle column
             ' style.
             MiddleCell.Add(PdfSharp.Wrapper.FlowDocumentExtensions.CreatePageNumberParagraph(Nothing, SectionStyle.ColumnAnchor.Middle.ID))
-            Row.Add(MiddleCell)
 
             Row.AddCell(SectionStyle.ColumnAnchor.Right.ID, RightValue)
         End If
