@@ -141,6 +141,7 @@ Partial Public Class EBTVoid
     Public Sub CopyTo(ByRef ebtVoid As EBTVoid)
         With ebtVoid
             .FamilyID = FamilyID
+            .FosterIndividualID = FosterIndividualID
             .ClinicID = ClinicID
             .PrintDate = PrintDate
             .FirstUseDate = FirstUseDate
