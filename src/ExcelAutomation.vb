@@ -130,8 +130,19 @@ Public Class ExcelAutomation
     ' Excel opens the copy, never the template, so Save writes only into FileName. Excel is
     ' shown only while a debugger is attached.
     Me.FileName = CreateTemporaryFile(TemplateContent)
-    Me.xlApp = OfficeAutomation.CreateExcel(Debugger.IsAttached)
-    Me.xlWorkbook = Me.xlApp.Workbooks.Open(Me.FileName)
+    Try
+      Me.xlApp = OfficeAutomation.CreateExcel(Debugger.IsAttached)
+      Me.xlWorkbook = Me.xlApp.Workbooks.Open(Me.FileName)
+    Catch
+      If Me.xlApp IsNot Nothing Then
+        Close()
+      End If
+      Try
+        File.Delete(Me.FileName)
+      Catch
+      End Try
+      Throw
+    End Try
   End Sub
 
   Private Shared Function CreateTemporaryFile(TemplateContent As Byte()) As String
@@ -230,7 +241,7 @@ Public Class ExcelAutomation
 
   ''' <summary>
   ''' Replaces any pending recordset. Fields are named Column1, Column2 and so on, in argument
-  ''' order. Strings get a 4096-character field.
+  ''' order. Strings, and any type stored as text, get a 4096-character field.
   ''' </summary>
   Public Sub AddColumns(ParamArray columnTypes As Type())
     ClearRows()
@@ -238,7 +249,7 @@ Public Class ExcelAutomation
     Rows.CursorLocation = CursorLocationEnum.adUseClient
     For Each item In columnTypes
       Me.ColumnCount += 1
-      If Type.GetTypeCode(item) = TypeCode.String Then
+      If TranslateType(item) = DataTypeEnum.adVarChar Then
         Rows.Fields.Append("Column" & Me.ColumnCount.ToString(), TranslateType(item), 4096, If(IsNullable(item), FieldAttributeEnum.adFldIsNullable, FieldAttributeEnum.adFldUnspecified), Nothing)
       Else
         Rows.Fields.Append("Column" & Me.ColumnCount.ToString(), TranslateType(item), SizeOf(item), If(IsNullable(item), FieldAttributeEnum.adFldIsNullable, FieldAttributeEnum.adFldUnspecified), Nothing)
@@ -390,7 +401,10 @@ Public Class ExcelAutomation
       columnIndex += 1
       Dim rowMaximum = rowIndex + Rows.Recordcount
       Dim columnMaximum = columnIndex + Rows.Fields.Count
-      xlWorkSheet(xlWorkSheet.Cells(rowIndex.Value + 1, columnIndex), xlWorkSheet.Cells(rowMaximum, columnMaximum)).CopyFromRecordset(Rows)
+      If Rows.Recordcount > 0 Then
+        Rows.MoveFirst()
+      End If
+      xlWorkSheet.Range(xlWorkSheet.Cells(rowIndex.Value + 1, columnIndex), xlWorkSheet.Cells(rowMaximum, columnMaximum)).CopyFromRecordset(Rows)
     End If
 
     ' Runs even when nothing was copied, so AddColumns is needed again before more rows.
@@ -426,7 +440,7 @@ Public Class ExcelAutomation
   ''' </summary>
   Public Sub SetCellValue(cellId As String, value As Object, Optional numberFormat As String = Nothing)
     If xlWorkSheet IsNot Nothing AndAlso Not String.IsNullOrWhiteSpace(cellId) Then
-      Dim cell = xlWorkSheet(cellId)
+      Dim cell = xlWorkSheet.Range(cellId)
       If Not String.IsNullOrWhiteSpace(numberFormat) Then
         cell.NumberFormat = numberFormat
         cell.NumberFormatLocal = numberFormat

@@ -46,6 +46,10 @@ Namespace ADODB
       m_Current = Records.Count - 1
     End Sub
 
+    Public Sub MoveFirst()
+      m_Current = If(Records.Count > 0, 0, -1)
+    End Sub
+
     Public Sub Close()
       Records.Clear()
       m_Current = -1
