@@ -748,13 +748,21 @@ Partial Public Class FNS798Report
         Catch e As Exception
             ' On any failure the workbook is closed and Excel quit before the exception goes
             ' back to the caller, so no half-built Application is returned.
-            xlWorkBook.Close()
-            xlApp.Quit()
+            If xlWorkBook IsNot Nothing Then xlWorkBook.Close()
+            If xlApp IsNot Nothing Then xlApp.Quit()
             releaseObject(xlApp)
             releaseObject(xlWorkBook)
             releaseObject(xlWorkSheet)
+            releaseObject(sheet2)
+            releaseObject(Sheet3)
+            releaseObject(HeaderStyle)
+            releaseObject(ColumnHeaderStyle)
             ' Set object references to nothing
             xlWorkSheet = Nothing
+            sheet2 = Nothing
+            Sheet3 = Nothing
+            HeaderStyle = Nothing
+            ColumnHeaderStyle = Nothing
             xlWorkBook = Nothing
             xlApp = Nothing
             ' Send the exception back up the calling stack to the caller
@@ -769,8 +777,8 @@ Partial Public Class FNS798Report
 
     ''' <summary>
     ''' Names and labels page 2 and applies number formats to pages 1 and 2. All of it,
-    ''' including the page 1 formats, runs only when sheet2 exists. Exceptions here are not
-    ''' passed to the caller; the workbook is saved, closed and Excel quit instead.
+    ''' including the page 1 formats, runs only when sheet2 exists. On an exception the
+    ''' workbook is saved, closed and Excel quit, and the exception is passed to the caller.
     ''' </summary>
     Private Sub GenerateHeaderandFooterForSheet2()
         Try
@@ -920,6 +928,10 @@ Partial Public Class FNS798Report
             releaseObject(xlApp)
             releaseObject(xlWorkBook)
             releaseObject(xlWorkSheet)
+            xlWorkSheet = Nothing
+            xlWorkBook = Nothing
+            xlApp = Nothing
+            Throw
         End Try
     End Sub
 
@@ -1006,7 +1018,7 @@ Partial Public Class FNS798Report
 
                 r = .Range("E4", "J4")
 
-                r.Value = "2." + ChrW(160) + "7" + ChrW(160) + "-" + ChrW(160) + "DIGIT CODE" + vbCrLf + "5191701"
+                r.Value = "2." + ChrW(160) + "7" + ChrW(160) + "-" + ChrW(160) + "DIGIT CODE" + vbCrLf & SystemConfiguration.Current.StateFipsCode
                 r.Borders(Excel.XlBordersIndex.xlEdgeRight).LineStyle = Excel.XlLineStyle.xlContinuous
                 r.Borders(Excel.XlBordersIndex.xlEdgeRight).Color = Color.Gray
                 r.Borders(Excel.XlBordersIndex.xlEdgeRight).Weight = Excel.XlBorderWeight.xlThin
@@ -2070,23 +2082,20 @@ Partial Public Class FNS798Report
 
         FiscalYear = FiscalYear.GetFiscalYearByParticipationMonth(m_ParticipationMonth.ID, YearTypeEnum.Federal)
 
-        ' TotalNsa is used only as the divisor for D8.
+        ' TotalNsa only decides whether D8 gets a value.
         TotalNsa = StateAccountingTransaction.GetSpendingNsaByStateAgency(m_StateAgencyID, FiscalYear.StartDate, FiscalYear.EndDate)
 
         For Each la In LocalAgency.GetLocalAgenciesByStateAgencyID(m_StateAgencyID)
-            ' This is reassigned on every pass, not accumulated. It only serves as the divisor
-            ' for the current agency.
+            ' This is reassigned on every pass, not accumulated. It only decides whether the
+            ' current agency is counted.
             ClientServicesPayments = StateAccountingTransaction.GetSpendingNsaByLocalAgency(la.ID, FiscalYear.StartDate, FiscalYear.EndDate)
             AdminTotal += StateAccountingTransaction.GetSpendingNsaAdminByLocalAgency(la.ID, FiscalYear.StartDate, FiscalYear.EndDate)
             NutritionEdTotal += StateAccountingTransaction.GetSpendingNsaNutritionEdByLocalAgency(la.ID, FiscalYear.StartDate, FiscalYear.EndDate)
             BreastfeedingTotal += StateAccountingTransaction.GetSpendingNsaBreastfeedingByLocalAgency(la.ID, FiscalYear.StartDate, FiscalYear.EndDate)
-            ' Client services is added as a ratio, not a dollar amount: each local agency's
-            ' client services spending divided by that agency's own NSA spending. Example: one
-            ' agency with 300 of 1,000 and another with 50 of 200 gives 0.3 + 0.25 = 0.55 in
-            ' H8. Agencies with zero or negative NSA spending are skipped, which also keeps
-            ' Decimal division from throwing DivideByZeroException.
+            ' Client services is added as each local agency's dollar amount. Agencies with
+            ' zero or negative NSA spending are skipped.
             If ClientServicesPayments > 0 Then
-                LocalClientServicesTotal += StateAccountingTransaction.GetSpendingNsaClientServicesByLocalAgency(la.ID, FiscalYear.StartDate, FiscalYear.EndDate) / ClientServicesPayments
+                LocalClientServicesTotal += StateAccountingTransaction.GetSpendingNsaClientServicesByLocalAgency(la.ID, FiscalYear.StartDate, FiscalYear.EndDate)
             End If
         Next
 
@@ -2108,9 +2117,9 @@ Partial Public Class FNS798Report
             r.Font.Size = 6
             r.Font.Color = Color.Blue
 
-            ' The same ratio rule applies at state level: client services spending over
-            ' TotalNsa. When TotalNsa is zero or negative the cell gets 0 instead of dividing.
-            If TotalNsa > 0 Then StateClientServicesTotal = StateAccountingTransaction.GetSpendingNsaClientServicesByStateAgency(m_StateAgencyID, FiscalYear.StartDate, FiscalYear.EndDate) / TotalNsa Else StateClientServicesTotal = 0
+            ' The state client services dollar amount is used when TotalNsa is positive. When
+            ' TotalNsa is zero or negative the cell gets 0.
+            If TotalNsa > 0 Then StateClientServicesTotal = StateAccountingTransaction.GetSpendingNsaClientServicesByStateAgency(m_StateAgencyID, FiscalYear.StartDate, FiscalYear.EndDate) Else StateClientServicesTotal = 0
             r = Sheet3.Range("D8")
             r.Value = StateClientServicesTotal
             r.HorizontalAlignment = Excel.XlHAlign.xlHAlignRight
@@ -2170,8 +2179,8 @@ Partial Public Class FNS798Report
             r.Font.Color = Color.Blue
             r = Sheet3.Range("K8", "L8")
 
-            ' The total adds the eight row 8 values exactly as computed above, so D8 and H8
-            ' enter as the ratios they hold. The value is written to both K8 and L8 before
+            ' The total adds the eight row 8 values exactly as computed above. The value is
+            ' written to both K8 and L8 before
             ' merging, and the merge keeps the top-left cell.
             r.Value = StateAdminTotal + StateClientServicesTotal + StateNutritionEdTotal + StateBreastfeedingTotal + AdminTotal + LocalClientServicesTotal + NutritionEdTotal + BreastfeedingTotal
             r.HorizontalAlignment = Excel.XlHAlign.xlHAlignRight
