@@ -319,9 +319,7 @@ Public Class FamilyAggregationHelper
         UpdateIssuanceMonthHeaders()
         For Each _Item In FoodIssuanceMembers
             _Item.FoodInstrumentIssuance.ClearFoodPrescriptions()
-            For Each PreparedFoodInstrument In PreparedFoodInstruments
-                AddFoodPrescriptions(_Item.FoodInstrumentIssuance, FoodPrescriptions)
-            Next
+            AddFoodPrescriptions(_Item.FoodInstrumentIssuance, FoodPrescriptions)
             _Item.Update(PreparedFoodInstruments, ParticipationMonths, FirstBenefitProration)
         Next
 
@@ -928,7 +926,7 @@ Public Class FamilyAggregationHelper
                 ' Each call copies the selection of the member with this ID to every member paired
                 ' under it as Key, then recalculates selection and the aggregation, so the family
                 ' totals are rebuilt once per relationship.
-                OnFoodIssuanceMemberSelectionChanged(_key.Value)
+                OnFoodIssuanceMemberSelectionChanged(_key.Key)
             Next
         End If
     End Sub
