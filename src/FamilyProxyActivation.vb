@@ -57,7 +57,7 @@ Partial Public Class FamilyProxyActivation
         Set(value As Lookup.ReasonInactivated)
             m_ReasonInactivated = value
             ' Assigning Nothing also clears the ID.
-            _lkReasonInactivatedID = If(m_ReasonInactivated Is Nothing, Nothing, m_ReasonInactivated.ID)
+            _lkReasonInactivatedID = If(m_ReasonInactivated Is Nothing, CType(Nothing, Integer?), m_ReasonInactivated.ID)
         End Set
     End Property
 
