@@ -364,7 +364,7 @@ Public Class FarmersMarketStateEligibility
 		End Get
 		Set(value As FiscalYear)
 			m_FiscalYear = value
-			FiscalYearID = value.ID
+			If value IsNot Nothing Then FiscalYearID = value.ID
 		End Set
 	End Property
 
