@@ -96,12 +96,13 @@ Public Class FarmersMarketCardIssuance
     End Property
 
     ''' <summary>
-    ''' Worked out again on every read, so any value that was set is replaced by the next Get.
+    ''' Worked out again on every read when there is a family or a foster individual, so any value
+    ''' that was set is then replaced by the next Get.
     ''' </summary>
     Property CardHolderName As String
     Get
             ' With a family, the guardian's name is used, or the proxy's name when there is no
-            ' guardian. Without a family, the foster individual's name is used. First and last
+            ' guardian. Without a family, the foster individual's name is used when there is one. First and last
             ' names are joined by two spaces.
             If (FamilyID IsNot Nothing) Then
                 If (ParentGuardianCareTaker Is Nothing) Then
@@ -110,7 +111,7 @@ Public Class FarmersMarketCardIssuance
                     m_CardHolderName = String.Concat(ParentGuardianCareTaker.FirstName, "  ", ParentGuardianCareTaker.LastName)
                 End If
 
-            Else
+            ElseIf FosterIndividual IsNot Nothing Then
                 m_CardHolderName = FosterIndividual.FullName
             End If
             Return m_CardHolderName
@@ -384,8 +385,8 @@ Public Class FarmersMarketCardIssuance
     ''' minus 9 gives 1. The sum is 10, so the number is valid.
     ''' </summary>
     Shared Function IsValidLuhnCheckDigit(number As String) As Boolean
-        ' Null or empty input, a single character, or text that is not numeric all return False.
-        If Not String.IsNullOrEmpty(number) AndAlso number.Length >= 2 AndAlso IsNumeric(number) Then
+        ' Null or empty input, a single character, or text that is not all digits all return False.
+        If Not String.IsNullOrEmpty(number) AndAlso number.Length >= 2 AndAlso number.All(Function(c) c >= "0"c AndAlso c <= "9"c) Then
             Dim sum As Integer = 0
             ' The rightmost digit is added as it is, and every second digit going left is doubled.
             Dim alternate As Boolean = True
