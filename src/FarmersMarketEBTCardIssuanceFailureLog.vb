@@ -41,6 +41,7 @@ Partial Public Class FarmersMarketEBTCardIssuanceFailureLog
         EbtIssueCardFailure.CreatedByAppUser = Me.CreatedByUser
         EbtIssueCardFailure.CreatedDate = Me.CreatedDate
         EbtIssueCardFailure.ctEBTErrorCodeID = Me.ctEBTErrorCodeID
+        EbtIssueCardFailure.CardIssuanceID = Me.CardIssuanceID
         ' The ID is copied, so the new object refers to the same log row.
         EbtIssueCardFailure.ID = Me.ID
         EbtIssueCardFailure.IsSuccessfullyCommunicated = Me.IsSuccessfullyCommunicated
