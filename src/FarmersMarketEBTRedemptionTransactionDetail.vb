@@ -33,7 +33,9 @@ Return m_UpcID
 End Get
 Set(value As Integer)
 m_UpcID = value
+m_UPCModel = Nothing
 m_UPC = Nothing
+m_UPCCode = Nothing
 End Set
 End Property
 
