@@ -321,7 +321,7 @@ Public NotInheritable Class FoodAnalysisSummaries
                        Select New FoodAnalysisSummaryItem With {
                             .VendorID = VendorID,
                             .Part = CType(g.Sum(Function(m) m.Part), Decimal?),
-                            .Weight = CType((From q1 In g Select q1.Month.Value).Distinct.Count, Decimal?)
+                            .Weight = CType((From q1 In g Select New With {Key .Y = q1.Year.Value, Key .M = q1.Month.Value}).Distinct.Count, Decimal?)
                            }).ToList
         Return Summary
     End Function

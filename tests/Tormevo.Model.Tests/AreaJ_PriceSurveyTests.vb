@@ -97,6 +97,17 @@ Public Class AreaJ_PriceSurveyTests
         Assert.Equal(Tuple.Create(True, CType(9.375D, Decimal?), CType(5D, Decimal?)), analysis.HasFoodSubCategoryData(redemption, 7511))
     End Sub
 
+    ' J38
+    <Fact>
+    Public Sub APeerGroupSummaryCountsTheSameMonthOfTwoYearsTwice()
+        Dim item = Function(y As Integer, m As Integer, part As Decimal) New FoodAnalysisSummaryItem With {.VendorID = 7537, .Year = y, .Month = m, .Part = part}
+        Dim items = {item(2023, 3, 10D), item(2024, 3, 20D), item(2024, 4, 30D)}
+        Dim summary = FoodAnalysisSummaries.GetPeerGroupAnalysisSummaryByVendorID(items, #1/1/2023#, #12/31/2024#).Single()
+        Assert.Equal(CType(60D, Decimal?), summary.Part)
+        ' March 2023, March 2024 and April 2024
+        Assert.Equal(CType(3D, Decimal?), summary.Weight)
+    End Sub
+
     <Fact>
     Public Sub SubmittingAnAnalysisCompletesTheFoodBasketStepOfTheCurrentAuthorization()
         Dim auth As New VendorAuthorization With {.VendorID = 7516, .VendorAuthorizationStatusID = 2}
