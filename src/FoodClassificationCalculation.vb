@@ -607,23 +607,23 @@ Partial Public Class FoodClassificationCalculation
             _PregnancyOutcomes = PregnancyOutcome.GetPregnancyOutcomesForLinkedChildrenLessThanOneYearOld(m_Individual.FamilyID)
 
             'Get the most recent linked child so we can assign the YoungestDyadLinked Datetime we need to live in the code.  Happens only in a Prenatal situation on Certification.
-            Dim _YoungestDyadLinkedDateOfBirth As Date = Date.MaxValue
+            Dim _YoungestDyadLinkedDateOfBirth As Date = Date.MinValue
 
-            ' The < comparison keeps the earliest DateOfBirth among the linked children.
-            ' Date.MaxValue marks that no child was found, and outcomes without a Child are
+            ' The > comparison keeps the latest DateOfBirth among the linked children.
+            ' Date.MinValue marks that no child was found, and outcomes without a Child are
             ' skipped.
             For Each _PregnancyOutcome As PregnancyOutcome In _PregnancyOutcomes
                 'Check if the Pregnacy Result was a Live Birth or Fetal Death
                 Dim _Child As Child = _PregnancyOutcome.Child
                 If _Child IsNot Nothing Then
                     'Live Births and Fetal Deaths
-                    If (_Child.DateOfBirth < _YoungestDyadLinkedDateOfBirth) Then
+                    If (_Child.DateOfBirth > _YoungestDyadLinkedDateOfBirth) Then
                         _YoungestDyadLinkedDateOfBirth = _Child.DateOfBirth
                     End If
                 End If
             Next
 
-            If _YoungestDyadLinkedDateOfBirth <> Date.MaxValue Then
+            If _YoungestDyadLinkedDateOfBirth <> Date.MinValue Then
                 'Save off the most recent linked Dyad based on the WicCategory and Pregnancy IF it is NOT Default Date.
                 m_YoungestDyadLinkedDateOfBirth = _YoungestDyadLinkedDateOfBirth
             Else
