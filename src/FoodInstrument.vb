@@ -158,11 +158,12 @@ Public Property MockParticipantID() As Nullable(Of Integer)
                     Dim isEBTStartDateEarlierThanIssueDate As Boolean? = (Me.Clinic.EBTStartDate <= IssuedDate.Value)
                     Dim useEBT As Boolean? = (isEBTEnabled AndAlso isEBTStartDateEarlierThanIssueDate)
                     If (useEBT) Then
-                        ' Both EBT bounds are inclusive and are compared with the full
-                        ' IssuedDate timestamp. IssuedDate carries the time of day when it
-                        ' comes from CreateFoodInstrument. If EBTEndDate holds midnight, an
-                        ' issue later that same day is treated as paper.
-                        If (Me.Clinic.EBTEndDate IsNot Nothing AndAlso Me.Clinic.EBTEndDate.Value >= IssuedDate.Value) OrElse Me.Clinic.EBTEndDate Is Nothing Then
+                        ' Both EBT bounds are inclusive. The start bound is compared with the
+                        ' full IssuedDate timestamp and the end bound with its date part.
+                        ' IssuedDate carries the time of day when it comes from
+                        ' CreateFoodInstrument. If EBTEndDate holds midnight, an issue later
+                        ' that same day is still treated as EBT.
+                        If (Me.Clinic.EBTEndDate IsNot Nothing AndAlso Me.Clinic.EBTEndDate.Value >= IssuedDate.Value.Date) OrElse Me.Clinic.EBTEndDate Is Nothing Then
                             Return FoodInstrumentIssuedFormat.EBT
                         End If
                     End If

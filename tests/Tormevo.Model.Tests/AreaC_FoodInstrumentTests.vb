@@ -54,6 +54,17 @@ Public Class AreaC_FoodInstrumentTests
     End Sub
 
     <Fact>
+    Public Sub AnFIIssuedDuringTheClinicsLastEBTDayIsEBT()
+        Dim clinic As New Clinic With {.IsEBTEnabled = True, .EBTStartDate = #1/1/2024#, .EBTEndDate = #5/31/2024#}
+        Dim issued = FI(0, 1)
+        issued.Clinic = clinic
+        issued.IssuedDate = #5/31/2024 2:30:00 PM#
+        Assert.Equal(FoodInstrumentIssuedFormat.EBT, issued.IssuedFormat)
+        issued.IssuedDate = #6/1/2024 8:00:00 AM#
+        Assert.Equal(FoodInstrumentIssuedFormat.Paper, issued.IssuedFormat)
+    End Sub
+
+    <Fact>
     Public Sub ReasonsJoinWithCommasAndOr()
         Assert.Equal("", FoodInstrument.AppendReasons(New List(Of String)))
         Assert.Equal("a or b", FoodInstrument.AppendReasons(New List(Of String) From {"a", "b"}))
