@@ -26,8 +26,8 @@ Partial Public Class FoodInstrumentTypeDetail
     End Get
         Set(value As FoodSubcategory)
             m_FoodSubcategory = value
-            ' Reading value.ID means assigning Nothing throws.
-            FoodSubcategoryID = value.ID
+            ' Assigning Nothing clears the ID to 0.
+            If value Is Nothing Then FoodSubcategoryID = 0 Else FoodSubcategoryID = value.ID
         End Set
     End Property
 
