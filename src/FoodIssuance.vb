@@ -247,7 +247,7 @@ Public Class FoodIssuance
             ' rounding.
             Quantity = FoodSubcategory.RoundUp(Quantity * division)
             If Quantity < FoodSubCategory.MinimumProratedQuantity * division Then
-                Quantity = FoodSubCategory.MinimumProratedQuantity
+                Quantity = FoodSubCategory.MinimumProratedQuantity * division
             End If
             Quantity = Quantity / division
         Else

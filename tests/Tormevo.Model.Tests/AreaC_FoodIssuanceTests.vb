@@ -74,6 +74,7 @@ Public Class AreaC_FoodIssuanceTests
     <InlineData("05", 5.0, 0.5, 1.0, True, 3.0)>
     <InlineData("05", 1.0, 0.25, 1.0, False, 1.0)>
     <InlineData("05", 3.0, 0.3, 0.25, False, 1.0)>
+    <InlineData("05", 2.5, 0.1, 1.0, False, 1.0)>
     <InlineData("51", 2.5, 0.5, 1.0, False, 1.0)>
     Public Sub ProrationRoundsInTheItemsStep(code As String, qty As Double, percentage As Double, minimum As Double, roundUp As Boolean, expected As Double)
         Dim s As New FoodSubcategory With {.FoodCategory = AreaCCategory(code), .MinimumProratedQuantity = CDec(minimum), .CanRoundUp = roundUp}
