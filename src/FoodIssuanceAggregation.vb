@@ -200,7 +200,7 @@ Partial Public Class FoodIssuanceAggregation
 
 
 				If FPDetailList.Count > 0 Then
-					Dim Individuals_By_Index = (From e In FPDetailList Select e._IndividualID).ToList
+					Dim Individuals_By_Index = (From e In FPDetailList Select e._IndividualID).Distinct.ToList
 					Dim SelectedIndividualIDsWithEBTBalance = New List(Of Integer)()
 					Dim BenefitQuantity As Decimal = Benefit.Quantity()
 					Dim AggregatedSelectedEBTBalance = New List(Of FoodIssuanceAggregation.ParticipantBenefitBalance)

@@ -193,6 +193,20 @@ Public Class AreaC_FoodSubcategoryTests
         Assert.Equal(3D, rxB.GetFoodPrescriptionDetails()(0).Quantity)
     End Sub
 
+    ' C54: a person matched through two FDTU rows, with balance left once the prescription is full
+    <Fact>
+    Public Sub AnEBTBalanceSplitEndsWhenAPersonWithTwoFDTURowsIsFull()
+        Dim eggs = AreaCSubcat("03")
+        Dim a As New Child With {.ID = 9403, .DateOfBirth = #1/1/2022#}
+        Dim rx = AreaCRx(9413, AreaCRxDetail(eggs, 2))
+        rx.IndividualID = a.ID : rx.GetFoodPrescriptionDetails()(0).FoodPrescriptionID = rx.ID
+        Dim fdtu = New List(Of Tuple(Of Integer, Date)) From {Tuple.Create(a.ID, #5/1/2024#), Tuple.Create(a.ID, #6/1/2024#)}
+        Dim balance = New List(Of FoodIssuanceAggregation) From {New FoodIssuanceAggregation(eggs, 5)}
+        Dim split = Task.Run(Function() FoodIssuanceAggregation.GetIndividualsBenefitBalance(balance, New List(Of Individual) From {a}, New List(Of Integer) From {a.ID}, New List(Of FoodPrescription) From {rx}, fdtu))
+        Assert.True(split.Wait(TimeSpan.FromSeconds(10)), "the split never ends")
+        Assert.Equal(2D, Assert.Single(split.Result).Quantity)
+    End Sub
+
     ' C19
     <Fact>
     Public Sub AlternatingQuantitiesFollowTheParticipationMonth()
