@@ -437,9 +437,8 @@ Public Property ShortDescription As String
             ' Built once per instance. Later changes to Description, CanAlter or
             ' AlternateSubcategory do not refresh it.
             If m_DescriptionWithAlternateFoodSubcategory Is Nothing Then
-                ' Any value counts here, including 0, whereas the optional variant below requires
-                ' a value above 0.
-                If CanAlter AndAlso AlternateSubcategory.HasValue Then
+                ' Only a value above 0 counts here, as in the optional variant below.
+                If CanAlter AndAlso AlternateSubcategory.HasValue AndAlso AlternateSubcategory.Value > 0 Then
                     m_DescriptionWithAlternateFoodSubcategory = Description & " ALTERNATE " & GetFoodSubcategory(CInt(AlternateSubcategory)).Description
                 Else
                     m_DescriptionWithAlternateFoodSubcategory = Description
