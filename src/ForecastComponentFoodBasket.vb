@@ -22,12 +22,20 @@ Public Class ForecastComponentFoodBasket
     ''' </summary>
     Private Property AdjustmentToFoodCostResults As Dictionary(Of Tuple(Of Integer, Byte?), Decimal)
 
+    ''' <summary>
+    ''' State agency whose values are held in AdjustmentToFoodCostResults.
+    ''' </summary>
+    Private _adjustmentToFoodCostStateAgencyID As Integer
+
 #End Region
 
     Overrides Function AdjustmentToFoodCost(stateAgencyID As Integer, ParticipationMonthID As Integer, StartParticipationMonthID As Integer, Optional WicCategory As Byte? = Nothing, Optional FoodCategory As FoodCategory = Nothing) As Decimal
-        If AdjustmentToFoodCostResults Is Nothing Then AdjustmentToFoodCostResults = New Dictionary(Of Tuple(Of Integer, Byte?), Decimal)()
-        ' The key holds only month and WIC category. A later call with the same pair but another
-        ' state agency or start month gets the first cached value.
+        If AdjustmentToFoodCostResults Is Nothing OrElse _adjustmentToFoodCostStateAgencyID <> stateAgencyID Then
+            AdjustmentToFoodCostResults = New Dictionary(Of Tuple(Of Integer, Byte?), Decimal)()
+            _adjustmentToFoodCostStateAgencyID = stateAgencyID
+        End If
+        ' The key holds only month and WIC category; the cache is reset when the state agency changes.
+        ' A later call with the same pair but another start month gets the first cached value.
         Dim key As New Tuple(Of Integer, Byte?)(ParticipationMonthID, WicCategory)
         If Not AdjustmentToFoodCostResults.ContainsKey(key) Then
             AdjustmentToFoodCostResults.Add(key, DataServicesFactory.GetFinanceDataService.GetForecastComponentFoodBasketInflatedCostbyParticipationMonthId(stateAgencyID, ID, ParticipationMonthID))
