@@ -85,17 +85,21 @@ Partial Public Class ForecastComponentFoodCostInflation
     End Function
 
     ''' <summary>
-    ''' These are filled from the first start month passed in and are not keyed by it. Later calls
-    ''' with a different start month reuse the same usage and prices.
+    ''' These are filled for the start month passed in and are refilled when a later call passes a
+    ''' different start month.
     ''' </summary>
     Dim m_CachedFoodCategoryUsage As Dictionary(Of Integer, Decimal)
     Dim m_CachedFoodCategoryPriceAverages As Dictionary(Of Integer, Decimal)
+    Dim m_CachedFoodCategoryStartMonthID As Integer
 
     Private Function CalculateInflationRate(CurrentParticipationMonth As ParticipationMonth, StartParticipationMonth As ParticipationMonth) As Decimal
         'Calculate Inflation Rate
-        If m_CachedFoodCategoryUsage Is Nothing Then m_CachedFoodCategoryUsage = GetFoodCategoryUsage(StartParticipationMonth.ID)
-        ' Prices are looked up with the day after the start month's end date.
-        If m_CachedFoodCategoryPriceAverages Is Nothing Then m_CachedFoodCategoryPriceAverages = EBTRedemptionTransaction.GetAverageFoodPricesByCategory(StartParticipationMonth.EndDate.AddDays(1))
+        If m_CachedFoodCategoryUsage Is Nothing OrElse m_CachedFoodCategoryPriceAverages Is Nothing OrElse m_CachedFoodCategoryStartMonthID <> StartParticipationMonth.ID Then
+            m_CachedFoodCategoryUsage = GetFoodCategoryUsage(StartParticipationMonth.ID)
+            ' Prices are looked up with the day after the start month's end date.
+            m_CachedFoodCategoryPriceAverages = EBTRedemptionTransaction.GetAverageFoodPricesByCategory(StartParticipationMonth.EndDate.AddDays(1))
+            m_CachedFoodCategoryStartMonthID = StartParticipationMonth.ID
+        End If
         'The Anchor is the start participation month so the inflation factor should always be relative to the start participaton month value, regardless of what the current participation month is 
         Dim DurationFromStartParticipationMonth As Integer = DateDiff(DateInterval.Month, StartParticipationMonth.StartDate, CurrentParticipationMonth.StartDate)
         Dim ByFoodCategory As IEnumerable(Of Integer)
