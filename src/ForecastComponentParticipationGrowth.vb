@@ -103,6 +103,9 @@ Public Class ForecastComponentParticipationGrowth
                 End If
 
                 Dim TotalParticipationCount As Integer = AllCategories.Sum(Function(e) e.ParticipationCount)
+                If TotalParticipationCount = 0 Then
+                    Return 1
+                End If
                 Dim AdjustedParticipantCount As Integer = 0
 
                 For Each _Item As MonthlyTotalWICCategory In AllCategories
