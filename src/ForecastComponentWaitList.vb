@@ -16,6 +16,7 @@ Public Class ForecastComponentWaitList
             ' one.
             If value <> m_WaitListCriteriaID Then
                 m_Criteria = Nothing
+                m_NumberOfEffectedParticipants = 0
             End If
             m_WaitListCriteriaID = value
         End Set
@@ -82,9 +83,8 @@ Public Class ForecastComponentWaitList
             If CurrentMonth Is Nothing OrElse Criteria.EffectiveDate > CurrentMonth.EndDate Then
                 Return 1
             Else
-                ' The last closed month is looked up for the signed-in user's state agency, not
-                ' for the stateAgencyID argument.
-                Dim EndMonth As MonthEndClose = MonthEndClose.GetLastClosedMonth(AppUser.GetStateAgencyID())
+                ' The last closed month is looked up for the stateAgencyID argument.
+                Dim EndMonth As MonthEndClose = MonthEndClose.GetLastClosedMonth(stateAgencyID)
 
                 If EndMonth Is Nothing Then
                     Return 1
