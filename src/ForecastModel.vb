@@ -341,7 +341,7 @@ Partial Public Class ForecastModel
     Public Property MonthlyProjections() As IList(Of Projection)
         Get
             ' This is built lazily for the current federal year from the recent one-year data. The
-            ' setter replaces it whenever a GetMonthlyProjections overload runs.
+            ' GetMonthlyProjections overloads replace it only while they run and then restore it.
             If m_MonthlyProjections Is Nothing Then
                 m_MonthlyProjections = InitializeMonthlyProjections(CurrentFederalFiscalYear.StartDate,
                                                                   CurrentFederalFiscalYear.EndDate,
@@ -383,7 +383,7 @@ Partial Public Class ForecastModel
         Dim FiscalYear As FiscalYear
         Dim MonthlyProjections As IList(Of Projection)
         Dim MonthlyProjection As Projection
-        ' This goes through the public GetMonthlyProjections, which replaces MonthlyProjections.
+        ' This goes through the public GetMonthlyProjections, which leaves MonthlyProjections as it was.
         ' It returns 0 when no starting point is found.
         FiscalYear = FiscalYear.GetFiscalYearByParticipationMonth(ParticipationMonthID, YearType)
         MonthlyProjections = Me.GetMonthlyProjections(FiscalYear.StartDate, FiscalYear.EndDate)
@@ -409,9 +409,11 @@ Partial Public Class ForecastModel
         ' give 0.969.
         Dim PercentageSum As Decimal = 1
         For Each ComponentItem As ForecastComponentBaseClass In Me.SelectedForecastComponents
-            ' A zero factor from any component makes the whole product zero here. The projection
-            ' runs skip zero factors instead.
-            PercentageSum *= ComponentItem.AdjustmentToParticipation(StateAgencyID, ParticipationMonthID, StartParticipationMonthID, WicCategory)
+            ' A zero factor from any component is skipped here, as the projection runs skip it.
+            Dim Factor As Decimal = ComponentItem.AdjustmentToParticipation(StateAgencyID, ParticipationMonthID, StartParticipationMonthID, WicCategory)
+            If Factor <> 0 Then
+                PercentageSum *= Factor
+            End If
         Next
         Return PercentageSum
     End Function
@@ -446,7 +448,7 @@ Partial Public Class ForecastModel
         If StartMonthEndClose Is Nothing OrElse WICCategoryMonthlyTotalStartingPoint Is Nothing OrElse WICCategoryMonthlyTotalStartingPoint.Count = 0 Then
             Return 0
         End If
-        ' This call replaces the model's MonthlyProjections with this fiscal year.
+        ' This call leaves the model's MonthlyProjections as they were.
         MonthlyProjections = GetMonthlyProjections(FiscalYear.StartDate, FiscalYear.EndDate, MonthEndCloses, WICCategoryMonthlyTotals, StartMonthEndClose, WICCategoryMonthlyTotalStartingPoint)
         MonthlyProjection = MonthlyProjections.Where(Function(_Item) _Item.ParticipationMonth.ID = ParticipationMonthID).FirstOrDefault
         If MonthlyProjection IsNot Nothing Then
@@ -569,8 +571,8 @@ Partial Public Class ForecastModel
             Me.RunProjection()
         End If
         Dim MonthlyProjection As Projection
-        ' MonthlyProjections is read as it stands. Any call through GetMonthlyProjections since
-        ' the one-time RunProjection has replaced it with that call's range.
+        ' MonthlyProjections is read as it stands. Calls through GetMonthlyProjections restore it
+        ' when they finish, so it keeps the range of the one-time RunProjection.
         MonthlyProjection = MonthlyProjections.Where(Function(_Item) _Item.ParticipationMonth.ID = ParticipationMonthID).FirstOrDefault
         If MonthlyProjection IsNot Nothing Then
             Return MonthlyProjection.Projected.FoodExpenditures
@@ -737,11 +739,16 @@ Partial Public Class ForecastModel
 
     Private Function GetMonthlyProjections(ByVal StartDate As DateTime, ByVal EndDate As DateTime, ByVal MonthEndCloses As IList(Of MonthEndClose), ByVal WICCategoryMonthlyTotals As IList(Of MonthlyTotalWICCategory), ByVal MonthEndCloseStartingPoint As MonthEndClose, ByVal WICCategoryMonthlyTotalStartingPoint As IList(Of MonthlyTotalWICCategory)) As IList(Of Projection)
         ' RunMonthlyProjection works on Me.MonthlyProjections, so the list must be replaced before
-        ' it runs. Every caller of this overload therefore overwrites the model's
-        ' MonthlyProjections with this range, and later readers of MonthlyProjections see it.
-        Me.MonthlyProjections = Me.InitializeMonthlyProjections(StartDate, EndDate, MonthEndCloses, WICCategoryMonthlyTotals)
-        RunMonthlyProjection(MonthEndCloseStartingPoint, WICCategoryMonthlyTotalStartingPoint)
-        Return Me.MonthlyProjections
+        ' it runs. The model's previous list is put back afterwards, so later readers of
+        ' MonthlyProjections do not see this range.
+        Dim PreviousMonthlyProjections As IList(Of Projection) = m_MonthlyProjections
+        Try
+            Me.MonthlyProjections = Me.InitializeMonthlyProjections(StartDate, EndDate, MonthEndCloses, WICCategoryMonthlyTotals)
+            RunMonthlyProjection(MonthEndCloseStartingPoint, WICCategoryMonthlyTotalStartingPoint)
+            Return Me.MonthlyProjections
+        Finally
+            m_MonthlyProjections = PreviousMonthlyProjections
+        End Try
 
     End Function
 
@@ -1037,6 +1044,7 @@ Partial Public Class ForecastModel
             ' components alone.
             _Projection.Projected.ParticipationCountAdjustment = 1
             _Projection.Projected.CostPerParticipantAdjustment = 1
+            _Projection.Projected.RebateAmountAdjustment = 1
             For Each _WICCategoryParticipationProjection As MonthlyTotalWICCategory In _Projection.Projected.WICCategoryMonthlyTotals
                 _WICCategoryParticipationProjection.ParticipationCountAdjustment = 1
                 _WICCategoryParticipationProjection.CostPerParticipantAdjustment = 1
