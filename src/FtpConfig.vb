@@ -60,9 +60,11 @@ Public Class FtpConfig
                         PasswordE = DataServicesFactory.GetCommonDataservice().Encrypt(value)
                     End If
                 Else
+                    m_Password = Nothing
                     PasswordE = Nothing
                 End If
             Catch ex As Exception
+                m_Password = Nothing
                 PasswordE = Nothing
             End Try
         End Set

@@ -120,6 +120,18 @@ Public Class AreaN_ServicesTests
         Assert.Equal("arean", FtpConfig.GetFtpConfig(98160).UserName)
     End Sub
 
+    ' N16: a password cleared and then given again is stored again
+    <Fact>
+    Public Sub AnFtpPasswordClearedAndSetAgainIsStoredAgain()
+        Dim ftp As New FtpConfig With {.FtpConfigTypeID = 98161}
+        ftp.Password = "arean-secret"
+        Assert.NotNull(ftp.PasswordE)
+        ftp.Password = ""
+        Assert.Null(ftp.PasswordE)
+        ftp.Password = "arean-secret"
+        Assert.NotNull(ftp.PasswordE)
+    End Sub
+
     ' N22
     <Fact>
     Public Sub AMachineNeverForcedToCheckInIsNotReportedSo()
