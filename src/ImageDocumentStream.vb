@@ -35,6 +35,12 @@ Public Class ImageDocumentStream
     ''' FontFamilyLookup come from it, so they cannot be used after Close.
     ''' </summary>
     Private m_PrivateFontCollection As PrivateFontCollection
+
+    ''' <summary>
+    ''' Font data added to the collection stays allocated until Close.
+    ''' </summary>
+    Private ReadOnly m_FontMemory As New List(Of IntPtr)
+
     Private ReadOnly Property PrivateFontCollection As PrivateFontCollection
         Get
             If m_PrivateFontCollection Is Nothing Then
@@ -195,7 +201,7 @@ Public Class ImageDocumentStream
             If (m_PrintImage Is Nothing) Then
                 m_PrintImage = New Bitmap(Me.Image.Width, Me.Image.Height, PixelFormat.Format1bppIndexed)
                 m_PrintImage.SetResolution(CSng(Me.HorizontalResolution), CSng(Me.VerticalResolution))
-                Dim bmData = Me.Image.LockBits(New System.Drawing.Rectangle(0, 0, m_PrintImage.Width, m_PrintImage.Height), ImageLockMode.ReadWrite, m_PrintImage.PixelFormat)
+                Dim bmData = Me.Image.LockBits(New System.Drawing.Rectangle(0, 0, m_PrintImage.Width, m_PrintImage.Height), ImageLockMode.ReadOnly, m_PrintImage.PixelFormat)
                 ' Rows are padded to whole 4-byte groups. For example, 406 pixels at 1 bit per
                 ' pixel need 51 bytes, so the stride is 52.
                 Dim bmSize As Integer = (bmData.Stride * bmData.Height)
@@ -443,14 +449,21 @@ Public Class ImageDocumentStream
 
                         Try
                             Marshal.Copy(bytes, 0, ptr, bytes.Length)
+                            Dim knownFamilies = Me.PrivateFontCollection.Families.Select(Function(f) f.Name).ToList()
                             Me.PrivateFontCollection.AddMemoryFont(ptr, bytes.Length)
+                            Me.m_FontMemory.Add(ptr)
 
-                            Me.FontFamilyLookup.Add(FontFamilyResourceName, Me.PrivateFontCollection.Families(Me.PrivateFontCollection.Families.Length - 1))
+                            Dim addedFamily = Me.PrivateFontCollection.Families.FirstOrDefault(Function(f) Not knownFamilies.Contains(f.Name))
+                            If addedFamily Is Nothing Then
+                                addedFamily = Me.PrivateFontCollection.Families(Me.PrivateFontCollection.Families.Length - 1)
+                            End If
 
-                            Return Me.PrivateFontCollection.Families(Me.PrivateFontCollection.Families.Length - 1)
+                            Me.FontFamilyLookup.Add(FontFamilyResourceName, addedFamily)
+
+                            Return addedFamily
 
                         Finally
-                            If (ptr <> IntPtr.Zero) Then
+                            If (ptr <> IntPtr.Zero) AndAlso Not Me.m_FontMemory.Contains(ptr) Then
                                 Marshal.FreeHGlobal(ptr)
 
                             End If
@@ -535,7 +548,7 @@ Public Class ImageDocumentStream
                 ' For example, pixel (200, 100, 50) averages 116.67, which rounds up to 117.
                 pixelThreshold = Math.Ceiling(pixelThreshold)
 
-                If pixelThreshold >= BackgroundThreshold Then
+                If pixelThreshold >= BgThreshold * 255.0F Then
                     bmBits(i) = bgColor.B ' blue
                     bmBits(i + 1) = bgColor.G ' green
                     bmBits(i + 2) = bgColor.R  ' red
@@ -647,8 +660,10 @@ Public Class ImageDocumentStream
             Using brush = Me.GetBrush(Color)
                 Dim _x As Single = Me.ConvertToScale(x, Me.ScaleX)
                 Dim _y As Single = Me.ConvertToScale(y, Me.ScaleY)
+                Dim _width As Single = Me.ConvertToScale(width, Me.ScaleX)
+                Dim _height As Single = Me.ConvertToScale(height, Me.ScaleY)
 
-                Me.Graphics.DrawString(Value, font, brush, _x, _y)
+                Me.Graphics.DrawString(Value, font, brush, New RectangleF(_x, _y, _width, _height))
 
             End Using
         End Using
@@ -952,6 +967,11 @@ Public Class ImageDocumentStream
             m_PrivateFontCollection = Nothing
 
         End If
+
+        For Each fontPtr In Me.m_FontMemory
+            Marshal.FreeHGlobal(fontPtr)
+        Next
+        Me.m_FontMemory.Clear()
 
         MyBase.Close()
 
