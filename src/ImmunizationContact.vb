@@ -31,6 +31,7 @@ Public Class ImmunizationContact
             Return m_ctImmunizationStatusID
         End Get
         Set(value As Int32)
+            If value <> m_ctImmunizationStatusID Then m_ImmunizationStatus = Nothing
             m_ctImmunizationStatusID = value
         End Set
     End Property
