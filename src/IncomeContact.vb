@@ -493,7 +493,7 @@ Public Class IncomeContact
                 End If
 
                 'else check if there is a verified adjunct program in which the program is a Medicaid Match (program name = Medicaid)
-                Dim lMedicaidMatches As List(Of AdjunctDetail) = AdjunctDetails.Where(Function(_AD) _AD.AdjunctProgram.IsMedicaid AndAlso _AD.IsVerified).ToList()
+                Dim lMedicaidMatches As List(Of AdjunctDetail) = AdjunctDetails.Where(Function(_AD) Me.Family IsNot Nothing AndAlso _AD.AdjunctProgram.IsMedicaid AndAlso _AD.IsVerified).ToList()
 
                 For Each _AD As AdjunctDetail In lMedicaidMatches
 
