@@ -361,7 +361,7 @@ Public Class InventoryTransferRequest
             If (lnQuantityApproved > lnQuantityReceived) Then
                 ' With no source warehouse, the shortfall is deactivated at the destination.
                 ' Otherwise it is transferred back to the source.
-                If ((IsNothing(FromWarehouseID) OrElse FromWarehouseID = 0)) Then
+                If ((IsNothing(FromWarehouseID) OrElse FromWarehouseID <= 0)) Then
                     lotToWarehouse.DeactivateItemInInventory(lotInventoryTransferRequestItem.ItemID, (lnQuantityApproved - lnQuantityReceived), 1, Nothing, False)
                 Else
                     Dim lotFromWarehouse As Warehouse = Model.Warehouse.GetWarehouse(FromWarehouseID)
