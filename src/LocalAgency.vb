@@ -528,7 +528,8 @@ Partial Public Class LocalAgency
             Me.PhysicalAddress = DataServicesFactory.GetSecurityDataservice.UpdateAddress(Me.ID, False, Me.PhysicalAddress)
             Return True
         Catch ex As Exception
-
+            Trace.TraceError(ex.ToString())
+            Return False
         End Try
     End Function
     Public Function UpdateMailingAddress() As Boolean
@@ -536,6 +537,8 @@ Partial Public Class LocalAgency
             Me.MailingAddress = DataServicesFactory.GetSecurityDataservice.UpdateAddress(Me.ID, True, Me.MailingAddress)
             Return True
         Catch ex As Exception
+            Trace.TraceError(ex.ToString())
+            Return False
         End Try
     End Function
 

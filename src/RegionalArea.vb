@@ -276,12 +276,14 @@ Imports System.Runtime.Serialization
     End Function
 
     Public Function UpdatePhysicalAddress() As Boolean
-        ' On any exception the function ends without a Return and yields False, the Boolean
-        ' default. The stored address is then left unchanged.
+        ' On any exception the error is traced and the function returns False. The stored
+        ' address is then left unchanged.
         Try
             PhysicalAddress = DataServicesFactory.GetSecurityDataservice().RegionalAreaUpdateAddress(ID, False, m_PhysicalAddress)
             Return True
         Catch ex As System.Exception
+            Trace.TraceError(ex.ToString())
+            Return False
         End Try
     End Function
 
@@ -290,6 +292,8 @@ Imports System.Runtime.Serialization
             MailingAddress = DataServicesFactory.GetSecurityDataservice().RegionalAreaUpdateAddress(ID, True, m_MailingAddress)
             Return True
         Catch ex As System.Exception
+            Trace.TraceError(ex.ToString())
+            Return False
         End Try
     End Function
 
