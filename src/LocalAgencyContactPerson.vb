@@ -119,8 +119,8 @@ Public Partial Class LocalAgencyContactPerson
     Private m_PrimaryTelephone As Phone
     ''' <summary>
     ''' Order 11 makes this member read after the unordered ones. Its setter therefore runs last
-    ''' and overwrites PrimaryTelephoneID with the phone's ID, or with Nothing when no phone
-    ''' came.
+    ''' and overwrites PrimaryTelephoneID with the phone's ID. Nothing clears the ID, except
+    ''' while deserializing, so a received ID without a phone is kept.
     ''' </summary>
     <DataMember(Order:=11)>
     Public Property PrimaryTelephone As Phone
@@ -130,12 +130,26 @@ Public Partial Class LocalAgencyContactPerson
         Set(value As Phone)
             m_PrimaryTelephone = value
             If (value Is Nothing) Then
-                m_PrimaryTelephoneID = Nothing
+                If (Not m_Deserializing) Then
+                    m_PrimaryTelephoneID = Nothing
+                End If
             Else
                 m_PrimaryTelephoneID = value.ID
             End If
         End Set
     End Property
+
+    <NonSerialized()> Private m_Deserializing As Boolean
+
+    <OnDeserializing()>
+    Private Sub OnDeserializingPrimaryTelephone(context As StreamingContext)
+        m_Deserializing = True
+    End Sub
+
+    <OnDeserialized()>
+    Private Sub OnDeserializedPrimaryTelephone(context As StreamingContext)
+        m_Deserializing = False
+    End Sub
 
     Private m_PrimaryTelephoneID As Integer?
     <DataMember()>
@@ -174,6 +188,9 @@ Public Partial Class LocalAgencyContactPerson
             If (PrimaryTelephone IsNot Nothing) Then
                 PrimaryTelephone.IsPrimary = False
             End If
+            For Each entry As Phone In m_Telephones.Where(Function(x) x IsNot phone AndAlso PrimaryTelephoneID.HasValue AndAlso x.ID = PrimaryTelephoneID.Value)
+                entry.IsPrimary = False
+            Next
             PrimaryTelephone = phone
             phone.IsPrimary = True
         End If
@@ -191,9 +208,9 @@ Public Partial Class LocalAgencyContactPerson
             End If
             If (match IsNot Nothing) Then
                 m_Telephones.Remove(match)
-                ' Clearing through the setter also clears PrimaryTelephoneID, but only when
-                ' the removed instance is the primary one.
-                If (PrimaryTelephone IsNot Nothing AndAlso PrimaryTelephone Is match) Then
+                ' PrimaryTelephone and PrimaryTelephoneID are cleared when the removed entry is
+                ' the primary instance or carries the primary ID (a saved one, not 0).
+                If (PrimaryTelephone IsNot Nothing AndAlso PrimaryTelephone Is match) OrElse (match.ID <> 0 AndAlso PrimaryTelephoneID.HasValue AndAlso match.ID = PrimaryTelephoneID.Value) Then
                     PrimaryTelephone = Nothing
                 End If
             End If

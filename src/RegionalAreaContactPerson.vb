@@ -84,8 +84,9 @@ Public Class RegionalAreaContactPerson
     Friend m_Person As Person
 
     ''' <summary>
-    ''' Order 11 makes this member deserialize last, so it overwrites PrimaryTelephoneID. IsPrimary
-    ''' flags and Telephones are left untouched.
+    ''' Order 11 makes this member deserialize last, so it overwrites PrimaryTelephoneID, except
+    ''' that a received Nothing keeps the received ID. IsPrimary flags and Telephones are left
+    ''' untouched.
     ''' </summary>
     <DataMember(Order:=11)>
     Public Property PrimaryTelephone As Phone
@@ -96,13 +97,24 @@ Public Class RegionalAreaContactPerson
             Me.m_PrimaryTelephone = Value
 
             If Value Is Nothing Then
-                Me.m_PrimaryTelephoneID = Nothing
+                If Not Me.m_Deserializing Then Me.m_PrimaryTelephoneID = Nothing
             Else
                 Me.m_PrimaryTelephoneID = Value.ID
             End If
         End Set
     End Property
     Private m_PrimaryTelephone As Phone
+    <NonSerialized()> Private m_Deserializing As Boolean
+
+    <OnDeserializing()>
+    Private Sub OnDeserializingPrimaryTelephone(context As StreamingContext)
+        Me.m_Deserializing = True
+    End Sub
+
+    <OnDeserialized()>
+    Private Sub OnDeserializedPrimaryTelephone(context As StreamingContext)
+        Me.m_Deserializing = False
+    End Sub
 
     <DataMember()>
     Public Property PrimaryTelephoneID As Integer?
@@ -147,6 +159,9 @@ Public Class RegionalAreaContactPerson
             If Me.PrimaryTelephone IsNot Nothing Then
                 Me.PrimaryTelephone.IsPrimary = False
             End If
+            For Each entry As Phone In Me.m_Telephones.Where(Function(x) x IsNot phone AndAlso Me.PrimaryTelephoneID.HasValue AndAlso x.ID = Me.PrimaryTelephoneID.Value)
+                entry.IsPrimary = False
+            Next
 
             Me.PrimaryTelephone = phone
             phone.IsPrimary = True
@@ -155,7 +170,7 @@ Public Class RegionalAreaContactPerson
 
     ''' <summary>
     ''' Removes the same instance if it is held, else the first phone of equal value. The primary is
-    ''' cleared only if it is that phone; IsPrimary flags stay as they are.
+    ''' cleared if it is that phone or carries the saved (non-zero) primary ID; IsPrimary flags stay as they are.
     ''' </summary>
     Public Sub RemoveTelephoneObject(phone As Phone)
 
@@ -175,7 +190,7 @@ Public Class RegionalAreaContactPerson
         If existingPhone IsNot Nothing Then
             Me.m_Telephones.Remove(existingPhone)
 
-            If Me.PrimaryTelephone IsNot Nothing AndAlso Me.PrimaryTelephone Is existingPhone Then
+            If (Me.PrimaryTelephone IsNot Nothing AndAlso Me.PrimaryTelephone Is existingPhone) OrElse (existingPhone.ID <> 0 AndAlso Me.PrimaryTelephoneID.HasValue AndAlso existingPhone.ID = Me.PrimaryTelephoneID.Value) Then
                 Me.PrimaryTelephone = Nothing
             End If
 

@@ -188,6 +188,29 @@ Public Class AreaG_StaffAndLocationTests
         Assert.NotEqual(0, saved.ID)
     End Sub
 
+    <Fact>
+    Public Sub AgencyContactPersonKeepsItsPrimaryPhoneIDThroughTheWire()
+        Dim serializer As New System.Runtime.Serialization.DataContractSerializer(GetType(LocalAgencyContactPerson))
+        Using stream As New IO.MemoryStream()
+            serializer.WriteObject(stream, New LocalAgencyContactPerson With {.PrimaryTelephoneID = 97351})
+            stream.Position = 0
+            Dim received = DirectCast(serializer.ReadObject(stream), LocalAgencyContactPerson)
+            Assert.Equal(CType(97351, Integer?), received.PrimaryTelephoneID)
+            received.PrimaryTelephone = Nothing
+            Assert.Null(received.PrimaryTelephoneID)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RemovingANewPhoneKeepsTheNewPrimaryPhone()
+        Dim person As New LocalAgencyContactPerson
+        Dim primary As New Phone, other As New Phone
+        person.AddTelephoneObject(primary, True)
+        person.AddTelephoneObject(other)
+        person.RemoveTelephoneObject(other)
+        Assert.Same(primary, person.PrimaryTelephone)
+    End Sub
+
     ' G37
     <Fact>
     Public Sub AgencyRegisteredWithEbtIsKept()
