@@ -40,6 +40,7 @@ Namespace Lookup
                 ' replace the current one.
                 If value IsNot Nothing Then
                     Me.WICCategoryID = value.ID
+                    m_WICCategory = value
                 Else
                     Throw New ArgumentException
                 End If
@@ -73,6 +74,7 @@ Namespace Lookup
                 ' setter.
                 If value IsNot Nothing Then
                     Me.RiskAgeCategoryID = value.ID
+                    m_RiskAgeCategory = value
                 Else
                     Throw New ArgumentException
                 End If
