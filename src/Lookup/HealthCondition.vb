@@ -25,6 +25,8 @@ Public Class HealthCondition
     ''' </summary>
     Public Property RiskCode As RiskCode
         Get
+            ' A cached risk code whose ID no longer matches RiskCodeID is dropped first.
+            If m_RiskCode IsNot Nothing AndAlso m_RiskCode.ID <> RiskCodeID Then m_RiskCode = Nothing
             If m_RiskCode Is Nothing AndAlso RiskCodeID <> 0 Then
                 m_RiskCode = (From _Item In RiskCode.RiskCodes
                               Where _Item.ID = RiskCodeID
@@ -34,9 +36,10 @@ Public Class HealthCondition
             Return m_RiskCode
         End Get
         Set(value As RiskCode)
-            ' Nothing is rejected with ArgumentException. Only the ID is stored here.
+            ' Nothing is rejected with ArgumentException. The ID is stored and the cache is replaced.
             If value IsNot Nothing Then
                 RiskCodeID = value.ID
+                m_RiskCode = value
             Else
                 Throw New ArgumentException
             End If
@@ -62,6 +65,7 @@ Public Class HealthCondition
         Set(value As WICCategory)
             If value IsNot Nothing Then
                 WICCategoryID = value.ID
+                m_WICCategory = value
             Else
                 Throw New ArgumentException
             End If
@@ -87,6 +91,7 @@ Public Class HealthCondition
         Set(value As HealthConditionType)
             If value IsNot Nothing Then
                 HealthConditionTypeID = value.ID
+                m_HealthConditionType = value
             Else
                 Throw New ArgumentException
             End If
