@@ -31,6 +31,7 @@ Public Class InappropriateNutritionPractice
             ' A Nothing value raises ArgumentException.
             If value IsNot Nothing Then
                 RiskCodeID = value.ID
+                m_RiskCode = value
             Else
                 Throw New ArgumentException
             End If
@@ -54,6 +55,7 @@ Public Class InappropriateNutritionPractice
         Set(value As WICCategory)
             If value IsNot Nothing Then
                 WICCategoryID = value.ID
+                m_WICCategory = value
             Else
                 Throw New ArgumentException
             End If
