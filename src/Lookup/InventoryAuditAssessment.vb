@@ -12,6 +12,7 @@ Namespace Lookup
                 Return Me._AssessmentTypeID
             End Get
             Set(ByVal value As Integer)
+                If _AssessmentTypeID <> value Then m_AssessmentType = Nothing
                 _AssessmentTypeID = value
             End Set
         End Property
@@ -34,6 +35,7 @@ Namespace Lookup
                 ' Nothing is rejected, so the ID cannot be cleared through this property.
                 If value IsNot Nothing Then
                     Me.AssessmentTypeID = value.ID
+                    m_AssessmentType = value
                 Else
                     Throw New ArgumentException
                 End If
