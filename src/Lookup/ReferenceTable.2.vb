@@ -49,8 +49,10 @@ Namespace Lookup
 		Public Shared Function GetMetaDataItem(ByVal NodeName As String) As XElement
 
 			Dim _Stream As Stream = GetType(ReferenceTable).Assembly.GetManifestResourceStream(MetadataFileName)
-			Dim _StreamReader As New StreamReader(_Stream)
-			Dim _XMLDocument As String = _StreamReader.ReadToEnd()
+			Dim _XMLDocument As String
+			Using _StreamReader As New StreamReader(_Stream)
+				_XMLDocument = _StreamReader.ReadToEnd()
+			End Using
 			Dim _Result As XDocument = XDocument.Parse(_XMLDocument)
 			' This returns the first element with this name at any depth. It throws
 			' InvalidOperationException when no such element exists.
@@ -711,6 +713,7 @@ Namespace Lookup
 			End Get
 			Set(value As Integer)
 				_AssessmentTypeID = value
+				m_AssessmentType = Nothing
 			End Set
 		End Property
 
