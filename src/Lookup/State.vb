@@ -16,7 +16,7 @@ Public Class State
     Public Property FIPSCode As Integer
 
     Public Function Clone() As Object Implements ICloneable.Clone
-        Dim copy = New State()
+        Dim copy = DirectCast(Me.MemberwiseClone(), State)
         If Not Abbreviation Is Nothing Then
             copy.Abbreviation = Abbreviation
         End If
