@@ -581,7 +581,7 @@ Public Class MasterCalendarSlot
     ' example, availability 1111 with open access 0110 gives 1001. OpenAccessBits must not be
     ' longer than AvailabilityBits.
     Dim AccessAfterClosure(AvailabilityBits.Length) As Byte
-    AccessAfterClosure = AvailabilityBits
+    AccessAfterClosure = CType(AvailabilityBits.Clone(), Byte())
     If Me.IsOpenAccessDefined Then
       Dim OABits() As Byte = OpenAccessBits
 

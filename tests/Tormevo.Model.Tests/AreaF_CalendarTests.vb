@@ -181,6 +181,15 @@ Public Class AreaF_CalendarTests
         Assert.Equal("11111100", Text(s.GetAvailabilityBitsAfterOpenAcess()))
     End Sub
 
+    <Fact>
+    Public Sub OpenAccessLeavesTheSlotsOwnAvailabilityBitsAsTheyWere()
+        OpenAccessClinic(9303, 1)
+        Dim day As New MasterCalendarDay With {.ClinicID = 9303, .CalendarDate = TormevoDate.Today.Date.AddDays(12)}
+        Dim s = Slot(T(8, 0), T(10, 0), "11111111", "00000011", day:=day)
+        Assert.Equal("11111100", Text(s.GetAvailabilityBitsAfterOpenAcess()))
+        Assert.Equal("11111111", Text(s.AvailabilityBits))
+    End Sub
+
     ' F27
     <Fact>
     Public Sub AnAssetIsAvailableOnlyOnItsFreeBlocksOfTheDay()
