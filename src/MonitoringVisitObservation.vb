@@ -35,7 +35,7 @@ Partial Public Class MonitoringVisitObservation
         End Get
         Set(value As Lookup.MonitoringVisitObservation)
             m_lkMonitoringVisitObservation = value
-            lkMonitoringVisitObservationID = value.ID
+            lkMonitoringVisitObservationID = If(value IsNot Nothing, value.ID, 0)
         End Set
     End Property
 
