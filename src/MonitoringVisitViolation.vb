@@ -18,7 +18,7 @@ Public Class MonitoringVisitViolation
         Me.YesNo = True
 
         Me.VendorID = VendorID
-        Me.ViolationID = VendorViolation.ID
+        Me.ViolationID = VendorViolation.Violation.ID
         ' Local clock, time part dropped, so the row is dated at midnight.
         Me.Date = Now.Date
     End Sub

@@ -52,6 +52,14 @@ Public Class AreaJ_ComplianceTests
         Assert.Equal(CType(#5/1/2091#, Date?), DataServicesFactory.GetVendorDataservice().GetMonitoringVisit(visit.ID).DateOfVisit)
     End Sub
 
+    <Fact>
+    Public Sub AMonitoringVisitViolationRecordsTheViolationItself()
+        Dim vv As New VendorViolation With {.ID = 7612, .Violation = New Violation With {.ID = 7611}}
+        Dim row As New MonitoringVisitViolation(vv, 7613, 7614)
+        Assert.Equal(7611, row.ViolationID)
+        Assert.Equal(CType(7612, Integer?), row.VendorViolationID)
+    End Sub
+
     ' J55
     <Fact>
     Public Sub AClosedInventoryAuditIsSavedAndItsViolationsPointBackAtIt()
