@@ -873,7 +873,7 @@ Public Module NullableExtensions
             Case TypeCode.Byte
                 DefaultValue = CByte(0)
             Case TypeCode.Char
-                DefaultValue = vbNullChar
+                DefaultValue = ChrW(0)
             Case TypeCode.DateTime
                 DefaultValue = Date.MinValue
             Case TypeCode.Decimal
@@ -935,6 +935,10 @@ Public Module NullableExtensions
 
                     DefaultValue = CBool(Value)
 
+                ElseIf TestNullableType Is GetType(Nullable(Of Byte)) Then
+
+                    DefaultValue = CByte(Value)
+
                 ElseIf TestNullableType Is GetType(Nullable(Of Char)) Then
 
                     DefaultValue = CChar(Value)
@@ -991,8 +995,9 @@ Public Module NullableExtensions
 
         End If
 
-        ' For a nullable T, a Nothing DefaultValue comes back as an empty nullable rather than
-        ' throwing.
+        ' A Nothing DefaultValue comes back as T's default (an empty nullable, or a zeroed
+        ' structure such as Guid) rather than throwing.
+        If DefaultValue Is Nothing Then Return Nothing
         Return DirectCast(DefaultValue, T)
 
     End Function

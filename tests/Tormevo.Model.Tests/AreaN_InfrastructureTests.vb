@@ -141,6 +141,13 @@ Public Class AreaN_InfrastructureTests
         Assert.Equal(String.Empty, NullableExtensions.ToString(CType(Nothing, Decimal?), "0.00"))
     End Sub
 
+    <Fact>
+    Public Sub SafeCastConvertsToNullableByteAndFallsBackForCharAndGuid()
+        Assert.Equal(CType(12, Byte?), NullableExtensions.SafeCastToType(Of Byte?)("12"))
+        Assert.Equal(ChrW(0), NullableExtensions.SafeCastToType(Of Char)(5))
+        Assert.Equal(Guid.Empty, NullableExtensions.SafeCastToType(Of Guid)("x"))
+    End Sub
+
     ' N26, N27
     <Fact>
     Public Sub CountyFilterAndQueriesFindCountiesByID()
