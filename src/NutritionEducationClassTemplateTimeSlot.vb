@@ -10,7 +10,7 @@ Imports System.Runtime.Serialization
     Private m_LanguageSpokenID As Integer
     Private m_NutritionEducationClassTemplate As NutritionEducationClassTemplate
     Private m_NutritionEducationClassTemplateID As Integer
-    Private m_NutritionEducationTopic As New NutritionEducationTopic
+    Private m_NutritionEducationTopic As NutritionEducationTopic = Nothing
     Private m_NutritionEducationClassTemplateTimeSlotSpecialNeeds As New List(Of NutritionEducationClassTemplateTimeSlotSpecialNeed)
     Private m_NutritionEducationClassTemplateTimeSlotAssets As New List(Of NutritionEducationClassTemplateTimeSlotAsset)
     Private m_TopicID As Integer
