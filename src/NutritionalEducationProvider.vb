@@ -47,6 +47,7 @@ Public Class NutritionalEducationProvider
             ID = DataServicesFactory.GetCarePlanDataService.SaveOrUpdateNutritionEducationProvider(objNutritionEducationProvider)
             Return True
         Catch ex As Exception
+            System.Diagnostics.Trace.TraceError(ex.ToString())
             Return False
         End Try
     End Function
