@@ -220,13 +220,13 @@ Public Class OutreachCampaign
     End Sub
     Private Sub FixupOutreachCampaignToLocations(ByVal sender As Object, ByVal e As NotifyCollectionChangedEventArgs)
         If (e.NewItems IsNot Nothing) Then
-            For Each item As OutreachCampaignActivity In e.NewItems
+            For Each item As OutreachCampaignToLocation In e.NewItems
                 item.OutreachCampaign = Me
             Next
 
         End If
         If (e.OldItems IsNot Nothing) Then
-            For Each item As OutreachCampaignActivity In e.OldItems
+            For Each item As OutreachCampaignToLocation In e.OldItems
                 If Object.ReferenceEquals(item.OutreachCampaign, Me) Then
                     item.OutreachCampaign = Nothing
                 End If

@@ -162,6 +162,16 @@ Public Class AreaH_CommunicationTests
         Assert.Same(org, OutreachOrganization.GetOutreachOrganizationByID(org.ID))
     End Sub
 
+    <Fact>
+    Public Sub ALocationAddedToACampaignPointsBackAtIt()
+        Dim campaign As New OutreachCampaign
+        Dim location As New OutreachCampaignToLocation
+        campaign.OutreachCampaignToLocations.Add(location)
+        Assert.Same(campaign, location.OutreachCampaign)
+        campaign.OutreachCampaignToLocations.Remove(location)
+        Assert.Null(location.OutreachCampaign)
+    End Sub
+
     ' H5
     Private Class RejectLetter
         Inherits PriceSurveyRejectDataDictionary
