@@ -265,7 +265,11 @@ Partial Public Class OutreachOrganization
             m_OutreachOrganizationType = value
             ' The ID is copied along with the object so the cached type and
             ' lkOutreachOrganizationTypeID agree after assignment.
-            Me.lkOutreachOrganizationTypeID = value.ID
+            If value IsNot Nothing Then
+                Me.lkOutreachOrganizationTypeID = value.ID
+            Else
+                Me.lkOutreachOrganizationTypeID = Nothing
+            End If
         End Set
     End Property
     Private m_CurrentPhysicalAddress As Address
