@@ -54,8 +54,8 @@ Public Class PDFDocumentStream
                 Return AddPDF(stream, callBack)
             End Using
         End If
-        ' A path that does not exist adds no pages and still returns True.
-        Return True
+        ' A path that does not exist adds no pages and returns False.
+        Return False
     End Function
 
     Public Function AddPDF(contents() As Byte, Optional callBack As PageImported = Nothing) As Boolean
@@ -111,9 +111,9 @@ Public Class PDFDocumentStream
                    OrElse documentSize.Width > documentSize.Height AndAlso template.Width <= template.Height Then
                     ' Turns the imported page a quarter turn. With the matrix (a, b, c, d, e,
                     ' f), x' = a·x + c·y + e and y' = b·x + d·y + f, so a source point (x, y)
-                    ' lands at (y, H − x), where H is the source page height after its own
+                    ' lands at (y, W − x), where W is the source page width after its own
                     ' rotation.
-                    stamper.AddTemplate(template, 0, -1, 1, 0, 0, reader.GetPageSizeWithRotation(page).Height)
+                    stamper.AddTemplate(template, 0, -1, 1, 0, 0, reader.GetPageSizeWithRotation(page).Width)
                 Else
                     ' When orientations match, the identity matrix draws the page at its own
                     ' size from the lower-left corner. No scaling is applied, so a source page
