@@ -79,7 +79,7 @@ Public NotInheritable Class PDFHelper
                     Dim bytes As Byte() = Framework.FileStorage.ReadLocalFile(sourceFilePath)
                     If bytes IsNot Nothing AndAlso bytes.Any Then memstream.Write(bytes, 0, bytes.Length)
                     Try
-                        Return MediumHelper.ExtractImage(memstream, FlowDocumentMimeType.PDF, 0)
+                        Return MediumHelper.ExtractImage(memstream, FlowDocumentMimeType.PDF, ImageIndex)
                     Catch ex As Exception
                         ' When PDFsharp rejects the file with this message, the raw PDF bytes
                         ' are returned instead of an image. Any other error is rethrown.
