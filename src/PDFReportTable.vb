@@ -140,7 +140,7 @@ Public Class PDFReportTable
 		End Set
 	End Property
 
-	Private mEndDateRangeFormat As String = "Dates Ending Or After: {0:MM/dd/yyyy}"
+	Private mEndDateRangeFormat As String = "Dates Ending Or Before: {0:MM/dd/yyyy}"
 	Public Property EndDateRangeFormat() As String
 		Get
 			Return mEndDateRangeFormat
