@@ -55,6 +55,7 @@ Public Class ParentGuardianCareTaker
                 ' Blank or whitespace input clears the ciphertext, so reads return an empty
                 ' string.
                 SSNE = Nothing
+                m_SSN = Nothing
             End If
         End Set
     End Property
@@ -181,8 +182,11 @@ Public Class ParentGuardianCareTaker
             ' Only lookup IDs are copied, and the target resolves its own lookup objects on
             ' first read.
             .IdentityDocumentID = Me.IdentityDocumentID
+            .m_IdentityDocument = Nothing
             .MaritalStatusID = Me.MaritalStatusID
+            .m_MaritalStatus = Nothing
             .EducationLevelID = Me.EducationLevelID
+            .m_EducationLevel = Nothing
             .IsParticipant = Me.m_IsParticipant
 
             .CreatedByAppUserID = Me.CreatedByAppUserID
