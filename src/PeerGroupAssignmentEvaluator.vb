@@ -289,6 +289,7 @@ Public Class PeerGroupAssignmentEvaluator
         LoadCriteria()
 
         If PeerGroupAssignment Is Nothing Then
+            If VendorOperation Is Nothing Then Return False
             'Get the best peer group
             Dim BestPeerGroup As PeerGroup = GetBestPeerGroup()
 
