@@ -78,12 +78,12 @@ Public Class PotentialEligible
         Dim potentialEligibleDetails As New List(Of PotentialEligibleDetail)
 
         Dim reader As IO.StreamReader = Nothing
-        ' Incremented once per failed level check, so one row can add more than one.
+        ' Incremented once per row that fails its level check.
         Dim recCount As Integer = 0
         Dim potenitalEligibleType As String = ""
 
-        ' String.Equals is ordinal and case-sensitive here, so "DATA.CSV" is rejected.
-        If IO.Path.GetExtension(Path).Equals(".csv") Then
+        ' The extension is compared ordinally and ignoring case, so "DATA.CSV" is accepted.
+        If IO.Path.GetExtension(Path).Equals(".csv", StringComparison.OrdinalIgnoreCase) Then
             Try
                 reader = New IO.StreamReader(Path)
             Catch ex As Exception
@@ -95,10 +95,11 @@ Public Class PotentialEligible
                 Return False
             End Try
 
-            ' The first line is the header. An empty file yields Nothing, which Split turns
-            ' into a single empty field, failing the five-field check below.
+            Try
+            ' The first line is the header. An empty file yields Nothing, read as an empty
+            ' line, which Split turns into a single empty field, failing the five-field check below.
             Dim line = reader.ReadLine()
-            line.Trim()
+            line = If(line, String.Empty).Trim()
             ' Plain split on commas with no quote handling, so a comma inside a field shifts
             ' every later column.
             Dim headerrow() As String = Split(line, ",")
@@ -265,8 +266,8 @@ Public Class PotentialEligible
                         If Not String.IsNullOrWhiteSpace(bodyrow(6)) Then
                             ' E.g. "501-1234" is padded to "00501-1234" and looked up as
                             ' "005011234".
-                            If bodyrow(6).Length < 10 Then
-                                bodyrow(6) = bodyrow(6).PadLeft(10, "0")
+                            If bodyrow(6).Length < If(bodyrow(6).Contains("-"), 10, 9) Then
+                                bodyrow(6) = bodyrow(6).PadLeft(If(bodyrow(6).Contains("-"), 10, 9), "0")
                             End If
                             zcv4 = ZipCode.GetZIPCodeByCode(bodyrow(6).Replace("-", ""))
                             ' Falls back to the five-digit ZIP when the full ZIP+4 is not
@@ -352,10 +353,10 @@ Public Class PotentialEligible
                             eachEligible.CountyID = cntCounty.ID
                             eachEligible.CountyFipsCode = cntCounty.FIPSCode
                         Else
-                            eachEligible.CountyID = Nothing
+                            If fipsCounty Is Nothing Then eachEligible.CountyID = Nothing
                             If PotentialEligibleTypeID = 4 Then
+                                If Not flag Then recCount += 1
                                 flag = True
-                                recCount += 1
                             End If
                         End If
 
@@ -386,8 +387,8 @@ Public Class PotentialEligible
                         Else
                             eachEligible.CensusTract = Nothing
                             If PotentialEligibleTypeID = 8 Then
+                                If Not flag Then recCount += 1
                                 flag = True
-                                recCount += 1
                             End If
                         End If
                         If zcta IsNot Nothing AndAlso Not String.IsNullOrWhiteSpace(zcta) Then
@@ -441,6 +442,8 @@ Public Class PotentialEligible
                             ' before anything is saved.
                             If String.IsNullOrWhiteSpace(lineBody) Then
                                 ErrorMessage = "Missing Trailer value. "
+                            Else
+                                ErrorMessage = "Potential eligible population record has fewer than expected values. "
                             End If
                             If reader IsNot Nothing Then
                                 reader.Close()
@@ -479,6 +482,12 @@ Public Class PotentialEligible
                 End If
                 Return False
             End If
+            Finally
+                If reader IsNot Nothing Then
+                    reader.Close()
+                    reader = Nothing
+                End If
+            End Try
 
         Else
             ErrorMessage = "Uploaded file format is invalid. "

@@ -40,8 +40,24 @@ Public Class AreaE_FileImportTests
     End Sub
 
     <Theory>
+    <InlineData("C", ",,,,Nowhere County,,,,,10", "County")>
+    <InlineData("T", ",,,,,,,,,10", "Census Tract")>
+    Public Sub ARowFailingTwoLevelChecksCountsOnceAgainstTheTrailer(unitType As String, row As String, levelName As String)
+        Dim name = PopulationFile(".csv", "AreaE unmatched set,06012024,2024,AreaE unmatched rows," & unitType & "|" & row & "|1")
+        Try
+            Dim population As New PotentialEligible
+            Dim message As String = Nothing
+            Assert.True(population.ProcessPotentialEligibleData(name, message))
+            Assert.Equal("1 record(s) not matched to location type: " & levelName & " . ", message)
+        Finally
+            File.Delete(name)
+        End Try
+    End Sub
+
+    <Theory>
     <InlineData(".txt", "AreaE set,06012024,2024,Desc,Y|,,,,,,,,24001,1|1", "Uploaded file format is invalid. ")>
     <InlineData(".csv", "AreaE set,06012024,2024,Desc", "Either the file is empty or the header row has more than expected values. ")>
+    <InlineData(".csv", "", "Either the file is empty or the header row has more than expected values. ")>
     <InlineData(".csv", ",06012024,2024,Desc,Y", "Potential eligible population set name is missing. ")>
     <InlineData(".csv", "AreaE set,2024-06,2024,Desc,Y", "Potential eligible population estimated date is missing or is not in the correct format. ")>
     <InlineData(".csv", "AreaE set,06012024,0,Desc,Y", "Potential eligible population represented year is missing. ")>
@@ -50,6 +66,8 @@ Public Class AreaE_FileImportTests
     <InlineData(".csv", "AreaE set,06012024,2024,Desc,Y|,,,,,,,,24001,none|1", "Missing Unit Population count value (s). ")>
     <InlineData(".csv", "AreaE set,06012024,2024,Desc,Y|,,,,,,,,24001,10|5", "Error importing Potential Eligible Data.  Expected 5 records, received 1. ")>
     <InlineData(".csv", "AreaE set,06012024,2024,Desc,Y|,,,,,,,,24001,10||1", "Missing Trailer value. ")>
+    <InlineData(".csv", "AreaE set,06012024,2024,Desc,Y|,,,,24001,10|1", "Potential eligible population record has fewer than expected values. ")>
+    <InlineData(".CSV", "AreaE set,06012024,2024,Desc,Y|,,,,,,,,24001,10|5", "Error importing Potential Eligible Data.  Expected 5 records, received 1. ")>
     Public Sub PopulationFileWithAMissingOrWrongValueIsNotSaved(extension As String, lines As String, expected As String)
         Dim name = PopulationFile(extension, lines)
         Try
