@@ -662,10 +662,12 @@ Public Class Pregnancy
     Private m_IsTotalWeightGainNegative As Boolean
     Public ReadOnly Property IsTotalWeightGainNegative() As Boolean
         Get
-            ' If either weight is Nothing, the comparison yields Nothing and the flag is not
-            ' set. Once set to True, the flag is never cleared on this object.
+            ' If either weight is Nothing, the comparison yields Nothing and the flag is
+            ' False. The flag is recomputed on every read.
             If Me.WeightAtDeliveryInGrams < Me.PrePregnancyWeightInGrams Then
                 m_IsTotalWeightGainNegative = True
+            Else
+                m_IsTotalWeightGainNegative = False
             End If
             Return m_IsTotalWeightGainNegative
         End Get
@@ -836,6 +838,7 @@ Public Class Pregnancy
     End Sub
 
     Public Sub AddPregnancyOutcome(ByVal PregnancyOutcome As PregnancyOutcome, ByVal IsUpdatingPersistanceOnly As Boolean)
+        If Not IsUpdatingPersistanceOnly AndAlso m_PregnancyOutcomes Is Nothing Then m_PregnancyOutcomes = Me.PregnancyOutcomes
         If Me.ID Then
             ' PregnancyID is set before saving because the service receives the whole outcome
             ' object.
@@ -914,7 +917,7 @@ Public Class Pregnancy
         ' Iterates over a copy because RemovePregnancyOutcome removes from
         ' m_PregnancyOutcomes, and removing while enumerating the live list would throw. For a
         ' saved pregnancy, each removal also deletes the stored row.
-        For Each outcome As PregnancyOutcome In m_PregnancyOutcomes.ToList
+        For Each outcome As PregnancyOutcome In Me.PregnancyOutcomes.ToList
             RemovePregnancyOutcome(outcome)
         Next
     End Sub
@@ -990,7 +993,7 @@ Public Class Pregnancy
             .IsWicPregnancy = Me.m_IsWicPregnancy
             .ProofOfPregnancy = Me.ProofOfPregnancy
             .PrePregnancyWeight = Me.PrePregnancyWeight
-            .WeightAtDelivery = Me.WeightAtDelivery
+            .WeightAtDeliveryInGrams = Me.WeightAtDeliveryInGrams
             .IsCurrentlyBreastFeeding = Me.IsCurrentlyBreastFeeding
             .CommentThreadID = Me.CommentThreadID
             .IsLockedAfterCertification = Me.IsLockedAfterCertification

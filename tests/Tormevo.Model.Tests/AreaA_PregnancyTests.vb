@@ -154,6 +154,19 @@ Public Class AreaA_PregnancyTests
         Assert.Same(source.PregnancyLaborMedications, copy.PregnancyLaborMedications)
     End Sub
 
+    <Fact>
+    Public Sub ACopyWithoutADeliveryWeightHasNoneAndACorrectedWeightIsNoLoss()
+        Dim source As New Pregnancy With {.PrePregnancyWeightInGrams = 60000D}
+        Dim copy As New Pregnancy
+        source.CopyValues(copy)
+        Assert.Null(copy.WeightAtDeliveryInGrams)
+        Assert.False(copy.IsTotalWeightGainNegative)
+        source.WeightAtDeliveryInGrams = 58000D
+        Assert.True(source.IsTotalWeightGainNegative)
+        source.WeightAtDeliveryInGrams = 70000D ' the entry is corrected
+        Assert.False(source.IsTotalWeightGainNegative)
+    End Sub
+
     ' ---- A31 auto-link of mother and infants in a saved family ----
 
     <Fact>
