@@ -9,6 +9,7 @@ Partial Public Class PregnancyLaborMedication
             Return _LaborMedicationID
         End Get
         Set(value As Integer)
+            If m_LaborMedication IsNot Nothing AndAlso m_LaborMedication.ID <> value Then m_LaborMedication = Nothing
             _LaborMedicationID = value
         End Set
     End Property
