@@ -83,7 +83,11 @@ Public Class PregnancyOutcome
         End Get
         Set(ByVal value As Tormevo.Model.Lookup.PregnancyBirthResult)
             m_PregnancyBirthResult = value
-            PregnancyBirthResultID = value.ID
+            If value Is Nothing Then
+                PregnancyBirthResultID = Nothing
+            Else
+                PregnancyBirthResultID = value.ID
+            End If
         End Set
     End Property
 
@@ -102,7 +106,7 @@ Public Class PregnancyOutcome
     End Property
     Public Property MedicalHome() As Tormevo.Model.Lookup.MedicalHome
         Get
-            If m_MedicalHome Is Nothing AndAlso MedicalHomeID <> Nothing Then
+            If m_MedicalHome Is Nothing AndAlso MedicalHomeID.GetValueOrDefault() <> 0 Then
                 m_MedicalHome = (From _Item In Configuration.Current.MedicalHomes
                                 Where _Item.ID = MedicalHomeID).Single()
             End If
@@ -122,7 +126,7 @@ Public Class PregnancyOutcome
     Private m_DeliveryType As Tormevo.Model.Lookup.DeliveryType
     Public Property DeliveryType() As Tormevo.Model.Lookup.DeliveryType
         Get
-            If m_DeliveryType Is Nothing AndAlso DeliveryTypeID <> Nothing Then
+            If m_DeliveryType Is Nothing AndAlso DeliveryTypeID.GetValueOrDefault() <> 0 Then
                 m_DeliveryType = (From _Item In Configuration.Current.DeliveryTypes
                                 Where _Item.ID = DeliveryTypeID).Single()
             End If
@@ -370,7 +374,7 @@ Public Class PregnancyOutcome
             'do nothing
         Else
             ChildMedicalHealthCondition.PregnancyOutcome = Me
-            m_ChildMedicalHealthConditions.Add(ChildMedicalHealthCondition)
+            ChildMedicalHealthConditions.Add(ChildMedicalHealthCondition)
         End If
     End Sub
 
@@ -381,7 +385,7 @@ Public Class PregnancyOutcome
             Dim service = DataServicesFactory.GetFamilyDataservice
             service.DeleteAllChildMedicalHealthConditions(ID)
         End If
-        m_ChildMedicalHealthConditions.Clear()
+        ChildMedicalHealthConditions.Clear()
     End Sub
 
 #End Region
@@ -405,6 +409,11 @@ Public Class PregnancyOutcome
         End Get
         Set(value As Tormevo.Model.Lookup.OnlineApplicantStatus)
             m_OnlineApplicantStatus = value
+            If value Is Nothing Then
+                OnlineApplicantStatusID = Nothing
+            Else
+                OnlineApplicantStatusID = value.ID
+            End If
         End Set
     End Property
 #End Region
