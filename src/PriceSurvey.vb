@@ -540,7 +540,7 @@ Partial Public Class PriceSurvey
                         End If
 
                         'Price
-                        If Not decPrice.GetValueOrDefault(1D) > 0 Then
+                        If Not decPrice.GetValueOrDefault(0D) > 0 Then
                             'Price is less than or equal to zero!
                             iZeroPriceRecords += 1
                         End If
