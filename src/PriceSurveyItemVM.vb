@@ -650,7 +650,7 @@ Public Class PriceSurveyItemVM
 					' The over-NTE error is only recorded in interactive sessions;
 					' non-interactive runs skip it.
 					If System.Environment.UserInteractive Then
-						Me.AddValidationError(Me.UpcCode, Me.UpcCode & " - " & Me.UpcDescription & " price must be less than or equal to $" & Me.AdjustedNTEPrice.ToString("0.00##") & ".", True)
+						Me.AddValidationError(Me.UpcCode, Me.UpcCode & " - " & Me.UpcDescription & " price must be less than or equal to $" & Me.AdjustedNTEPrice.Value.ToString("0.00##") & ".", True)
 					End If
 				ElseIf Me.AdjustedSurveyPrice.IsNotEmpty AndAlso Me.AdjustedSurveyPrice > 999.99 Then
 					Me.AddValidationError(Me.UpcCode, Me.UpcCode & " - " & Me.UpcDescription & " price must be less than or equal to $999.99.", SurveyPriceCanBeEmpty)
