@@ -205,12 +205,11 @@ Public Class PriceSurveyValidationSearchResult
             Dim IsValidMinResubmissionDate As Boolean = (DenialCountValue <= 0) OrElse (EffectiveDateValue >= MinResubmissionDate)
 
             ' Only dates before the wait ends are flagged. Once denials reach the limit, the rule
-            ' becomes FutureSubmissionLimitExceeded. Otherwise it is EarlySubmission, but only
-            ' when the date is also past the grace window.
+            ' becomes FutureSubmissionLimitExceeded. Otherwise it is EarlySubmission.
             If Not IsValidMinResubmissionDate Then
                 If IsResubmissionLimitExceeded(DenialCount) Then
                     Validations.MergeRange({PriceSurvey.PriceSurveyValidationRules.FutureSubmissionLimitExceeded})
-                ElseIf Not IsValidMaxResubmissionDate Then
+                Else
                     Validations.MergeRange({PriceSurvey.PriceSurveyValidationRules.EarlySubmission})
                 End If
             End If

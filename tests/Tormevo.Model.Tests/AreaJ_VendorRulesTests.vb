@@ -181,6 +181,26 @@ Public Class AreaJ_VendorRulesTests
         Assert.Equal(PriceSurvey.PriceSurveyStatuses.Active, clean.GetPriceSurveyStatusID())
     End Sub
 
+    <Fact>
+    Public Sub ASurveyResubmittedBeforeTheWaitAfterItsDenialIsAnEarlySubmission()
+        Dim settings = SystemConfiguration.Current
+        Dim saved = {settings.MinimumWaitDaysToResubmitPriceSurvey, settings.MaximumDaysGracePriceSurveyResubmissionAllowed, settings.PriceSurveyResubmissionsAllowed}
+        Try
+            settings.MinimumWaitDaysToResubmitPriceSurvey = 14
+            settings.MaximumDaysGracePriceSurveyResubmissionAllowed = 30
+            settings.PriceSurveyResubmissionsAllowed = 3
+            Dim r As New PriceSurveyValidationSearchResult With {.DenialCount = 1, .FirstDenialDate = #3/1/2024#, .LastDenialDate = #3/1/2024#, .SurveyDate = #3/6/2024#}
+            Assert.Equal({CInt(PriceSurvey.PriceSurveyValidationRules.EarlySubmission)}, r.Validate())
+            Assert.Equal(PriceSurvey.PriceSurveyStatuses.DeniedEarlySubmission, r.GetPriceSurveyStatusID())
+            r.SurveyDate = #3/20/2024#
+            Assert.Empty(r.Validate())
+        Finally
+            settings.MinimumWaitDaysToResubmitPriceSurvey = saved(0)
+            settings.MaximumDaysGracePriceSurveyResubmissionAllowed = saved(1)
+            settings.PriceSurveyResubmissionsAllowed = saved(2)
+        End Try
+    End Sub
+
     ' J47
     <Theory>
     <InlineData(2, 1, Nothing, "Pending")>
