@@ -382,7 +382,7 @@ Public MustInherit Class PrintDocumentStream
             Case Printing.PaperKind.A3Transverse
                 Return New Global.System.Drawing.SizeF(1169.2914F, 1653.5433F)
             Case Printing.PaperKind.A3ExtraTransverse
-                Return New Global.System.Drawing.SizeF(1307.0867F, 1751.9685F)
+                Return New Global.System.Drawing.SizeF(1267.7166F, 1751.9685F)
             Case Printing.PaperKind.JapaneseDoublePostcard
                 Return New Global.System.Drawing.SizeF(787.40155F, 582.6772F)
             Case Printing.PaperKind.A6
