@@ -214,9 +214,9 @@ Public Class ProcessFMRedemptionFile
     End Function
     Private Function CheckFor_DuplicateRedemption(ByVal exception As FarmersMarketFoodInstrumentReconciliationException, ByVal foodInstrument As FarmersMarketFoodInstrument) As Boolean
 
-        ' Status 6 is what MarkFmfiAsRedeemed sets for a payment on or before LastUseDate; a prior
-        ' paid amount with that status raises a duplicate.
-        If (exception.PaidAmount > Decimal.Zero) AndAlso ((foodInstrument.FICreationStatusID = 6) AndAlso (foodInstrument.PaidAmount > Decimal.Zero)) Then
+        ' Statuses 6, 7 and 8 are what MarkFmfiAsRedeemed sets for a payment; a prior paid amount
+        ' with any of those statuses raises a duplicate.
+        If (exception.PaidAmount > Decimal.Zero) AndAlso ((foodInstrument.FICreationStatusID = 6 Or foodInstrument.FICreationStatusID = 7 Or foodInstrument.FICreationStatusID = 8) AndAlso (foodInstrument.PaidAmount > Decimal.Zero)) Then
             exception.ID = 0
             exception.ExceptionDate = Tormevo.Model.TormevoDate.Today.Date
             exception.IsCompleted = False
