@@ -101,7 +101,9 @@ Public Class Product
             Return Me.ProductType.Name
         End Get
         Set(ByVal value As String)
-            Me.ProductType.Name = value
+            Dim pt As ProductType = Me.ProductType
+            pt.Name = value
+            Me.m_ProductType = pt
         End Set
     End Property
 
@@ -129,12 +131,14 @@ Public Class Product
 
         Set(value As System.Nullable(Of Integer))
             Me.m_ManufacturerID = value
-            ' Nothing and zero skip the lookup and leave Manufacturer as it was, so the getter
-            ' keeps reporting the old object's ID. Any other value calls the inventory service on
+            ' Nothing and zero skip the lookup and clear Manufacturer unless it already carries
+            ' that ID. Any other value calls the inventory service on
             ' every set. This includes deserialization, where this member comes after Manufacturer
             ' and replaces it.
             If (Me.m_ManufacturerID) Then
                 Me.Manufacturer = DataServicesFactory.GetInventoryDataservice().GetManufacturer(value.Value)
+            ElseIf Me.Manufacturer IsNot Nothing AndAlso Not value.Equals(Me.Manufacturer.ID) Then
+                Me.Manufacturer = Nothing
             End If
         End Set
     End Property
