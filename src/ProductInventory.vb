@@ -32,6 +32,9 @@ Public Class ProductInventory
             Return m_WarehouseID
         End Get
         Set(value As Integer)
+            If (m_WarehouseID > 0 AndAlso value <> m_WarehouseID) Then
+                m_Warehouse = Nothing
+            End If
             m_WarehouseID = value
         End Set
     End Property
@@ -41,7 +44,7 @@ Public Class ProductInventory
     Public Overridable Property Warehouse() As Warehouse
         Get
             ' Loaded once and then kept. Setting the Warehouse object does not change WarehouseID,
-            ' and changing WarehouseID after a load does not reload it, so the two can disagree.
+            ' so the two can disagree; changing WarehouseID to another value drops the kept one so it is read again.
             If (m_Warehouse Is Nothing And m_WarehouseID > 0) Then
                 m_Warehouse = DataServicesFactory.GetInventoryDataservice().GetWarehouseByWarehouseID(m_WarehouseID)
             End If
