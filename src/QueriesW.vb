@@ -1,4 +1,5 @@
 Imports System.Data.Entity
+Imports System.Data.SqlTypes
 Imports System.IO
 Imports Tormevo.Framework
 Imports PdfSharp.Wrapper
@@ -832,9 +833,9 @@ Partial Public NotInheritable Class Queries
         Dim VendorID As Integer = filter.VendorID.GetValueOrDefault(Integer.MinValue)
         ' Seconds and fractions of a second are not carried into the query, because this format
         ' stops at minutes. A missing VendorID becomes Integer.MinValue and missing dates become
-        ' Date.MinValue, so the query text is always complete.
-        Dim StartDate As String = filter.StartDate.GetValueOrDefault(Date.MinValue).ToString("MM/dd/yyyy HH:mm tt")
-        Dim EndDate As String = filter.EndDate.GetValueOrDefault(Date.MinValue).ToString("MM/dd/yyyy HH:mm tt")
+        ' the earliest and latest SQL DATETIME values, so the query text is always complete.
+        Dim StartDate As String = filter.StartDate.GetValueOrDefault(SqlDateTime.MinValue.Value).ToString("MM/dd/yyyy HH:mm tt")
+        Dim EndDate As String = filter.EndDate.GetValueOrDefault(SqlDateTime.MaxValue.Value).ToString("MM/dd/yyyy HH:mm tt")
         Dim FoodSubCategoryIds As List(Of Integer) = If(filter.FoodSubCategoryIds Is Nothing, New List(Of Integer), filter.FoodSubCategoryIds.ToList)
         ' T-SQL rejects an empty IN () list, so an empty ID list is replaced by Integer.MinValue.
         ' For example {12, 40} renders as "12,40" and an empty list renders as "-2147483648".
@@ -930,8 +931,8 @@ Partial Public NotInheritable Class Queries
         If filter Is Nothing OrElse filter.HasNoItems Then Return New List(Of InventoryAuditRedemptionSummaryRow)()
 
         Dim VendorID As Integer = filter.VendorID.GetValueOrDefault(Integer.MinValue)
-        Dim StartDate As String = filter.StartDate.GetValueOrDefault(Date.MinValue).ToString("MM/dd/yyyy HH:mm tt")
-        Dim EndDate As String = filter.EndDate.GetValueOrDefault(Date.MinValue).ToString("MM/dd/yyyy HH:mm tt")
+        Dim StartDate As String = filter.StartDate.GetValueOrDefault(SqlDateTime.MinValue.Value).ToString("MM/dd/yyyy HH:mm tt")
+        Dim EndDate As String = filter.EndDate.GetValueOrDefault(SqlDateTime.MaxValue.Value).ToString("MM/dd/yyyy HH:mm tt")
         Dim FoodSubCategoryIds As List(Of Integer) = If(filter.FoodSubCategoryIds Is Nothing, New List(Of Integer), filter.FoodSubCategoryIds.ToList)
         ' This follows the same rule as the redemption summary: an empty list gets
         ' Integer.MinValue so that IN () is never empty.
@@ -958,7 +959,7 @@ Partial Public NotInheritable Class Queries
 				)
 
 				SELECT	FSC.FoodCategoryID,
-						FoodSubCategoryID = FSC.ID, 
+						FoodSubCategoryID = BFSC.ID, 
 						UPCID = NULL, 
 						MinPriceFactor = MIN(PSUPC.SurveyPrice),
 						AvgPriceFactor = AVG(PSUPC.SurveyPrice),
@@ -971,7 +972,7 @@ Partial Public NotInheritable Class Queries
 						JOIN FoodSubCategory BFSC WITH (NOLOCK) ON BFSC.FoodCategoryID = FSC.FoodCategoryID AND BFSC.SubcategoryCode = '000'
 				WHERE	PS.ID = @PriceSurveyID
 				AND		BFSC.ID IN ({3})
-				GROUP BY FSC.FoodCategoryID, FSC.ID
+				GROUP BY FSC.FoodCategoryID, BFSC.ID
 				UNION ALL
 				SELECT	FSC.FoodCategoryID,
 						FoodSubCategoryID = FSC.ID, 
