@@ -170,9 +170,9 @@ Imports System.Runtime.Serialization
             m_RegionalAreaToPhones = value
 
             ' Flags the first phone whose ID matches the contact's primary telephone ID. Other
-            ' phones keep their IsPrimary value. A non-empty list needs ContactPerson set first,
-            ' so renaming either property can change that order.
-            If Not m_RegionalAreaToPhones Is Nothing AndAlso m_RegionalAreaToPhones.Count > 0 Then
+            ' phones keep their IsPrimary value. No phone is flagged unless ContactPerson is set
+            ' first, so renaming either property can change that order.
+            If Not m_RegionalAreaToPhones Is Nothing AndAlso m_RegionalAreaToPhones.Count > 0 AndAlso ContactPerson IsNot Nothing Then
                 Dim i = m_RegionalAreaToPhones.Where(Function(x) x.ID = ContactPerson.PrimaryTelephoneID).FirstOrDefault
                 If Not i Is Nothing Then i.Phone.IsPrimary = True
             End If
