@@ -36,7 +36,7 @@ Partial Public Class ReturnedFormula
         Set(ByVal value As FoodSubcategory)
             m_FoodSubCategory = value
             ' Keeps FoodSubcategoryID in step with the object so the serialized ID matches it.
-            Me.FoodSubcategoryID = value.ID
+            Me.FoodSubcategoryID = If(value Is Nothing, 0, value.ID)
         End Set
     End Property
 
