@@ -18,6 +18,7 @@ Partial Public Class RiskCode
         End Get
         Set(ByVal value As Integer)
             _RiskTypeID = value
+            m_RiskType = Nothing
         End Set
     End Property
 
@@ -71,8 +72,8 @@ Partial Public Class RiskCode
 
     Public Property RiskType() As Lookup.RiskType
         Get
-            ' A zero RiskTypeID means no type, and this returns Nothing. The lookup runs once and
-            ' the result is kept. Single throws unless exactly one configured type has the ID.
+            ' A zero RiskTypeID means no type, and this returns Nothing. The lookup runs once per ID
+            ' and the result is kept. Single throws unless exactly one configured type has the ID.
             If m_RiskType Is Nothing AndAlso Me.RiskTypeID <> 0 Then
                 m_RiskType = Configuration.Current.RiskTypes.Where(Function(_Item) _Item.ID = Me.RiskTypeID).Single
             End If
