@@ -132,16 +132,19 @@ Partial Public Class RiskContact
         ' Me.Individual must not be Nothing here. The data service fills both ID lists.
         Me.ID = DataServicesFactory.GetCertificationDataService().AddOrUpdateRiskContact(Me, Me.Individual.ID, AddingRiskContactDetailIDs, RemovedRiskContactDetailIDs)
         If AddingRiskContactDetailIDs.Count > 0 Then
-            ' New IDs are matched to details by position. The list must hold one ID per detail, in
-            ' the same order as RiskContactDetails, or indexing throws.
+            ' New IDs are matched, in order, to the details that have no ID yet.
+            Dim NewIndex As Integer = 0
             For i As Integer = 0 To RiskContactDetails.Count - 1
                 RiskContactDetails(i).RiskContactID = Me.ID
-                RiskContactDetails(i).ID = AddingRiskContactDetailIDs(i)
+                If RiskContactDetails(i).ID = 0 AndAlso NewIndex < AddingRiskContactDetailIDs.Count Then
+                    RiskContactDetails(i).ID = AddingRiskContactDetailIDs(NewIndex)
+                    NewIndex += 1
+                End If
             Next
         End If
         If RemovedRiskContactDetailIDs.Count > 0 Then
-            For i As Integer = 0 To ScannedDocuments.Count - 1
-                ScannedDocuments(i).ID = RemovedRiskContactDetailIDs(i)
+            For Each RemovedID As Integer In RemovedRiskContactDetailIDs
+                m_RemovedRiskContactDetails.Remove(RemovedID)
             Next
         End If
     End Sub
