@@ -91,12 +91,11 @@ Partial Public Class RiskContactDetail
             Return m_RiskFactor
         End Get
         Set(ByVal value As RiskFactor)
-            ' The setter changes only RiskFactorID and leaves any factor already loaded in place.
-            ' Nothing throws instead of clearing.
+            ' The setter replaces any factor already loaded and updates RiskFactorID to match.
+            ' Nothing clears the loaded factor and keeps the existing RiskFactorID.
+            m_RiskFactor = value
             If value IsNot Nothing Then
                 Me.RiskFactorID = value.ID
-            Else
-                Throw New ArgumentException()
             End If
         End Set
     End Property
