@@ -57,9 +57,10 @@ Public Class RiskFactor
         End Get
         Set(value As RiskCode)
             ' Nothing is refused here, so a link can be cleared only by setting RiskCodeID to
-            ' 0. The setter writes the ID alone.
+            ' 0. The setter writes the ID and keeps the object for later reads.
             If value IsNot Nothing Then
                 RiskCodeID = value.ID
+                m_RiskCode = value
             Else
                 Throw New ArgumentException()
             End If
@@ -79,6 +80,7 @@ Public Class RiskFactor
         Set(value As Lookup.PriorityLevel)
             If value IsNot Nothing Then
                 PriorityLevelID = value.ID
+                m_PriorityLevel = value
             Else
                 Throw New ArgumentException()
             End If
@@ -96,6 +98,7 @@ Public Class RiskFactor
         Set(value As Lookup.RiskFactorAssignmentType)
             If value IsNot Nothing Then
                 RiskFactorAssignmentTypeID = value.ID
+                m_RiskFactorAssignmentType = value
             Else
                 Throw New ArgumentException()
             End If
@@ -111,7 +114,8 @@ Public Class RiskFactor
             Return m_HighRiskThreshold
         End Get
         Set(value As RiskThreshold)
-            HighRiskThresholdID = value.ID
+            m_HighRiskThreshold = value
+            If value IsNot Nothing Then HighRiskThresholdID = value.ID Else HighRiskThresholdID = Nothing
         End Set
     End Property
 
@@ -122,7 +126,8 @@ Public Class RiskFactor
             Return m_AssignmentThreshold
         End Get
         Set(value As RiskThreshold)
-            AssignmentThresholdID = value.ID
+            m_AssignmentThreshold = value
+            If value IsNot Nothing Then AssignmentThresholdID = value.ID Else AssignmentThresholdID = Nothing
         End Set
     End Property
 
@@ -139,6 +144,7 @@ Public Class RiskFactor
         Set(value As Lookup.WICCategory)
             If value IsNot Nothing Then
                 WICCategoryID = value.ID
+                m_WICCategory = value
             Else
                 Throw New ArgumentException()
             End If
@@ -156,6 +162,7 @@ Public Class RiskFactor
         Set(value As Lookup.RiskAgeCategory)
             If value IsNot Nothing Then
                 RiskAgeCategoryID = value.ID
+                m_RiskAgeCategory = value
             Else
                 Throw New ArgumentException()
             End If
