@@ -709,10 +709,10 @@ Partial Public Class RiskFactorAssignmentEngine
                                             End If
                                         End If
 
-                                        ' This extra check runs only when 039_006_007 is not
-                                        ' already in the result, and it can add 039_006_018 a
+                                        ' This extra check runs only when 039_006_018 is not
+                                        ' already in the result, so it never adds 039_006_018 a
                                         ' second time.
-                                        If Not _Return.Contains(_WIC_039_006_007) Then
+                                        If Not _Return.Contains(_WIC_039_006_018) Then
                                             ' It covers 5 months up to, but not including,
                                             ' c_ElevatedBloodLeadLevelCutOffMonths. The contact at
                                             ' least 4 months old is preferred, then the one at
