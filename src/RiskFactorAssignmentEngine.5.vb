@@ -323,7 +323,7 @@ Partial Public Class RiskFactorAssignmentEngine
                         If SbiblingIndivid.IsWoman AndAlso SbiblingIndivid.GetWICCategory = WicCategory.B Then
                             _ApplicationForPregntPregantOutcomeIndivs = SbiblingIndivid.Application
 
-                            Dim SiblingChildPrevPregOutcome As Integer
+                            Dim SiblingChildPrevPregOutcome As Integer = 0
                             If _ApplicationForPregntPregantOutcomeIndivs IsNot Nothing AndAlso _ApplicationForPregntPregantOutcomeIndivs.PregnancyID IsNot Nothing Then
 
                                 ' The infant's pregnancy outcome must point at the same
