@@ -331,9 +331,9 @@ Partial Public Class RiskFactorAssignmentEngine
                                 New Action() {New Action(Sub() hrfs = FindHighRiskFactors(_Individual, Nothing, _RiskFactors))}
                             )
 
-                            ' When no factor is high risk, the IsHighRisk flags are left as
-                            ' they were, including the flags on reused details.
-                            If hrfs IsNot Nothing AndAlso hrfs.Any Then
+                            ' Every IsHighRisk flag is set from the result, so with no
+                            ' high-risk factor the flags on reused details are cleared.
+                            If hrfs IsNot Nothing Then
                                 For Each _RCD As RiskContactDetail In NewRiskContactDetails
                                     ' Matching is by ID, so every detail whose RiskFactorID
                                     ' appears in the result is marked.
