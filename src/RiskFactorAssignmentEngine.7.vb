@@ -172,7 +172,7 @@ Partial Public Class RiskFactorAssignmentEngine
         Dim AverageMonthWeightGain As Integer
         Select Case AgeInMonths
 
-            Case Is > 60
+            Case Is >= 60
                 RefrenceAgeInMonths = 60
                 AverageMonthWeightGain = 1
             Case Is >= 54
