@@ -87,6 +87,7 @@ Partial Public Class RiskFactorAssignmentEngine
             Else
                 ' The individual is excluded from their own check by reference.
                 Dim _IsSmokerInHousehold As Boolean = [Individual].Family.LivingIndividuals.Any(Function(x) Not x Is [Individual] AndAlso (x.SmokeCategory.IsUser OrElse x.SmokeCategoryID = 4))
+                _RtnValue = _IsSmokerInHousehold
                 If Not _IsSmokerInHousehold Then
                     ' An unanswered HasSmokerInHouse counts as no.
                     _RtnValue = _FamilyAssessmentContact.HasSmokerInHouse.HasValue AndAlso _FamilyAssessmentContact.HasSmokerInHouse.Value

@@ -121,6 +121,19 @@ Public Class AreaA_RiskTests
         Assert.Empty(Engine().AssignOtherRiskFactors(kid, False))
     End Sub
 
+    <Fact>
+    Public Sub SmokerInTheHouseholdOfAPostpartumWoman()
+        ' 904: another living member of the household smokes.
+        Dim woman As New Woman With {.WicCategory = WicCategory.N, .DateOfBirth = Today().AddYears(-28), .Application = New Application,
+                                     .Family = New Family With {.FamilyAssessmentContact = New FamilyAssessmentContact}}
+        Dim partner As New Woman With {.DateOfBirth = Today().AddYears(-30), .SmokeCategoryID = 9, .SmokeCategory = New Lookup.SmokeCategory With {.IsUser = True}}
+        woman.Family.AllIndividuals.Add(woman)
+        woman.Family.AllIndividuals.Add(partner)
+        Assert.Equal({"904"}, Codes(Engine().AssignOtherRiskFactors(woman, False)))
+        partner.SmokeCategory.IsUser = False
+        Assert.Empty(Engine().AssignOtherRiskFactors(woman, False))
+    End Sub
+
     ' ---- A45 high risk ----
 
     <Fact>
@@ -279,6 +292,8 @@ Friend Module RiskSetup
             ' 901 abuse, 903 foster care (children).
             Add(9345, Code(9314, "901", "1", False), 5, 9301, Nothing, True, 4)
             Add(9346, Code(9315, "903", "1", False), 5, 9301, Nothing, True, 4)
+            ' 904 smoker in the household (category N).
+            Add(9385, Code(9333, "904", "1", False), 3, 9301, Nothing, True, 4)
             ' High risk: 101 and 371 (a pair), T45 flagged, T44 not.
             Add(9351, Code(9316, "101", "1", True), 1, 9301, Nothing, True, 1)
             Add(9352, Code(9317, "371", "1", True), 1, 9301, Nothing, True, 1)
