@@ -35,6 +35,7 @@ Public Class RiskFactorDefault
 
             If value IsNot Nothing Then
                 RiskFactorID = value.ID
+                m_RiskFactor = value
             Else
                 ' Nothing is rejected rather than clearing the ID.
                 Throw New ArgumentException()
@@ -57,6 +58,7 @@ Public Class RiskFactorDefault
 
             If value IsNot Nothing Then
                 WICCategoryID = value.ID
+                m_WICCategory = value
             Else
                 Throw New ArgumentException()
             End If
@@ -78,6 +80,7 @@ Public Class RiskFactorDefault
 
             If value IsNot Nothing Then
                 RiskAgeCategoryID = value.ID
+                m_RiskAgeCategory = value
             Else
                 Throw New ArgumentException()
             End If
