@@ -103,7 +103,7 @@ Imports System.Runtime.Serialization
             ' Built only when no path is stored yet. The result is kept, so later changes to
             ' ServerName, PathName or FileName alone do not alter it.
             If String.IsNullOrEmpty(m_ServerFilePath) AndAlso Not String.IsNullOrEmpty(m_ServerName) AndAlso Not String.IsNullOrEmpty(m_FileName) Then
-                m_ServerFilePath = Path.Combine(Path.Combine(m_ServerName, m_PathName), m_FileName)
+                m_ServerFilePath = Path.Combine(Path.Combine(m_ServerName, If(m_PathName, String.Empty)), m_FileName)
             End If
             Return m_ServerFilePath
         End Get
