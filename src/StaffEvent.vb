@@ -726,7 +726,7 @@ Imports System.Linq
         Dim VTEHs As New List(Of VendorTrainingEventHistory)
         Dim sVTehs As List(Of VendorTrainingEventHistory) = Me.VendorTrainingEventHistories
 
-        ' If the service call throws, these collections stay empty on this object.
+        ' They are put back after the service call, even if it throws.
         Me.StaffEventStaffs.Clear()
         Me.StaffEventAssets.Clear()
         Me.StaffEventToVendors.Clear()
@@ -741,13 +741,16 @@ Imports System.Linq
         VendorRepresentatives = VRs
         ' Only the ID is taken from the returned object. None of this object's other fields are
         ' refreshed from it.
-        ID = DataServicesFactory.GetAppointmentDataService.AddOrUpdateTrainingEvent(Me, SESTAS, SETVS, SETVRS, SEASS).ID
-        ' The restored collections are plain Lists, so the collection setters attach no fixup
-        ' handlers to them. Items added afterwards get no StaffEvent back-reference.
-        Me.StaffEventStaffs = SESTAS
-        Me.StaffEventAssets = SEASS
-        Me.StaffEventToVendors = SETVS
-        Me.StaffEventToVendorRepresentatives = SETVRS
+        Try
+            ID = DataServicesFactory.GetAppointmentDataService.AddOrUpdateTrainingEvent(Me, SESTAS, SETVS, SETVRS, SEASS).ID
+        Finally
+            ' The restored collections are plain Lists, so the collection setters attach no fixup
+            ' handlers to them. Items added afterwards get no StaffEvent back-reference.
+            Me.StaffEventStaffs = SESTAS
+            Me.StaffEventAssets = SEASS
+            Me.StaffEventToVendors = SETVS
+            Me.StaffEventToVendorRepresentatives = SETVRS
+        End Try
 
         Return ID
     End Function
@@ -815,13 +818,13 @@ Imports System.Linq
     End Function
 
     ''' <summary>
-    ''' This writes to _ScannedDocuments directly, so the ScannedDocuments getter must have run
-    ''' first; otherwise the call throws NullReferenceException. The document takes the event's
+    ''' This adds through the ScannedDocuments getter, which creates the list if it is missing.
+    ''' The document takes the event's
     ''' current ID, so add it once the event has been saved.
     ''' </summary>
     Public Overridable Sub AddScannedDocument(scannedDoc As StaffEventToScannedDocument)
         scannedDoc.StaffEventID = ID
-        _ScannedDocuments.Add(scannedDoc)
+        ScannedDocuments.Add(scannedDoc)
     End Sub
 
     Public Sub RemoveScannedDocument(scannedDoc As StaffEventToScannedDocument)
