@@ -98,7 +98,11 @@ Public Class StaffEventStaff
 			Return Me._StaffEvent
 		End Get
 		Set(ByVal value As StaffEvent)
-			Me._StaffEvent = value
+			If Not Object.ReferenceEquals(Me._StaffEvent, value) Then
+				Dim previousValue As StaffEvent = Me._StaffEvent
+				Me._StaffEvent = value
+				Me.FixupStaffEvent(previousValue)
+			End If
 		End Set
 	End Property
 
