@@ -25,6 +25,7 @@ Imports Tormevo.Model.Lookup
     ''' below; the two are not kept in step.
     ''' </summary>
     Private m_LocalAgenciesXXX As List(Of LocalAgency)
+    <NonSerialized()> Private m_LocalAgenciesLoaded As Boolean
 #End Region
 
 
@@ -222,12 +223,14 @@ Imports Tormevo.Model.Lookup
     Public ReadOnly Property EBTEnabledClinic() As Clinic
         Get
             ' Or evaluates both sides, so LocalAgencies must not be Nothing here; the getter
-            ' above creates the collection when needed. An empty collection is replaced by a
-            ' list loaded by ID. That list carries no fixup handler, so later adds no longer
-            ' set StateAgency. While the result stays empty, each read calls the service
-            ' again.
-            If LocalAgencies Is Nothing Or LocalAgencies.Count = 0 Then
-                _localAgencies = GetAllLocalAgenciesbyState(ID)
+            ' above creates the collection when needed. An empty collection is filled once
+            ' with the agencies loaded by ID, added through the collection so its fixup
+            ' handler stays in place and sets StateAgency.
+            If (LocalAgencies Is Nothing Or LocalAgencies.Count = 0) AndAlso Not m_LocalAgenciesLoaded Then
+                m_LocalAgenciesLoaded = True
+                For Each la As LocalAgency In If(GetAllLocalAgenciesbyState(ID), New List(Of LocalAgency))
+                    LocalAgencies.Add(la)
+                Next
             End If
             ' Returns the first non-Nothing clinic in collection order, or Nothing when no
             ' agency has one.

@@ -241,4 +241,13 @@ Public Class AreaG_StaffAndLocationTests
         Assert.Same(state, state.LocalAgencies.First().StateAgency)
     End Sub
 
+    <Fact>
+    Public Sub AnAgencyAddedAfterTheEbtClinicOfAnEmptyStateAgencyIsReadPointsAtIt()
+        Dim state As New StateAgency With {.ID = 97401}
+        Assert.Null(state.EBTEnabledClinic)
+        Dim added As New LocalAgency
+        state.LocalAgencies.Add(added)
+        Assert.Same(state, added.StateAgency)
+    End Sub
+
 End Class
