@@ -76,7 +76,15 @@ Public Class SystemConfiguration
 
             ' When a reload throws after the reset, the exception propagates and
             ' m_SystemConfiguration is left as Nothing until a later access loads it.
-            Return m_SystemConfiguration
+            ' A caller that finds Nothing here waits on the lock for the running reload.
+            Dim currentConfiguration As SystemConfiguration = m_SystemConfiguration
+            If currentConfiguration Is Nothing Then
+                SyncLock m_SyncLockObject
+                    Initialize()
+                    currentConfiguration = m_SystemConfiguration
+                End SyncLock
+            End If
+            Return currentConfiguration
         End Get
     End Property
 
