@@ -24,7 +24,8 @@ Public Class TCPIPCommunications
     ''' is returned, and Nothing when DNS gives no address.
     ''' </summary>
     Public Shared Function GetIPAddress(ByVal sHostString As String) As String
-        If IsIPAddress(sHostString) Then
+        Dim oParsedIP As System.Net.IPAddress = Nothing
+        If IsIPAddress(sHostString) AndAlso System.Net.IPAddress.TryParse(sHostString, oParsedIP) Then
             Return sHostString
         Else
             Dim oHostEntry As System.Net.IPHostEntry = System.Net.Dns.GetHostEntry(sHostString)
@@ -46,7 +47,7 @@ Public Class TCPIPCommunications
 
         Try
             oIP = System.Net.IPAddress.Parse(GetIPAddress(pServer))
-            oTCPClient = New System.Net.Sockets.TcpClient
+            oTCPClient = New System.Net.Sockets.TcpClient(oIP.AddressFamily)
             oTCPClient.NoDelay = True
             Dim oResult As IAsyncResult = oTCPClient.BeginConnect(oIP, pPort, Nothing, Nothing)
             Dim oSuccess As Boolean = oResult.AsyncWaitHandle.WaitOne(pTimeoutInMilliseconds, True)
@@ -57,7 +58,7 @@ Public Class TCPIPCommunications
             End If
 
         Catch
-            oTCPClient = Nothing
+            ' The client is closed in the Finally block.
         Finally
             oIP = Nothing
             If oTCPClient IsNot Nothing Then
