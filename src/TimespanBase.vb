@@ -42,9 +42,10 @@ Public Class TimespanBase
         End Get
         Set(value As TimeSpan)
             ' The ticks count from 0001-01-01 local. For example, 08:30 set in a UTC-5 zone is
-            ' stored as 0001-01-01 13:30 UTC and reads back as 08:30. A negative TimeSpan throws
-            ' here.
-            m_StartUTCTime = (New DateTime(value.Ticks, Kind:=DateTimeKind.Local)).ToUniversalTime()
+            ' stored as 0001-01-01 13:30 UTC and reads back as 08:30. A time earlier than the UTC
+            ' offset of a zone east of UTC counts from 0001-01-02, as it would fall before the
+            ' first date. A negative TimeSpan throws here.
+            m_StartUTCTime = ToUTCTime(value)
         End Set
     End Property
     Public Overridable Property EndTime() As TimeSpan Implements ITimespanBase.EndTime
@@ -52,7 +53,13 @@ Public Class TimespanBase
             Return EndUTCTime.ToLocalTime.TimeOfDay
         End Get
         Set(value As TimeSpan)
-            m_EndUTCTime = (New DateTime(value.Ticks, Kind:=DateTimeKind.Local)).ToUniversalTime()
+            m_EndUTCTime = ToUTCTime(value)
         End Set
     End Property
+
+    Private Shared Function ToUTCTime(value As TimeSpan) As Date
+        Dim localTime As New DateTime(value.Ticks, Kind:=DateTimeKind.Local)
+        If value < TimeZoneInfo.Local.GetUtcOffset(localTime) Then localTime = localTime.AddDays(1)
+        Return localTime.ToUniversalTime()
+    End Function
 End Class
