@@ -124,10 +124,11 @@ Public Structure TormevoDate
         Return TormevoServerDateAndTime.ServerTime.ToShortDateString()
     End Function
     Public Shared Function GetLastDayOfMonth() As Date
-        Return New Date(TormevoServerDateAndTime.ServerTime.Year, TormevoServerDateAndTime.ServerTime.Month, 1).AddMonths(1).AddDays(-1)
+        Dim serverNow As Date = TormevoServerDateAndTime.ServerTime
+        Return New Date(serverNow.Year, serverNow.Month, 1).AddMonths(1).AddDays(-1)
     End Function
     Public Shared Function DayAtMidnight() As Date
-        Return TormevoServerDateAndTime.ServerTime - TormevoServerDateAndTime.ServerTime.TimeOfDay()
+        Return TormevoServerDateAndTime.ServerTime.Date
     End Function
 
 End Structure
