@@ -111,11 +111,13 @@ Public Structure TormevoDateTime
     Public Shared Function GetLastDayOfMonth() As Date
         ' Takes the 1st of the server month, adds one month and subtracts one day. In a 30-day
         ' month that is 1st, then 1st of next month, then the 30th. The time is midnight.
-        Return New Date(TormevoServerDateAndTime.ServerTime.Year, TormevoServerDateAndTime.ServerTime.Month, 1).AddMonths(1).AddDays(-1)
+        Dim serverNow As Date = TormevoServerDateAndTime.ServerTime
+        Return New Date(serverNow.Year, serverNow.Month, 1).AddMonths(1).AddDays(-1)
     End Function
     Public Shared Function DayAtMidnight() As Date
         ' Subtracting the time of day leaves midnight of the current server day.
-        Return TormevoServerDateAndTime.ServerTime - TormevoServerDateAndTime.ServerTime.TimeOfDay()
+        Dim serverNow As Date = TormevoServerDateAndTime.ServerTime
+        Return serverNow - serverNow.TimeOfDay()
     End Function
 
     ''the below functions are for converting eb times
