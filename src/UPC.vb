@@ -445,10 +445,9 @@ Public Class UPC
 
         If (Me.m_AssessmentQuestions Is Nothing) Then
 
-            ' This reads m_FoodSubcategory rather than the property, so the subcategory must
-            ' already be loaded, either by reading FoodSubcategory or by assigning it.
-            ' Otherwise this line throws.
-            Dim l_Questions As IList(Of UpcNutritionAssessmentQuestion) = DataServicesFactory.GetFoodDataService.GetUpcNutritionAssessmentQuestions(Me.m_FoodSubcategory.FoodCategory.ID)
+            ' This reads the FoodSubcategory property, which loads the subcategory from its
+            ' ID when it has not been loaded yet.
+            Dim l_Questions As IList(Of UpcNutritionAssessmentQuestion) = DataServicesFactory.GetFoodDataService.GetUpcNutritionAssessmentQuestions(Me.FoodSubcategory.FoodCategory.ID)
 
             For Each l_Question As UpcNutritionAssessmentQuestion In l_Questions
                 l_Question.FoodCategory = Me.m_FoodSubcategory.FoodCategory
