@@ -51,7 +51,7 @@ Public Class UpcPluNteBatchFileProcessor
                     upcItem.FoodSubcategory.FoodCategory.CategoryCode.Trim().Length > 2 Then
                         upcStr = upcItem.FoodSubcategory.FoodCategory.CategoryCode.Trim().Substring(0, 2)
                     Else
-                        upcStr = upcItem.FoodSubcategory.FoodCategory.CategoryCode.Trim()
+                        upcStr = If(upcItem.FoodSubcategory.FoodCategory.CategoryCode, String.Empty).Trim()
                     End If
                     ' 99 should be added to the upcPlu file for completeness, but should not be transmitted to EBT
                     If (upcStr = "99" AndAlso SystemConfiguration.Current.SuppressEBTTransmissionOfFoodCategoryCode99()) Then
@@ -120,7 +120,7 @@ Public Class UpcPluNteBatchFileProcessor
                     upcItem.FoodSubcategory.SubcategoryCode.Trim().Length > 3) Then
                             batchItem.SubcategoryCode = upcItem.FoodSubcategory.SubcategoryCode.Trim().Substring(0, 3)
                         Else
-                            batchItem.SubcategoryCode = upcItem.FoodSubcategory.SubcategoryCode.Trim()
+                            batchItem.SubcategoryCode = If(upcItem.FoodSubcategory.SubcategoryCode, String.Empty).Trim()
                         End If
                         ' Boolean flags are written as 0 or 1.
                         batchItem.IsPLUFlag = Convert.ToSByte(upcItem.IsPLU)
