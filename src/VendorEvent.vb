@@ -563,7 +563,7 @@ Public Class VendorEvent
             Else
                 LongDescription = $"Email was sent. Subject: {VendorCommunication.Subject}."
             End If
-            If Not IsNothing(addRecDetail) Then
+            If Not String.IsNullOrEmpty(addRecDetail) Then
                 LongDescription = $"{LongDescription} {addRecDetail}"
             End If
         ElseIf VendorCommunication.DeliveryTypeID = 2 Then
