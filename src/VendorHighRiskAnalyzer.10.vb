@@ -82,8 +82,8 @@ Partial Public NotInheritable Class VendorHighRiskAnalyzer
                  Select New With {.Vendor = v, .Value = d.Value}).ToList
             VolumePercents.ForEach(Sub(m) m.Vendor.VolumeOfWICBusinessScore = SafeRound(CType(100D * m.Value, Nullable(Of Decimal))))
             ' Only vendors below the threshold are weighted. Those at or above it keep the
-            ' unweighted percent. The test uses the fraction before it is scaled by 100.
-            VolumePercents.Where(Function(m) m.Value.HasValue AndAlso m.Value < Threshold).ToList.ForEach(
+            ' unweighted percent. The test scales the fraction by 100 before comparing.
+            VolumePercents.Where(Function(m) m.Value.HasValue AndAlso 100D * m.Value < Threshold).ToList.ForEach(
                 Sub(m)
                     ' For example, 40 * 10 * 0.01 / 50 = 0.08.
                     m.Vendor.VolumeOfWICBusinessScore = ((m.Vendor.VolumeOfWICBusinessScore.Value * Weight * 0.01) / Threshold)

@@ -63,11 +63,11 @@ Partial Public NotInheritable Class VendorHighRiskAnalyzer
             ' The stored score is a percentage: a ratio of 0.25 becomes SafeRound(25).
             vendorInfo.ForEach(Sub(m) m.Vendor.HighAveragePriceComparedToMARScore = SafeRound(100D * m.Value))
 
-            ' The threshold is compared with the unscaled ratio (0.25), not the percentage. A
+            ' The threshold is compared with the ratio as a percentage (25). A
             ' Nothing threshold or value makes the comparison Nothing, so that vendor is not
             ' selected.
             Dim PricesOlderThanXDaysVendors = (From p In vendorInfo
-                                         Where p.Value >= Threshold
+                                         Where 100D * p.Value >= Threshold
                                          Select p).ToList
             PricesOlderThanXDaysVendors.ForEach(Sub(m) RecalculatePercents(m.Vendor, m.Value, Threshold, Weight))
         End If
@@ -105,10 +105,10 @@ Partial Public NotInheritable Class VendorHighRiskAnalyzer
 
             vendorInfo.ForEach(Sub(m) m.Vendor.RedeemedPriceHigherThanListPriceScore = SafeRound(100D * m.Value))
 
-            ' The threshold is compared with the unscaled ratio, and a Nothing threshold selects
-            ' no vendor.
+            ' The threshold is compared with the ratio as a percentage, and a Nothing threshold
+            ' selects no vendor.
             Dim PricesOlderThanXDaysVendors = (From p In vendorInfo
-                                         Where p.Value >= Threshold
+                                         Where 100D * p.Value >= Threshold
                                          Select p).ToList
             PricesOlderThanXDaysVendors.ForEach(Sub(m) RecalculatePercents(m.Vendor, m.Value, Threshold, Weight))
         End If
