@@ -22,15 +22,15 @@ Partial Public NotInheritable Class VendorHighRiskAnalyzer
         ' Stores a percentage, so a share of 0.125 becomes 12.5 before rounding.
         vendorPercents.ForEach(Sub(m) m.Vendor.HighPercentOfGeographicAreaWICBusinessScore = SafeRound(100D * m.Value))
 
-        ' Threshold is compared with the unscaled share, not the percentage; a null threshold lets
-        ' any positive share qualify.
+        ' Threshold is compared with the share as a percentage; a null threshold lets any
+        ' positive share qualify.
         Dim vendorsAboveThreshold = (From m In vendorPercents
-                                     Where m.Value > Threshold.GetValueOrDefault(0D)
+                                     Where 100D * m.Value > Threshold.GetValueOrDefault(0D)
                                      Select m) _
             .ToList()
 
-        ' Score is replaced by the weight, not added to.
-        vendorsAboveThreshold.ForEach(Sub(m) m.Vendor.Score = Weight.GetValueOrDefault(0D))
+        ' Score is increased by the weight, not replaced.
+        vendorsAboveThreshold.ForEach(Sub(m) m.Vendor.Score = m.Vendor.Score.GetValueOrDefault(0D) + Weight.GetValueOrDefault(0D))
 
         Return Vendors
 

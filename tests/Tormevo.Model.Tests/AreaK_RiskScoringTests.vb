@@ -72,6 +72,21 @@ Public Class AreaK_RiskScoringTests
         Assert.Equal({5D, 0D}, list.Select(Function(v) v.TotalHighRiskAssessment))
     End Sub
 
+    ' K6 (slips: the percent threshold was compared with the share, and the weight replaced the score)
+    <Fact>
+    Public Sub AHighShareOfTheCountyAddsTheWeightToTheScore()
+        Dim list = Vendors(24, 25, 26)
+        list(0).Score = 3D
+        ' county 1: 30, 60 and 10 of 100
+        Dim sales = {Row(24, part:=30), Row(25, part:=60), Row(26, part:=10)}
+        For Each r In sales
+            r.CountyID = 1
+        Next
+        VendorHighRiskAnalyzer.CalculateHighPercentOfGeographicAreasWICBusinessScore(list, 20D, 2D, sales)
+        Assert.Equal({30D, 60D, 10D}, list.Select(Function(v) v.HighPercentOfGeographicAreaWICBusinessScore.Value))
+        Assert.Equal({5D, 2D, Nothing}, list.Select(Function(v) v.Score))
+    End Sub
+
     ' K7
     <Fact>
     Public Sub WicToTotalSalesPoolsTheYearsAndTakesProjectedSalesWhereActualAreMissing()
