@@ -77,8 +77,8 @@ Partial Public NotInheritable Class VendorHighRiskAnalyzer
 
 #Region "consecutive check numbers"
     ''' <summary>
-    ''' Unlike the health risk score, every vendor starts at 100. A vendor with no computed
-    ''' score therefore shows 100 but is not in the joined set, so no amount is calculated for
+    ''' Like the health risk score, every vendor starts at zero. A vendor with no computed
+    ''' score therefore shows zero and is not in the joined set, so no amount is calculated for
     ''' it.
     ''' </summary>
     Public Shared Function CalculateConsecutiveCheckNumbersScore(Vendors As List(Of VendorToVendorRiskAnalysis), Threshold As Decimal?, Weight As Decimal?,
@@ -89,8 +89,8 @@ Partial Public NotInheritable Class VendorHighRiskAnalyzer
             Return Vendors
         End If
 
-        'Initialize the consecutive check numbers score field on all vendors to 100.
-        Vendors.ForEach(Sub(m) m.ConsecutiveCheckNumbersScore = 100)
+        'Initialize the consecutive check numbers score field on all vendors to zero.
+        Vendors.ForEach(Sub(m) m.ConsecutiveCheckNumbersScore = Zero)
 
         'Calculate the consecutive check numbers score, using the vendor consecutive check numbers summary and the consecutive check numbers food instruments.
         Dim ConsecutiveCheckNumbersScores As IDictionary(Of Integer?, Double?) =
