@@ -14,8 +14,8 @@ Partial Public NotInheritable Class VendorHighRiskAnalyzer
         ' Denominator is above 0, since every pair kept has fi.Weight > 0.
         Dim ConsecutiveChecksFractionPerVendor = (From c In ConsecutiveChecksPerVendor
                                                   Select c.VendorID,
-                                                         Part = c.g.Sum(Function(m) m.vs.Weight) /  'Total Vendor Weight
-                                                                c.g.Sum(Function(m) m.fi.Weight)).ToList() 'divided by Total Vendor Transactions
+                                                         Part = ConsecutiveChecksFoodInstruments.Where(Function(m) m.VendorID.Equals(c.VendorID)).Sum(Function(m) m.Weight) /  'Total Vendor Weight
+                                                                VendorSummary.Where(Function(m) m.VendorID.Equals(c.VendorID) AndAlso m.Weight > 0).Sum(Function(m) m.Weight)).ToList() 'divided by Total Vendor Transactions
         ' Weight counts the vendors sharing an identical Part.
         Dim IntermediateWeights = (From t1 In ConsecutiveChecksFractionPerVendor 'to be normalized
                                    Group t1 By t1.Part Into g = Group

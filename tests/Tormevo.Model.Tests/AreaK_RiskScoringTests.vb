@@ -109,6 +109,19 @@ Public Class AreaK_RiskScoringTests
         Assert.Equal({8D, 2D, 0D}, list.Select(Function(v) v.MultipleParticipantComplaintsScore.Value))
     End Sub
 
+    ' K8 (slips: a vendor without consecutive checks started at 100, and a vendor in two peer
+    ' groups had its consecutive checks counted twice)
+    <Fact>
+    Public Sub ConsecutiveChecksScoreTheirShareOfTheVendorsChecks()
+        Dim list = Vendors(46, 47)
+        ' vendor 46: 5 consecutive checks of 10 + 10 checks in two peer groups
+        Dim summary = {Row(46, weight:=10), Row(46, weight:=10), Row(47, weight:=10)}
+        summary(1).PeerGroupID = 2
+        VendorHighRiskAnalyzer.CalculateConsecutiveCheckNumbersScore(list, 20D, 2D, summary, {Row(46, weight:=5)})
+        Assert.Equal({25D, 0D}, list.Select(Function(v) v.ConsecutiveCheckNumbersScore.Value))
+        Assert.Equal(50D, list(0).ConsecutiveCheckNumbersAmount)
+    End Sub
+
     ' K8 (gap: the check-error and investigation scores were never weighed)
     <Fact>
     Public Sub CheckErrorsAndRecordedInvestigationsAddTheWeightFromTheThreshold()
