@@ -25,13 +25,13 @@ Partial Public NotInheritable Class VendorHighRiskAnalyzer
 
             Result.ForEach(Sub(m) m.Vendor.HighPercentOfManualFoodInstrumentsScore = SafeRound(CType(100D * m.Value, Decimal?)))
 
-            ' Threshold is compared with the raw share (0 to 1), not the percentage score. A
+            ' Threshold is compared with the share as a percentage, like the score. A
             ' Nothing threshold matches no vendor, so no score is weighted.
             Dim WithThreshold = (From r In Result
-                                 Where r.Value > Threshold
+                                 Where 100D * r.Value > Threshold
               ).ToList()
 
-            WithThreshold.ForEach(Sub(f) f.Vendor.HighPercentOfManualFoodInstrumentsScore = SafeRound(100D * f.Vendor.HighPercentOfManualFoodInstrumentsScore * Weight))
+            WithThreshold.ForEach(Sub(f) f.Vendor.HighPercentOfManualFoodInstrumentsScore = SafeRound(f.Vendor.HighPercentOfManualFoodInstrumentsScore * Weight))
         End If
 
         Return Vendors
@@ -47,12 +47,12 @@ Partial Public NotInheritable Class VendorHighRiskAnalyzer
                                             Group By VendorID = fi.VendorID Into g = Group
                                             Select VendorID, Total = g.Sum(Function(m) m.Weight)).ToList()
 
-        ' The manual side counts rows with any weight, while the total sums weights. For example,
-        ' 10 manual rows over a total weight of 40 gives 0.25, which becomes a score of 25.
+        ' Both sides sum weights. For example, a manual weight of 10 over a total weight of 40
+        ' gives 0.25, which becomes a score of 25.
         Dim TotalNumberOfManualFoodInstruments = (From fi In ManualFoodInstruments
                                                   Where fi.Weight IsNot Nothing
                                                   Group By VendorID = fi.VendorID Into g = Group
-                                                  Select VendorID, Part = CType(g.Count(), Double?)).ToList()
+                                                  Select VendorID, Part = g.Sum(Function(m) m.Weight)).ToList()
 
         ' The inner join drops vendors missing from either list. Each vendor appears once per
         ' list, so each group sums a single ratio.
