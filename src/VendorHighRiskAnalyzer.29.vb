@@ -28,7 +28,7 @@ Partial Public NotInheritable Class VendorHighRiskAnalyzer
             ' Part is scaled by 100, e.g. 0.25 becomes 25 before rounding.
             VendorAndValues.ForEach(Sub(m) m.Vendor.HighShelfPricesInPeerGroupScore = SafeRound(CType(OneHundred * m.Value, Decimal?)))
             Dim VendorsWithHighShelfPricesInPeerGroups = (From m In VendorAndValues
-                                                          Where m.Value.HasValue).ToList
+                                                          Where m.Value.HasValue AndAlso Threshold.HasValue AndAlso CDec(OneHundred * m.Value.Value) >= Threshold.Value).ToList
             VendorsWithHighShelfPricesInPeerGroups.ForEach(Sub(m) m.Vendor.HighShelfPricesInPeerGroups = True)
         End If
         ' The same list is returned, updated in place.
