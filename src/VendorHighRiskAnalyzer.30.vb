@@ -206,9 +206,9 @@ Partial Public NotInheritable Class VendorHighRiskAnalyzer
         Join(volumeRatios, Function(v) v.VendorID, Function(d) d.Key, Function(v, d) New With {.Vendor = v, .Value = d.Value}
         ).
         ForEach(Sub(m)
-                    ' The score is the ratio as a percentage minus 100, so a ratio of 1.25 scores
-                    ' 25 and a ratio of exactly 1 scores 0.
-                    m.Vendor.HighVolumeOfWICBusinessScore = SafeRound(100D * m.Value - 100D)
+                    ' The score is the ratio as a percentage, so a ratio of 0.25 scores
+                    ' 25 and a ratio of exactly 1 scores 100.
+                    m.Vendor.HighVolumeOfWICBusinessScore = SafeRound(100D * m.Value)
                 End Sub)
 
     End Sub
