@@ -127,7 +127,7 @@ Partial Public Class VendorParent
         Set(ByVal value As Lookup.CommunicationPreference)
             ' The setter keeps the object and CommunicationPreferenceID in step by writing both.
             m_CommunicationPreference = value
-            Me.CommunicationPreferenceID = value.ID
+            Me.CommunicationPreferenceID = If(value Is Nothing, 0, value.ID)
         End Set
     End Property
 
