@@ -257,6 +257,7 @@ Partial Public Class VendorPortalAppUser : Inherits ModelBase
             Result = DataService.SetVendorPortalUserActiveFlag(IsActive, AppUserID)
 
         Catch ex As Exception
+            Throw
         End Try
 
         Return Result
@@ -272,6 +273,7 @@ Partial Public Class VendorPortalAppUser : Inherits ModelBase
             Result = DataService.SetVendorPortalUserArchiveFlag(Archive, AppUserID)
 
         Catch ex As Exception
+            Throw
         End Try
 
         Return Result
