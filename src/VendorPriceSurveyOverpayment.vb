@@ -88,7 +88,7 @@ Public Class VendorPriceSurveyOverpayment
         Set(ByVal value As List(Of FoodInstrumentOverpayment))
             m_FoodInstrumentOverpaymentList = value
             'Set sum to overpayment total
-            If m_FoodInstrumentOverpaymentList.Count > 0 Then
+            If m_FoodInstrumentOverpaymentList IsNot Nothing AndAlso m_FoodInstrumentOverpaymentList.Count > 0 Then
                 ' Only selected items count. For example, items of 2.50 (selected), 1.00 (not
                 ' selected) and 4.00 (selected) give 6.50. This is recomputed only when a list is
                 ' assigned, not when items change later. An empty list leaves Overpayment as it
