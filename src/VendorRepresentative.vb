@@ -137,7 +137,9 @@ Public Class VendorRepresentative
         Get
             ' Only a 10-character number is split, e.g. "0123456789" becomes "(012) 345-6789". Any
             ' other length is returned as stored, including Nothing, since Len gives 0 for it.
-            If Len(_Phone.Number) = 10 Then
+            If IsNothing(_Phone) Then
+                Return String.Empty
+            ElseIf Len(_Phone.Number) = 10 Then
                 Return String.Format("({0}) {1}-{2}", _Phone.Number.Substring(0, 3), _Phone.Number.Substring(3, 3), _Phone.Number.Substring(6, 4))
             Else
                 Return _Phone.Number
@@ -479,6 +481,8 @@ Public Class VendorRepresentative
         representative.LastName = LastName
         representative.Comment = Comment
         representative.EmailAddress = EmailAddress
+        representative.PhoneID = PhoneID
+        representative.AddressID = AddressID
         representative.Phone = Phone
         representative.Address = Address
         representative.CreatedByAppUserID = CreatedByAppUserID
