@@ -1,6 +1,7 @@
 Imports Tormevo.Framework
 Imports System.Collections.Specialized
 Imports System.Runtime.Serialization
+Imports System.Globalization
 
 ''' <summary>
 ''' Analysis header saved as a data contract. The setting and FI-setting navigation properties
@@ -419,15 +420,15 @@ Public Class VendorRiskAnalysis
 
     ' Calc the Percent of High Priced Checks.  If a 50% of the vendor's checks are paid more than $50 (regardless of FI Type), then increase the risk score.
     Private Function CalcPercentOfHighPricedChecks(ByVal VendorFIs As List(Of FoodInstrument)) As Decimal
-        ' Only amounts strictly above 50 count: 12 of 40 gives 30. An empty VendorFIs makes
-        ' the Double quotient NaN, and CDec of NaN raises OverflowException.
+        ' Only amounts strictly above 50 count: 12 of 40 gives 30. An empty VendorFIs gives
+        ' 0.
         Dim intHighPriceChecks As Integer = 0
         For Each fi As FoodInstrument In VendorFIs
             If (fi.PresentmentAmount > 50) Then intHighPriceChecks = intHighPriceChecks + 1
         Next
 
         'changed dbl to decimal
-        Return CDec(CDbl(intHighPriceChecks) / CDbl(VendorFIs.Count) * 100)
+        Return CDec(SafeDivide(CDbl(intHighPriceChecks), CDbl(VendorFIs.Count)) * 100)
 
     End Function
 
@@ -456,6 +457,7 @@ Public Class VendorRiskAnalysis
 
 
             Dim dblVendorFIsWithSamePrice As Double() = New Double(0) {}
+            store2 = 0
             For Each f As Double In FIPrice
 
                 store1 = f
@@ -471,14 +473,14 @@ Public Class VendorRiskAnalysis
                     Select Case Round
                         Case Is <= 0.25
                             'add all 0 values found together
-                            dblVendorFIsWithSamePrice = FIPrice.Where(Function(c) c > Fix(store1) And c < Fix(store1) + 0.26).ToArray()
-                        Case 0.26 To 0.5
+                            dblVendorFIsWithSamePrice = FIPrice.Where(Function(c) c >= Fix(store1) And c < Fix(store1) + 0.26).ToArray()
+                        Case Is <= 0.5
                             'add all .25 values found together
                             dblVendorFIsWithSamePrice = FIPrice.Where(Function(c) c > Fix(store1) + 0.25 And c < Fix(store1) + 0.51).ToArray()
-                        Case 0.51 To 0.75
+                        Case Is <= 0.75
                             'add all .5 values found together
                             dblVendorFIsWithSamePrice = FIPrice.Where(Function(c) c > Fix(store1) + 0.5 And c < Fix(store1) + 0.76).ToArray()
-                        Case Is >= 0.76
+                        Case Else
                             'add all .75 values found together
                             dblVendorFIsWithSamePrice = FIPrice.Where(Function(c) c > Fix(store1) + 0.75 And c < Fix(store1) + 1).ToArray()
                     End Select
@@ -512,15 +514,15 @@ Public Class VendorRiskAnalysis
             ' A Quarter outside 1 to 4 matches no case. fis stays empty and the method returns
             ' 0.
             Case 1
-                ' These strings become Dates under the current culture. They read as
-                ' month/day/year only where that culture uses that order.
-                fis = GetVendorFIs(VendorID, "1/1/" & Year, "3/31/" & Year)
+                ' These strings become Dates under the invariant culture, so they read as
+                ' month/day/year whatever the current culture is.
+                fis = GetVendorFIs(VendorID, Date.Parse("1/1/" & Year, CultureInfo.InvariantCulture), Date.Parse("3/31/" & Year, CultureInfo.InvariantCulture))
             Case 2
-                fis = GetVendorFIs(VendorID, "4/1/" & Year, "6/30/" & Year)
+                fis = GetVendorFIs(VendorID, Date.Parse("4/1/" & Year, CultureInfo.InvariantCulture), Date.Parse("6/30/" & Year, CultureInfo.InvariantCulture))
             Case 3
-                fis = GetVendorFIs(VendorID, "7/1/" & Year, "9/30/" & Year)
+                fis = GetVendorFIs(VendorID, Date.Parse("7/1/" & Year, CultureInfo.InvariantCulture), Date.Parse("9/30/" & Year, CultureInfo.InvariantCulture))
             Case 4
-                fis = GetVendorFIs(VendorID, "10/1/" & Year, "12/31/" & Year)
+                fis = GetVendorFIs(VendorID, Date.Parse("10/1/" & Year, CultureInfo.InvariantCulture), Date.Parse("12/31/" & Year, CultureInfo.InvariantCulture))
         End Select
 
         'Totals the dollar amounts of the selected quarter
