@@ -89,6 +89,7 @@ Public Class VendorTrainingEventHistory
             If Not ReferenceEquals(Me._StaffEvent, value) Then
                 Dim previousValue = Me._StaffEvent
                 Me._StaffEvent = value
+                FixupStaffEvent(previousValue)
             End If
         End Set
     End Property
@@ -102,6 +103,7 @@ Public Class VendorTrainingEventHistory
             If Not ReferenceEquals(Me._Vendor, value) Then
                 Dim previousValue = Me._Vendor
                 Me._Vendor = value
+                FixupVendor(previousValue)
             End If
         End Set
     End Property
