@@ -369,7 +369,7 @@ Public Class VendorViolation
     End Function
 
     Public Shared Function GetVendorViolationsNotAssessedNotoverturnedNotCMP(VendorID As Integer) As List(Of VendorViolation)
-        Return DataServicesFactory.GetVendorDataservice().GetVendorViolations(VendorID)
+        Return DataServicesFactory.GetVendorDataservice().GetVendorViolations(VendorID).Where(Function(_Item) Not _Item.IsAssessed AndAlso Not _Item.Overturned.GetValueOrDefault(False) AndAlso Not _Item.IsCMP).ToList()
     End Function
 
     Public Shared Function GetPriorVendorViolationsAssessed(VendorViolationId As Integer) As List(Of VendorViolation)
@@ -498,13 +498,13 @@ Public Class VendorViolation
     ''' <summary>
     ''' With implementation 1 the highest period wins, otherwise periods add up; for example 3,
     ''' Nothing and 6 give 6 or 9. Max and Sum skip Nothing items. Max of a list that is empty or
-    ''' all Nothing is Nothing, so .Value then throws; Sum returns 0 in that case.
+    ''' all Nothing is Nothing, which is taken as 0; Sum returns 0 in that case.
     ''' </summary>
     Public Shared Function GetSuggestedMonthsOfDisqualification(_VendorViolations As List(Of VendorViolation)) As Integer
         Dim retval As Integer = 0
         If SystemConfiguration.Current.MultipleDisqualificationsImplementationId = 1 Then
             'aggregate method = Highest Disqualification
-            retval = _VendorViolations.Select(Function(_Item) _Item.DisqualificationPeriod).Max.Value
+            retval = _VendorViolations.Select(Function(_Item) _Item.DisqualificationPeriod).Max.GetValueOrDefault(0)
         Else
             'aggregate method = all additive
             retval = _VendorViolations.Select(Function(_Item) _Item.DisqualificationPeriod).Sum.Value

@@ -155,6 +155,18 @@ Public Class AreaJ_VendorRecordsTests
     End Sub
 
     <Fact>
+    Public Sub NoDisqualificationPeriodSuggestsNoMonthsUnderTheHighestRule()
+        Dim settings = SystemConfiguration.Current
+        Dim saved = settings.MultipleDisqualificationsImplementationId
+        Try
+            settings.MultipleDisqualificationsImplementationId = 1
+            Assert.Equal(0, VendorViolation.GetSuggestedMonthsOfDisqualification(New List(Of VendorViolation) From {New VendorViolation()}))
+        Finally
+            settings.MultipleDisqualificationsImplementationId = saved
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub AnAssessmentWithADisqualificationPeriodLeadsToTheDisqualificationScreen()
         Dim settings = SystemConfiguration.Current
         Dim saved = settings.IsSanctionPoints
