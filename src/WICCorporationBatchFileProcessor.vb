@@ -169,12 +169,11 @@ Public Class WICCorporationBatchFileProcessor
                     Else
                         'No contact on Vendor either....
                         Dim _contactAtVendor = (From _Contact In _allVendorContactPersons
-                                                Where _Contact.PersonID <> 0
+                                                Where _Contact.PersonID <> 0 AndAlso _Contact.VendorParentID = _row._VP.ID
                                                 Select _Contact).FirstOrDefault()
 
                         ' This is reached only when the parent has no vendor at all. It takes the
-                        ' first contact in the whole table with a non-zero PersonID, which need
-                        ' not be linked to this parent.
+                        ' first contact linked to this parent with a non-zero PersonID.
                         If _contactAtVendor IsNot Nothing Then
                             Dim _contactPerson As Person = Person.GetPersonByID(_contactAtVendor.PersonID)
                             dtContactFirstName = _contactPerson.FirstName
