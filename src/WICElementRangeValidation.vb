@@ -27,6 +27,7 @@ Public Class WICElementRangeValidation
         Set(ByVal value As WICElementThreshold)
             ' The value must not be Nothing, because its ID is read directly.
             ImplausableMinThresholdID = value.ID
+            m_ImplausableMinThreshold = value
         End Set
     End Property
     Private m_ImplausableMinThreshold As WICElementThreshold
@@ -40,6 +41,7 @@ Public Class WICElementRangeValidation
         End Get
         Set(ByVal value As WICElementThreshold)
             ImplausableMaxThresholdID = value.ID
+            m_ImplausableMaxThreshold = value
         End Set
     End Property
     Private m_ImplausableMaxThreshold As WICElementThreshold
@@ -53,6 +55,7 @@ Public Class WICElementRangeValidation
         End Get
         Set(ByVal value As WICElementThreshold)
             ImpossibleMinThresholdID = value.ID
+            m_ImpossibleMinThreshold = value
         End Set
     End Property
     Private m_ImpossibleMinThreshold As WICElementThreshold
@@ -66,6 +69,7 @@ Public Class WICElementRangeValidation
         End Get
         Set(ByVal value As WICElementThreshold)
             ImpossibleMaxThresholdID = value.ID
+            m_ImpossibleMaxThreshold = value
         End Set
     End Property
     Private m_ImpossibleMaxThreshold As WICElementThreshold

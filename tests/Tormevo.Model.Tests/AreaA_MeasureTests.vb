@@ -117,6 +117,17 @@ Public Class AreaA_MeasureTests
     End Sub
 
     <Fact>
+    Public Sub AThresholdSetAfterAReadIsTheOneReadBack()
+        KeepParaLimits()
+        Dim rv As New WICElementRangeValidation With {.ImplausableMaxThresholdID = 9412}
+        Assert.Equal(10D, rv.ImplausableMaxThreshold.Value)
+        ' a new limit, not saved yet
+        Dim raised As New WICElementThreshold With {.OperatorID = 9411, .Value = 12D}
+        rv.ImplausableMaxThreshold = raised
+        Assert.Same(raised, rv.ImplausableMaxThreshold)
+    End Sub
+
+    <Fact>
     Public Sub AnElementWithoutLimitsIsValid()
         KeepParaLimits()
         Assert.Equal(WICElementValidationResult.Valid, WICElementRangeValidation.Validate(WICElement.Gravida, 999D).Result)
