@@ -23,6 +23,7 @@ Public Class WICElementThreshold
             ' Nothing is rejected, so this property cannot clear OperatorID.
             If Not value Is Nothing Then
                 OperatorID = value.ID
+                m_Operator = value
             Else
                 Throw New ArgumentException
             End If
@@ -44,6 +45,7 @@ Public Class WICElementThreshold
         Set(ByVal value As Tormevo.Model.Lookup.UnitOfMeasure)
             If Not value Is Nothing Then
                 UnitOfMeasureID = value.ID
+                m_UnitOfMeasure = value
             Else
                 Throw New ArgumentException
             End If
