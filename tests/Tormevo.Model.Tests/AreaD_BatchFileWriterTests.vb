@@ -217,32 +217,6 @@ Partial Public Class AreaD_BatchFileTests
         End Property
     End Class
 
-    ' D31: the record of a file read before stays with that file
-    <Fact>
-    Public Sub AnUnreadableFileAfterARecordedOneGetsNoRecord()
-        Dim good = Path.GetTempFileName()
-        Dim bad = Path.GetTempFileName()
-        Try
-            File.WriteAllText(good,
-                "<MIStoEBTBatchFile xmlns=""http://tempuri.org/MIStoEBTBatchFile.xsd""><BatchFileHeader>" &
-                "<WICEBTSystemID>5</WICEBTSystemID><MessageType>9400</MessageType><MessageVersion>1.0</MessageVersion>" &
-                "<WICStateAgencyID>83</WICStateAgencyID><WICMISSystemID>3</WICMISSystemID><MessageDatetime>2024-06-01T08:00:00</MessageDatetime>" &
-                "<FileSequenceNumber>33</FileSequenceNumber><RecordCount>1</RecordCount></BatchFileHeader></MIStoEBTBatchFile>")
-            File.WriteAllText(bad, "not a batch file")
-
-            Using checker As New InboundFileChecker With {.BatchProcessID = 3103}
-                Assert.False(checker.Skips(good))
-                Assert.Equal(Path.GetFileName(good), checker.Run.EBTFileName)
-                Assert.True(checker.Skips(bad))
-                Assert.Equal(13, checker.BatchProcessError)
-                Assert.Null(checker.Run)
-            End Using
-        Finally
-            File.Delete(good)
-            File.Delete(bad)
-        End Try
-    End Sub
-
     ' D31, D32
     <Fact>
     Public Sub InboundFileIsRecordedFromItsHeaderAndAnUnreadableOneIsSkipped()
@@ -267,6 +241,9 @@ Partial Public Class AreaD_BatchFileTests
                 Assert.False(run.IsSuccessful.Value)
                 ' saved: the ID the service gives back is written onto the record
                 Assert.NotEqual(0, run.ID)
+                ' an unreadable file read next gets no record, not the one read before
+                Assert.True(checker.Skips(bad))
+                Assert.Null(checker.Run)
             End Using
             Using checker As New InboundFileChecker()
                 Assert.True(checker.Skips(bad))

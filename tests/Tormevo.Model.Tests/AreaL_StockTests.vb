@@ -86,23 +86,13 @@ Public Class AreaL_StockTests
         Dim saved = DataServicesFactory.GetCarePlanDataService().GetBreastPumpIssuanceAnswers(881071)
         Assert.Equal({1, 3}, saved.Select(Function(a) a.BreastPumpIssuanceQuestionID).ToArray())
         Assert.Equal("LM six weeks", saved(1).FreeFormAnswerText)
-    End Sub
-
-    <Fact>
-    Public Sub SavingScreeningAnswersAgainKeepsEachAnswerOnItsQuestion()
-        Dim contact As New BreastPumpIssuanceContact With {.ID = 881072}
-        Dim first As New BreastPumpIssuanceAnswer With {.BreastPumpIssuanceContactID = 881072, .BreastPumpIssuanceQuestionID = 1, .BreastPumpIssuanceQuestionAnswerID = 2}
-        Dim second As New BreastPumpIssuanceAnswer With {.BreastPumpIssuanceContactID = 881072, .BreastPumpIssuanceQuestionID = 3, .FreeFormAnswerText = "LM eight weeks"}
-        contact.AddBreastPumpIssuanceAnswer(first)
-        contact.AddBreastPumpIssuanceAnswer(second)
-        contact.SaveBreastPumpIssuanceAnswers()
 
         ' the second answer is taken off and put back before the contact is saved again
         contact.RemoveBreastPumpIssuanceAnswer(second)
         contact.AddBreastPumpIssuanceAnswer(second)
         contact.SaveBreastPumpIssuanceAnswers()
 
-        Dim saved = DataServicesFactory.GetCarePlanDataService().GetBreastPumpIssuanceAnswers(881072)
+        saved = DataServicesFactory.GetCarePlanDataService().GetBreastPumpIssuanceAnswers(881071)
         Assert.Equal({1, 3}, saved.Select(Function(a) a.BreastPumpIssuanceQuestionID).ToArray())
         Assert.Equal({2, 0}, saved.Select(Function(a) a.BreastPumpIssuanceQuestionAnswerID).ToArray())
     End Sub
