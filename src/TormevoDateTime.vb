@@ -115,9 +115,8 @@ Public Structure TormevoDateTime
         Return New Date(serverNow.Year, serverNow.Month, 1).AddMonths(1).AddDays(-1)
     End Function
     Public Shared Function DayAtMidnight() As Date
-        ' Subtracting the time of day leaves midnight of the current server day.
-        Dim serverNow As Date = TormevoServerDateAndTime.ServerTime
-        Return serverNow - serverNow.TimeOfDay()
+        ' The date part is midnight of the current server day.
+        Return TormevoServerDateAndTime.ServerTime.Date
     End Function
 
     ''the below functions are for converting eb times
