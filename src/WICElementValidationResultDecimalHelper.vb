@@ -33,15 +33,15 @@ Public Class WICElementValidationResultDecimalHelper
 
     Public ReadOnly Property MinValue() As Decimal
         Get
-            ' Math.Round on a Decimal rounds halves to even, so 2.25 gives 2.2 and 2.35 gives
-            ' 2.4.
-            Return Math.Round(Me.WICElementValidationResultItem.MinValue, 1)
+            ' Math.Round on a Decimal rounds halves to even, so at one decimal place 2.25 gives
+            ' 2.2 and 2.35 gives 2.4.
+            Return Math.Round(Me.WICElementValidationResultItem.MinValue, m_NumberOfDecimalPlaces)
         End Get
     End Property
 
     Public ReadOnly Property MaxValue() As Decimal
         Get
-            Return Math.Round(Me.WICElementValidationResultItem.MaxValue, 1)
+            Return Math.Round(Me.WICElementValidationResultItem.MaxValue, m_NumberOfDecimalPlaces)
         End Get
     End Property
 

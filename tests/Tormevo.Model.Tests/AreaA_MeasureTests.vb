@@ -140,8 +140,9 @@ Public Class AreaA_MeasureTests
         Assert.Equal(2250D, New WICElementValidationResultWeightHelper(item).MetricMinValue.TotalWeightInGrams)
         ' Ages are kept in months before today.
         Assert.Equal(24, New WICElementValidationResultAgeHelper(item).MaxValue.AgeInMonths)
-        ' Decimals show one place, rounded to even.
-        Assert.Equal(2.2D, New WICElementValidationResultDecimalHelper(item).MinValue)
+        ' Decimals show the places asked for, 3 by default, rounded to even.
+        Assert.Equal(2.25D, New WICElementValidationResultDecimalHelper(item).MinValue)
+        Assert.Equal(2.2D, New WICElementValidationResultDecimalHelper(item, 1).MinValue)
         Assert.Equal(24D, New WICElementValidationResultHeightHelper(item).MetricMaxValue.TotalCentimeters)
     End Sub
 
