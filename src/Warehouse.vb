@@ -19,7 +19,7 @@ Partial Public Class Warehouse
     Private m_StateAgency As StateAgency
     Public ReadOnly Property StateAgency As StateAgency
         Get
-            If m_StateAgency IsNot Nothing And StateAgencyID.HasValue Then
+            If m_StateAgency Is Nothing And StateAgencyID.HasValue Then
                 m_StateAgency = Model.StateAgency.GetStateAgencyByID(StateAgencyID.Value)
             End If
             Return m_StateAgency
@@ -57,10 +57,7 @@ Partial Public Class Warehouse
             ElseIf LocalAgencyID.HasValue Then
                 m_Name = LocalAgency.DisplayName
             ElseIf StateAgencyID.HasValue Then
-                If IsNothing(StateAgency) Then
-                    Dim mystateAgency As StateAgency = Model.StateAgency.GetStateAgencyByID(StateAgencyID.Value)
-                    m_Name = mystateAgency.StateAgencyName
-                End If
+                m_Name = StateAgency.StateAgencyName
             End If
             Return m_Name
         End Get
@@ -433,6 +430,7 @@ Partial Public Class Warehouse
                 Exit For
             End If
         Next i
+        Return tempTotalIssued
     End Function
 
 

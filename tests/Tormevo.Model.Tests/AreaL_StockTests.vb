@@ -108,6 +108,9 @@ Public Class AreaL_StockTests
         Assert.Equal(id, Warehouse.GetWarehouseByClinicID(881090).ID)
         ' only a local agency's warehouse sees the other clinics' inventories
         Assert.Null(warehouse.GetProductInventoriesForAllClinicsByProductID(881091))
+        ' a state agency's warehouse is named after the agency
+        InMemoryDataService.Keep(New StateAgency With {.ID = 881092, .StateAgencyName = "LM State"})
+        Assert.Equal("LM State", New Warehouse With {.StateAgencyID = 881092}.Name)
     End Sub
 
     ' L10: ordering raises on-order; receiving lowers it, never below zero
