@@ -541,11 +541,12 @@ Partial Public Class WomanAnthropometricContact
                         Dim fourteenWeekItem As WomanAnthropometricContactHistoryItem = Nothing
                         If Me.Pregnancy.LMP IsNot Nothing Then
                             For Each historyItem As WomanAnthropometricContactHistoryItem In listAnthropometricHistoryItems
-                                ' The list is in ascending date order, so the last match wins:
-                                ' the latest contact from LMP on, at 13 or more weeks, and at
+                                ' The list is in ascending date order, so the first match wins:
+                                ' the earliest contact from LMP on, at 13 or more weeks, and at
                                 ' least 7 days before this measurement.
                                 If ((historyItem.Contact.MeasurementDate >= Me.Pregnancy.LMP.Value) And (historyItem.Contact.MeasurementDate < (DateAdd(DateInterval.Day, -6, Me.MeasurementDate)))) And (historyItem.Contact.CurrentWeeksGestation >= 13) Then
                                     fourteenWeekItem = historyItem
+                                    Exit For
                                 End If
                             Next
                         End If
@@ -617,6 +618,7 @@ Partial Public Class WomanAnthropometricContact
                             For Each historyItem As WomanAnthropometricContactHistoryItem In listAnthropometricHistoryItems
                                 If ((historyItem.Contact.MeasurementDate >= Me.Pregnancy.LMP.Value) And (historyItem.Contact.MeasurementDate < (DateAdd(DateInterval.Day, -6, Me.MeasurementDate)))) And (historyItem.Contact.CurrentWeeksGestation >= 13) Then
                                     fourteenWeekItem = historyItem
+                                    Exit For
                                 End If
                             Next
                         End If

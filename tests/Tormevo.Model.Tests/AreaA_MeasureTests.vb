@@ -102,6 +102,20 @@ Public Class AreaA_MeasureTests
         Assert.False(PregnantContact(22D, 1900D * ounce, 20, 2000D * ounce).IsExpectedWeightGainBelowLowSlope)
     End Sub
 
+    <Fact>
+    Public Sub GainPerWeekIsTakenFromTheEarliestContactAfterWeek13()
+        Dim ounce = 28.349523125D
+        Dim lmp = #1/2/2023#
+        Dim p As New Pregnancy With {.LMP = lmp, .LatestEDD = lmp.AddDays(280), .PrePregnancyWeightInGrams = 1900D * ounce}
+        DataServices.InMemoryDataService.Keep(p, New Woman With {.ID = 9431})
+        Dim at14 As New WomanAnthropometricContact With {.WomanID = 9431, .Pregnancy = p, .MeasurementDate = lmp.AddDays(98), .Weight = New Weight(MeasurementType.Metric, 2000D * ounce)}
+        Dim at20 As New WomanAnthropometricContact With {.WomanID = 9431, .Pregnancy = p, .MeasurementDate = lmp.AddDays(140), .Weight = New Weight(MeasurementType.Metric, 2120D * ounce)}
+        DataServices.InMemoryDataService.Keep(New WomanAnthropometricContactHistoryItem(at20), New WomanAnthropometricContactHistoryItem(at14))
+        ' Week 30: 240 oz over the 16 weeks since week 14 = 15 oz a week (from week 20: 120 / 10 = 12).
+        Dim at30 As New WomanAnthropometricContact With {.WomanID = 9431, .Pregnancy = p, .MeasurementDate = lmp.AddDays(210), .Weight = New Weight(MeasurementType.Metric, 2240D * ounce)}
+        Assert.Equal(15D, Math.Round(at30.PerWeekWeightGain1.TotalWeightInOunces, 3))
+    End Sub
+
     ' ---- A15, A16 range validation ----
 
     <Theory>
