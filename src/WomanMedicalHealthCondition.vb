@@ -46,8 +46,8 @@ Partial Public Class WomanMedicalHealthCondition
         Set(ByVal value As Pregnancy)
 
             If (value IsNot Nothing) Then
-                ' Only the ID is stored. A pregnancy already held is kept and returned by the
-                ' getter.
+                ' The pregnancy and its ID are both stored, so the getter returns this pregnancy.
+                Me.m_Pregnancy = value
                 Me.PregnancyID = value.ID
             Else
                 Throw New ArgumentException()
@@ -74,8 +74,8 @@ Partial Public Class WomanMedicalHealthCondition
 
             If (value IsNot Nothing) Then
 
-                ' Only the ID is stored. A condition already held is kept and returned by the
-                ' getter.
+                ' The condition and its ID are both stored, so the getter returns this condition.
+                Me.m_HealthCondition = value
                 Me.HealthConditionID = value.ID
 
             Else
@@ -115,9 +115,10 @@ Partial Public Class WomanMedicalHealthCondition
     End Sub
 
     Public Sub New(HealthCondition As HealthCondition)
-        ' HealthCondition must not be Nothing. HealthConditionID stays at its default; only the
-        ' object and its comment thread ID are copied.
+        ' HealthCondition must not be Nothing. The object, its ID and its comment thread ID are
+        ' copied.
         Me.m_HealthCondition = HealthCondition
+        Me.HealthConditionID = HealthCondition.ID
         Me.CommentThreadID = HealthCondition.CommentThreadID
     End Sub
 
