@@ -16,6 +16,7 @@ Imports System.Runtime.Serialization
       ' The link cannot be cleared with Nothing.
       If value IsNot Nothing Then
         PregnancyID = value.ID
+        m_Pregnancy = value
       Else
         Throw New ArgumentException()
       End If
@@ -31,6 +32,7 @@ Imports System.Runtime.Serialization
     Set(value As Lookup.HealthCondition)
       If value IsNot Nothing Then
         HealthConditionID = value.ID
+        m_HealthCondition = value
       Else
         Throw New ArgumentException()
       End If
@@ -60,6 +62,7 @@ Imports System.Runtime.Serialization
   End Sub
   Public Sub New(HealthCondition As Lookup.HealthCondition)
     m_HealthCondition = HealthCondition
+    HealthConditionID = HealthCondition.ID
     Me.CommentThreadID = HealthCondition.CommentThreadID
   End Sub
 
