@@ -290,10 +290,12 @@ Public Class ChildSocialContact
             .IsParticipantLimitedInAbilityToFeed = Me.IsParticipantLimitedInAbilityToFeed
 
             If (Not Me.ScannedDocuments Is Nothing) Then
-                ' Each document must be a ContactScannedDocument, or the cast throws. Calling this
-                ' twice on the same target adds the documents twice.
+                ' Each document must be a ContactScannedDocument, or the cast throws. Documents the
+                ' target already holds are not added twice.
                 For Each scandocument As Tormevo.Model.ContactScannedDocument In Me.ScannedDocuments
-                    .ScannedDocuments.Add(scandocument)
+                    If Not .ScannedDocuments.Contains(scandocument) Then
+                        .ScannedDocuments.Add(scandocument)
+                    End If
                 Next
             End If
 

@@ -75,8 +75,10 @@ Partial Public Class WomanSocialContact
 			.LastModifiedByAppUserID = Me.LastModifiedByAppUserID
 			.LastModifiedDate = Me.LastModifiedDate
 			.WomanID = Me.WomanID
-			' Throws if Me.Woman is Nothing, for example when WomanID is 0 and nothing is cached.
-			.Woman = Me.Woman
+			' Skipped if Me.Woman is Nothing, for example when WomanID is 0 and nothing is cached.
+			If Me.Woman IsNot Nothing Then
+				.Woman = Me.Woman
+			End If
 			.IsDietarySupplementTakenDuringPregnancy = Me.IsDietarySupplementTakenDuringPregnancy
 			' The target's lock flag was just copied from Me, so this tests the source's lock
 			' state.
@@ -92,8 +94,10 @@ Partial Public Class WomanSocialContact
 			If Me.ScannedDocuments IsNot Nothing Then
 				For Each scannedDoc As ContactScannedDocument In Me.ScannedDocuments
 					' Appends the same document instances, so documents the target already holds
-					' are kept.
-					.ScannedDocuments.Add(scannedDoc)
+					' are kept and not added twice.
+					If Not .ScannedDocuments.Contains(scannedDoc) Then
+						.ScannedDocuments.Add(scannedDoc)
+					End If
 				Next
 			End If
 		End With
