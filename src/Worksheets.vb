@@ -399,6 +399,7 @@ Public Class Worksheets
         headerParagraph.Add(New Chunk(" " + vbLf, New Font(Font.HELVETICA, 10)))
         bhead.Add(headerParagraph)
 
+        headerParagraph = New Paragraph
         headerParagraph.Add(New Chunk(Vendor.Name + vbLf, New Font(Font.HELVETICA, 14)))
         headerParagraph.SetAlignment("Center")
         bhead.Add(headerParagraph)

@@ -116,6 +116,23 @@ Public Class AreaM_ReportTests
         Assert.Contains("Cost Containment", text)
     End Sub
 
+    ' M19: price-survey worksheet, whose running page header starts on page 2
+    <Fact>
+    Public Sub PriceSurveyPageHeaderHasItsBlankLineAndVendorNameOnce()
+        Dim vendor As New Vendor With {.ID = 880180, .Name = "LM Header Market", .VendorStoreType = New Lookup.VendorStoreType With {.Name = "LM store"}}
+        DataServices.InMemoryDataService.Keep(New VendorOperation With {.VendorID = 880180},
+            New VendorAuthorization With {.VendorID = 880180, .VendorAuthorizationStatus = New Lookup.VendorAuthorizationStatus With {.ID = 3, .Name = "LM status"}})
+
+        Dim survey As New PriceSurvey With {.PriceSurveyStatusID = PriceSurvey.PriceSurveyStatuses.Blank, .SurveyDate = #5/6/2024#, .EffectiveDate = #5/6/2024#,
+            .PriceSurveyUpcs = Enumerable.Range(1, 40).Select(Function(i) New PriceSurveyUpc With {.IsRequiredOnPriceSurvey = True}).ToList()}
+        Dim pdf = Worksheets.PrintPriceSurvey(survey, vendor, 1)
+
+        ' Page 2 starts with the running header alone: one blank line, then the vendor name once.
+        Assert.Equal(2, PageCount(pdf))
+        Dim header = PageText(pdf, 2).Split(ChrW(10)).Where(Function(l) l <> "").Take(3).ToArray()
+        Assert.Equal({" ", "LM Header Market", "Applicant ID: A0"}, header)
+    End Sub
+
     ' M10
     <Fact>
     Public Sub OverpaymentTableEndsWithTotalsOfItsRows()
