@@ -124,9 +124,11 @@ Public Class StateAccountingExpenseReport
             ' the same list instance skips the loop.
             If Not value Is m_ScannedDocuments Then
                 m_ScannedDocuments = value
-                For Each scannedDocument As StateAccountingExpenseReportToScannedDocument In m_ScannedDocuments
-                    scannedDocument.StateAccountingExpenseReportID = Me.ID
-                Next
+                If m_ScannedDocuments IsNot Nothing Then
+                    For Each scannedDocument As StateAccountingExpenseReportToScannedDocument In m_ScannedDocuments
+                        scannedDocument.StateAccountingExpenseReportID = Me.ID
+                    Next
+                End If
             End If
         End Set
     End Property
