@@ -346,8 +346,8 @@ Namespace DataServices
         ''' <summary>
         ''' Each argument that names a property of the object (case aside; a list argument such as
         ''' ClinicIDs names ClinicID and matches any of its items) must equal it; arguments that are
-        ''' Nothing or name no property leave the match open. With requireOne, at least one must
-        ''' name a property.
+        ''' Nothing or name no property leave the match open; a nonzero &lt;Type&gt;ID names the object's
+        ''' own ID. With requireOne, at least one must name a property.
         ''' </summary>
         Private Function Matches(o As Object, parameters As ParameterInfo(), args As Object(), requireOne As Boolean) As Boolean
             Dim matched As Integer = 0
@@ -364,6 +364,8 @@ Namespace DataServices
                     Next
                 Else
                     prop = FindProperty(o.GetType(), name)
+                    ' StateAgencyID of a StateAgency, which has no such property, is its own ID; 0 asks for all
+                    If prop Is Nothing AndAlso Not SameValue(value, 0) AndAlso Singulars(o.GetType().Name).Any(Function(n) name.Equals(n & "ID", StringComparison.OrdinalIgnoreCase)) Then prop = FindProperty(o.GetType(), "ID")
                 End If
                 If prop Is Nothing Then Continue For
                 Dim actual = prop.GetValue(o, Nothing)
