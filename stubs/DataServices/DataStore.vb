@@ -339,8 +339,12 @@ Namespace DataServices
         Private Function IsByID(subject As String, parameters As ParameterInfo(), type As Type) As Boolean
             If parameters.Length = 0 OrElse Not IsNumberType(parameters(0).ParameterType) Then Return False
             If subject.EndsWith("ByID", StringComparison.OrdinalIgnoreCase) Then Return True
-            Dim name = ParameterName(parameters(0))
-            Return parameters.Length = 1 AndAlso (name.Equals("ID", StringComparison.OrdinalIgnoreCase) OrElse Singulars(type.Name).Any(Function(n) name.Equals(n & "ID", StringComparison.OrdinalIgnoreCase)))
+            Return parameters.Length = 1 AndAlso NamesOwnID(ParameterName(parameters(0)), type)
+        End Function
+
+        ''' <summary>ID, or &lt;Type&gt;ID (a plural type's singular too), names the object's own ID.</summary>
+        Private Function NamesOwnID(name As String, type As Type) As Boolean
+            Return name.Equals("ID", StringComparison.OrdinalIgnoreCase) OrElse Singulars(type.Name).Any(Function(n) name.Equals(n & "ID", StringComparison.OrdinalIgnoreCase))
         End Function
 
         ''' <summary>
@@ -365,7 +369,7 @@ Namespace DataServices
                 Else
                     prop = FindProperty(o.GetType(), name)
                     ' StateAgencyID of a StateAgency, which has no such property, is its own ID; 0 asks for all
-                    If prop Is Nothing AndAlso Not SameValue(value, 0) AndAlso Singulars(o.GetType().Name).Any(Function(n) name.Equals(n & "ID", StringComparison.OrdinalIgnoreCase)) Then prop = FindProperty(o.GetType(), "ID")
+                    If prop Is Nothing AndAlso Not SameValue(value, 0) AndAlso NamesOwnID(name, o.GetType()) Then prop = FindProperty(o.GetType(), "ID")
                 End If
                 If prop Is Nothing Then Continue For
                 Dim actual = prop.GetValue(o, Nothing)
