@@ -1,5 +1,5 @@
 ''' <summary>
-''' Area A, contacts kept through the data service: blood work (src/BloodworkContact.vb), lead
+''' Contacts kept through the data service: blood work (src/BloodworkContact.vb), lead
 ''' tests (src/LeadTestContact.vb) and risk contacts (src/RiskContact.vb). Individual IDs 91xxx
 ''' belong to these tests.
 ''' </summary>

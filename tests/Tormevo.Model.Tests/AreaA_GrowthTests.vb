@@ -1,7 +1,7 @@
 Imports Tormevo.Framework
 
 ''' <summary>
-''' Area A, pure rules: age (src/Age.vb), WIC category of a child (src/Child.vb), BMI, length and
+''' Pure rules: age (src/Age.vb), WIC category of a child (src/Child.vb), BMI, length and
 ''' weight (src/AnthropometricContact.vb, src/ContactsSummary.vb, src/CalculatorBuilder.vb,
 ''' src/FakeContactClasses.vb), age at a child's measurement and weight gain
 ''' (src/ChildAnthropometricContact*.vb), growth percentiles (src/HCToAge.vb), pregnancy dates and
@@ -13,12 +13,12 @@ Public Class AreaA_GrowthTests
         Return TormevoDate.Today.Date
     End Function
 
-    ''' <summary>Keeps reference rows in the data-service stand-in (the tables behind the cache).</summary>
+    ''' <summary>Keeps reference rows in the in-memory data service (the tables behind the cache).</summary>
     Friend Shared Sub Keep(ParamArray items As Object())
         DataServices.InMemoryDataService.Keep(items)
     End Sub
 
-    ' ---- A1 Age ----
+    ' ---- Age ----
 
     <Fact>
     Public Sub AgeAtAGivenDate()
@@ -56,7 +56,7 @@ Public Class AreaA_GrowthTests
         Assert.Equal(String.Empty, a.ToString())
     End Sub
 
-    ' ---- A2, A3 infant year and WIC category ----
+    ' ---- Infant year and WIC category ----
 
     <Fact>
     Public Sub DaysInTheInfantYear()
@@ -82,7 +82,7 @@ Public Class AreaA_GrowthTests
         Assert.False(tooOld.IsCategorilyEligible)
     End Sub
 
-    ' ---- A4 BMI ----
+    ' ---- BMI ----
 
     <Fact>
     Public Sub BMIFromHeightAndWeight()
@@ -102,7 +102,7 @@ Public Class AreaA_GrowthTests
         Assert.Equal(15.3D, summary.BMI)
     End Sub
 
-    ' ---- A5 Length ----
+    ' ---- Length ----
 
     <Fact>
     Public Sub LengthInFeetInchesAndEighths()
@@ -127,7 +127,7 @@ Public Class AreaA_GrowthTests
         Assert.Throws(Of Tormevo.Framework.Exceptions.InvalidDimensionException)(Function() New Length(MeasurementType.Standard, 5, -1D))
     End Sub
 
-    ' ---- A6 Weight ----
+    ' ---- Weight ----
 
     <Fact>
     Public Sub WeightInPoundsOuncesAndKilograms()
@@ -149,7 +149,7 @@ Public Class AreaA_GrowthTests
         Assert.Throws(Of Tormevo.Framework.Exceptions.InvalidDimensionException)(Function() New Weight(MeasurementType.Metric, 3, -1))
     End Sub
 
-    ' ---- A7 growth percentile of a child's weight ----
+    ' ---- Growth percentile of a child's weight ----
 
     <Fact>
     Public Sub WeightForAgePercentileOfAChild()
@@ -168,7 +168,7 @@ Public Class AreaA_GrowthTests
         Assert.Equal(0D, c.WeightToAgePercentile)
     End Sub
 
-    ' ---- A17 blood-work date ----
+    ' ---- Blood-work date ----
 
     <Fact>
     Public Sub ChildBloodworkDateMustFollowBirthAndNineMonths()
@@ -186,7 +186,7 @@ Public Class AreaA_GrowthTests
     End Sub
 
 
-    ' ---- A9 age at measurement ----
+    ' ---- Age at measurement ----
 
     <Fact>
     Public Sub AgeAtMeasurementUsesTheContactDateWhenDeferred()
@@ -204,7 +204,7 @@ Public Class AreaA_GrowthTests
         Assert.Equal("2 Yrs, 5 Mos", c.AgeAtMeasurementDisplay)
     End Sub
 
-    ' ---- A10 weight change between contacts ----
+    ' ---- Weight change between contacts ----
 
     <Fact>
     Public Sub ChildWeightGainBetweenTwoContacts()
@@ -220,7 +220,7 @@ Public Class AreaA_GrowthTests
         Assert.Equal(86D, item.ExpectedWeightGain.TotalWeightInGrams)
     End Sub
 
-    ' A10 (slip: the change subtracted whole pounds, so 12.5 lb to 11.0 lb gave 1 lb and 60 kg to 62.5 kg gave 2268 g)
+    ' The change is taken from the total weights, fractions included: 12.5 lb to 11.0 lb loses 24 oz, 60 kg to 62.5 kg gains 2.5 kg
     <Fact>
     Public Sub WeightChangeBetweenContactsTakesTheTotalWeights()
         Dim loss As New ChildAnthropometricContactHistoryItem(
@@ -235,7 +235,7 @@ Public Class AreaA_GrowthTests
         Assert.False(gain.IsIncrementalWeightGainNegative)
     End Sub
 
-    ' ---- A11 growth percentile ----
+    ' ---- Growth percentile ----
 
     <Theory>
     <InlineData(10.0, 50.0)>
@@ -247,7 +247,7 @@ Public Class AreaA_GrowthTests
         Assert.Equal(expected, CDbl(row.GetPercentile(CDec(measurement))), 2)
     End Sub
 
-    ' ---- A21 age categories ----
+    ' ---- Age categories ----
 
     <Theory>
     <InlineData(0, 1)>
@@ -267,7 +267,7 @@ Public Class AreaA_GrowthTests
         Assert.Throws(Of FormatException)(Function() Lookup.AgeCategory.GetAgeCategoryID(-1))
     End Sub
 
-    ' ---- A27, A28 pregnancy dates, weight group, weight gain ----
+    ' ---- Pregnancy dates, weight group, weight gain ----
 
     <Fact>
     Public Sub PregnancyDatesFromDeliveryAndEDD()
@@ -313,7 +313,7 @@ Public Class AreaA_GrowthTests
         Assert.True(p.IsMaternalSmoking)
     End Sub
 
-    ' ---- A39 question order ----
+    ' ---- Question order ----
 
     <Fact>
     Public Sub AssessmentQuestionsAreOrderedDepthFirst()
@@ -325,7 +325,7 @@ Public Class AreaA_GrowthTests
         Assert.Equal(New List(Of Integer) From {9101, 9104, 9103, 9102}, ordered)
     End Sub
 
-    ' ---- A48, A49 operators and month intervals ----
+    ' ---- Operators and month intervals ----
 
     <Theory>
     <InlineData(Lookup.Operator.OperatorName.LESS_THAN, 4, 5, True)>

@@ -1,7 +1,7 @@
 Imports Tormevo.Framework
 
 ''' <summary>
-''' Area A, measurements checked against references: preterm age correction
+''' Measurements checked against references: preterm age correction
 ''' (src/ChildAnthropometricContact.vb), growth tables (src/WeightToGestation.vb, src/CalculatorBuilder.vb),
 ''' a pregnant woman's weight-for-gestation and gain lines (src/WomanAnthropometricContact.vb),
 ''' range validation of measured values (src/WICElementRangeValidation.vb and its result helpers) and
@@ -13,7 +13,7 @@ Public Class AreaA_MeasureTests
         Return TormevoDate.Today.Date
     End Function
 
-    ' ---- A8 preterm age correction ----
+    ' ---- Preterm age correction ----
 
     <Fact>
     Public Sub PretermAgeIsCorrectedUnderTwoYearsUpToTheCutoff()
@@ -46,7 +46,7 @@ Public Class AreaA_MeasureTests
         End Try
     End Sub
 
-    ' ---- A12, A13 weight-for-gestation table and percentile ----
+    ' ---- Weight-for-gestation table and percentile ----
 
     <Fact>
     Public Sub WeightForGestationPercentileOfAPregnantWoman()
@@ -75,7 +75,7 @@ Public Class AreaA_MeasureTests
         Return New WomanAnthropometricContact With {.Pregnancy = p, .MeasurementDate = Today(), .Weight = New Weight(MeasurementType.Metric, grams)}
     End Function
 
-    ' ---- A14 prenatal weight-gain lines ----
+    ' ---- Prenatal weight-gain lines ----
 
     <Theory>
     <InlineData(40, 22.0, 400.0)>
@@ -116,7 +116,7 @@ Public Class AreaA_MeasureTests
         Assert.Equal(15D, Math.Round(at30.PerWeekWeightGain1.TotalWeightInOunces, 3))
     End Sub
 
-    ' ---- A15, A16 range validation ----
+    ' ---- Range validation ----
 
     <Theory>
     <InlineData(5, WICElementValidationResult.Valid, 0)>
@@ -181,7 +181,7 @@ Public Class AreaA_MeasureTests
         End SyncLock
     End Sub
 
-    ' ---- A18, A20 anemia cut-off with the altitude adjustment ----
+    ' ---- Anemia cut-off with the altitude adjustment ----
 
     <Fact>
     Public Sub AnemiaCutOffOfAPregnantWomanWithTheAltitudeAdjustment()

@@ -1,7 +1,7 @@
 Imports Tormevo.Framework
 
 ''' <summary>
-''' Area A, a person's contacts kept through the data service: immunization
+''' A person's contacts kept through the data service: immunization
 ''' (src/ImmunizationContact.vb, src/ImmunizationMessage.vb), a child's anthropometric contacts and
 ''' outcome link (src/Child.vb), a woman's contacts (src/Woman.vb), family-assessment and dietary
 ''' contacts (src/FamilyAssessmentContact.vb, src/DietaryContact.vb). IDs 44xxx.
@@ -16,7 +16,7 @@ Public Class AreaA_PeopleTests
         DataServices.InMemoryDataService.Keep(items)
     End Sub
 
-    ' ---- A23 immunization ----
+    ' ---- Immunization ----
 
     <Fact>
     Public Sub ImmunizationContactIsSavedAndReadBackWithThePersonsMessages()
@@ -33,7 +33,7 @@ Public Class AreaA_PeopleTests
         Assert.Equal("C1", ImmunizationMessage.GetImmunizationMessage(mine.ID).ControlID)
     End Sub
 
-    ' ---- A24 a child's anthropometric contacts and outcome ----
+    ' ---- A child's anthropometric contacts and outcome ----
 
     <Fact>
     Public Sub ChildAnthropometricHistoryPointsBackAtTheChild()
@@ -68,7 +68,7 @@ Public Class AreaA_PeopleTests
         Assert.Equal(0, kid.WeeksOfGestation)
     End Sub
 
-    ' ---- A25 a woman's contacts ----
+    ' ---- A woman's contacts ----
 
     <Fact>
     Public Sub WomanContactsAreSavedListedAndDeleted()
@@ -91,7 +91,7 @@ Public Class AreaA_PeopleTests
         Assert.Empty(LeadTestContact.GetAllLeadTestContacts(44301))
     End Sub
 
-    ' ---- A37 family-assessment and dietary contacts ----
+    ' ---- Family-assessment and dietary contacts ----
 
     <Fact>
     Public Sub FamilyAssessmentAnswersTakeTheSavedIDAndAreCopiedWithoutIt()

@@ -1,7 +1,7 @@
 Imports Tormevo.Framework
 
 ''' <summary>
-''' Area A, a woman's pregnancies (src/Woman.vb), their outcomes, conditions and medications
+''' A woman's pregnancies (src/Woman.vb), their outcomes, conditions and medications
 ''' (src/Pregnancy.vb, src/PregnancyOutcome.vb) and the automatic mother-infant link of a saved
 ''' family (PregnancyOutcome.ConnectChild/ConnectWoman). IDs 445xx-446xx.
 ''' </summary>
@@ -19,7 +19,7 @@ Public Class AreaA_PregnancyTests
         Return outcomes.Select(Function(o) o.ID).OrderBy(Function(i) i).ToArray()
     End Function
 
-    ' ---- A26 a woman's pregnancies ----
+    ' ---- A woman's pregnancies ----
 
     <Fact>
     Public Sub PregnanciesAreAddedWithTheirPartsAndOnlyDeliveredOnesMakeTheHistory()
@@ -69,7 +69,7 @@ Public Class AreaA_PregnancyTests
         Assert.Equal(IDs({first, added}), IDs(PregnancyOutcome.GetPregnancyOutcomesByPregnancyID(pregnancy.ID)))
     End Sub
 
-    ' ---- A30 outcomes, conditions, medications ----
+    ' ---- Outcomes, conditions, medications ----
 
     <Fact>
     Public Sub OutcomesAreLinkedUnlinkedAndClearedFromASavedPregnancy()
@@ -167,7 +167,7 @@ Public Class AreaA_PregnancyTests
         Assert.False(source.IsTotalWeightGainNegative)
     End Sub
 
-    ' ---- A31 auto-link of mother and infants in a saved family ----
+    ' ---- Auto-link of mother and infants in a saved family ----
 
     <Fact>
     Public Sub InfantsBornTogetherAreLinkedToTheMothersPregnancy()

@@ -1,13 +1,13 @@
 Imports Tormevo.Framework
 
 ''' <summary>
-''' Area A, records kept through the data service: EDD history (src/EDDHistory.vb), breastfeeding
+''' Records kept through the data service: EDD history (src/EDDHistory.vb), breastfeeding
 ''' contacts (src/BreastFeedingContact.vb), social contacts (src/ChildSocialContact.vb,
 ''' src/WomanSocialContact.vb) and pregnancy outcomes (src/PregnancyOutcome.vb). IDs 95xxx.
 ''' </summary>
 Public Class AreaA_RecordsTests
 
-    ' ---- A33 EDD history ----
+    ' ---- EDD history ----
 
     <Fact>
     Public Sub EDDHistoryIsRecordedAndRead()
@@ -19,7 +19,7 @@ Public Class AreaA_RecordsTests
         Assert.Empty(EDDHistory.GetEDDHistory(95002))
     End Sub
 
-    ' ---- A34 breastfeeding contacts ----
+    ' ---- Breastfeeding contacts ----
 
     <Fact>
     Public Sub BreastfeedingContactIsSavedLoadedAndGetsComplications()
@@ -36,7 +36,7 @@ Public Class AreaA_RecordsTests
         Assert.Equal(7, complication.BreastFeedingComplicationID)
     End Sub
 
-    ' ---- A35, A36 social contacts ----
+    ' ---- Social contacts ----
 
     <Fact>
     Public Sub ChildSocialFlagsComeFromTheFamilyAndTheChild()
@@ -64,7 +64,7 @@ Public Class AreaA_RecordsTests
         Assert.Equal(95031, kept.WomanID)
     End Sub
 
-    ' ---- A32 outcomes of a pregnancy ----
+    ' ---- Outcomes of a pregnancy ----
 
     <Fact>
     Public Sub OutcomesAreFoundByTheirPregnancy()
@@ -74,7 +74,7 @@ Public Class AreaA_RecordsTests
         Assert.Equal(39, Assert.Single(PregnancyOutcome.GetPregnancyOutcomesByPregnancyID(95041)).WeeksGestation)
     End Sub
 
-    ' ---- A29 certification tied to a pregnancy ----
+    ' ---- Certification tied to a pregnancy ----
 
     <Fact>
     Public Sub ActiveCertificationTiedToThisPregnancy()
@@ -94,7 +94,7 @@ Public Class AreaA_RecordsTests
         Assert.False(unsaved.IsWomanCertifiedWithMyID)
     End Sub
 
-    ' ---- A38 answer and question filters ----
+    ' ---- Answer and question filters ----
 
     <Fact>
     Public Sub AssessmentAnswersAndQuestionsAreFiltered()

@@ -1,7 +1,7 @@
 Imports Tormevo.Framework
 
 ''' <summary>
-''' Area A, the nutrition-risk engine (src/RiskFactorAssignmentEngine*.vb) and risk codes
+''' The nutrition-risk engine (src/RiskFactorAssignmentEngine*.vb) and risk codes
 ''' (src/RiskCode.vb, src/RiskContact.vb). RiskSetup keeps a small catalogue of risk codes,
 ''' thresholds and factors (IDs 93xx) and hands them to the engine; the people are made by each
 ''' test (ID 0, so their application is the one the test gives).
@@ -26,7 +26,7 @@ Public Class AreaA_RiskTests
         Return factors.Select(Function(f) f.RiskCode.Code).OrderBy(Function(c) c).ToList()
     End Function
 
-    ' ---- A47 finding factors ----
+    ' ---- Finding factors ----
 
     <Fact>
     Public Sub RiskFactorsAreFoundByCodeCategoryAgeAndAssignment()
@@ -41,7 +41,7 @@ Public Class AreaA_RiskTests
         Assert.Empty(RiskFactorAssignmentEngine.GetRiskFactors("T47", "2", 30, 5, False))
     End Sub
 
-    ' ---- A41 biochemical ----
+    ' ---- Biochemical ----
 
     <Theory>
     <InlineData(5.0, -2, True)>
@@ -60,7 +60,7 @@ Public Class AreaA_RiskTests
         Assert.Throws(Of ArgumentException)(Function() Engine().AssignBioChemicalRiskFactors(Nothing, False))
     End Sub
 
-    ' ---- A41/A18 low Hct or Hb of a pregnant woman within the cutoff days ----
+    ' ---- Low Hct or Hb of a pregnant woman within the cutoff days ----
 
     <Fact>
     Public Sub LowHematocritOfAPregnantWomanCountsOnlyWithinTheCutoffDays()
@@ -76,7 +76,7 @@ Public Class AreaA_RiskTests
         Assert.Empty(Engine().AssignBioChemicalRiskFactors(woman, False))
     End Sub
 
-    ' ---- A42 stillbirth by birth weight (pounds and ounces) ----
+    ' ---- Stillbirth by birth weight (pounds and ounces) ----
 
     <Theory>
     <InlineData(5, 0, True)>
@@ -92,7 +92,7 @@ Public Class AreaA_RiskTests
         Assert.Equal(expected, Codes(Engine().AssignClinicalOrMedicalRiskFactors(woman, False)).Contains("321"))
     End Sub
 
-    ' ---- A42 clinical and obstetric history ----
+    ' ---- Clinical and obstetric history ----
 
     <Fact>
     Public Sub YoungAgeAtConceptionOfAPregnantWoman()
@@ -108,7 +108,7 @@ Public Class AreaA_RiskTests
         Assert.Empty(Engine().AssignClinicalOrMedicalRiskFactors(young, False))
     End Sub
 
-    ' ---- A44 household and social ----
+    ' ---- Household and social ----
 
     <Fact>
     Public Sub FosterCareAndAbuseOfAChild()
@@ -134,7 +134,7 @@ Public Class AreaA_RiskTests
         Assert.Empty(Engine().AssignOtherRiskFactors(woman, False))
     End Sub
 
-    ' ---- A45 high risk ----
+    ' ---- High risk ----
 
     <Fact>
     Public Sub HighRiskFactorsAmongTheAssignedOnes()
@@ -147,7 +147,7 @@ Public Class AreaA_RiskTests
         Assert.Throws(Of ArgumentException)(Function() Engine().FindHighRiskFactors(Nothing, False, New List(Of RiskFactor)))
     End Sub
 
-    ' ---- A40 anthropometric ----
+    ' ---- Anthropometric ----
 
     <Fact>
     Public Sub LowBirthWeightOfAChild()
@@ -159,7 +159,7 @@ Public Class AreaA_RiskTests
         Assert.Empty(Engine().AssignAnthropometricRiskFactors(kid, False))
     End Sub
 
-    ' ---- A43 dietary and health conditions ----
+    ' ---- Dietary and health conditions ----
 
     <Fact>
     Public Sub DietaryAndHealthConditionFactorsOfAChild()
@@ -175,7 +175,7 @@ Public Class AreaA_RiskTests
         Assert.Empty(Engine().AssignDietaryRiskFactors(woman, False))
     End Sub
 
-    ' ---- A46 category change ----
+    ' ---- Category change ----
 
     <Fact>
     Public Sub RiskContactFollowsABreastfeedingWomanWhoStops()
@@ -192,7 +192,7 @@ Public Class AreaA_RiskTests
         Assert.Null(Engine().GetTranslatedRiskContactIDForNewWICCategory(WicCategory.N, WicCategory.P, current, False, priority))
     End Sub
 
-    ' ---- A51 factors staff may pick; presumptive factor ----
+    ' ---- Factors staff may pick; presumptive factor ----
 
     <Fact>
     Public Sub ManualFactorsOfACategoryAndThePresumptiveOne()
@@ -203,7 +203,7 @@ Public Class AreaA_RiskTests
         Assert.Equal("503", RiskContact.GetPresumptiveRiskFactor().RiskCode.Code)
     End Sub
 
-    ' ---- A54 risk code text ----
+    ' ---- Risk code text ----
 
     <Fact>
     Public Sub RiskCodeDisplayAndCarePlanText()
