@@ -1,4 +1,4 @@
-''' <summary>Area B (wave 2): applications, their contacts and statuses; a person's category, flags and records.</summary>
+''' <summary>Applications, their contacts and statuses; a person's category, flags and records.</summary>
 Public Class AreaB_ApplicationTests
 
     Private Shared Function NewApplication() As Application
@@ -10,7 +10,6 @@ Public Class AreaB_ApplicationTests
         Return New Lookup.WICCategory With {.ID = 85000 + Asc(code), .CategoryCode = code}
     End Function
 
-    ' B1
     <Fact>
     Public Sub ANewFamilyNeedsVoterRegistrationFromAnAdultGuardian()
         Dim fam As New Family With {.lkResidenceProofID = 2, .MigrantStatus = New Lookup.MigrantStatus}
@@ -34,7 +33,6 @@ Public Class AreaB_ApplicationTests
         Assert.Equal(CInt(Contact_Status.Valid), app.NewFamilyContactStatus("Family"))
     End Sub
 
-    ' B2
     <Fact>
     Public Sub BloodworkRelinksTheNewestRecentSampleOfAToddler()
         SystemConfiguration.Current.RequireBiochemical = True
@@ -68,7 +66,6 @@ Public Class AreaB_ApplicationTests
         Assert.Equal(Contact_Status.NotRequired, Application.ProcessBiochemical(womansApp, woman, Nothing, Nothing, True, New List(Of Certification)))
     End Sub
 
-    ' B4
     <Fact>
     Public Sub ContactsAreLinkedOnlyWhenTheyBelongToTheSamePerson()
         Dim app = NewApplication()
@@ -82,7 +79,6 @@ Public Class AreaB_ApplicationTests
         Assert.Null(app.AnthropometricContactID)
     End Sub
 
-    ' B5
     <Fact>
     Public Sub AnApplicationIsSavedAndIneligibilityNeedsAReasonAndAUser()
         Dim app = NewApplication()
@@ -96,7 +92,6 @@ Public Class AreaB_ApplicationTests
         Assert.True(app.UpdateApplicationAsInEligible())
     End Sub
 
-    ' B6
     <Fact>
     Public Sub ACopiedApplicationKeepsItsKeyLinksAndCategory()
         Dim app = NewApplication()
@@ -113,7 +108,6 @@ Public Class AreaB_ApplicationTests
         Assert.Null(copy.lkInEligibilityReasonID)
     End Sub
 
-    ' B24
     <Fact>
     Public Sub AChildsCategoryAtADateIsInfantInItsFirstYear()
         Dim born = TormevoDate.Today.AddYears(-2).AddDays(-10)
@@ -126,7 +120,6 @@ Public Class AreaB_ApplicationTests
         Assert.Equal(w.WicCategory, w.GetWICCategory(born))
     End Sub
 
-    ' B26
     <Fact>
     Public Sub FamilyStatusesFlagAPersonAsHomelessOrMigrant()
         Dim fam As New Family With {.MigrantStatus = New Lookup.MigrantStatus}
@@ -138,7 +131,6 @@ Public Class AreaB_ApplicationTests
         Assert.False(c.IsHighRisk)
     End Sub
 
-    ' B28
     <Fact>
     Public Sub APersonsApplicationsAreFoundAndADeathDateIsKept()
         Dim app = NewApplication()

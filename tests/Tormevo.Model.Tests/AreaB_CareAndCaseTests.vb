@@ -1,7 +1,6 @@
-''' <summary>Area B (wave 2): case files, transfers, persons, scans and signatures, care plans, referrals.</summary>
+''' <summary>Case files, transfers, persons, scans and signatures, care plans, referrals.</summary>
 Public Class AreaB_CareAndCaseTests
 
-    ' B9
     <Fact>
     Public Sub ATerminationIsSavedAndGetsItsID()
         Dim t As New CertificationTermination With {.CertificationID = 84001, .TerminationReasonID = 3, .TerminationDate = #5/1/2091#}
@@ -10,7 +9,6 @@ Public Class AreaB_CareAndCaseTests
         Assert.Equal(id, t.ID)
     End Sub
 
-    ' B47
     <Fact>
     Public Sub AnOtherStateParticipantTakesTheKeyTheServiceGivesAndIsDeletedByState()
         Dim p As New OtherStateParticipant With {.StateAbbreviation = "Q8", .ParticipantId = "OS-84002", .FirstName = "Ola"}
@@ -21,7 +19,6 @@ Public Class AreaB_CareAndCaseTests
         Assert.True(p.ID > 0)
     End Sub
 
-    ' B49
     <Fact>
     Public Sub AVocTransferLogIsFoundByPersonAndAClinicTransferByFamily()
         Dim voc As New TransferLogVOC With {.IndividualID = 84003, .CertificationID = 84903, .IsTransferOutOfState = True}
@@ -35,7 +32,6 @@ Public Class AreaB_CareAndCaseTests
         Assert.Null(New TransferLogClinic().GetFamilyTransferClinic(84999))
     End Sub
 
-    ' B51
     <Fact>
     Public Sub APersonIsSavedAndFoundByID()
         Dim p As New Person With {.FirstName = "Pia", .LastName = "Area84005"}
@@ -44,7 +40,6 @@ Public Class AreaB_CareAndCaseTests
         Assert.Equal("Area84005", Person.GetPersonByID(id).LastName)
     End Sub
 
-    ' B53
     <Fact>
     Public Sub ASignatureSplitsItsUncPathAndSavesItsID()
         Dim s As New Signature With {.ServerFilePath = "\\srv\share\sig84006.png", .StaffID = 84006}
@@ -67,7 +62,6 @@ Public Class AreaB_CareAndCaseTests
         Assert.Equal(id, d.ID)
     End Sub
 
-    ' B63
     <Fact>
     Public Sub CaseFilesAreSearchedByNumberAndScansPointAtTheirFile()
         Keep(New CaseFile With {.CaseFileNumber = "CF-84008", .WICID = "W84008"})
@@ -82,7 +76,6 @@ Public Class AreaB_CareAndCaseTests
         Assert.Empty(found.ScannedDocuments)
     End Sub
 
-    ' B64
     <Fact>
     Public Sub CaseInvestigationsAndSanctionsAreSavedWithIDs()
         Dim inv As New CaseInvestigation With {.CaseFileID = 84009}
@@ -95,7 +88,6 @@ Public Class AreaB_CareAndCaseTests
         Assert.Equal(id, sanction.ID)
     End Sub
 
-    ' B66
     <Fact>
     Public Sub CarePlanGoalsAndAssignmentsAreSavedAndListed()
         Dim goal As New CarePlanGoal With {.Name = "Area84010 goal", .FamilyID = 84010}
@@ -124,7 +116,6 @@ Public Class AreaB_CareAndCaseTests
         Assert.Equal(0, copy.CarePlanGoalOutcomeID)
     End Sub
 
-    ' B69
     <Fact>
     Public Sub PeerCounselingContactsAreSavedAndListedByPerson()
         Dim c As New BreastFeedingPeerCounseling With {.IndividualID = 84012, .ContactDate = #2/2/2091#}
@@ -133,7 +124,6 @@ Public Class AreaB_CareAndCaseTests
         Assert.Equal(#2/2/2091#, Assert.Single(BreastFeedingPeerCounseling.GetBreastFeedingPeerCounselingContacts(84012)).ContactDate.Value)
     End Sub
 
-    ' B71
     <Fact>
     Public Sub NutritionTopicsComeFromTheCachedListAndAnUnknownIDThrows()
         Keep(New NutritionEducationTopic With {.ID = 84013})
@@ -141,7 +131,6 @@ Public Class AreaB_CareAndCaseTests
         Assert.Throws(Of InvalidOperationException)(Function() NutritionEducationTopic.GetNutritionEducationTopicByID(-84013))
     End Sub
 
-    ' B72
     <Fact>
     Public Sub AReferralDetailPointsBackToItsContactAndHistoryIsByPerson()
         Dim rc As New ReferralContact With {.IndividualID = 84014}
@@ -154,7 +143,6 @@ Public Class AreaB_CareAndCaseTests
         Assert.Single(ReferralContact.GetFamilyReferralHistory(New List(Of Integer) From {84014}))
     End Sub
 
-    ' B73
     <Fact>
     Public Sub AReferralOrganizationIsSavedAndFoundAgain()
         Dim org As New Organization With {.Name = "Area84015 Pantry", .PhysicalAddressID = 0}
@@ -163,7 +151,6 @@ Public Class AreaB_CareAndCaseTests
         Assert.Equal("Area84015 Pantry", Organization.GetOrganization(org.ID).Name)
     End Sub
 
-    ' B68
     <Fact>
     Public Sub TheJournalListsAPersonsActivitiesAndFetchesTheirDetailByID()
         Keep(New JournalTransactionHistory With {.IndividualID = 84016, .ActivityDescription = "Area84016 referral"})
@@ -175,7 +162,6 @@ Public Class AreaB_CareAndCaseTests
         Assert.Equal(84017, journal.GetTransferLogClinicInformation(move.ID).FamilyID)
     End Sub
 
-    ' B29
     <Fact>
     Public Sub FormulaIssuancesAreListedForTheGivenClinics()
         Keep(New Participation With {.IndividualID = 84018, .ClinicID = 84918})

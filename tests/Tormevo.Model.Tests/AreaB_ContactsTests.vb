@@ -1,7 +1,6 @@
-''' <summary>Area B (wave 2): income re-creation, contact scans, participation timing, nutrition education, CNDS history.</summary>
+''' <summary>Income re-creation, contact scans, participation timing, nutrition education, CNDS history.</summary>
 Public Class AreaB_ContactsTests
 
-    ' B17
     <Fact>
     Public Sub AFamilyTransferSavesACopyWithoutTheMovedPeoplesAdjuncts()
         Dim c As New IncomeContact With {.FamilyID = 87001, .FamilyCount = 4, .ContactDate = #1/1/2090#}
@@ -18,7 +17,6 @@ Public Class AreaB_ContactsTests
         Assert.Equal(2, c.AdjunctDetails.Count)
     End Sub
 
-    ' B54
     <Fact>
     Public Sub AScanAttachedToAContactPointsBackToIt()
         Dim contact As New BloodworkContact With {.ID = 87004}
@@ -37,7 +35,6 @@ Public Class AreaB_ContactsTests
         Assert.Equal(87005, issueScan.CustomerServiceIssueID)
     End Sub
 
-    ' B56
     <Fact>
     Public Sub ParticipationPrecedesARecentCertificationOnlyWhenThePersonWasNotCertifiedInTheWindow()
         Dim march As New ParticipationMonth With {.Year = 2093, .Month = 3}
@@ -51,7 +48,6 @@ Public Class AreaB_ContactsTests
         Assert.True(Participation.DetermineIfParticipationPreceedsCertification(person, recent, #3/31/2093#))
     End Sub
 
-    ' B70
     <Fact>
     Public Sub NutritionEducationContactsAreSavedAndFoundByID()
         Dim contact As New NutritionEducationContact With {.WasNutritionEducationOffered = True}
@@ -61,7 +57,6 @@ Public Class AreaB_ContactsTests
         Assert.Same(contact, NutritionEducationContact.GetNutritionEducationContact(id))
     End Sub
 
-    ' B34
     <Fact>
     Public Sub ACrossReferenceRecordsDemographicsBeforeAndAfter()
         Dim t = CndsTransactionHistory.SetCndsTransactionDefaultStatus(New CndsTransactionHistory, "XREF")
@@ -78,7 +73,7 @@ Public Class AreaB_ContactsTests
         Assert.Equal("N87007", t.TargetCndsID)
     End Sub
 
-    ' B34: a person update from a registry record that gives no language
+    ' A person update from a registry record that gives no language
     <Fact>
     Public Sub APersonUpdateWithoutALanguagePreferenceLeavesOnlyTheLanguageEmpty()
         Dim creole As New Lookup.LanguageRead With {.ID = 87908, .Name = "French Creole"}
@@ -92,7 +87,6 @@ Public Class AreaB_ContactsTests
         Assert.Null(t.lkLanguageReadIDAfter)
     End Sub
 
-    ' B32
     <Fact>
     Public Sub ARegistryRefreshKeepsNamesThatDifferOnlyInPunctuationAndTakesTheBirthDate()
         Dim creole As New Lookup.LanguageRead With {.ID = 87908, .Name = "French Creole"}
@@ -111,7 +105,6 @@ Public Class AreaB_ContactsTests
         Assert.Equal(87908, kid.Family.LanguageRead.ID)
     End Sub
 
-    ' B21
     <Fact>
     Public Sub TheWaitListTreeSplitsOnTheGivenRiskScoreAndSkipsInactiveLevels()
         Dim criteria As New WaitOrCallListCriteria With {.RiskScore = 5, .ClinicID = 87009}

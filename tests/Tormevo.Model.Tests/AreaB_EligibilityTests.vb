@@ -1,11 +1,10 @@
-''' <summary>Area B: income, adjunct and Medicaid eligibility, contact validity, participation rules.</summary>
+''' <summary>Income, adjunct and Medicaid eligibility, contact validity, participation rules.</summary>
 Public Class AreaB_EligibilityTests
 
     Private Shared Function Medicaid(individualID As Integer, verified As Boolean) As AdjunctDetail
         Return New AdjunctDetail With {.IndividualID = individualID, .AdjunctProgram = New AdjunctProgram With {.IsMedicaid = True}, .IsVerified = verified}
     End Function
 
-    ' B12
     <Fact>
     Public Sub OneFrequencyIsDividedByItsFactorAndAMixIsAnnual()
         Dim weekly As New IncomeContact
@@ -28,7 +27,6 @@ Public Class AreaB_EligibilityTests
         Assert.Equal(0D, c.TotalIncome)
     End Sub
 
-    ' B13
     <Fact>
     Public Sub IncomeLimitCountsExpectedInfantsAndDecidesEligibility()
         Keep(New IncomeEligibilityAmount With {.FamilySize = 37, .AnnualAmount = 90000D, .MonthlyAmount = 7500D})
@@ -49,7 +47,6 @@ Public Class AreaB_EligibilityTests
         Assert.True(c.IsIncomeEligible)
     End Sub
 
-    ' B14
     <Fact>
     Public Sub AdjunctDetailsAreKeptOncePerPersonAndProgram()
         Dim c As New IncomeContact
@@ -71,7 +68,6 @@ Public Class AreaB_EligibilityTests
         Assert.False(none.IsFamilyEligible)
     End Sub
 
-    ' B15
     <Fact>
     Public Sub IncomeProofsMustBeGivenForEveryLine()
         Dim c As New IncomeContact
@@ -101,7 +97,6 @@ Public Class AreaB_EligibilityTests
         Assert.True(c.IsSelfDeclared)
     End Sub
 
-    ' B11
     <Fact>
     Public Sub MedicaidComesFromAVerifiedAdjunctOfThePerson()
         Dim woman As New Woman With {.ID = 8111}
@@ -113,7 +108,6 @@ Public Class AreaB_EligibilityTests
         Assert.True(Participation.DetermineMedicaid(woman, cert, fam))
     End Sub
 
-    ' B55
     <Fact>
     Public Sub ASecondDelayedParticipationInAMonthIsDisregarded()
         Dim existing As New List(Of Participation) From {New Participation With {.IndividualID = 5, .ParticipationMonthID = 40, .OperationalParticipationMonthID = 40}}
@@ -127,7 +121,6 @@ Public Class AreaB_EligibilityTests
         Assert.False(other.IsDisregarded)
     End Sub
 
-    ' B57
     <Fact>
     Public Sub CountyComesFromThePhysicalAddressBeforeTheMailingOne()
         Dim f As New Family With {.MailingAddress = New Address With {.CountyID = 12}}
@@ -136,7 +129,6 @@ Public Class AreaB_EligibilityTests
         Assert.Equal(7, Participation.DetermineCountyID(f))
     End Sub
 
-    ' B58
     <Fact>
     Public Sub ParticipationsAreDeduplicatedPerPersonAndMonth()
         Dim a As New Participation With {.IndividualID = 7, .OperationalParticipationMonthID = 12}
@@ -146,7 +138,6 @@ Public Class AreaB_EligibilityTests
         Assert.Same(a, distinct(0))
     End Sub
 
-    ' B61
     <Fact>
     Public Sub ALastUseDateCountsForThePreviousMonthUnlessItIsAMonthEnd()
         Dim months As New List(Of ParticipationMonth) From {New ParticipationMonth With {.ID = 1, .Year = 2091, .Month = 2}, New ParticipationMonth With {.ID = 2, .Year = 2091, .Month = 3}}
@@ -163,7 +154,6 @@ Public Class AreaB_EligibilityTests
         Assert.True(march.CompareTo(New ParticipationMonth With {.Year = 2091, .Month = 2}) > 0)
     End Sub
 
-    ' B3
     <Fact>
     Public Sub AnthropometricsStaySixtyDaysAndABloodworkDeferralNeverExpires()
         Keep(New Lookup.ApplicationStatus With {.ID = 1, .Name = "New"})

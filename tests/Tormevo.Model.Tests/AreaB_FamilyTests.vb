@@ -1,7 +1,6 @@
-''' <summary>Area B (wave 2): families kept through the data services, their members, searches and duplicates.</summary>
+''' <summary>Families kept through the data services, their members, searches and duplicates.</summary>
 Public Class AreaB_FamilyTests
 
-    ' B36
     <Fact>
     Public Sub TheOldestWomanLeadsTheFamilyAndTheProxyActivationIsFoundByRole()
         Dim fam As New Family With {.ID = 86001}
@@ -22,7 +21,6 @@ Public Class AreaB_FamilyTests
         Assert.Null(fam.FamilyProxy1)
     End Sub
 
-    ' B37
     <Fact>
     Public Sub ANewFamilyGetsItsIDAndItsAddressesTheirs()
         Dim fam As New Family With {.ParentGuardian1 = New ParentGuardianCareTaker With {.ID = 86903, .FirstName = "Gail"}}
@@ -38,7 +36,6 @@ Public Class AreaB_FamilyTests
         Assert.True(fam.IsMailingAddressDifferent)
     End Sub
 
-    ' B38
     <Fact>
     Public Sub AnAddedChildGetsAnIDAndJoinsTheMemberList()
         Dim fam As New Family With {.ID = 86004}
@@ -51,7 +48,6 @@ Public Class AreaB_FamilyTests
         Assert.Equal("Kid86004", Assert.Single(fam.AllIndividuals).FirstName)
     End Sub
 
-    ' B39
     <Theory>
     <InlineData(5, 12, True)>
     <InlineData(5, 5, False)>
@@ -76,7 +72,6 @@ Public Class AreaB_FamilyTests
         Assert.Same(second, fam.PrimaryTelephone)
     End Sub
 
-    ' B40
     <Fact>
     Public Sub FamiliesAreFoundByIDAndWicID()
         Dim fam As New Family With {.WicId = "W86007"}
@@ -85,7 +80,6 @@ Public Class AreaB_FamilyTests
         Assert.Equal(fam.ID, Family.GetFamily("W86007").ID)
     End Sub
 
-    ' B43
     <Fact>
     Public Sub SearchResultsSortByPaddedWicIDThenParticipantID()
         FamilySearch_Result.SortOrder = SortMethod.WicID
@@ -96,7 +90,6 @@ Public Class AreaB_FamilyTests
         Assert.True(New SortableWicID("5", "2").CompareTo(New SortableWicID("5", "1")) > 0)
     End Sub
 
-    ' B44
     <Fact>
     Public Sub DuplicateLinksAndSeparationsGetTheirIDs()
         Dim link As New DuplicateIndividualLink With {.IndividualID = 86008, .DuplicateIndividualID = 86009}
@@ -109,7 +102,6 @@ Public Class AreaB_FamilyTests
         Assert.Single(DisassociateParticipant.GetAllDisassociateParticipantsByIndividualIDs(New List(Of Integer) From {86008}))
     End Sub
 
-    ' B46
     <Fact>
     Public Sub ADualRowSplitsIntoTwoDetailsAndNoRowsGiveNothing()
         Dim row As New DualParticipationSearchResult With {.IndividualID1 = 86010, .ClinicName1 = "North", .IndividualID2 = 86011, .ClinicName2 = "South"}

@@ -1,6 +1,6 @@
 Imports System.Reflection
 
-''' <summary>Area B helpers: keep objects in the data-service stand-in (InMemoryDataService.Keep).</summary>
+''' <summary>Helpers: keep objects in the in-memory data service (InMemoryDataService.Keep).</summary>
 Friend Module AreaBData
 
     ''' <summary>Keeps lookups and other objects that no contract operation saves.</summary>
@@ -20,10 +20,9 @@ Friend Module AreaBData
 
 End Module
 
-''' <summary>Area B: names, status codes, CNDS codes, phones and family contact data (pure jobs).</summary>
+''' <summary>Names, status codes, CNDS codes, phones and family contact data (pure rules).</summary>
 Public Class AreaB_PeopleTests
 
-    ' B22
     <Fact>
     Public Sub FormatNameUsesTheMiddleInitialWhenThereIsOne()
         Assert.Equal("Ann M. Lee", Individual.FormatName("Ann", "M", "Lee"))
@@ -32,7 +31,6 @@ Public Class AreaB_PeopleTests
         Assert.Equal("Ann", Individual.FormatFirstNameAndMiddleInitial("Ann", Nothing))
     End Sub
 
-    ' B23
     <Theory>
     <InlineData("N", "Applicant")>
     <InlineData("X", "Certification Expired")>
@@ -50,7 +48,6 @@ Public Class AreaB_PeopleTests
         Assert.Null(Individual.GetWICCategoryName("Z"))
     End Sub
 
-    ' B33
     <Fact>
     Public Sub CndsLanguageCodesMapBothWaysAndUnknownIsOther()
         Assert.Equal("SP", CndsPersonHelper.GetLanguageCodeFromNameForCnds("Spanish"))
@@ -59,7 +56,6 @@ Public Class AreaB_PeopleTests
         Assert.Equal("Other", CndsPersonHelper.GetLanguageNameFromCodeForCnds("ZZ"))
     End Sub
 
-    ' B35
     <Fact>
     Public Sub AddingAPrimaryPhoneDemotesThePreviousOne()
         Dim f As New Family
@@ -93,7 +89,6 @@ Public Class AreaB_PeopleTests
         Assert.Same(a, f.MailingAddress)
     End Sub
 
-    ' B50
     <Fact>
     Public Sub PhonesFormatAsUsNumbersAndCopiesCompareEqual()
         Dim p As New Phone With {.ID = 4, .Number = "1-617-555-0100", .IsDoNotCall = True}
@@ -108,7 +103,6 @@ Public Class AreaB_PeopleTests
         Assert.Null(copy)
     End Sub
 
-    ' B25
     <Fact>
     Public Sub AnUnsavedPersonWasNeverCertified()
         Assert.False(New Child().IsEverCertified)

@@ -1,7 +1,6 @@
-''' <summary>Area B: records kept through the data services (wait and call lists, income, case files, participations).</summary>
+''' <summary>Records kept through the data services (wait and call lists, income, case files, participations).</summary>
 Public Class AreaB_RecordsTests
 
-    ' B19
     <Fact>
     Public Sub AWaitListEntryIsSavedAndFoundAgain()
         Dim w As New WaitList With {.IndividualID = 82001, .ClinicID = 8201, .IndividualName = "AreaB Wait"}
@@ -22,7 +21,6 @@ Public Class AreaB_RecordsTests
         Assert.Null(w.Age)
     End Sub
 
-    ' B18
     <Fact>
     Public Sub CallListEntriesAreFoundByClinic()
         Keep(New CallList With {.IndividualID = 82002, .ClinicID = 8202, .IndividualName = "AreaB Call"})
@@ -36,7 +34,6 @@ Public Class AreaB_RecordsTests
         Assert.False(CallListCriteria.IsCallListActive(8209))
     End Sub
 
-    ' B20
     <Fact>
     Public Sub WaitListCriteriaAreSavedAndFoundByID()
         Dim c As New WaitListCriteria With {.ClinicID = 8201, .RiskScore = 17, .EffectiveDate = #1/1/2091#}
@@ -45,7 +42,6 @@ Public Class AreaB_RecordsTests
         Assert.Equal(17, WaitListCriteria.GetWaitListCriteriaByID(id).RiskScore)
     End Sub
 
-    ' B16
     <Fact>
     Public Sub AnIncomeContactIsSavedAndLoadedWithItsLines()
         Dim c As New IncomeContact With {.FamilyID = 82003, .FamilyCount = 3}
@@ -57,7 +53,6 @@ Public Class AreaB_RecordsTests
         Assert.Equal(400D, loaded.TotalIncome)
     End Sub
 
-    ' B8
     <Fact>
     Public Sub ACertificationSignatureIsSavedAndFoundByID()
         Dim s As New CertificationSignature With {.FamilyID = 82004}
@@ -66,7 +61,6 @@ Public Class AreaB_RecordsTests
         Assert.Equal(82004, CertificationSignature.GetCertificationSignaturebyId(s.ID).FamilyID)
     End Sub
 
-    ' B60
     <Fact>
     Public Sub InsertedParticipationsGetIDsAndAreFoundByPerson()
         Dim list As New List(Of Participation) From {New Participation With {.IndividualID = 82005, .ParticipationMonthID = 1}, New Participation With {.IndividualID = 82005, .ParticipationMonthID = 2}}

@@ -1,7 +1,7 @@
-''' <summary>Area B: suspected slips confirmed by a test (IDs 924xx).</summary>
+''' <summary>Blood work that an earlier certification's sample leaves required, and the care plan export of a postpartum woman (IDs 924xx).</summary>
 Public Class AreaB_SlipTests
 
-    ' B2: a toddler's 9-12-month sample that an earlier certification already used means new blood
+    ' A toddler's 9-12-month sample that an earlier certification already used means new blood
     ' work is required, whichever of the certifications used it.
     <Fact>
     Public Sub AnInfantSampleUsedByAnyEarlierCertificationLeavesBloodworkRequired()
@@ -17,8 +17,8 @@ Public Class AreaB_SlipTests
         Assert.Equal(Contact_Status.NotRequired, Application.ProcessBiochemical(app, toddler, Nothing, Nothing, False, New List(Of Certification) From {other}))
     End Sub
 
-    ' B42: a postpartum woman whose pregnancy has no delivery date yet gets no PostPartum element;
-    ' the rest of the care plan is still exported (an empty date made the whole export empty).
+    ' A postpartum woman whose pregnancy has no delivery date yet gets no PostPartum element;
+    ' the rest of the care plan is still exported (an empty date does not empty the whole export).
     <Fact>
     Public Sub ACarePlanIsExportedForAPostpartumWomanWithoutADeliveryDate()
         Dim today = TormevoDate.Today.Date
