@@ -1,13 +1,13 @@
 Imports DataServices
 
 ''' <summary>
-''' Area C: a family's issuance grid (FamilyAggregationHelper, C11) and the recalculation of a
-''' family's remaining benefits after a prescription change or split (UpdateParticipantPrescriptions, C35).
-''' People of C11 have IDs 61xxx, those of C35 63xxx.
+''' A family's issuance grid (FamilyAggregationHelper) and the recalculation of a
+''' family's remaining benefits after a prescription change or split (UpdateParticipantPrescriptions).
+''' People of the grid have IDs 61xxx, those of the recalculation 63xxx.
 ''' </summary>
 Public Class AreaC_FamilyGridTests
 
-    ''' <summary>A prescription of the person kept through the stand-in, its details pointing back at it.</summary>
+    ''' <summary>A prescription of the person kept through the in-memory data service, its details pointing back at it.</summary>
     Private Shared Function KeptRx(individualID As Integer, ParamArray details As FoodPrescriptionDetail()) As FoodPrescription
         Dim rx = AreaCRx(0, details)
         rx.IndividualID = individualID
@@ -71,7 +71,7 @@ Public Class AreaC_FamilyGridTests
         Return String.Join(" ", pfi.FoodIssuanceAggregationList.Select(Function(h) h.FoodSubCategory.FoodCategory.CategoryCode & "=" & h.FoodIssuanceAggregation.Quantity.ToString("0.##", Globalization.CultureInfo.InvariantCulture)))
     End Function
 
-    ' C11: the grid (members x months): who is issued in which month, each month's family totals, and the selection cascade
+    ' The grid (members x months): who is issued in which month, each month's family totals, and the selection cascade
     <Fact>
     Public Sub TheGridIssuesEachMonthToTheSelectedMembersNotYetIssued()
         Dim prepared As List(Of PrepareFoodInstument) = Nothing
@@ -113,7 +113,7 @@ Public Class AreaC_FamilyGridTests
         Assert.Equal("09=2", Quantities(grid.PreparedFoodInstruments(1)))
     End Sub
 
-    ' C11: with a fourth month allowed, month 0 is the extra one and the range moves to 1..3
+    ' With a fourth month allowed, month 0 is the extra one and the range moves to 1..3
     <Fact>
     Public Sub AFourthMonthMovesTheRangeAndKeepsAQuarterlyMemberInTheLastMonth()
         Dim prepared As List(Of PrepareFoodInstument) = Nothing
@@ -142,7 +142,7 @@ Public Class AreaC_FamilyGridTests
         Return amount.Name
     End Function
 
-    ' C11: a breastfeeding mother's prescription against her linked infant's formula (100 oz a month: PBF<50)
+    ' A breastfeeding mother's prescription against her linked infant's formula (100 oz a month: PBF<50)
     <Theory>
     <InlineData(61021, 2, "Dyad Prescription Contradiction Notification", True)>
     <InlineData(61022, 5, "Dyad Prescription Warning", False)>
@@ -187,7 +187,7 @@ Public Class AreaC_FamilyGridTests
         Assert.Equal(If(restricted, "", "09=3"), Quantities(grid.PreparedFoodInstruments(0)))
     End Sub
 
-    ' C35: a benefit split hands the family's balance back out per person, cheese counted in milk equivalents
+    ' A benefit split hands the family's balance back out per person, cheese counted in milk equivalents
     <Fact>
     Public Sub ABenefitSplitDeductsEachPersonsPrescriptionFromTheFamilyBalance()
         Dim milk = Subcat("51"), cheese = Subcat("02")
@@ -212,7 +212,7 @@ Public Class AreaC_FamilyGridTests
         Assert.Equal({5D, 1D}, current.Select(Function(b) b.Quantity).ToArray())
     End Sub
 
-    ' C35: without a changed prescription or a split the current benefits come back as they are
+    ' Without a changed prescription or a split the current benefits come back as they are
     <Fact>
     Public Sub WithoutAChangeTheCurrentBenefitsComeBackAsCopies()
         Dim eggs = Subcat("03")
@@ -229,7 +229,7 @@ Public Class AreaC_FamilyGridTests
         Assert.Equal(CType(5, Integer?), update.UpdatedFoodBenefits(0).AlternateFundingSourceID)
     End Sub
 
-    ' C35: prorating a prescription by a rule (package sizes, formula in whole cases, tiny amounts dropped)
+    ' Prorating a prescription by a rule (package sizes, formula in whole cases, tiny amounts dropped)
     <Fact>
     Public Sub APrescriptionIsProratedDetailByDetail()
         Dim cereal = AreaCSubcat("09"), formula = AreaCSubcat("21", 8D)

@@ -1,7 +1,7 @@
 Imports DataServices
 
 ''' <summary>
-''' Area C (wave 3): who in a family gets food, linked infants, default packages, classification
+''' Who in a family gets food, linked infants, default packages, classification
 ''' rules and the FI search filter. Tests that set Configuration or SystemConfiguration put the old
 ''' values back.
 ''' </summary>
@@ -23,7 +23,6 @@ Public Class AreaC_FoodFamilyTests
         Food.RemoveFoodsForAllSubcategories()
     End Sub
 
-    ' C5
     <Fact>
     Public Sub CategoricallyEligibleChildrenComeFirstAndOthersNeedAnActiveCertification()
         Const familyID = 95101
@@ -65,7 +64,6 @@ Public Class AreaC_FoodFamilyTests
         End Try
     End Sub
 
-    ' C18
     <Fact>
     Public Sub AMothersLinkedInfantsAreHerNonFosterChildrenUpToOneYear()
         Const familyID = 95103
@@ -88,7 +86,6 @@ Public Class AreaC_FoodFamilyTests
         Assert.Empty(FamilyFormulaAmountSummary.GetLinkedInfants(mother.ID, Nothing, Date.Today))
     End Sub
 
-    ' C33
     <Fact>
     Public Sub PrescriptionsByFirstDayToUseComeWithTheirDetails()
         Dim cheese = AreaCSubcat("02")
@@ -100,7 +97,6 @@ Public Class AreaC_FoodFamilyTests
         Assert.Equal(2D, found.Item2.TotalQtyPrescribed(cheese.FoodCategoryID))
     End Sub
 
-    ' C57
     <Fact>
     Public Sub AnIssuanceBatchListsEachFoodInstrumentOnce()
         Dim a As New FoodInstrument With {.SerialNumber = 95105001}, b As New FoodInstrument With {.SerialNumber = 95105002}, c As New FoodInstrument With {.SerialNumber = 95105003}
@@ -111,7 +107,6 @@ Public Class AreaC_FoodFamilyTests
         Assert.Equal({a, b, c}, p.AllFoodInstruments().ToArray())
     End Sub
 
-    ' C66
     <Fact>
     Public Sub TheFISearchQueryHoldsTheFiltersGiven()
         Dim filter = New FoodInstrumentSearchFilter().WithFamily(New Family With {.ID = 4}).WithFamily(New Family With {.ID = 9}).WithIndividual(New Child With {.ID = 7}).WithIssuedCreationStatuses().WithUsageStartingOn(#3/5/2024#).WithUsageEndingOn(#3/5/2024 10:00:00 AM#)
@@ -134,7 +129,6 @@ Public Class AreaC_FoodFamilyTests
         Assert.EndsWith("WHERE P.IsDeleted = 0" & vbCrLf, CType(Nothing, FoodInstrumentSearchFilter).CreateSQLQueryForIndividuals())
     End Sub
 
-    ' C30
     <Fact>
     Public Sub TheDefaultPackageCountsMilkWithItsSubstitutesAndEachOtherFood()
         Const fc = 95106
@@ -157,7 +151,6 @@ Public Class AreaC_FoodFamilyTests
         Assert.Equal(0D, FoodPrescription.DetermineMilkQuantityForDefaultPrescription(95199))
     End Sub
 
-    ' C25, C26
     <Fact>
     Public Sub AnInfantsDefaultPackageSuggestsFormulaUpToTheMaximum()
         Dim fc As New FoodClassification With {.ctWicCategoryID = 4, .ctFormulaGivenAmountID = 3}
@@ -178,7 +171,7 @@ Public Class AreaC_FoodFamilyTests
             rx.ClearDefaultPrescription()
             Assert.Equal(806D, rx.GetDefaultFoodPrescription()(0).InitialQuantity)
 
-            ' C26: the default items at or under their maxima are no medical foods; more, or another count, are.
+            ' The default items at or under their maxima are no medical foods; more, or another count, are.
             rx.SetFoodPrescriptionDetails(New List(Of FoodPrescriptionDetail) From {AreaCRxDetail(formula, 806), AreaCRxDetail(cereal, 24)})
             Assert.False(rx.HasMedicalFoods())
             rx.SetFoodPrescriptionDetails(New List(Of FoodPrescriptionDetail) From {AreaCRxDetail(formula, 807), AreaCRxDetail(cereal, 24)})
@@ -190,7 +183,6 @@ Public Class AreaC_FoodFamilyTests
         End Try
     End Sub
 
-    ' C15
     <Fact>
     Public Sub AnInfantPastElevenMonthsOnThePrescriptionDateIsClassifiedAsAChild()
         Dim saved = Configuration.Current.WICCategories
@@ -219,7 +211,6 @@ Public Class AreaC_FoodFamilyTests
         Assert.Equal(expected, calc.DetermineFormulaGivenAmountBasedOn(ounces, ageCategoryID))
     End Sub
 
-    ' C47
     <Fact>
     Public Sub FIsWithCAPOrdersSentLeaveOutOrdersStillWaiting()
         InMemoryDataService.Keep(New CAPOrderData With {.FoodInstrumentID = 95201, .OrderStatus = "S"},
@@ -236,7 +227,6 @@ Public Class AreaC_FoodFamilyTests
         Assert.NotEqual(0, link.ID)
     End Sub
 
-    ' C45
     <Fact>
     Public Sub ASavedSubcategoryIsFoundAtOnceInTheCachedList()
         Dim known = AreaCSubcat("09", categoryID:=0)
@@ -247,7 +237,6 @@ Public Class AreaC_FoodFamilyTests
         Assert.Equal("AreaC saved cereal", FoodSubcategory.GetFoodSubcategory(s.ID).Description)
     End Sub
 
-    ' C68
     <Fact>
     Public Sub DelayedSignatureRowsAreRegroupedUnderTheirParticipations()
         Dim p1 As New DelayedSignatureParticipation With {.ID = 95301, .IndividualID = 1}, p2 As New DelayedSignatureParticipation With {.ID = 95302, .IndividualID = 2}
@@ -274,7 +263,6 @@ Public Class AreaC_FoodFamilyTests
         Assert.Null(DelayedSignatureParticipation.CreateParticipation(0, New Child, Nothing, 40, Date.Today, New Family))
     End Sub
 
-    ' C12
     <Fact>
     Public Sub EachIssuanceMonthIsLabelledForTheParticipant()
         Dim fc As New FoodClassification With {.ctWicCategoryID = 5}

@@ -1,4 +1,4 @@
-''' <summary>Area C: food instruments, their benefit lines and EBT outcomes (pure jobs).</summary>
+''' <summary>Food instruments, their benefit lines and EBT outcomes (pure rules).</summary>
 Public Class AreaC_FoodInstrumentTests
 
     Private Shared Function FI(id As Integer, serial As Decimal, Optional fdtu As Date? = Nothing, Optional ldtu As Date? = Nothing, Optional status As Integer = 3) As FoodInstrument
@@ -9,7 +9,6 @@ Public Class AreaC_FoodInstrumentTests
         Return New FoodInstrumentDetail With {.FoodSubcategoryID = subcat, .Quantity = qty, .IsOrOptionSelected = orOption, .AlternateFundingSourceID = funding}
     End Function
 
-    ' C50
     <Fact>
     Public Sub SerialNumbersBecomeRanges()
         Dim list = {108D, 101D, 103D, 102D, 107D}.Select(Function(s) FI(0, s)).ToList()
@@ -18,7 +17,6 @@ Public Class AreaC_FoodInstrumentTests
         Assert.Equal("0", FoodInstrument.CreateFINumberString(Nothing))
     End Sub
 
-    ' C59
     <Fact>
     Public Sub RemainingBenefitsAfterATransfer()
         Dim current = FI(0, 1)
@@ -30,7 +28,6 @@ Public Class AreaC_FoodInstrumentTests
         Assert.Equal({5, 6, 7}, rest.Select(Function(d) d.FoodSubcategoryID).ToArray())
     End Sub
 
-    ' C60
     <Fact>
     Public Sub ReasonsThatPreventAVoid()
         Dim past = Date.Today.AddDays(-3)
@@ -70,7 +67,6 @@ Public Class AreaC_FoodInstrumentTests
         Assert.Equal("a or b", FoodInstrument.AppendReasons(New List(Of String) From {"a", "b"}))
     End Sub
 
-    ' C61
     <Fact>
     Public Sub FIsAreOrderedLatestFirstForIssuance()
         Dim a = FI(1, 10, #1/1/2024#, #1/31/2024#)
@@ -100,7 +96,6 @@ Public Class AreaC_FoodInstrumentTests
         Assert.Null(FoodInstrument.GetCurrentMonthFoodInstrument(New List(Of FoodInstrument) From {old}))
     End Sub
 
-    ' C52
     <Fact>
     Public Sub FIsAreAggregatedByLastDateToUse()
         Dim a = FI(0, 1, #1/1/2024#, #1/31/2024#)
@@ -151,7 +146,6 @@ Public Class AreaC_FoodInstrumentTests
         Assert.Equal(3, lines(1).AlternateFundingSourceID)
     End Sub
 
-    ' C75
     <Fact>
     Public Sub PrintListFollowsDisplayOrder()
         Dim p As New PrepareFoodInstument(#3/1/2024#, #3/31/2024#, #2/28/2024#, "P", "F", "L")
@@ -162,7 +156,6 @@ Public Class AreaC_FoodInstrumentTests
         Assert.Equal(522, p.FoodIssuanceAggregationList(0).FoodIssuanceAggregation.FoodSubCategory.ID)
     End Sub
 
-    ' C62
     <Fact>
     Public Sub ANewFIIsBuiltFromBenefitLines()
         Dim s As New FoodSubcategory With {.ID = 531}
@@ -190,7 +183,6 @@ Public Class AreaC_FoodInstrumentTests
         Assert.Equal(4455, f.ParticipationMonthID)
     End Sub
 
-    ' C58
     Private Shared Function Pair(code As String, Optional reason As Integer? = 1) As EBTRequestResponsePair(Of EBTAdjustBenefitsRequest)
         Return New EBTRequestResponsePair(Of EBTAdjustBenefitsRequest)(New EBTAdjustBenefitsRequest With {.BenefitReasonID = reason}, New EBTResponseMessage("AdjustBenefits", code))
     End Function
@@ -221,7 +213,6 @@ Public Class AreaC_FoodInstrumentTests
         Assert.Equal("9999", FoodIssuanceReturnObject.GetEBTErrorCode(New List(Of FoodIssuanceReturnObject) From {first, New FoodIssuanceReturnObject With {.EBTResponses = New List(Of EBTRequestResponsePair(Of EBTAdjustBenefitsRequest)) From {Pair("9999")}}}))
     End Sub
 
-    ' C6
     <Fact>
     Public Sub IssuedFIsAreGroupedPerFosterChildAndFamily()
         Dim mom As New Woman With {.ID = 9101}
@@ -242,7 +233,6 @@ Public Class AreaC_FoodInstrumentTests
         Return New DelayedSignatureFoodInstrumentParticipation With {.DelayedSignatureParticipation = New DelayedSignatureParticipation With {.IndividualID = individualID}, .FoodInstrument = f}
     End Function
 
-    ' C69
     <Fact>
     Public Sub DelayedParticipationsBecomeTransportObjects()
         Dim links = New List(Of DelayedSignatureFoodInstrumentParticipation) From {New DelayedSignatureFoodInstrumentParticipation With {.FoodInstrumentID = 5}}
@@ -252,7 +242,6 @@ Public Class AreaC_FoodInstrumentTests
         Assert.Same(links, t.FIParticipations)
     End Sub
 
-    ' C77
     <Theory>
     <InlineData(1, "Signature Pending")>
     <InlineData(2, "Issued")>
@@ -272,7 +261,6 @@ Public Class AreaC_FoodInstrumentTests
         Assert.Equal({2, 3, 1}, people.Select(Function(p) p.ID).ToArray())
     End Sub
 
-    ' C79
     <Fact>
     Public Sub NTEArithmetic()
         Assert.Equal(2.47D, New NTEPrices With {.OverrideNTE = 1.2345D}.DetermineUPCsPerUnitNTE(2))

@@ -1,6 +1,6 @@
 Imports DataServices
 
-''' <summary>Area C: food subcategories, prescriptions and a family's monthly issuance.</summary>
+''' <summary>Food subcategories, prescriptions and a family's monthly issuance.</summary>
 Friend Module AreaCFood
 
     ''' <summary>A category with the code, not kept (the subcategory holds it): a new ID of its own (so cached lists are not shared between tests), or the ID given (0 lists its subcategories under key 0).</summary>
@@ -12,7 +12,7 @@ Friend Module AreaCFood
     End Function
 
     ''' <summary>
-    ''' A subcategory of the category code, kept through the stand-in (for its own ID) with the
+    ''' A subcategory of the category code, kept through the in-memory data service (for its own ID) with the
     ''' given authorization timeframes (start, end, RFO); by default one open since 2000.
     ''' </summary>
     Public Function AreaCSubcat(code As String, Optional rfo As Decimal? = Nothing, Optional description As String = "AreaC food", Optional timeframes As FoodSubcategoryAuthorization() = Nothing, Optional categoryID As Integer = -1) As FoodSubcategory
@@ -46,7 +46,6 @@ End Module
 
 Public Class AreaC_FoodIssuanceTests
 
-    ' C1
     <Fact>
     Public Sub AFamilysMonthMergesEveryMembersPrescription()
         Dim fdtu = #5/1/2024#, ldtu = #5/31/2024#
@@ -67,7 +66,6 @@ Public Class AreaC_FoodIssuanceTests
         Assert.Equal(3, lines(1).AlternateFundingSourceID)
     End Sub
 
-    ' C2
     <Theory>
     <InlineData("05", 2.5, 0.5, 1.0, False, 1.5)>
     <InlineData("05", 5.0, 0.5, 1.0, False, 2.0)>
@@ -99,7 +97,6 @@ Public Class AreaC_FoodIssuanceTests
         Assert.Equal(2, lines(0).AlternateFundingSourceID)
     End Sub
 
-    ' C4
     <Fact>
     Public Sub FormulaIsReexpressedUnderANewRFO()
         Dim formula = AreaCSubcat("21", timeframes:={AreaCTimeframe(#1/1/2000#, #12/31/2023#, 13D), AreaCTimeframe(#1/1/2024#, Nothing, 12D)})
@@ -117,7 +114,6 @@ Public Class AreaC_FoodIssuanceTests
         Assert.False(changed)
     End Sub
 
-    ' C13
     <Fact>
     Public Sub PrescriptionsAreHeldByFirstDayToUse()
         Dim d = #7/1/2024#
@@ -141,7 +137,6 @@ Public Class AreaC_FoodIssuanceTests
         Assert.False(issuance.HasMedicaidPrescription)
     End Sub
 
-    ' C14
     <Fact>
     Public Sub BenefitDatesFollowTheIssuanceDay()
         Assert.Equal(#4/30/2024#, FamilyIssuanceDay.DetermineIssuanceDay(2024, 4, 31))
@@ -166,7 +161,6 @@ Public Class AreaC_FoodIssuanceTests
         Assert.Equal(9, FamilyIssuanceDay.GetFamilyIssuanceDay(New Family With {.ID = 9302, .IssuanceDay = 0}).IssuanceDay)
     End Sub
 
-    ' C17
     <Theory>
     <InlineData("2023-03-15", "2024-05-14", 13)>
     <InlineData("2023-03-15", "2024-05-15", 14)>
@@ -175,7 +169,6 @@ Public Class AreaC_FoodIssuanceTests
         Assert.Equal(months, New FoodPrescriptionAge(Date.Parse(born), Date.Parse(asOf)).AgeInMonths)
     End Sub
 
-    ' C34
     <Fact>
     Public Sub OrOptionAndAlternateIDsEncodeAndDecode()
         Assert.Equal(-1000042, FoodPrescriptionDetail.DetermineCorrectedFoodSubcategoryIDBasedOnOrOption(42))
@@ -191,7 +184,6 @@ Public Class AreaC_FoodIssuanceTests
         Assert.Equal({"5 3.5", "7 3"}, summed.Select(Function(d) d.FoodSubcategoryID & " " & d.Quantity.ToString(Globalization.CultureInfo.InvariantCulture)).ToArray())
     End Sub
 
-    ' C31
     <Fact>
     Public Sub PrescriptionTotals()
         Dim formulaA = AreaCSubcat("21"), formulaB = AreaCSubcat("31"), milk = AreaCSubcat("51")
@@ -209,7 +201,6 @@ Public Class AreaC_FoodIssuanceTests
         Assert.True(p.IsOnlyOneFormulaPrescribed())
     End Sub
 
-    ' C29
     <Fact>
     Public Sub SubstitutesForMilkEggsAndCash()
         Dim cheese As New FoodSubcategory With {.FoodCategory = AreaCCategory("02"), .CanSubstituteForMilk = True}

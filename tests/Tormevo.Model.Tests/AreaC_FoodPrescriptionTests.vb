@@ -1,7 +1,7 @@
 Imports DataServices
 
 ''' <summary>
-''' Area C: prescriptions, age categories, dyads and the manual FI validator. The tests that set
+''' Prescriptions, age categories, dyads and the manual FI validator. The tests that set
 ''' Configuration.Current.FoodAgeCategories sit in this one class, so they never run side by side.
 ''' </summary>
 Public Class AreaC_FoodPrescriptionTests
@@ -38,7 +38,6 @@ Public Class AreaC_FoodPrescriptionTests
         Return New FoodInstrumentQuantityValidator("AREAC-V1", Date.Today, f).IsValid()
     End Function
 
-    ' C16
     <Fact>
     Public Sub FoodAndFarmersMarketAgeCategoriesFollowTheAgeInMonths()
         Dim savedFM = Configuration.Current.FarmersMarketAgeCategories
@@ -61,7 +60,6 @@ Public Class AreaC_FoodPrescriptionTests
         End Try
     End Sub
 
-    ' C24
     <Fact>
     Public Sub AnInfantsFoodAgeCategoryComesFromTheAgeOnThePrescriptionDate()
         WithFoodAgeCategories(
@@ -75,7 +73,6 @@ Public Class AreaC_FoodPrescriptionTests
             End Sub)
     End Sub
 
-    ' C22
     <Fact>
     Public Sub AManualFIIsCheckedAgainstTheParticipantsItemAndCategoryMaxima()
         Dim kid As New Child With {.ParticipantID = "AREAC-V1", .DateOfBirth = Date.Today.AddYears(-2)}
@@ -124,7 +121,6 @@ Public Class AreaC_FoodPrescriptionTests
         End Try
     End Sub
 
-    ' C26
     <Fact>
     Public Sub TheMaximumFormulaAllowedUsesMedicalDocumentationAboveTheMaximum()
         Dim formulaA = AreaCSubcat("21", categoryID:=0), formulaB = AreaCSubcat("31", categoryID:=0), cheese = AreaCSubcat("02", categoryID:=0)
@@ -138,7 +134,6 @@ Public Class AreaC_FoodPrescriptionTests
         Assert.Equal(30, rx.GetMaximumFormulaAmountAllowed())
     End Sub
 
-    ' C46
     <Fact>
     Public Sub PrescribedFormulaIsSpreadIntoCansPerAgeMonth()
         Dim infant As New Child With {.DateOfBirth = Date.Today.AddMonths(-1).AddDays(-10)}
@@ -163,7 +158,6 @@ Public Class AreaC_FoodPrescriptionTests
         Assert.Equal("39 / 13", calc.CalculationSummary)
     End Sub
 
-    ' C28
     <Fact>
     Public Sub AnInfantsDyadMotherIsTheFirstBreastfeedingOrPregnantWoman()
         Dim familyID = 98201
@@ -179,7 +173,6 @@ Public Class AreaC_FoodPrescriptionTests
         Assert.Null(FoodPrescription.GetChildren(Nothing))
     End Sub
 
-    ' C32
     <Fact>
     Public Sub ACopyTakesTheFieldsAndNewDetails()
         Dim cheese As New FoodSubcategory With {.ID = 12}
@@ -199,7 +192,6 @@ Public Class AreaC_FoodPrescriptionTests
         Assert.True(d.IsOrOptionSelected)
     End Sub
 
-    ' C48
     <Fact>
     Public Sub OnlyReasonsMarkedInactiveAreLeftOut()
         InMemoryDataService.Keep(New Lookup.FIVoidReason With {.Name = "AreaC lost", .IsActive = True},
@@ -209,7 +201,6 @@ Public Class AreaC_FoodPrescriptionTests
         Assert.Equal({"AreaC lost", "AreaC damaged"}, names)
     End Sub
 
-    ' C76
     <Fact>
     Public Sub AProrationTypeTakesItsNewID()
         Dim t As New ProrationType With {.Description = "AreaC half month"}

@@ -1,9 +1,8 @@
 Imports DataServices
 
-''' <summary>Area C: food records kept through the data service (medical documentation, formula, FI links and exceptions).</summary>
+''' <summary>Food records kept through the data service (medical documentation, formula, FI links and exceptions).</summary>
 Public Class AreaC_FoodRecordsTests
 
-    ' C36
     <Fact>
     Public Sub MedicalDocumentationIsSavedWithoutTheDetailsMarkedForDelete()
         Dim keep As New MedicalDocumentationDetail, drop As New MedicalDocumentationDetail With {.MarkedForDelete = True}
@@ -17,7 +16,6 @@ Public Class AreaC_FoodRecordsTests
         Assert.Empty(MedicalDocumentation.GetAllMedicalDocumentations(98402))
     End Sub
 
-    ' C37
     <Fact>
     Public Sub TodaysMedicaidVerificationAndAReturnedFormulaAreFound()
         Dim v As New MedicaidVerification With {.IndividualID = 98411, .MedicaidNumber = "AREAC-M1"}
@@ -29,7 +27,6 @@ Public Class AreaC_FoodRecordsTests
         Assert.Same(returned, ReturnedFormula.GetReturnedFormula(returned.ID))
     End Sub
 
-    ' C67
     <Fact>
     Public Sub AnFIIsLinkedToEachParticipation()
         Dim links = FoodInstrumentParticipation.CreateFoodInstrumentParticipations(98421, New List(Of Integer) From {5, 9})
@@ -39,7 +36,6 @@ Public Class AreaC_FoodRecordsTests
         Assert.Empty(FoodInstrumentParticipation.GetFoodInstrumentParticipationsByFoodInstrumentID(98422))
     End Sub
 
-    ' C71
     <Fact>
     Public Sub ReconciliationExceptionsAreFoundByFIAndID()
         Dim a As New FoodInstrumentReconciliationException With {.FoodInstrumentID = 98431, .PresentedSerialNumber = "1", .UpdatedSerialNumber = "2"}
@@ -50,7 +46,6 @@ Public Class AreaC_FoodRecordsTests
         Assert.Empty(FoodInstrumentReconciliationException.GetFIReconciliationExceptionByFoodInstrumentID(98432))
     End Sub
 
-    ' C73
     <Theory>
     <InlineData(False, False, False)>
     <InlineData(True, False, True)>

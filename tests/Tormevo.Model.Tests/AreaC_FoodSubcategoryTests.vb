@@ -1,9 +1,8 @@
 Imports DataServices
 
-''' <summary>Area C: subcategory timeframes, formula reconstitution, quantities as text, NTE and FI records.</summary>
+''' <summary>Subcategory timeframes, formula reconstitution, quantities as text, NTE and FI records.</summary>
 Public Class AreaC_FoodSubcategoryTests
 
-    ' C39
     <Fact>
     Public Sub ASubcategoryIsActiveWithinItsTimeframes()
         Dim s = AreaCSubcat("05", timeframes:={AreaCTimeframe(#1/1/2020#, #12/31/2020#), AreaCTimeframe(#1/1/2022#, Nothing)})
@@ -22,7 +21,6 @@ Public Class AreaC_FoodSubcategoryTests
         Assert.Null(future.AuthorizationStartDate)
     End Sub
 
-    ' C40
     <Fact>
     Public Sub FormulaOuncesAndCansFollowTheRFOOfTheDate()
         Dim formula = AreaCSubcat("21", timeframes:={AreaCTimeframe(#1/1/2000#, #12/31/2023#, 13D), AreaCTimeframe(#1/1/2024#, Nothing, 12D)})
@@ -39,7 +37,6 @@ Public Class AreaC_FoodSubcategoryTests
         Assert.Equal(3.5D, New FoodSubcategory With {.FoodCategory = AreaCCategory("05")}.ConvertEBTQuantityBackToWICQuantity(3.5D, Date.Today, Date.Today))
     End Sub
 
-    ' C41
     <Theory>
     <InlineData("21", "formula")>
     <InlineData("31", "formula special")>
@@ -72,7 +69,6 @@ Public Class AreaC_FoodSubcategoryTests
         Assert.Equal(kinds, String.Join(" ", found))
     End Sub
 
-    ' C21
     <Fact>
     Public Sub CategoryTypesAndIDByCode()
         Assert.True(AreaCCategory("19 ").IsCashValue())
@@ -90,7 +86,6 @@ Public Class AreaC_FoodSubcategoryTests
         Assert.Equal(1, FoodCategory.DetermineFoodTypeID(4))
     End Sub
 
-    ' C42
     <Fact>
     Public Sub QuantitiesAsText()
         Dim formula = AreaCSubcat("21", 13D)
@@ -113,7 +108,6 @@ Public Class AreaC_FoodSubcategoryTests
         Assert.Equal("Cereal", cereal.ShortenedDescription)
     End Sub
 
-    ' C43, C38
     <Fact>
     Public Sub AQuantityIsSplitIntoPurchaseSizesLargestFirst()
         Dim juice = AreaCSubcat("54")
@@ -130,7 +124,6 @@ Public Class AreaC_FoodSubcategoryTests
         Assert.Equal(7D, Assert.Single(plain.ConvertToFoodPurchaseSize(7, "units", True)).Quantity)
     End Sub
 
-    ' C44
     <Fact>
     Public Sub SubcategoriesOfACategoryByDescriptionAndActivity()
         Dim categoryID = 7990
@@ -146,7 +139,6 @@ Public Class AreaC_FoodSubcategoryTests
         Assert.Equal({b.ID}, FoodSubcategory.GetFoodSubcategoriesWithoutCashValueUOM(categoryID).Select(Function(s) s.ID).ToArray())
     End Sub
 
-    ' C49
     <Fact>
     Public Sub CategoryQuantityAsText()
         Dim cereal As New FoodSubcategory With {.FoodCategory = AreaCCategory("09")}
@@ -160,7 +152,6 @@ Public Class AreaC_FoodSubcategoryTests
         Assert.Equal("$12.00", New SubcatHelper With {.FoodSubCategory = New FoodSubcategory With {.FoodCategory = AreaCCategory("19")}, .SubCatQuantity = 1200}.DisplayOfSubCatQuantity)
     End Sub
 
-    ' C53
     <Fact>
     Public Sub ABenefitLinesTextAndDescriptions()
         Dim cereal As New FoodSubcategory With {.FoodCategory = AreaCCategory("09", description:="Infant Cereal"), .Description = "Rice cereal"}
@@ -173,7 +164,6 @@ Public Class AreaC_FoodSubcategoryTests
         Assert.Equal("Rice cereal", helper.FoodSubCategoryDescription)
     End Sub
 
-    ' C54
     <Fact>
     Public Sub AnEBTBalanceIsSplitRoundRobinFollowingPrescriptions()
         Dim milk = AreaCSubcat("51")
@@ -193,7 +183,7 @@ Public Class AreaC_FoodSubcategoryTests
         Assert.Equal(3D, rxB.GetFoodPrescriptionDetails()(0).Quantity)
     End Sub
 
-    ' C54: a person matched through two FDTU rows, with balance left once the prescription is full
+    ' A person matched through two FDTU rows, with balance left once the prescription is full
     <Fact>
     Public Sub AnEBTBalanceSplitEndsWhenAPersonWithTwoFDTURowsIsFull()
         Dim eggs = AreaCSubcat("03")
@@ -207,7 +197,6 @@ Public Class AreaC_FoodSubcategoryTests
         Assert.Equal(2D, Assert.Single(split.Result).Quantity)
     End Sub
 
-    ' C19
     <Fact>
     Public Sub AlternatingQuantitiesFollowTheParticipationMonth()
         Dim classificationID = 9501
@@ -227,7 +216,6 @@ Public Class AreaC_FoodSubcategoryTests
         Assert.Equal(2D, small.GetFoodPrescriptionDetails()(0).Quantity)
     End Sub
 
-    ' C23
     <Fact>
     Public Sub ASubcategoryHasTheMaximumQuantityPerFIOfItsRule()
         Dim three As New Lookup.MaximumQuantityPerFI With {.MaximumQuantity = 3D}, five As New Lookup.MaximumQuantityPerFI With {.MaximumQuantity = 5D}
@@ -239,7 +227,6 @@ Public Class AreaC_FoodSubcategoryTests
         Assert.Equal(5D, New FoodSubcategory With {.FoodDistributionRuleMaximumQuantityPerFIID = rules(1).ID}.MaximumQuantityPerFI)
     End Sub
 
-    ' C70
     <Fact>
     Public Sub AnFIOverrideIsKeptAndFoundByItsFI()
         Dim o As New FoodInstrumentOverride With {.FoodInstrumentID = 96001}
@@ -250,14 +237,12 @@ Public Class AreaC_FoodSubcategoryTests
         Assert.Null(FoodInstrumentOverride.GetFoodInstrumentOverride(96002))
     End Sub
 
-    ' C78
     <Fact>
     Public Sub NTERuleDescriptions()
         Assert.Equal("1,234.5", New NTERule With {.NTEAlgorithmID = 1, .AlgorithmFactor = 1234.5D}.RuleDescription)
         Assert.Equal("25.0%", New NTERule With {.NTEAlgorithmID = 9901, .AlgorithmFactor = 0.25D}.RuleDescription)
     End Sub
 
-    ' C80
     <Fact>
     Public Sub NTEPricesAreFoundByUPCAndPeerGroup()
         Dim price As New NTEPrices With {.FoodSubcategoryID = 40, .PeerGroupID = 97001, .PricingTierID = 1, .OverrideNTE = 2.75D}
@@ -266,7 +251,6 @@ Public Class AreaC_FoodSubcategoryTests
         Assert.Null(NTEPrices.GetNtePrice(0, 97002, Date.Today))
     End Sub
 
-    ' C20
     <Fact>
     Public Sub AMedicallyPrescribedSubcategoryIsListedOnceForItsClassification()
         Dim tuna = AreaCSubcat("06", categoryID:=0)
@@ -281,7 +265,6 @@ Public Class AreaC_FoodSubcategoryTests
         Assert.Equal({other.ID}, Food.GetPrescribableFoodSubcategoriesByFoodClassificationAndFoodCategory(9601, 0, Nothing).Select(Function(f) f.ID).ToArray())
     End Sub
 
-    ' C51
     <Fact>
     Public Sub FormulaFromLocalInventoryIsCountedInCans()
         Dim formula = AreaCSubcat("21", 13D, "AreaC soy formula", categoryID:=0)
@@ -297,7 +280,6 @@ Public Class AreaC_FoodSubcategoryTests
         Assert.Equal("", FoodInstrument.CreateLocalInventoryString(New List(Of FoodInstrument) From {New FoodInstrument}, True))
     End Sub
 
-    ' C63
     <Fact>
     Public Sub AnFIIsSavedUnderItsSerialNumber()
         Dim f As New FoodInstrument With {.FamilyID = 9701, .SerialNumber = 1}
@@ -307,7 +289,6 @@ Public Class AreaC_FoodSubcategoryTests
         Assert.Null(FoodInstrument.GetFoodInstrumentBySerialNumber(9700556D))
     End Sub
 
-    ' C74, C9
     <Fact>
     Public Sub AVoidAndAManualTemplateAreFound()
         Dim v As New FoodInstrumentVoid With {.FoodInstrumentID = 97501}
