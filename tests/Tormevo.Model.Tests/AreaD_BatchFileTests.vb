@@ -3,7 +3,7 @@ Imports System.Xml.Linq
 Imports Tormevo.Model.Lookup
 
 ''' <summary>
-''' Area D: EBT batch files. Outbound files are built by a processor's GenerateData into the typed
+''' EBT batch files. Outbound files are built by a processor's GenerateData into the typed
 ''' data set MIStoEBTBatchFile (src/EbtBatchFileProcessor.vb and its subclasses); inbound files
 ''' are read from disk by the EbtMessageProcessor subclasses (src/CardChangeBatchFileProcessor.vb).
 ''' </summary>
@@ -62,7 +62,6 @@ Public Class AreaD_BatchFileTests
         End Function
     End Class
 
-    ' D39
     <Fact>
     Public Sub CardChangeFileWithIncompleteRowsIsRejectedRowByRow()
         Dim batchFile = Path.GetTempFileName()
@@ -134,7 +133,6 @@ Public Class AreaD_BatchFileTests
         End Try
     End Sub
 
-    ' D30
     <Fact>
     Public Sub BatchFileIsNamedPerProcessorAndHeaderCarriesTheTIGAgencyCode()
         Dim settings = SystemConfiguration.Current
@@ -177,7 +175,6 @@ Public Class AreaD_BatchFileTests
         End Using
     End Sub
 
-    ' D33
     <Fact>
     Public Sub FMNPVendorFileHasARowPerVendorWithDefaultsForBlankFields()
         DataServices.InMemoryDataService.Keep(

@@ -3,7 +3,7 @@ Imports System.Xml.Linq
 Imports Tormevo.Model.Lookup
 
 ''' <summary>
-''' Area D: more EBT batch files, written by the processors' GenerateData into the typed data set
+''' More EBT batch files, written by the processors' GenerateData into the typed data set
 ''' MIStoEBTBatchFile. Part of AreaD_BatchFileTests so that the tests that change the EBT settings
 ''' run one after another.
 ''' </summary>
@@ -35,7 +35,7 @@ Partial Public Class AreaD_BatchFileTests
         End Try
     End Sub
 
-    ''' <summary>A subcategory of a new category code, kept through the stand-in for its own ID.</summary>
+    ''' <summary>A subcategory of a new category code, kept through the in-memory data service for its own ID.</summary>
     Private Shared Function AreaDSubcategory(categoryCode As String, subcategoryCode As String) As FoodSubcategory
         Dim category As New FoodCategory With {.CategoryCode = categoryCode, .Description = "Area D category " & categoryCode}
         DataServices.InMemoryDataService.Keep(category)
@@ -51,7 +51,7 @@ Partial Public Class AreaD_BatchFileTests
         Return item
     End Function
 
-    ' D35 (issue 6: the UPC/PLU NTE file)
+    ' The UPC/PLU NTE file
     <Fact>
     Public Sub UpcPluNteFileHasAuthorizedItemsWithTheirNTEPerPeerGroup()
         Dim today = TormevoDate.Today
@@ -126,7 +126,7 @@ Partial Public Class AreaD_BatchFileTests
         End Function
     End Class
 
-    ' D38 (slip: a corporate request without an account number looked its bank up through a vendor that is Nothing)
+    ' A corporate request without an account number finds its bank through its corporation, with no vendor
     <Fact>
     Public Sub ACHPaymentFileTakesCorporateBankInfoAndSkipsRequestsWithoutAccount()
         Dim parent As New VendorParent With {.Name = "Area D Corporate Payee Name Longer"}
@@ -174,7 +174,6 @@ Partial Public Class AreaD_BatchFileTests
         Return subcategory
     End Function
 
-    ' D34
     <Fact>
     Public Sub CategorySubcategoryFileCutsCodesCleansTextAndSuppressesCategory99()
         Dim milk = AreaDActiveSubcategory(3401, " 123 ", "Milk & Eggs, Dairy!", #2/1/2024#)
@@ -217,7 +216,6 @@ Partial Public Class AreaD_BatchFileTests
         End Property
     End Class
 
-    ' D31, D32
     <Fact>
     Public Sub InboundFileIsRecordedFromItsHeaderAndAnUnreadableOneIsSkipped()
         Dim good = Path.GetTempFileName()

@@ -1,10 +1,9 @@
 ''' <summary>
-''' Area D: EBT request messages built from a family's, clinic's and cardholder's data
+''' EBT request messages built from a family's, clinic's and cardholder's data
 ''' (src/EBTCardIssuanceRequest.vb).
 ''' </summary>
 Public Class AreaD_EbtRequestTests
 
-    ' D2
     <Fact>
     Public Sub CardRequestTakesClinicFamilyAndTheRightCardholder()
         Dim clinic As New Clinic With {.ID = 201, .EmailAddress = "clinic@example.org"}

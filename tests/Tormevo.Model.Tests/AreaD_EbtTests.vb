@@ -3,7 +3,7 @@ Imports CardStatusType = Tormevo.Net.Services.EBT.BalanceInquiry.CardStatusType
 Imports DiscrepancyType = Tormevo.Utility.Enumerations.EBTRedemptionDiscrepancyType
 
 ''' <summary>
-''' Area D: EBT messages and the rules the EBT workflows rest on (responses, adjust-benefits
+''' EBT messages and the rules the EBT workflows rest on (responses, adjust-benefits
 ''' requests, error codes, card-issuance matching, processor rules, void reasons, redemption
 ''' discrepancies).
 ''' </summary>
@@ -15,7 +15,6 @@ Public Class AreaD_EbtTests
         If Not list.Any(Function(o) o.ID = item.ID) Then list.Add(item)
     End Sub
 
-    ' D4
     <Fact>
     Public Sub ResponseIsSuccessOnlyForCode0000AndMissingCodesGetTheirOwnMessage()
         Assert.True(EBTResponseMessage.IsSuccess(New EBTResponseMessage("AdjustBenefits", "0000")))
@@ -30,7 +29,6 @@ Public Class AreaD_EbtTests
         Assert.Equal("The Error Code returned was blank.", EBTResponseMessage.GetErrorMessage("  "))
     End Sub
 
-    ' D5
     <Theory>
     <InlineData(1, 5, True, True, False, True)>
     <InlineData(2, 5, False, False, True, True)>
@@ -43,7 +41,6 @@ Public Class AreaD_EbtTests
         Assert.Equal(participation, request.IsParticipationNeeded())
     End Sub
 
-    ' D3
     <Fact>
     Public Sub AdjustBenefitsRequestIsDescribedInPlainWords()
         Dim request As New EBTAdjustBenefitsRequest With {.BenefitReasonID = 2, .HouseholdID = "HH-D3", .UniqueBenefitID = 12345.6D,
@@ -55,7 +52,6 @@ Public Class AreaD_EbtTests
         Assert.StartsWith("Unknown the following benefits for account number HH-D3 identified by the serial number an unknown benefit number for the benefit period an unknown date thru an unknown date.", unknown.GetRequestString())
     End Sub
 
-    ' D6
     <Fact>
     Public Sub UnrecoverableAdjustBenefitsCodesAreMappedToTheirKnownIDs()
         EnsureLookup(Configuration.Current.EBTErrorCodes, New Lookup.EBTErrorCode With {.ID = 9406, .ErrorCode = "2050", .Name = "Timeframe overlap", .IsActive = True})
@@ -66,7 +62,6 @@ Public Class AreaD_EbtTests
         Assert.Equal(32, EBTConfiguration.GetNumberOfEBAExpirationDays())
     End Sub
 
-    ' D7
     <Fact>
     Public Sub EBTErrorCodeIDFallsBackTo239AndMessageTypesArePadded()
         EnsureLookup(Configuration.Current.EBTErrorCodes, New Lookup.EBTErrorCode With {.ID = 9401, .ErrorCode = "D7X1", .Name = "Area D card is closed", .IsActive = True})
@@ -78,7 +73,6 @@ Public Class AreaD_EbtTests
         Assert.Equal(210, CInt(Lookup.EbtMessageType.GetMessageTypeCode("0210")))
     End Sub
 
-    ' D8
     <Fact>
     Public Sub CardIssuanceSearchKeepsTheIssuanceNearestTheStatusDateWithin20Hours()
         Dim statusDate = #3/10/2024 12:00:00 PM#
@@ -100,7 +94,6 @@ Public Class AreaD_EbtTests
         Assert.True(deactivated.IsEmpty())
     End Sub
 
-    ' D9
     <Fact>
     Public Sub ProcessorRulesFollowTheConfiguredEBTSystem()
         Dim solutran As New SystemConfiguration With {.IsEBTEnabled = True, .WICEBTSystemID = CShort(WICEBTSystemEnum.Solutran), .StateFipsCode = 53, .EBTStateFIPSCode = 53}
@@ -123,7 +116,6 @@ Public Class AreaD_EbtTests
         Assert.Equal("13", off.EBTStateAgencyID())
     End Sub
 
-    ' D15
     <Fact>
     Public Sub DefaultVoidReasonIsTheReturnOneAndInHandReasonsGiveStatus4()
         Dim saved = Configuration.Current.VoidReasons
@@ -147,7 +139,6 @@ Public Class AreaD_EbtTests
         End Try
     End Sub
 
-    ' D28
     <Fact>
     Public Sub RedemptionDiscrepancyIsDescribedByItsType()
         Dim purchase = #5/4/2024 9:30:00 PM#

@@ -1,11 +1,10 @@
-''' <summary>Area D: EBT void records built from issuance aggregations or food instrument details (src/Enrollment.vb).</summary>
+''' <summary>EBT void records built from issuance aggregations or food instrument details (src/Enrollment.vb).</summary>
 Public Class AreaD_EbtVoidTests
 
     Private Shared Function Detail(v As EBTVoidDetail) As String
         Return v.FoodSubcategoryID & ":" & v.Quantity & ":" & v.ID
     End Function
 
-    ' D23
     <Fact>
     Public Sub VoidHasADetailPerAggregationAndACopyGetsFreshDetails()
         Dim milk As New FoodSubcategory With {.ID = 2301}

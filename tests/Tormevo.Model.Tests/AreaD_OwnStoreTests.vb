@@ -1,7 +1,7 @@
 Imports Tormevo.Model.Lookup
 
 ''' <summary>
-''' Runs a test step in an application domain of its own. The data-service stand-in keeps one
+''' Runs a test step in an application domain of its own. The in-memory data service keeps one
 ''' store per domain, so a step that reads every kept object of a kind (the corporation file reads
 ''' every VendorParent, the ACH file every payment request) sees only what it keeps itself. The
 ''' step returns plain text; the test asserts on it in its own domain.
@@ -14,7 +14,7 @@ Public Class AreaDEOwnStore
     End Function
 
     ''' <summary>
-    ''' The new domain reads a copy of the test configuration that names the stand-in's assembly by
+    ''' The new domain reads a copy of the test configuration that names the in-memory data service's assembly by
     ''' the absolute path the test's own reference loads it from, so DataServicesFactory and the test
     ''' keep to one copy of the store.
     ''' </summary>
@@ -44,7 +44,7 @@ Public Class AreaDEOwnStore
     End Sub
 End Class
 
-''' <summary>Area D: outbound EBT batch files whose data step reads every kept record of a kind.</summary>
+''' <summary>Outbound EBT batch files whose data step reads every kept record of a kind.</summary>
 Public Class AreaD_OwnStoreTests
 
     Private Class CorporationFileWriter
@@ -100,7 +100,6 @@ Public Class AreaD_OwnStoreTests
         End Using
     End Function
 
-    ' D36
     <Fact>
     Public Sub CorporationFileHasARowPerCorporationWithItsContactAddressPhonesAndBank()
         Dim lines = AreaDEOwnStore.RunInOwnStore(AddressOf CorporationFile)
@@ -136,7 +135,7 @@ Public Class AreaD_OwnStoreTests
         End Using
     End Function
 
-    ' D38 (slip: a vendor request whose vendor is not found threw at theVendor.Name / theVendor.ID)
+    ' A payment request whose vendor is not found is written with its own bank information, or skipped without an account
     <Fact>
     Public Sub ACHPaymentRequestOfAnUnknownVendorIsWrittenWithItsOwnBankOrSkipped()
         Dim lines = AreaDEOwnStore.RunInOwnStore(AddressOf ACHFileForUnknownVendors)
@@ -178,7 +177,6 @@ Public Class AreaD_OwnStoreTests
         End Try
     End Function
 
-    ' D40
     <Fact>
     Public Sub RedemptionFileWhoseHouseholdsAreUnknownIsRejectedWhole()
         Dim lines = AreaDEOwnStore.RunInOwnStore(AddressOf RedemptionFileOfUnknownHouseholds)

@@ -1,7 +1,7 @@
-''' <summary>Area D slips confirmed by a test: remaining balances voided without a family or an individual (src/VoidRemainingEBTBenefitsWorkflow.vb), an error code by its ID (src/Lookup/ReferenceTable.2.vb) and a saved EBT file run (src/EBTFile.vb).</summary>
+''' <summary>Remaining balances voided without a family or an individual (src/VoidRemainingEBTBenefitsWorkflow.vb), an error code by its ID (src/Lookup/ReferenceTable.2.vb) and a saved EBT file run (src/EBTFile.vb).</summary>
 Public Class AreaD_SlipTests
 
-    ' D20: with neither a family nor an individual no void is made, so none is recorded or sent
+    ' With neither a family nor an individual no void is made, so none is recorded or sent
     <Fact>
     Public Sub ABalanceWithNeitherFamilyNorIndividualMakesNoVoid()
         SyncLock Configuration.Current.ParticipationMonths
@@ -15,14 +15,14 @@ Public Class AreaD_SlipTests
     End Sub
 
 
-    ' D7: an error code's ID gives back the code, not its name
+    ' An error code's ID gives back the code, not its name
     <Fact>
     Public Sub AnErrorCodeIDGivesBackTheCodeNotItsName()
         AreaD_EbtTests.EnsureLookup(Configuration.Current.EBTErrorCodes, New Lookup.EBTErrorCode With {.ID = 9407, .ErrorCode = "D7X2", .Name = "Area D benefit already voided", .IsActive = True})
         Assert.Equal("D7X2", Lookup.EBTErrorCode.GetErrorCode(9407))
     End Sub
 
-    ' D32: a file run the service saves answers True and takes the saved ID
+    ' A file run the service saves answers True and takes the saved ID
     <Fact>
     Public Sub ASavedFileRunAnswersTrue()
         Dim run As New EBTFile With {.EBTFileName = "aread-slip-run.txt"}
