@@ -2,7 +2,7 @@ Imports System.IO
 Imports Tormevo.Model.Lookup
 
 ''' <summary>
-''' Area E: importing a potential-eligible population file (src/PotentialEligible.vb) and running
+''' Importing a potential-eligible population file (src/PotentialEligible.vb) and running
 ''' batch groups on demand (src/BatchProcessGroup.vb).
 ''' </summary>
 Public Class AreaE_FileImportTests
@@ -14,7 +14,6 @@ Public Class AreaE_FileImportTests
         Return name
     End Function
 
-    ' E10
     <Fact>
     Public Sub PopulationFileKeepsTheMatchedRowsAndCountsTheOthersAgainstTheTrailer()
         Dim name = PopulationFile(".csv",
@@ -105,7 +104,6 @@ Public Class AreaE_FileImportTests
         Return results.ToArray()
     End Function
 
-    ' E3
     <Fact>
     Public Sub RestartingAGroupRunsItsJobAndLogsAFailureUnderTheGroupsName()
         Dim lines = AreaDEOwnStore.RunInOwnStore(AddressOf RestartedGroups)

@@ -1,7 +1,7 @@
 Imports System.Globalization
 Imports System.Threading
 
-''' <summary>Area E slips confirmed by a test: the monthly rule of AutomatedProcessingTask.IsScheduled.</summary>
+''' <summary>The monthly rule of AutomatedProcessingTask.IsScheduled.</summary>
 Public Class AreaE_SlipTests
 
     Private Shared Function Monthly(dayOfMonth As Integer, lastRun As Date) As AutomatedProcessingTask
@@ -9,7 +9,7 @@ Public Class AreaE_SlipTests
             .IsOnlyExecuteOnceAMonth = True, .DayOfMonth = dayOfMonth, .LastExecutionDate = lastRun}
     End Function
 
-    ' E2: the day of the month is that of the time asked about, as the window and the month are
+    ' The day of the month is that of the time asked about, as the window and the month are
     <Fact>
     Public Sub AMonthlyTaskIsDueOnItsDayOfTheMonthAskedAbout()
         Dim day = If(Date.Today.Day = 15, 16, 15)
@@ -18,7 +18,7 @@ Public Class AreaE_SlipTests
         Assert.False(task.IsScheduled(New Date(2091, 4, day + 2, 9, 0, 0)))
     End Sub
 
-    ' E2: day 31 in a 30-day month runs on the 30th, whatever the culture
+    ' Day 31 in a 30-day month runs on the 30th, whatever the culture
     <Fact>
     Public Sub ADayPastTheMonthsEndRunsOnItsLastDayInAnyCulture()
         Dim task = Monthly(31, #3/31/2091#)
