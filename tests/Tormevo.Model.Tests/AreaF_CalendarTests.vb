@@ -1,7 +1,7 @@
 Imports Tormevo.Framework.AppointmentExport
 
 
-''' <summary>Area F: availability bits, open access, calendar slots and the ICS export (pure jobs).</summary>
+''' <summary>Availability bits, open access, calendar slots and the ICS export (pure rules).</summary>
 Public Class AreaF_CalendarTests
 
     Private Shared Function T(h As Integer, m As Integer) As TimeSpan
@@ -32,7 +32,6 @@ Public Class AreaF_CalendarTests
     End Sub
 
 
-    ' F1
     <Fact>
     Public Sub TimeRangesBecomeFifteenMinuteIndexesFromMidnight()
         Assert.Equal(New List(Of Integer) From {32, 33, 34, 35}, AppointmentModule.GetAvailabilityOrOpenAccessBitsIndex(T(8, 0), T(9, 0)))
@@ -53,7 +52,6 @@ Public Class AreaF_CalendarTests
         Assert.Equal("000010", Text(day).Substring(0, 6))
     End Sub
 
-    ' F2
     <Fact>
     Public Sub OpenAccessByCountIsReservedAtTheEndOfTheWindow()
         Dim result = AppointmentModule.GetOpenAccessBits(3, T(0, 30), New Byte(15) {})
@@ -71,7 +69,6 @@ Public Class AreaF_CalendarTests
         Assert.Equal(expected, Text(AppointmentModule.GetOpenAccessBits(percent, T(8, 0), T(12, 0), types)))
     End Sub
 
-    ' F3
     <Fact>
     Public Sub RescheduleSearchLooksFromTodayToTheDayBeforeTheLatestAppointment()
         Dim d1 = TormevoDate.Today.Date.AddDays(9)
@@ -88,7 +85,6 @@ Public Class AreaF_CalendarTests
         Assert.Single(one.AppointmentTypeSearchFilters)
     End Sub
 
-    ' F4
     <Theory>
     <InlineData(1, 0, 10)>
     <InlineData(4, 0, 10)>
@@ -99,7 +95,6 @@ Public Class AreaF_CalendarTests
         Assert.Equal(days, AppointmentModule.GetDaysRemaining(category, migrant))
     End Sub
 
-    ' F5
     <Fact>
     Public Sub TimePreferencesAreAnyMorningAfternoonThenHoursSixToNine()
         Dim list = AppointmentModule.GetListOfTimePreference()
@@ -111,7 +106,6 @@ Public Class AreaF_CalendarTests
         Assert.Equal(T(21, 0), list(3).TimeValue.EndTime)
     End Sub
 
-    ' F24, F26
     <Fact>
     Public Sub AWindowIsAvailableOnlyInsideTheSlotAndOnFreeBlocks()
         Dim s = Slot(T(8, 0), T(10, 0), "11111111")
@@ -150,7 +144,6 @@ Public Class AreaF_CalendarTests
         Assert.Equal("0", Text(s.AvailabilityBits))
     End Sub
 
-    ' F25
     <Fact>
     Public Sub FreeTimesAreTheFreeRunsThatHoldTheDuration()
         Dim s = Slot(T(8, 0), T(10, 0), "11110011")
@@ -190,7 +183,6 @@ Public Class AreaF_CalendarTests
         Assert.Equal("11111111", Text(s.AvailabilityBits))
     End Sub
 
-    ' F27
     <Fact>
     Public Sub AnAssetIsAvailableOnlyOnItsFreeBlocksOfTheDay()
         Dim a As New MasterCalendarDayAsset With {.StartTime = T(8, 0), .EndTime = T(9, 0), .AvailabilityBits = Bits("1101"),
@@ -201,7 +193,6 @@ Public Class AreaF_CalendarTests
         Assert.Throws(Of ArgumentException)(Function() a.IsAvailable(T(8, 5), T(8, 30)))
     End Sub
 
-    ' F28
     <Fact>
     Public Sub ADayIsInsideTheOpenAccessWindowFromTodayToNDaysAhead()
         OpenAccessClinic(9304, 3)
@@ -213,7 +204,6 @@ Public Class AreaF_CalendarTests
         Assert.False(past.IsWithinOpenAccessWindow())
     End Sub
 
-    ' F17
     <Fact>
     Public Sub ClassCapacityHoldsBackOpenAccessSeatsOutsideTheWindow()
         OpenAccessClinic(9305, 3)
@@ -225,7 +215,6 @@ Public Class AreaF_CalendarTests
         Assert.Equal(11, far.ActualMaxCapacity)
     End Sub
 
-    ' F30
     <Fact>
     Public Sub ConflictsAreCountedPerKind()
         Dim c As New MasterCalendarConflict
@@ -242,7 +231,6 @@ Public Class AreaF_CalendarTests
         Assert.Equal("02:15 PM", d.ConflictingEndTimeString)
     End Sub
 
-    ' F34
     <Fact>
     Public Sub RescheduledTimesReadAsFromToText()
         Dim r As New RescheduleParticipantAppointmentDetail With {.NewScheduledStartTimeValue = T(13, 0), .NewScheduledEndTimeValue = T(13, 30)}
@@ -250,7 +238,6 @@ Public Class AreaF_CalendarTests
         Assert.Equal(String.Empty, r.OldScheduledTime)
     End Sub
 
-    ' F9 (issue 8)
     <Fact>
     Public Sub AnAppointmentExportsAsAnICalendarEventWithAttendeesAndAlarm()
         Dim appt As New AppointmentICSExport With {

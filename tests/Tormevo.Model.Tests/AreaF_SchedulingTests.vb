@@ -1,11 +1,10 @@
-''' <summary>Area F: jobs that keep and read calendar data through the appointment data service.</summary>
+''' <summary>Keeping and reading calendar data through the appointment data service.</summary>
 Public Class AreaF_SchedulingTests
 
     Private Shared Sub Keep(ParamArray items As Object())
         Global.DataServices.InMemoryDataService.Keep(items)
     End Sub
 
-    ' F6
     <Fact>
     Public Sub FoundDaysLinkTheirSlotsAndAssetsBackToTheDay()
         Dim day As New MasterCalendarDay With {.ClinicID = 9601, .CalendarDate = TormevoDate.Today.Date.AddDays(20)}
@@ -20,7 +19,6 @@ Public Class AreaF_SchedulingTests
         Assert.Same(day, asset.MasterCalendarDay)
     End Sub
 
-    ' F7
     <Fact>
     Public Sub BookedAppointmentsAreKeptAndFoundByID()
         Keep(New StateAgency With {.StateID = 9})
@@ -30,7 +28,6 @@ Public Class AreaF_SchedulingTests
         Assert.Same(appt, AppointmentModule.GetAppointmentByID(appt.ID))
     End Sub
 
-    ' F15
     <Fact>
     Public Sub ASavedStaffEventTakesItsIDAndIsFoundByIt()
         Dim ev As New StaffEvent With {.ClinicID = 9603, .ScheduledDate = TormevoDate.Today.Date.AddDays(4)}
@@ -40,7 +37,6 @@ Public Class AreaF_SchedulingTests
         Assert.Same(ev, AppointmentModule.GetStaffEventByID(id))
     End Sub
 
-    ' F22
     <Fact>
     Public Sub ATelehealthRequestShowsItsRequestedTimeFrame()
         Keep(New ctApptRequestedTimeFrame With {.ID = 9604, .Description = "Mornings next week"})
@@ -49,7 +45,6 @@ Public Class AreaF_SchedulingTests
         Assert.Equal(String.Empty, r.IndividualName)
     End Sub
 
-    ' F23
     <Fact>
     Public Sub AMasterCalendarSlotIsSavedAndFoundByID()
         Dim slot As New MasterCalendarSlot With {.StartTime = New TimeSpan(13, 0, 0), .EndTime = New TimeSpan(14, 0, 0), .MasterCalendarDayID = 9605}

@@ -1,4 +1,4 @@
-''' <summary>Area F (wave 2): templates, holidays, appointment types, assets, classes, telehealth portal, pending list, workflow timing.</summary>
+''' <summary>Templates, holidays, appointment types, assets, classes, telehealth portal, pending list, workflow timing.</summary>
 Public Class AreaF_TemplatesTests
 
     Private Shared Sub Keep(ParamArray items As Object())
@@ -9,7 +9,6 @@ Public Class AreaF_TemplatesTests
         Return New TimeSpan(h, m, 0)
     End Function
 
-    ' F10
     <Fact>
     Public Sub ASavedSlotTemplateTakesItsIDAndIsFoundByIt()
         Dim template As New AppointmentSlotTemplate With {.ClinicID = 9701, .Name = "F10 mornings"}
@@ -50,7 +49,6 @@ Public Class AreaF_TemplatesTests
         Assert.Same(template, AppointmentModule.GetAssetTemplateByID(id))
     End Sub
 
-    ' F11
     <Fact>
     Public Sub ClinicHolidaysAndTheDefaultWorkingDayAreKeptPerClinic()
         Dim ids As New List(Of Integer)
@@ -63,7 +61,6 @@ Public Class AreaF_TemplatesTests
         Assert.Same(day, AppointmentModule.GetDefaultWorkingDay(9704))
     End Sub
 
-    ' F12
     <Fact>
     Public Sub ASavedAppointmentTypeIsListedForItsClinic()
         Dim type As New AppointmentType With {.ClinicID = 9705, .Name = "F12 recert", .MinimumTime = 30}
@@ -77,7 +74,6 @@ Public Class AreaF_TemplatesTests
         Assert.Same(type.AppointmentTypeWicCategories, target.AppointmentTypeWicCategories)
     End Sub
 
-    ' F13
     <Fact>
     Public Sub ASavedAssetIsFoundWithoutACurrentClinic()
         Dim asset As New Asset With {.ClinicID = 9706, .Name = "F13 scale"}
@@ -87,7 +83,6 @@ Public Class AreaF_TemplatesTests
         Assert.Same(asset, AppointmentModule.GetAsset(id))
     End Sub
 
-    ' F18
     <Fact>
     Public Sub AClassAttendeeLoadsItsPersonByID()
         Dim person As New Woman With {.FirstName = "F18", .LastName = "Attendee"}
@@ -102,7 +97,6 @@ Public Class AreaF_TemplatesTests
         Assert.Null(New NutritionEducationClassAttendee().Individual)
     End Sub
 
-    ' F16
     <Fact>
     Public Sub ClassTopicsAreTheTopicsTaughtInGroups()
         Dim group As New NutritionEducationTopic With {.Description = "F16 group topic", .NutritionEducationTopicMethods = New List(Of NutritionEducationTopicMethod) From {New NutritionEducationTopicMethod With {.MethodID = 1}, New NutritionEducationTopicMethod With {.MethodID = 3}}}
@@ -117,7 +111,6 @@ Public Class AreaF_TemplatesTests
         End Try
     End Sub
 
-    ' F19
     <Fact>
     Public Sub ACopiedClassTemplateOwnsNewSlotsAndAssets()
         Dim source As New NutritionEducationClassTemplate With {.ClinicID = 9708, .Name = "F19 classes"}
@@ -138,7 +131,6 @@ Public Class AreaF_TemplatesTests
         Assert.Equal(44, asset.AssetID)
     End Sub
 
-    ' F21
     <Fact>
     Public Sub APortalMessageIsSavedAndListedForItsFamily()
         Dim msg As New TelehealthCommMessage With {.FamilyID = 9709, .Message = "F21 hello", .FromClient = True}
@@ -157,7 +149,6 @@ Public Class AreaF_TemplatesTests
         Assert.Equal(0, d.FamilyID)
     End Sub
 
-    ' F33
     <Fact>
     Public Sub APendingListEntryIsAddedListedAndDeleted()
         Dim entry As New PendingList With {.AppointmentID = 9710, .Comments = "F33 wait"}
@@ -169,7 +160,6 @@ Public Class AreaF_TemplatesTests
         Assert.False(PendingList.DeletePendingList(New List(Of PendingList) From {entry}))
     End Sub
 
-    ' F35
     <Fact>
     Public Sub AVisitStepIsRecordedWithItsTimes()
         Dim start = New Date(2027, 2, 1, 9, 0, 0)
@@ -183,7 +173,6 @@ Public Class AreaF_TemplatesTests
         Assert.Equal(2, found.FunctionExecutionCount)
     End Sub
 
-    ' F36
     <Fact>
     Public Sub AClinicsAppointmentSummaryIsReadForTheClinic()
         Keep(New ClinicAppointmentSummary With {.ClinicID = 9714, .Appointments = 6, .CheckedIn = 2, .InProgress = 1, .Completed = 3})
