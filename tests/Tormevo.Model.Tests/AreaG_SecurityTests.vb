@@ -1,9 +1,9 @@
 Imports System.Text.RegularExpressions
 
-''' <summary>Area G: users, passwords, SSO, clinics and agencies.</summary>
+''' <summary>Users, passwords, SSO, clinics and agencies.</summary>
 Public Class AreaG_SecurityTests
 
-    ''' <summary>Keeps objects through the data-service stand-in (IDs and names 97xx / "areag.").</summary>
+    ''' <summary>Keeps objects through the in-memory data service (IDs and names 97xx / "areag.").</summary>
     Private Shared Sub Keep(ParamArray items As Object())
         Global.DataServices.InMemoryDataService.Keep(items)
     End Sub
@@ -12,7 +12,6 @@ Public Class AreaG_SecurityTests
         Return Regex.Matches(text, pattern).Count
     End Function
 
-    ' G1
     <Fact>
     Public Sub AFailedLoginSetsNoCredential()
         Dim status As AppUser.ReturnCode = AppUser.ReturnCode.UserDoesNotExists
@@ -25,7 +24,6 @@ Public Class AreaG_SecurityTests
         Assert.NotEqual("areag.nobody", AppUser.LoginUserName)
     End Sub
 
-    ' G2
     <Fact>
     Public Sub PasswordHashIsBase64OfMd5OfLowerUserNameAndPassword()
         ' MD5("areag.jane" & "Secret1!") in Base64
@@ -35,7 +33,6 @@ Public Class AreaG_SecurityTests
         Assert.Equal("zW8j9y0UBO78Ey/xIWE1Ug==", user.Password)
     End Sub
 
-    ' G3
     <Theory>
     <InlineData("Abcdef1@", True)>
     <InlineData("abcdef1@", False)>
@@ -49,7 +46,6 @@ Public Class AreaG_SecurityTests
         Assert.Equal(valid, AppUser.ValidatePassword(password, 8, 12, 1, 1, 1))
     End Sub
 
-    ' G4
     <Fact>
     Public Sub RandomPasswordFollowsTheUserTypesSecurityConfiguration()
         Keep(New SecurityConfiguration With {.AppUserTypeID = 9701, .PasswordMinimumCharacters = 10, .PasswordMinimumNumeric = 2, .PasswordMinimumSpecial = 1, .PasswordMinimumUppercase = 2})
@@ -79,7 +75,6 @@ Public Class AreaG_SecurityTests
         Assert.Throws(Of ArgumentException)(Sub() AppUser.PasswordResetRequest("areag.unknown", "x@example.org"))
     End Sub
 
-    ' G5
     <Fact>
     Public Sub GeneratedPasswordHoldsEveryRequiredClassEvenWhenLongerThanThePool()
         For i = 1 To 40
@@ -98,7 +93,6 @@ Public Class AreaG_SecurityTests
         Assert.Null(RandomPassword.Generate(0, 1, 1, 1, 1))
     End Sub
 
-    ' G6
     <Fact>
     Public Sub UserNameSuggestionsSkipNamesAlreadyTaken()
         Keep(New AppUser With {.UserName = "areag.nurse1"}, New AppUser With {.UserName = "areag.nurse3"})
@@ -110,7 +104,7 @@ Public Class AreaG_SecurityTests
         Assert.Equal(AppUser.ReturnCode.UserDoesNotExists, code)
     End Sub
 
-    ' G15 (and issue 8: an encrypt/decrypt round trip)
+    ' An encrypt/decrypt round trip
     <Fact>
     Public Sub SsoPassKeyRoundTripsUserPasswordRedirectAndSession()
         Dim sso As New SSO With {.UserName = "areag.sso", .Password = "pw", .RedirectUrl = "https://clinic.example.org/home", .SessionID = "S-9701"}
@@ -124,7 +118,6 @@ Public Class AreaG_SecurityTests
         Assert.False(New SSO().SSODecrypt("bm90IGEgcGFzcyBrZXk="))
     End Sub
 
-    ' G16
     <Fact>
     Public Sub DesEncryptionRoundTripsWithTheFirstEightKeyCharacters()
         Dim secret = Encryption64.Encrypt("user;pass", "abcdefgh-ignored")
@@ -137,7 +130,6 @@ Public Class AreaG_SecurityTests
         Assert.Null(Encryption64.Encrypt("user;pass", "short"))
     End Sub
 
-    ' G17
     <Fact>
     Public Sub ProfileAndAuthenticationResponsesAsText()
         Dim profile As New UserProfileResponse With {.LastName = "Doe", .FirstName = "Jane", .Email = "j@x.org", .GUID = "g-1", .UserID = "hidden"}
@@ -147,7 +139,6 @@ Public Class AreaG_SecurityTests
         Assert.Equal("IsAuthenticated=True,ResponseCode=200,ResponseMessage=ok", response.ToString())
     End Sub
 
-    ' G22
     <Theory>
     <InlineData(2, "Clerk 2")>
     <InlineData(0, "Clerk")>
@@ -156,7 +147,6 @@ Public Class AreaG_SecurityTests
         Assert.Equal(expected, role.Name)
     End Sub
 
-    ' G24
     <Fact>
     Public Sub ClinicWorkingDaysComeFromItsDefaultWorkingDayRecord()
         Dim clinic As New Clinic
@@ -165,7 +155,6 @@ Public Class AreaG_SecurityTests
         Assert.ThrowsAny(Of Exception)(Sub() clinic.UpdateClinicDefaultWorkingDay(Nothing))
     End Sub
 
-    ' G25
     <Fact>
     Public Sub ClinicTelephoneIsTypeOneAndFaxTypeFive()
         Dim clinic As New Clinic
@@ -189,7 +178,6 @@ Public Class AreaG_SecurityTests
         Assert.Equal({physical}, clinic.ClinicToAddresses.Select(Function(a) a.Address))
     End Sub
 
-    ' G26
     <Fact>
     Public Sub ContactPersonKeepsOnePrimaryPhone()
         Dim person As New ClinicContactPerson
@@ -205,7 +193,6 @@ Public Class AreaG_SecurityTests
         Assert.Equal({"5125550001"}, person.ClinicContactPersonToPhones.Select(Function(p) p.Phone.Number))
     End Sub
 
-    ' G31
     <Theory>
     <InlineData("12345", "45", "12345")>
     <InlineData("7", "07", "007")>
@@ -225,7 +212,6 @@ Public Class AreaG_SecurityTests
         Assert.Equal({"Sunday", "Saturday", ""}, {0S, 6S, 7S}.Select(Function(d) (New LocalAgencyHoursOfOperation With {.DayOfWeek = d}).Day))
     End Sub
 
-    ' G21
     <Fact>
     Public Sub WicStaffIsReadByID()
         Keep(New WICStaff With {.ID = 9703})
@@ -233,7 +219,7 @@ Public Class AreaG_SecurityTests
         Assert.Null(WICStaff.GetWICStaffByID(9799))
     End Sub
 
-    ' G32 (and issue 8: an enum's string value)
+    ' Appointment types found by an enum's string value
     <Fact>
     Public Sub ClinicFindsItsSystemDefinedAppointmentTypesByTheirStringValue()
         Keep(New AppointmentType With {.ClinicID = 9704, .Name = "Initial Certification", .IsSystemDefined = True, .IsEnabled = True},
@@ -243,7 +229,6 @@ Public Class AreaG_SecurityTests
         Assert.Null(clinic.FoodBenefitIssuanceAppointmentType)
     End Sub
 
-    ' G14
     <Fact>
     Public Sub SecurityConfigurationIsReadPerUserType()
         Keep(New SecurityConfiguration With {.AppUserTypeID = 9705, .MaximumFailedAttempts = 3}, New SecurityConfiguration With {.AppUserTypeID = 9706, .MaximumFailedAttempts = 5})
@@ -251,7 +236,6 @@ Public Class AreaG_SecurityTests
         Assert.Null(SecurityConfiguration.GetSecurityConfiguration(9799))
     End Sub
 
-    ' G36
     <Fact>
     Public Sub LocalAgencyIsFoundByName()
         Keep(New LocalAgency With {.LocalAgencyName = "AreaG Agency", .AlternateId = "97"})

@@ -1,9 +1,9 @@
 Imports System.Text.RegularExpressions
 
-''' <summary>Area G slips confirmed by a test: reset IDs and verified users (src/AppUser.vb), monitoring scans (src/ClinicMonitoring.vb), agency hours (src/LocalAgencyHoursOfOperation.vb), profiles as text (src/UserProfileResponse.vb) and a new clinic's EBT save (src/Clinic.vb).</summary>
+''' <summary>Reset IDs and verified users (src/AppUser.vb), monitoring scans (src/ClinicMonitoring.vb), agency hours (src/LocalAgencyHoursOfOperation.vb), profiles as text (src/UserProfileResponse.vb) and a new clinic's EBT save (src/Clinic.vb).</summary>
 Public Class AreaG_SlipTests
 
-    ' G4: a minimum length of 16 with 3 digits and 3 capitals is a valid setting; the 20-character
+    ' A minimum length of 16 with 3 digits and 3 capitals is a valid setting; the 20-character
     ' reset ID must still be made
     <Fact>
     Public Sub AResetIDIsMadeForALongMinimumPasswordLength()
@@ -15,7 +15,7 @@ Public Class AreaG_SlipTests
         Assert.True(Regex.Matches(id, "[A-Z]").Count >= 3)
     End Sub
 
-    ' G31: hours and their agency stay joined from either side
+    ' Hours and their agency stay joined from either side
     <Fact>
     Public Sub HoursJoinTheirAgencyFromEitherSide()
         Dim agency As New LocalAgency With {.ID = 9742}
@@ -27,7 +27,7 @@ Public Class AreaG_SlipTests
         Assert.Equal({monday, tuesday}, agency.HoursOfOperations.ToArray())
     End Sub
 
-    ' G34: a monitoring visit's scanned file is saved and the ID the service gave it handed back
+    ' A monitoring visit's scanned file is saved and the ID the service gave it handed back
     <Fact>
     Public Sub AMonitoringScanSaveHandsBackItsID()
         Dim doc As New ClinicMonitoringToScannedDocument
@@ -36,13 +36,13 @@ Public Class AreaG_SlipTests
         Assert.Equal(doc.ID, id)
     End Sub
 
-    ' G6: the service's answer stands; a name it does not verify is not verified
+    ' The service's answer stands; a name it does not verify is not verified
     <Fact>
     Public Sub AUserNameTheServiceDoesNotVerifyIsNotVerified()
         Assert.False(AppUser.VerifyUser("areag.slip.nobody"))
     End Sub
 
-    ' G17: each list is written once, not once per item
+    ' Each list is written once, not once per item
     <Fact>
     Public Sub AProfileWritesEachListOnce()
         Dim profile As New UserProfileResponse
@@ -51,7 +51,7 @@ Public Class AreaG_SlipTests
         Assert.EndsWith(",Division=North,South,Department=Nutrition,Clinic,", profile.ToString())
     End Sub
 
-    ' G27: a new clinic reaches the EBT save with the ID its save gave it, so no second clinic is made
+    ' A new clinic reaches the EBT save with the ID its save gave it, so no second clinic is made
     <Fact>
     Public Sub ANewClinicReachesTheEbtSaveWithItsNewID()
         Dim clinic As New Clinic With {.ClinicName = "AreaG slip clinic", .ClinicContactPerson = New ClinicContactPerson With {.Person = New Person}, .ClinicToAddresses = New List(Of ClinicToAddress)}

@@ -1,4 +1,4 @@
-''' <summary>Area G (second part): work location, permissions, staff, roles, clinics and agencies (IDs 972xx).</summary>
+''' <summary>Work location, permissions, staff, roles, clinics and agencies (IDs 972xx).</summary>
 Public Class AreaG_StaffAndLocationTests
 
     Private Shared Sub Keep(ParamArray items As Object())
@@ -20,7 +20,6 @@ Public Class AreaG_StaffAndLocationTests
         End Try
     End Sub
 
-    ' G7
     <Fact>
     Public Sub AtAnAgencyTheCurrentIDsComeFromItAndItsEbtClinicMakesItEbtEnabled()
         Dim agency As New LocalAgency With {.ID = 97201, .StateAgencyID = 97200, .Clinics = New List(Of Clinic) From {New Clinic With {.IsEBTEnabled = True}}}
@@ -34,7 +33,6 @@ Public Class AreaG_StaffAndLocationTests
         AtLocation(LocationContext.LocalAgency, Nothing, paperAgency, Sub() Assert.False(AppUser.IsCurrentLocationEbtEnabled()))
     End Sub
 
-    ' G8
     <Fact>
     Public Sub AccessLevelIsTheRolesLevelForThePermissionCode()
         Dim permission As New AppPermission With {.ID = 97210, .AppPermissionCode = 97211}
@@ -56,16 +54,14 @@ Public Class AreaG_StaffAndLocationTests
         End Try
     End Sub
 
-    ' G9
     <Fact>
     Public Sub VendorAgenciesAreThoseOfPermission200042OrNoneMarkedMinusOne()
         Dim user As New AppUser With {.ID = 97220}
         Assert.Empty(user.GetVendorAvailableLocalAgencyIDs(True))
-        ' the stand-in holds no agency for this user under 200042: the list says "none" with -1
+        ' the in-memory data service holds no agency for this user under 200042: the list says "none" with -1
         Assert.Equal({-1}, user.GetVendorAvailableLocalAgencyIDs(False))
     End Sub
 
-    ' G10
     <Fact>
     Public Sub UserSearchNeedsTheUserTypesTheSearcherMayManage()
         Keep(New AppUser With {.UserName = "areag.search1", .AppUserTypeID = 97230})
@@ -75,7 +71,6 @@ Public Class AreaG_StaffAndLocationTests
         Assert.Contains(AppUser.GetUsersByCriteria(filter), Function(u) u.UserName = "areag.search1")
     End Sub
 
-    ' G11
     <Fact>
     Public Sub ApprovingARoleRequestSavesTheRoleAndDropsTheRequest()
         Dim request As New AppUserAppRoleClinicApproval With {.AppUserID = 97240, .AppRoleID = 97241, .ClinicID = 97242, .LocalAgencyID = 97243, .FTE = 0.5D}
@@ -98,7 +93,6 @@ Public Class AreaG_StaffAndLocationTests
         Assert.All(kept, Sub(r) Assert.Equal("No training", r.DenialReason))
     End Sub
 
-    ' G12
     <Fact>
     Public Sub RoleIsSavedWithItsAccessLevels()
         Dim role As New AppRole With {.Name = "AreaG Clerk"}
@@ -106,14 +100,12 @@ Public Class AreaG_StaffAndLocationTests
         Assert.Contains(AppRole.GetAllAppRoles(), Function(r) r.Name = "AreaG Clerk")
     End Sub
 
-    ' G13
     <Fact>
     Public Sub PermissionsAreListedByTheirParentCode()
         Keep(New AppPermission With {.AppPermissionCode = 97260, .Description = "AreaG parent"}, New AppPermission With {.AppPermissionCode = 97262})
         Assert.Equal({"AreaG parent"}, SecurityModule.GetAllAppPermissionsByParentCode(97260).Where(Function(p) p.AppPermissionCode > 97200).Select(Function(p) p.Description))
     End Sub
 
-    ' G18
     <Fact>
     Public Sub NavigationPagesNeedALoggedInUser()
         Dim nobody As New AppUser
@@ -124,7 +116,6 @@ Public Class AreaG_StaffAndLocationTests
         Assert.Contains(NavPagesByClinicRoom.GetNavPages(97270), Function(p) p.NavPageName = "AreaG page")
     End Sub
 
-    ' G19
     <Fact>
     Public Sub TrainingTypeIsSavedReadByIDAndDeleted()
         Dim training As New StaffTrainingType With {.Description = "AreaG Breastfeeding basics"}
@@ -134,7 +125,6 @@ Public Class AreaG_StaffAndLocationTests
         Assert.Null(StaffTrainingType.GetStaffTrainingTypeByID(training.ID))
     End Sub
 
-    ' G20
     <Fact>
     Public Sub StaffFteIsReportedPerClinicOfTheAgency()
         Keep(New StaffReport With {.ClinicID = 97280, .AppRoleName = "Nutritionist", .FTECount = 0.755D})
@@ -144,7 +134,6 @@ Public Class AreaG_StaffAndLocationTests
         Assert.Equal(0.76D, row.FTECount)
     End Sub
 
-    ' G27
     <Fact>
     Public Sub SavingAClinicSendsItsMailingAddressAndPhoneToEbt()
         Dim person As New ClinicContactPerson With {.Person = New Person With {.FirstName = "Ann"}}
@@ -156,14 +145,12 @@ Public Class AreaG_StaffAndLocationTests
         Assert.Contains(Clinic.GetClinicsByLocalAgencyIDs(New List(Of Integer) From {97290}), Function(c) c.ClinicName = "AreaG Clinic")
     End Sub
 
-    ' G28
     <Fact>
     Public Sub ClinicsAreFoundByTheirAgencies()
         Keep(New Clinic With {.ClinicName = "AreaG North", .LocalAgencyID = 97300}, New Clinic With {.ClinicName = "AreaG South", .LocalAgencyID = 97301})
         Assert.Equal({"AreaG North"}, Clinic.GetClinicsByLocalAgencyIDs(New List(Of Integer) From {97300}).Select(Function(c) c.ClinicName))
     End Sub
 
-    ' G29
     <Fact>
     Public Sub ClinicsNearAZipCodeComeFromTheService()
         Keep(New ClinicSearch With {.ClinicID = 97310, .ClinicName = "AreaG Near", .ClinicZipCode = "97310", .ClinicMiles = 2D})
@@ -173,14 +160,12 @@ Public Class AreaG_StaffAndLocationTests
         Assert.Equal({"AreaG Near", "97310"}, {copy.ClinicName, copy.ClinicZipCode})
     End Sub
 
-    ' G34
     <Fact>
     Public Sub ClinicRoomsAreSavedAndListedPerClinic()
         ClinicRoom.SaveRooms(New List(Of ClinicRoom) From {New ClinicRoom With {.ClinicID = 97340, .ClinicRoomName = "Room A"}, New ClinicRoom With {.ClinicID = 97341, .ClinicRoomName = "Room B"}}, New List(Of Integer))
         Assert.Equal({"Room A"}, ClinicRoom.GetByClinicID(97340).Select(Function(r) r.ClinicRoomName))
     End Sub
 
-    ' G35
     <Fact>
     Public Sub AgencyContactPersonIsSavedWithAnID()
         Dim agency As New LocalAgency With {.ID = 97350}
@@ -211,14 +196,12 @@ Public Class AreaG_StaffAndLocationTests
         Assert.Same(primary, person.PrimaryTelephone)
     End Sub
 
-    ' G37
     <Fact>
     Public Sub AgencyRegisteredWithEbtIsKept()
         LocalAgency.SaveOrUpdateLAInEBT(New LocalAgency With {.LocalAgencyName = "AreaG EBT Agency", .AlternateId = "937"}, "5125559737", New Person, New Address, 97370, False)
         Assert.Equal("937", LocalAgency.GetLocalAgencyByName("AreaG EBT Agency").AlternateId)
     End Sub
 
-    ' G39
     <Theory>
     <InlineData("2024-06-30", "A")>
     <InlineData("2024-07-01", "B")>
@@ -230,7 +213,6 @@ Public Class AreaG_StaffAndLocationTests
         Assert.Equal(expected, If(found Is Nothing, Nothing, If(found.RegionalAreaID = 1, "A", "B")))
     End Sub
 
-    ' G40
     <Fact>
     Public Sub StateAgencysEbtClinicIsTheFirstOfItsAgencies()
         Dim ebt As New Clinic With {.IsEBTEnabled = True}
