@@ -6,7 +6,7 @@ Imports Tormevo.Framework
 ''' outcome link (src/Child.vb), a woman's contacts (src/Woman.vb), family-assessment and dietary
 ''' contacts (src/FamilyAssessmentContact.vb, src/DietaryContact.vb). IDs 44xxx.
 ''' </summary>
-Public Class AreaA_PeopleTests
+Public Class PersonContactTests
 
     Public Sub New()
         RiskSetup.Ensure() ' the lookups a new Application reads

@@ -5,7 +5,7 @@ Imports Tormevo.Framework
 ''' (src/Pregnancy.vb, src/PregnancyOutcome.vb) and the automatic mother-infant link of a saved
 ''' family (PregnancyOutcome.ConnectChild/ConnectWoman). IDs 445xx-446xx.
 ''' </summary>
-Public Class AreaA_PregnancyTests
+Public Class PregnancyTests
 
     Public Sub New()
         RiskSetup.Ensure() ' the lookups a new Application reads

@@ -7,7 +7,7 @@ Imports Tormevo.Framework
 ''' (src/ChildAnthropometricContact*.vb), growth percentiles (src/HCToAge.vb), pregnancy dates and
 ''' weight groups (src/Pregnancy.vb), age categories, question order and month intervals.
 ''' </summary>
-Public Class AreaA_GrowthTests
+Public Class GrowthTests
 
     Private Shared Function Today() As Date
         Return TormevoDate.Today.Date

@@ -5,7 +5,7 @@ Imports Tormevo.Framework
 ''' contacts (src/BreastFeedingContact.vb), social contacts (src/ChildSocialContact.vb,
 ''' src/WomanSocialContact.vb) and pregnancy outcomes (src/PregnancyOutcome.vb). IDs 95xxx.
 ''' </summary>
-Public Class AreaA_RecordsTests
+Public Class MotherAndChildRecordTests
 
     ' ---- EDD history ----
 

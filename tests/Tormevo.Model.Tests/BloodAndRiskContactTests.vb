@@ -3,7 +3,7 @@
 ''' tests (src/LeadTestContact.vb) and risk contacts (src/RiskContact.vb). Individual IDs 91xxx
 ''' belong to these tests.
 ''' </summary>
-Public Class AreaA_ContactTests
+Public Class BloodAndRiskContactTests
 
     <Fact>
     Public Sub BloodworkIsSavedListedAndCopied()

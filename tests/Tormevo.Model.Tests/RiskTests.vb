@@ -6,7 +6,7 @@ Imports Tormevo.Framework
 ''' thresholds and factors (IDs 93xx) and hands them to the engine; the people are made by each
 ''' test (ID 0, so their application is the one the test gives).
 ''' </summary>
-Public Class AreaA_RiskTests
+Public Class RiskTests
 
     Public Sub New()
         ' A new Application reads its starting status from the lookups kept here.

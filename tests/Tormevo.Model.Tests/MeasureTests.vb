@@ -7,7 +7,7 @@ Imports Tormevo.Framework
 ''' range validation of measured values (src/WICElementRangeValidation.vb and its result helpers) and
 ''' the anemia cut-off of blood work (src/BloodworkContact.vb, src/Lookup/AnemiaCutOff.vb). Rows and IDs 94xx.
 ''' </summary>
-Public Class AreaA_MeasureTests
+Public Class MeasureTests
 
     Private Shared Function Today() As Date
         Return TormevoDate.Today.Date
@@ -162,7 +162,7 @@ Public Class AreaA_MeasureTests
 
     ''' <summary>Para (8): implausible above 10, impossible above 20 (operators 9411).</summary>
     Private Shared Sub KeepParaLimits()
-        SyncLock GetType(AreaA_MeasureTests)
+        SyncLock GetType(MeasureTests)
             If WICElementRangeValidation.WICElementRangeValidations.Any(Function(v) v.ID = WICElement.Para AndAlso v.Description = "A15") Then Return
             Dim greater As New Lookup.Operator With {.ID = 9411, .Name = "Greater Than"}
             Dim operators = Lookup.Operator.Operators
