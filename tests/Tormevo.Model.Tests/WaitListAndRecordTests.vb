@@ -1,5 +1,5 @@
 ''' <summary>Records kept through the data services (wait and call lists, income, case files, participations).</summary>
-Public Class AreaB_RecordsTests
+Public Class WaitListAndRecordTests
 
     <Fact>
     Public Sub AWaitListEntryIsSavedAndFoundAgain()

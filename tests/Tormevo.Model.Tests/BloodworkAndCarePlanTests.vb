@@ -1,5 +1,5 @@
 ''' <summary>Blood work that an earlier certification's sample leaves required, and the care plan export of a postpartum woman (IDs 924xx).</summary>
-Public Class AreaB_SlipTests
+Public Class BloodworkAndCarePlanTests
 
     ' A toddler's 9-12-month sample that an earlier certification already used means new blood
     ' work is required, whichever of the certifications used it.

@@ -1,5 +1,5 @@
 ''' <summary>Case files, transfers, persons, scans and signatures, care plans, referrals.</summary>
-Public Class AreaB_CareAndCaseTests
+Public Class CareAndCaseTests
 
     <Fact>
     Public Sub ATerminationIsSavedAndGetsItsID()

@@ -1,5 +1,5 @@
 ''' <summary>Income, adjunct and Medicaid eligibility, contact validity, participation rules.</summary>
-Public Class AreaB_EligibilityTests
+Public Class EligibilityTests
 
     Private Shared Function Medicaid(individualID As Integer, verified As Boolean) As AdjunctDetail
         Return New AdjunctDetail With {.IndividualID = individualID, .AdjunctProgram = New AdjunctProgram With {.IsMedicaid = True}, .IsVerified = verified}

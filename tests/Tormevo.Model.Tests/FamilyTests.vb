@@ -1,5 +1,5 @@
 ''' <summary>Families kept through the data services, their members, searches and duplicates.</summary>
-Public Class AreaB_FamilyTests
+Public Class FamilyTests
 
     <Fact>
     Public Sub TheOldestWomanLeadsTheFamilyAndTheProxyActivationIsFoundByRole()

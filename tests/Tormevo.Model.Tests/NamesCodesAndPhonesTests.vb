@@ -1,7 +1,7 @@
 Imports System.Reflection
 
 ''' <summary>Helpers: keep objects in the in-memory data service (InMemoryDataService.Keep).</summary>
-Friend Module AreaBData
+Friend Module DataServiceSetup
 
     ''' <summary>Keeps lookups and other objects that no contract operation saves.</summary>
     Public Sub Keep(ParamArray items As Object())
@@ -21,7 +21,7 @@ Friend Module AreaBData
 End Module
 
 ''' <summary>Names, status codes, CNDS codes, phones and family contact data (pure rules).</summary>
-Public Class AreaB_PeopleTests
+Public Class NamesCodesAndPhonesTests
 
     <Fact>
     Public Sub FormatNameUsesTheMiddleInitialWhenThereIsOne()

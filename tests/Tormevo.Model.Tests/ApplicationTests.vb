@@ -1,5 +1,5 @@
 ''' <summary>Applications, their contacts and statuses; a person's category, flags and records.</summary>
-Public Class AreaB_ApplicationTests
+Public Class ApplicationTests
 
     Private Shared Function NewApplication() As Application
         Keep(New Lookup.ApplicationStatus With {.ID = 1, .Name = "New"})

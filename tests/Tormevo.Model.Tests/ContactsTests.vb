@@ -1,5 +1,5 @@
 ''' <summary>Income re-creation, contact scans, participation timing, nutrition education, CNDS history.</summary>
-Public Class AreaB_ContactsTests
+Public Class ContactsTests
 
     <Fact>
     Public Sub AFamilyTransferSavesACopyWithoutTheMovedPeoplesAdjuncts()
