@@ -1,12 +1,12 @@
 Imports DataServices
 
 ''' <summary>Food subcategories, prescriptions and a family's monthly issuance.</summary>
-Friend Module AreaCFood
+Friend Module FoodSetup
 
     ''' <summary>A category with the code, not kept (the subcategory holds it): a new ID of its own (so cached lists are not shared between tests), or the ID given (0 lists its subcategories under key 0).</summary>
     Private m_LastCategoryID As Integer = 71000
 
-    Public Function AreaCCategory(code As String, Optional id As Integer = -1, Optional description As String = Nothing) As FoodCategory
+    Public Function MakeCategory(code As String, Optional id As Integer = -1, Optional description As String = Nothing) As FoodCategory
         If id < 0 Then id = Threading.Interlocked.Increment(m_LastCategoryID)
         Return New FoodCategory With {.ID = id, .CategoryCode = code, .Description = If(description, "AreaC category " & code)}
     End Function
@@ -15,10 +15,10 @@ Friend Module AreaCFood
     ''' A subcategory of the category code, kept through the in-memory data service (for its own ID) with the
     ''' given authorization timeframes (start, end, RFO); by default one open since 2000.
     ''' </summary>
-    Public Function AreaCSubcat(code As String, Optional rfo As Decimal? = Nothing, Optional description As String = "AreaC food", Optional timeframes As FoodSubcategoryAuthorization() = Nothing, Optional categoryID As Integer = -1) As FoodSubcategory
-        Dim s As New FoodSubcategory With {.FoodCategory = AreaCCategory(code, categoryID), .Description = description, .MinimumProratedQuantity = 1D, .CanProrate = True}
+    Public Function MakeSubcat(code As String, Optional rfo As Decimal? = Nothing, Optional description As String = "AreaC food", Optional timeframes As FoodSubcategoryAuthorization() = Nothing, Optional categoryID As Integer = -1) As FoodSubcategory
+        Dim s As New FoodSubcategory With {.FoodCategory = MakeCategory(code, categoryID), .Description = description, .MinimumProratedQuantity = 1D, .CanProrate = True}
         InMemoryDataService.Keep(s)
-        If timeframes Is Nothing Then timeframes = {AreaCTimeframe(#1/1/2000#, Nothing, rfo)}
+        If timeframes Is Nothing Then timeframes = {MakeTimeframe(#1/1/2000#, Nothing, rfo)}
         For Each tf As FoodSubcategoryAuthorization In timeframes
             tf.FoodSubcategoryID = s.ID
             InMemoryDataService.Keep(tf)
@@ -28,15 +28,15 @@ Friend Module AreaCFood
         Return s
     End Function
 
-    Public Function AreaCTimeframe(start As Date, [end] As Date?, Optional rfo As Decimal? = Nothing) As FoodSubcategoryAuthorization
+    Public Function MakeTimeframe(start As Date, [end] As Date?, Optional rfo As Decimal? = Nothing) As FoodSubcategoryAuthorization
         Return New FoodSubcategoryAuthorization With {.StartDate = start, .EndDate = [end], .ReconstitutedFluidOunces = rfo}
     End Function
 
-    Public Function AreaCRxDetail(s As FoodSubcategory, qty As Decimal, Optional funding As Integer? = Nothing) As FoodPrescriptionDetail
+    Public Function MakeRxDetail(s As FoodSubcategory, qty As Decimal, Optional funding As Integer? = Nothing) As FoodPrescriptionDetail
         Return New FoodPrescriptionDetail With {.FoodSubcategory = s, .Quantity = qty, .ctAlternateFundingSouceID = funding}
     End Function
 
-    Public Function AreaCRx(id As Integer, ParamArray details As FoodPrescriptionDetail()) As FoodPrescription
+    Public Function MakeRx(id As Integer, ParamArray details As FoodPrescriptionDetail()) As FoodPrescription
         Dim p As New FoodPrescription With {.ID = id}
         p.SetFoodPrescriptionDetails(details.ToList())
         Return p
@@ -44,19 +44,19 @@ Friend Module AreaCFood
 
 End Module
 
-Public Class AreaC_FoodIssuanceTests
+Public Class FoodIssuanceTests
 
     <Fact>
     Public Sub AFamilysMonthMergesEveryMembersPrescription()
         Dim fdtu = #5/1/2024#, ldtu = #5/31/2024#
-        Dim milk = AreaCSubcat("51"), cheese = AreaCSubcat("02"), formula = AreaCSubcat("21", 8D), eggs = AreaCSubcat("03")
+        Dim milk = MakeSubcat("51"), cheese = MakeSubcat("02"), formula = MakeSubcat("21", 8D), eggs = MakeSubcat("03")
         Dim mom As New FoodInstrumentIssuance With {.Individual = New Woman With {.ID = 9201}}
-        mom.AddFoodPrescription(fdtu, AreaCRx(1, AreaCRxDetail(milk, 4), AreaCRxDetail(formula, 26, 3)))
+        mom.AddFoodPrescription(fdtu, MakeRx(1, MakeRxDetail(milk, 4), MakeRxDetail(formula, 26, 3)))
         Dim aunt As New FoodInstrumentIssuance With {.Individual = New Woman With {.ID = 9202}}
-        aunt.AddFoodPrescription(fdtu, AreaCRx(2, AreaCRxDetail(milk, 3), AreaCRxDetail(cheese, 1), AreaCRxDetail(eggs, 0)))
+        aunt.AddFoodPrescription(fdtu, MakeRx(2, MakeRxDetail(milk, 3), MakeRxDetail(cheese, 1), MakeRxDetail(eggs, 0)))
         ' A mother whose infant gets too much formula, with no later start month, gets no food.
         Dim skipped As New FoodInstrumentIssuance With {.Individual = New Woman With {.ID = 9203}, .IsMomOf6MonthOldThatGetsTooMuchFormulaForThemToReceiveFood = True, .ParticipantRelationshipBeginsInMonthX = -1}
-        skipped.AddFoodPrescription(fdtu, AreaCRx(3, AreaCRxDetail(eggs, 1)))
+        skipped.AddFoodPrescription(fdtu, MakeRx(3, MakeRxDetail(eggs, 1)))
         Dim noRx As New FoodInstrumentIssuance With {.Individual = New Woman With {.ID = 9204}}
 
         Dim lines = FoodIssuance.GetNextMonthFamilyFoodIssuanceAggregation(New List(Of FoodInstrumentIssuance) From {mom, aunt, skipped, noRx}, 0, fdtu, ldtu, fdtu)
@@ -75,13 +75,13 @@ Public Class AreaC_FoodIssuanceTests
     <InlineData("05", 2.5, 0.1, 1.0, False, 1.0)>
     <InlineData("51", 2.5, 0.5, 1.0, False, 1.0)>
     Public Sub ProrationRoundsInTheItemsStep(code As String, qty As Double, percentage As Double, minimum As Double, roundUp As Boolean, expected As Double)
-        Dim s As New FoodSubcategory With {.FoodCategory = AreaCCategory(code), .MinimumProratedQuantity = CDec(minimum), .CanRoundUp = roundUp}
+        Dim s As New FoodSubcategory With {.FoodCategory = MakeCategory(code), .MinimumProratedQuantity = CDec(minimum), .CanRoundUp = roundUp}
         Assert.Equal(CDec(expected), FoodIssuance.ApplyProrationRules(s, CDec(qty), CDec(percentage)))
     End Sub
 
     <Fact>
     Public Sub FormulaIsProratedThenIssuedInWholeCases()
-        Dim formula = AreaCSubcat("21", 4D)
+        Dim formula = MakeSubcat("21", 4D)
         Dim half As New ProrationRule With {.ProrationPercentage = 0.5D}
         Dim full As New ProrationRule With {.ProrationPercentage = 1D}
         ' 10 units at 50% is 5, then Ceiling(5 / 4) = 2 cases = 8 units.
@@ -91,16 +91,16 @@ Public Class AreaC_FoodIssuanceTests
         Assert.Equal(0D, FoodIssuance.AdjustForMinimumPackageSize(formula, 0.005D, Nothing, #5/1/2024#, #5/1/2024#))
 
         Dim lines As New List(Of FoodIssuanceAggregation)
-        FoodIssuance.AddFormulaToFamilyIssuanceAggregations(lines, #5/1/2024#, #5/1/2024#, AreaCRxDetail(formula, 10, 2), False, 1D)
-        FoodIssuance.AddFormulaToFamilyIssuanceAggregations(lines, #5/1/2024#, #5/1/2024#, AreaCRxDetail(formula, 10), True, 0.5D)
+        FoodIssuance.AddFormulaToFamilyIssuanceAggregations(lines, #5/1/2024#, #5/1/2024#, MakeRxDetail(formula, 10, 2), False, 1D)
+        FoodIssuance.AddFormulaToFamilyIssuanceAggregations(lines, #5/1/2024#, #5/1/2024#, MakeRxDetail(formula, 10), True, 0.5D)
         Assert.Equal({12D, 4D}, lines.Select(Function(l) l.Quantity).ToArray())
         Assert.Equal(2, lines(0).AlternateFundingSourceID)
     End Sub
 
     <Fact>
     Public Sub FormulaIsReexpressedUnderANewRFO()
-        Dim formula = AreaCSubcat("21", timeframes:={AreaCTimeframe(#1/1/2000#, #12/31/2023#, 13D), AreaCTimeframe(#1/1/2024#, Nothing, 12D)})
-        Dim cereal = AreaCSubcat("09")
+        Dim formula = MakeSubcat("21", timeframes:={MakeTimeframe(#1/1/2000#, #12/31/2023#, 13D), MakeTimeframe(#1/1/2024#, Nothing, 12D)})
+        Dim cereal = MakeSubcat("09")
         Dim details = New List(Of FoodInstrumentDetail) From {
             New FoodInstrumentDetail With {.FoodSubcategory = formula, .Quantity = 52},
             New FoodInstrumentDetail With {.FoodSubcategory = cereal, .Quantity = 3}}
@@ -117,8 +117,8 @@ Public Class AreaC_FoodIssuanceTests
     <Fact>
     Public Sub PrescriptionsAreHeldByFirstDayToUse()
         Dim d = #7/1/2024#
-        Dim plain = AreaCRx(11, New FoodPrescriptionDetail With {.Quantity = 1})
-        Dim medicaid = AreaCRx(12, New FoodPrescriptionDetail With {.Quantity = 1, .ctAlternateFundingSouceID = Tormevo.Framework.Enums.AlternativeFundingSource.Medicaid})
+        Dim plain = MakeRx(11, New FoodPrescriptionDetail With {.Quantity = 1})
+        Dim medicaid = MakeRx(12, New FoodPrescriptionDetail With {.Quantity = 1, .ctAlternateFundingSouceID = Tormevo.Framework.Enums.AlternativeFundingSource.Medicaid})
         Dim issuance As New FoodInstrumentIssuance
         Assert.Null(issuance.RetrieveFoodPrescription(d))
         issuance.AddFoodPrescription(d, plain)
@@ -180,21 +180,21 @@ Public Class AreaC_FoodIssuanceTests
         Assert.True(FoodPrescriptionDetail.IsAlternateOptionUtilized(-42))
         Assert.False(FoodPrescriptionDetail.IsAlternateOptionUtilized(0))
         Dim a As New FoodSubcategory With {.ID = 5}, b As New FoodSubcategory With {.ID = 7}
-        Dim summed = FoodPrescriptionDetail.AggregagateByFoodSubcategory(New List(Of FoodPrescriptionDetail) From {AreaCRxDetail(a, 2.5D), AreaCRxDetail(a, 1), AreaCRxDetail(b, 3)})
+        Dim summed = FoodPrescriptionDetail.AggregagateByFoodSubcategory(New List(Of FoodPrescriptionDetail) From {MakeRxDetail(a, 2.5D), MakeRxDetail(a, 1), MakeRxDetail(b, 3)})
         Assert.Equal({"5 3.5", "7 3"}, summed.Select(Function(d) d.FoodSubcategoryID & " " & d.Quantity.ToString(Globalization.CultureInfo.InvariantCulture)).ToArray())
     End Sub
 
     <Fact>
     Public Sub PrescriptionTotals()
-        Dim formulaA = AreaCSubcat("21"), formulaB = AreaCSubcat("31"), milk = AreaCSubcat("51")
-        Dim p = AreaCRx(0, AreaCRxDetail(formulaA, 26), AreaCRxDetail(formulaB, 0), AreaCRxDetail(milk, 4), AreaCRxDetail(milk, 2))
+        Dim formulaA = MakeSubcat("21"), formulaB = MakeSubcat("31"), milk = MakeSubcat("51")
+        Dim p = MakeRx(0, MakeRxDetail(formulaA, 26), MakeRxDetail(formulaB, 0), MakeRxDetail(milk, 4), MakeRxDetail(milk, 2))
         Assert.Equal(6D, p.TotalQtyPrescribed(milk.FoodCategoryID))
         Assert.Equal(26D, p.TotalQtyPrescribedForFormula())
         Assert.True(p.IsOnlyOneFormulaPrescribed())
         Assert.Equal(formulaA.ID, p.ReturnOnlyFormulaPrescribedSubcategoryID(p.GetFoodPrescriptionDetails()))
         Assert.True(p.IsFoodPrescriptionEstablished())
-        Assert.False(AreaCRx(0, AreaCRxDetail(milk, 0)).IsFoodPrescriptionEstablished())
-        Dim added = AreaCRxDetail(formulaB, 3)
+        Assert.False(MakeRx(0, MakeRxDetail(milk, 0)).IsFoodPrescriptionEstablished())
+        Dim added = MakeRxDetail(formulaB, 3)
         p.AddFoodPrescriptionDetail(added)
         Assert.False(p.IsOnlyOneFormulaPrescribed())
         p.RemoveFoodPrescriptionDetail(added)
@@ -203,16 +203,16 @@ Public Class AreaC_FoodIssuanceTests
 
     <Fact>
     Public Sub SubstitutesForMilkEggsAndCash()
-        Dim cheese As New FoodSubcategory With {.FoodCategory = AreaCCategory("02"), .CanSubstituteForMilk = True}
-        Dim beans As New FoodSubcategory With {.FoodCategory = AreaCCategory("06")}
-        Assert.True(FoodPrescription.CanSubstituteForMilk(New FoodSubcategory With {.FoodCategory = AreaCCategory("52")}))
+        Dim cheese As New FoodSubcategory With {.FoodCategory = MakeCategory("02"), .CanSubstituteForMilk = True}
+        Dim beans As New FoodSubcategory With {.FoodCategory = MakeCategory("06")}
+        Assert.True(FoodPrescription.CanSubstituteForMilk(New FoodSubcategory With {.FoodCategory = MakeCategory("52")}))
         Assert.True(FoodPrescription.CanSubstituteForMilk(cheese))
         Assert.False(FoodPrescription.CanSubstituteForMilk(beans))
-        Assert.True(FoodPrescription.CanSubstituteForEggs(New FoodSubcategory With {.FoodCategory = AreaCCategory("03")}))
+        Assert.True(FoodPrescription.CanSubstituteForEggs(New FoodSubcategory With {.FoodCategory = MakeCategory("03")}))
         Assert.False(FoodPrescription.CanSubstituteForEggs(beans))
         beans.CanSubstituteForEgg = True
         Assert.True(FoodPrescription.CanSubstituteForEggs(beans))
-        Assert.True(FoodPrescription.CanSubstituteForCash(New FoodSubcategory With {.FoodCategory = AreaCCategory("54")}))
+        Assert.True(FoodPrescription.CanSubstituteForCash(New FoodSubcategory With {.FoodCategory = MakeCategory("54")}))
         Assert.False(FoodPrescription.CanSubstituteForCash(cheese))
     End Sub
 

@@ -1,5 +1,5 @@
 ''' <summary>Food instruments, their benefit lines and EBT outcomes (pure rules).</summary>
-Public Class AreaC_FoodInstrumentTests
+Public Class FoodInstrumentTests
 
     Private Shared Function FI(id As Integer, serial As Decimal, Optional fdtu As Date? = Nothing, Optional ldtu As Date? = Nothing, Optional status As Integer = 3) As FoodInstrument
         Return New FoodInstrument With {.ID = id, .SerialNumber = serial, .FirstUseDate = fdtu, .LastUseDate = ldtu, .ctFICreationStatusID = status, .FoodInstrumentDetails = New List(Of FoodInstrumentDetail)}

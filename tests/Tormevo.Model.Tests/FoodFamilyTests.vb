@@ -5,7 +5,7 @@ Imports DataServices
 ''' rules and the FI search filter. Tests that set Configuration or SystemConfiguration put the old
 ''' values back.
 ''' </summary>
-Public Class AreaC_FoodFamilyTests
+Public Class FoodFamilyTests
 
     ''' <summary>A child of the family, kept (for its ID), with an active certification when WIC category given.</summary>
     Private Shared Function KeptChild(familyID As Integer, dob As Date, Optional certWicCategoryID As Integer = 0, Optional onWaitList As Boolean = False) As Child
@@ -88,9 +88,9 @@ Public Class AreaC_FoodFamilyTests
 
     <Fact>
     Public Sub PrescriptionsByFirstDayToUseComeWithTheirDetails()
-        Dim cheese = AreaCSubcat("02")
+        Dim cheese = MakeSubcat("02")
         Dim rx As New FoodPrescription With {.IndividualID = 95104}
-        InMemoryDataService.Keep(Tuple.Create(#6/1/2024#, rx, New List(Of FoodPrescriptionDetail) From {AreaCRxDetail(cheese, 2)}))
+        InMemoryDataService.Keep(Tuple.Create(#6/1/2024#, rx, New List(Of FoodPrescriptionDetail) From {MakeRxDetail(cheese, 2)}))
         Dim found = FoodPrescription.GetFoodPrescriptions(New List(Of Integer) From {95104}, New List(Of DateTime) From {#6/1/2024#}).Single(Function(t) t.Item2 Is rx)
         Assert.Equal(#6/1/2024#, found.Item1)
         Assert.True(found.Item2.IsFoodPrescriptionEstablished())
@@ -132,8 +132,8 @@ Public Class AreaC_FoodFamilyTests
     <Fact>
     Public Sub TheDefaultPackageCountsMilkWithItsSubstitutesAndEachOtherFood()
         Const fc = 95106
-        Dim milk = AreaCSubcat("51", categoryID:=0), cheese = AreaCSubcat("02", categoryID:=0), eggs = AreaCSubcat("03", categoryID:=0)
-        Dim juice = AreaCSubcat("54", categoryID:=0), cash = AreaCSubcat("19", categoryID:=0), cereal = AreaCSubcat("09", categoryID:=0)
+        Dim milk = MakeSubcat("51", categoryID:=0), cheese = MakeSubcat("02", categoryID:=0), eggs = MakeSubcat("03", categoryID:=0)
+        Dim juice = MakeSubcat("54", categoryID:=0), cash = MakeSubcat("19", categoryID:=0), cereal = MakeSubcat("09", categoryID:=0)
         cheese.CanSubstituteForMilk = True
         cheese.MilkSubstitutionRate = 3D
         KeepFoods(New Food With {.FoodSubcategoryID = milk.ID, .FoodClassificationID = fc, .InitialQuantity = 4D},
@@ -155,7 +155,7 @@ Public Class AreaC_FoodFamilyTests
     Public Sub AnInfantsDefaultPackageSuggestsFormulaUpToTheMaximum()
         Dim fc As New FoodClassification With {.ctWicCategoryID = 4, .ctFormulaGivenAmountID = 3}
         InMemoryDataService.Keep(fc)
-        Dim formula = AreaCSubcat("21", 13D, categoryID:=0), cereal = AreaCSubcat("09", categoryID:=0)
+        Dim formula = MakeSubcat("21", 13D, categoryID:=0), cereal = MakeSubcat("09", categoryID:=0)
         Dim formulaFood As New Food With {.FoodSubcategoryID = formula.ID, .FoodClassificationID = fc.ID, .InitialQuantity = 400D, .MaximumQuantity = 806D}
         KeepFoods(formulaFood, New Food With {.FoodSubcategoryID = cereal.ID, .FoodClassificationID = fc.ID, .InitialQuantity = 24D, .MaximumQuantity = 24D})
         Dim infant = KeptChild(95107, Date.Today.AddMonths(-2))
@@ -172,11 +172,11 @@ Public Class AreaC_FoodFamilyTests
             Assert.Equal(806D, rx.GetDefaultFoodPrescription()(0).InitialQuantity)
 
             ' The default items at or under their maxima are no medical foods; more, or another count, are.
-            rx.SetFoodPrescriptionDetails(New List(Of FoodPrescriptionDetail) From {AreaCRxDetail(formula, 806), AreaCRxDetail(cereal, 24)})
+            rx.SetFoodPrescriptionDetails(New List(Of FoodPrescriptionDetail) From {MakeRxDetail(formula, 806), MakeRxDetail(cereal, 24)})
             Assert.False(rx.HasMedicalFoods())
-            rx.SetFoodPrescriptionDetails(New List(Of FoodPrescriptionDetail) From {AreaCRxDetail(formula, 807), AreaCRxDetail(cereal, 24)})
+            rx.SetFoodPrescriptionDetails(New List(Of FoodPrescriptionDetail) From {MakeRxDetail(formula, 807), MakeRxDetail(cereal, 24)})
             Assert.True(rx.HasMedicalFoods())
-            rx.SetFoodPrescriptionDetails(New List(Of FoodPrescriptionDetail) From {AreaCRxDetail(cereal, 24)})
+            rx.SetFoodPrescriptionDetails(New List(Of FoodPrescriptionDetail) From {MakeRxDetail(cereal, 24)})
             Assert.True(rx.HasMedicalFoods())
         Finally
             SystemConfiguration.Current.IsSuggestDefaultFormulaAmount = saved
@@ -229,9 +229,9 @@ Public Class AreaC_FoodFamilyTests
 
     <Fact>
     Public Sub ASavedSubcategoryIsFoundAtOnceInTheCachedList()
-        Dim known = AreaCSubcat("09", categoryID:=0)
+        Dim known = MakeSubcat("09", categoryID:=0)
         Assert.NotNull(FoodSubcategory.GetFoodSubcategory(known.ID))
-        Dim s As New FoodSubcategory With {.FoodCategory = AreaCCategory("09", 0), .Description = "AreaC saved cereal"}
+        Dim s As New FoodSubcategory With {.FoodCategory = MakeCategory("09", 0), .Description = "AreaC saved cereal"}
         Assert.Same(s, s.SaveFoodSubcategory())
         Assert.NotEqual(0, s.ID)
         Assert.Equal("AreaC saved cereal", FoodSubcategory.GetFoodSubcategory(s.ID).Description)
@@ -267,7 +267,7 @@ Public Class AreaC_FoodFamilyTests
     Public Sub EachIssuanceMonthIsLabelledForTheParticipant()
         Dim fc As New FoodClassification With {.ctWicCategoryID = 5}
         InMemoryDataService.Keep(fc)
-        Dim cereal = AreaCSubcat("09", categoryID:=0)
+        Dim cereal = MakeSubcat("09", categoryID:=0)
         Dim kid As New Child With {.DateOfBirth = Date.Today.AddYears(-3)}
         Dim fdtus = {#6/1/2030#, #7/1/2030#, #8/1/2030#, #9/1/2030#}
         Dim months = Enumerable.Range(0, 4).Select(Function(i) New ParticipationMonth With {.ID = 95401 + i}).ToList()
@@ -275,7 +275,7 @@ Public Class AreaC_FoodFamilyTests
         Dim issuance As New FoodInstrumentIssuance With {.Individual = kid, .Certification = New Certification With {.EndDate = #9/30/2030#}, .FirstBenefitProration = New ProrationRule With {.ProrationDescription = "AreaC half"}}
         For Each d In fdtus.Take(3)
             Dim rx As New FoodPrescription With {.Individual = kid, .FoodClassification = fc}
-            rx.SetFoodPrescriptionDetails(New List(Of FoodPrescriptionDetail) From {AreaCRxDetail(cereal, 2)})
+            rx.SetFoodPrescriptionDetails(New List(Of FoodPrescriptionDetail) From {MakeRxDetail(cereal, 2)})
             issuance.AddFoodPrescription(d, rx)
         Next
         Dim issued As New List(Of Participation) From {New Participation With {.OperationalParticipationMonthID = 95402}}

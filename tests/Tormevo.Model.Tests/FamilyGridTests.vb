@@ -5,11 +5,11 @@ Imports DataServices
 ''' family's remaining benefits after a prescription change or split (UpdateParticipantPrescriptions).
 ''' People of the grid have IDs 61xxx, those of the recalculation 63xxx.
 ''' </summary>
-Public Class AreaC_FamilyGridTests
+Public Class FamilyGridTests
 
     ''' <summary>A prescription of the person kept through the in-memory data service, its details pointing back at it.</summary>
     Private Shared Function KeptRx(individualID As Integer, ParamArray details As FoodPrescriptionDetail()) As FoodPrescription
-        Dim rx = AreaCRx(0, details)
+        Dim rx = MakeRx(0, details)
         rx.IndividualID = individualID
         InMemoryDataService.Keep(rx)
         For Each d In details
@@ -21,7 +21,7 @@ Public Class AreaC_FamilyGridTests
 
     ''' <summary>A subcategory in category 0 (the list GetFoodSubcategory reads) with a unit of measure.</summary>
     Private Shared Function Subcat(code As String) As FoodSubcategory
-        Dim s = AreaCSubcat(code, categoryID:=0)
+        Dim s = MakeSubcat(code, categoryID:=0)
         s.UnitOfMeasure = New Lookup.UnitOfMeasure With {.Name = "AreaC unit " & code}
         Return s
     End Function
@@ -58,7 +58,7 @@ Public Class AreaC_FamilyGridTests
     Private Shared Function GridChild(id As Integer, prepared As List(Of PrepareFoodInstument), rxs As List(Of Tuple(Of Date, FoodPrescription)), ParamArray details As Tuple(Of FoodSubcategory, Decimal)()) As FoodInstrumentIssuance
         Dim child As New Child With {.ID = id, .FirstName = "Grid" & id, .LastName = "AreaC", .DateOfBirth = Date.Today.AddYears(-2)}
         For Each pfi In prepared
-            Dim rx = AreaCRx(id * 10 + pfi.FDTU.Month, details.Select(Function(d) AreaCRxDetail(d.Item1, d.Item2)).ToArray())
+            Dim rx = MakeRx(id * 10 + pfi.FDTU.Month, details.Select(Function(d) MakeRxDetail(d.Item1, d.Item2)).ToArray())
             rx.Individual = child
             rx.FoodClassification = New FoodClassification With {.ID = 61950}
             rxs.Add(Tuple.Create(pfi.FDTU, rx))
@@ -76,7 +76,7 @@ Public Class AreaC_FamilyGridTests
     Public Sub TheGridIssuesEachMonthToTheSelectedMembersNotYetIssued()
         Dim prepared As List(Of PrepareFoodInstument) = Nothing
         Dim months = Months2096(prepared)
-        Dim cereal = AreaCSubcat("09"), eggs = AreaCSubcat("03")
+        Dim cereal = MakeSubcat("09"), eggs = MakeSubcat("03")
         Dim rxs As New List(Of Tuple(Of Date, FoodPrescription))
         Dim anna = GridChild(61001, prepared, rxs, Tuple.Create(cereal, 2D))
         Dim ben = GridChild(61002, prepared, rxs, Tuple.Create(cereal, 3D), Tuple.Create(eggs, 1D))
@@ -118,7 +118,7 @@ Public Class AreaC_FamilyGridTests
     Public Sub AFourthMonthMovesTheRangeAndKeepsAQuarterlyMemberInTheLastMonth()
         Dim prepared As List(Of PrepareFoodInstument) = Nothing
         Dim months = Months2096(prepared)
-        Dim cereal = AreaCSubcat("09")
+        Dim cereal = MakeSubcat("09")
         Dim rxs As New List(Of Tuple(Of Date, FoodPrescription))
         Dim cara = GridChild(61011, prepared, rxs, Tuple.Create(cereal, 2D))
         Dim grid As New FamilyAggregationHelper(New List(Of FoodInstrumentIssuance) From {cara}, prepared,
@@ -150,14 +150,14 @@ Public Class AreaC_FamilyGridTests
     Public Sub AMothersFormulaAmountIsCheckedAgainstHerLinkedInfant(momID As Integer, momFormulaAmountID As Integer, header As String, restricted As Boolean)
         Dim prepared As List(Of PrepareFoodInstument) = Nothing
         Dim months = Months2096(prepared)
-        Dim cereal = AreaCSubcat("09")
+        Dim cereal = MakeSubcat("09")
         ' The infant is linked through the family's formula summary (the first age category: half the budget is 364 oz).
         InMemoryDataService.Keep(New Child With {.ID = 61031, .FirstName = "Infant", .LastName = "AreaC", .DateOfBirth = #11/1/2095#})
         InMemoryDataService.Keep(New FamilyFormulaAmountSummary With {.IndividualID = 61031, .IsPrescribed = True, .FormulaAmountInOunces = 100, .ctFoodAgeCategoryID = 1})
         Dim mom As New Woman With {.ID = momID, .FamilyID = 61030, .FirstName = "Mom" & momID, .LastName = "AreaC", .WicCategoryData = "B"}
         Dim rxs As New List(Of Tuple(Of Date, FoodPrescription))
         For Each pfi In prepared
-            Dim rx = AreaCRx(momID * 10 + pfi.FDTU.Month, AreaCRxDetail(cereal, 1))
+            Dim rx = MakeRx(momID * 10 + pfi.FDTU.Month, MakeRxDetail(cereal, 1))
             rx.Individual = mom
             rx.FoodClassification = New FoodClassification With {.ID = 61952, .ctWicCategoryID = WicCategory.B, .ctFormulaGivenAmountID = momFormulaAmountID}
             rxs.Add(Tuple.Create(pfi.FDTU, rx))
@@ -195,8 +195,8 @@ Public Class AreaC_FamilyGridTests
         cheese.MilkSubstitutionRate = 3D
         Dim mom As New Woman With {.ID = 63001, .DateOfBirth = #3/1/1994#}
         Dim child As New Child With {.ID = 63002, .DateOfBirth = #3/1/2021#}
-        KeptRx(mom.ID, AreaCRxDetail(cheese, 1), AreaCRxDetail(milk, 4))
-        KeptRx(child.ID, AreaCRxDetail(milk, 2))
+        KeptRx(mom.ID, MakeRxDetail(cheese, 1), MakeRxDetail(milk, 4))
+        KeptRx(child.ID, MakeRxDetail(milk, 2))
         Dim current As New List(Of FoodIssuanceAggregation) From {New FoodIssuanceAggregation(milk, 5), New FoodIssuanceAggregation(cheese, 1)}
 
         Dim update As New UpdateParticipantPrescriptions(current, New List(Of Individual) From {mom, child}, #5/1/2024#, True, Nothing, Nothing, True, True)
@@ -217,7 +217,7 @@ Public Class AreaC_FamilyGridTests
     Public Sub WithoutAChangeTheCurrentBenefitsComeBackAsCopies()
         Dim eggs = Subcat("03")
         Dim adult As New Woman With {.ID = 63011, .DateOfBirth = #1/1/1990#}
-        KeptRx(adult.ID, AreaCRxDetail(eggs, 2))
+        KeptRx(adult.ID, MakeRxDetail(eggs, 2))
         Dim current As New List(Of FoodIssuanceAggregation) From {New FoodIssuanceAggregation(eggs, 1, False, 5)}
 
         Dim update As New UpdateParticipantPrescriptions(current, New List(Of Individual) From {adult}, #5/1/2024#, True, Nothing, Nothing, False, True)
@@ -232,10 +232,10 @@ Public Class AreaC_FamilyGridTests
     ' Prorating a prescription by a rule (package sizes, formula in whole cases, tiny amounts dropped)
     <Fact>
     Public Sub APrescriptionIsProratedDetailByDetail()
-        Dim cereal = AreaCSubcat("09"), formula = AreaCSubcat("21", 8D)
+        Dim cereal = MakeSubcat("09"), formula = MakeSubcat("21", 8D)
         Dim update As New UpdateParticipantPrescriptions(New List(Of FoodIssuanceAggregation), New List(Of Individual), #5/1/2024#, True, Nothing, Nothing, False, True)
         Dim unknown As New FoodPrescriptionDetail With {.Quantity = 5}
-        Dim rx = AreaCRx(0, AreaCRxDetail(cereal, 6), AreaCRxDetail(formula, 26), AreaCRxDetail(cereal, 0.005D), unknown)
+        Dim rx = MakeRx(0, MakeRxDetail(cereal, 6), MakeRxDetail(formula, 26), MakeRxDetail(cereal, 0.005D), unknown)
 
         ' Without a rule nothing changes.
         update.ProrateFoodPrescription(rx, Nothing, #5/15/2024#)

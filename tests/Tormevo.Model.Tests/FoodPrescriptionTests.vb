@@ -4,7 +4,7 @@ Imports DataServices
 ''' Prescriptions, age categories, dyads and the manual FI validator. The tests that set
 ''' Configuration.Current.FoodAgeCategories sit in this one class, so they never run side by side.
 ''' </summary>
-Public Class AreaC_FoodPrescriptionTests
+Public Class FoodPrescriptionTests
 
     ''' <summary>Runs the action with these food age categories configured, then puts the old list back.</summary>
     Private Shared Sub WithFoodAgeCategories(action As Action)
@@ -78,7 +78,7 @@ Public Class AreaC_FoodPrescriptionTests
         Dim kid As New Child With {.ParticipantID = "AREAC-V1", .DateOfBirth = Date.Today.AddYears(-2)}
         Dim fc As New FoodClassification With {.ctWicCategoryID = 5}
         InMemoryDataService.Keep(kid, fc)
-        Dim cheese = AreaCSubcat("02", categoryID:=0), milk = AreaCSubcat("51", categoryID:=0), formula = AreaCSubcat("21", 8D, categoryID:=0)
+        Dim cheese = MakeSubcat("02", categoryID:=0), milk = MakeSubcat("51", categoryID:=0), formula = MakeSubcat("21", 8D, categoryID:=0)
         ' A medical documentation quantity below the maximum does not lower it; milk has none.
         KeepFoods(New Food With {.FoodSubcategoryID = cheese.ID, .FoodClassificationID = fc.ID, .MaximumQuantity = 3D, .MedicalDocumentationQuantity = 2D},
                   New Food With {.FoodSubcategoryID = milk.ID, .FoodClassificationID = fc.ID, .MaximumQuantity = 4D},
@@ -123,11 +123,11 @@ Public Class AreaC_FoodPrescriptionTests
 
     <Fact>
     Public Sub TheMaximumFormulaAllowedUsesMedicalDocumentationAboveTheMaximum()
-        Dim formulaA = AreaCSubcat("21", categoryID:=0), formulaB = AreaCSubcat("31", categoryID:=0), cheese = AreaCSubcat("02", categoryID:=0)
+        Dim formulaA = MakeSubcat("21", categoryID:=0), formulaB = MakeSubcat("31", categoryID:=0), cheese = MakeSubcat("02", categoryID:=0)
         KeepFoods(New Food With {.FoodSubcategoryID = formulaA.ID, .FoodClassificationID = 9811, .MaximumQuantity = 26D, .MedicalDocumentationQuantity = 40D},
                   New Food With {.FoodSubcategoryID = formulaB.ID, .FoodClassificationID = 9811, .MaximumQuantity = 30D},
                   New Food With {.FoodSubcategoryID = cheese.ID, .FoodClassificationID = 9811, .MaximumQuantity = 99D})
-        Dim rx = AreaCRx(0, AreaCRxDetail(formulaA, 35D), AreaCRxDetail(formulaB, 10D), AreaCRxDetail(cheese, 1D))
+        Dim rx = MakeRx(0, MakeRxDetail(formulaA, 35D), MakeRxDetail(formulaB, 10D), MakeRxDetail(cheese, 1D))
         rx.FoodClassificationID = 9811
         Assert.Equal(40, rx.GetMaximumFormulaAmountAllowed())
         rx.GetFoodPrescriptionDetails()(0).Quantity = 20D
@@ -139,7 +139,7 @@ Public Class AreaC_FoodPrescriptionTests
         Dim infant As New Child With {.DateOfBirth = Date.Today.AddMonths(-1).AddDays(-10)}
         Dim cert As New Certification With {.StartDate = Date.Today.AddMonths(-1)}
         Dim months4To5 As New Lookup.FoodAgeCategory With {.ID = 3, .LowValue = 4, .HighValue = 5, .IsActive = True}
-        Dim formula = AreaCSubcat("21", 13D)
+        Dim formula = MakeSubcat("21", 13D)
         formula.IsExcessFrontLoaded = True
         formula.CanRoundUp = True
         ' Two months of 30 ounces are 60 / 13 = 4.6, rounded up to 5 cans; the odd can comes first.
@@ -176,7 +176,7 @@ Public Class AreaC_FoodPrescriptionTests
     <Fact>
     Public Sub ACopyTakesTheFieldsAndNewDetails()
         Dim cheese As New FoodSubcategory With {.ID = 12}
-        Dim original = AreaCRx(5, New FoodPrescriptionDetail With {.ID = 77, .FoodPrescriptionID = 5, .FoodSubcategoryID = 12, .Quantity = 2D, .IsOrOptionSelected = True, .ctAlternateFundingSouceID = 3})
+        Dim original = MakeRx(5, New FoodPrescriptionDetail With {.ID = 77, .FoodPrescriptionID = 5, .FoodSubcategoryID = 12, .Quantity = 2D, .IsOrOptionSelected = True, .ctAlternateFundingSouceID = 3})
         original.IndividualID = 9830
         original.FoodClassificationID = 44
         original.PrescriptionDate = #3/4/2024#

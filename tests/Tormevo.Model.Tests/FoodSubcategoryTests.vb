@@ -1,21 +1,21 @@
 Imports DataServices
 
 ''' <summary>Subcategory timeframes, formula reconstitution, quantities as text, NTE and FI records.</summary>
-Public Class AreaC_FoodSubcategoryTests
+Public Class FoodSubcategoryTests
 
     <Fact>
     Public Sub ASubcategoryIsActiveWithinItsTimeframes()
-        Dim s = AreaCSubcat("05", timeframes:={AreaCTimeframe(#1/1/2020#, #12/31/2020#), AreaCTimeframe(#1/1/2022#, Nothing)})
+        Dim s = MakeSubcat("05", timeframes:={MakeTimeframe(#1/1/2020#, #12/31/2020#), MakeTimeframe(#1/1/2022#, Nothing)})
         Assert.True(s.GetIsActive(#6/1/2020#))
         Assert.False(s.GetIsActive(#6/1/2021#))
         Assert.True(s.GetIsActive(#1/1/2023#))
         Assert.Equal(#12/31/2020#, s.GetOnlyActiveTimeframe(#6/1/2020#).EndDate.Value)
         Assert.True(s.IsActiveNow)
         Assert.True(s.IsActiveNowOrInTheFuture)
-        Dim ended = AreaCSubcat("05", timeframes:={AreaCTimeframe(#1/1/2020#, #12/31/2020#)})
+        Dim ended = MakeSubcat("05", timeframes:={MakeTimeframe(#1/1/2020#, #12/31/2020#)})
         Assert.False(ended.IsActiveNow)
         Assert.False(ended.IsActiveNowOrInTheFuture)
-        Dim future = AreaCSubcat("05", timeframes:={AreaCTimeframe(Date.Today.AddDays(30), Nothing)})
+        Dim future = MakeSubcat("05", timeframes:={MakeTimeframe(Date.Today.AddDays(30), Nothing)})
         Assert.False(future.IsActiveNow)
         Assert.True(future.IsActiveNowOrInTheFuture)
         Assert.Null(future.AuthorizationStartDate)
@@ -23,7 +23,7 @@ Public Class AreaC_FoodSubcategoryTests
 
     <Fact>
     Public Sub FormulaOuncesAndCansFollowTheRFOOfTheDate()
-        Dim formula = AreaCSubcat("21", timeframes:={AreaCTimeframe(#1/1/2000#, #12/31/2023#, 13D), AreaCTimeframe(#1/1/2024#, Nothing, 12D)})
+        Dim formula = MakeSubcat("21", timeframes:={MakeTimeframe(#1/1/2000#, #12/31/2023#, 13D), MakeTimeframe(#1/1/2024#, Nothing, 12D)})
         Assert.Equal(13D, formula.GetRFO(#6/1/2023#, #6/1/2023#))
         Assert.Equal(12D, formula(#2/1/2024#, #2/1/2024#))
         Assert.Equal(0D, formula.GetRFO(#1/1/1999#, #1/1/1999#))
@@ -33,8 +33,8 @@ Public Class AreaC_FoodSubcategoryTests
         Assert.Equal(48D, formula.ConvertEBTQuantityBackToWICQuantity(4, #2/1/2024#, #2/1/2024#))
         ' Without an RFO the quantity passes through (but EBT formula goes to 0).
         Assert.Equal(7D, formula.ConvertToCans(7, #1/1/1999#, #1/1/1999#))
-        Assert.Equal(350D, New FoodSubcategory With {.FoodCategory = AreaCCategory("19")}.ConvertEBTQuantityBackToWICQuantity(3.5D, Date.Today, Date.Today))
-        Assert.Equal(3.5D, New FoodSubcategory With {.FoodCategory = AreaCCategory("05")}.ConvertEBTQuantityBackToWICQuantity(3.5D, Date.Today, Date.Today))
+        Assert.Equal(350D, New FoodSubcategory With {.FoodCategory = MakeCategory("19")}.ConvertEBTQuantityBackToWICQuantity(3.5D, Date.Today, Date.Today))
+        Assert.Equal(3.5D, New FoodSubcategory With {.FoodCategory = MakeCategory("05")}.ConvertEBTQuantityBackToWICQuantity(3.5D, Date.Today, Date.Today))
     End Sub
 
     <Theory>
@@ -52,7 +52,7 @@ Public Class AreaC_FoodSubcategoryTests
     <InlineData("06", "")>
     <InlineData("02", "cheese tofu", "Firm Tofu")>
     Public Sub ASubcategoryIsClassifiedByItsCategoryCode(code As String, kinds As String, Optional description As String = "Cheddar")
-        Dim s As New FoodSubcategory With {.FoodCategory = AreaCCategory(code), .Description = description}
+        Dim s As New FoodSubcategory With {.FoodCategory = MakeCategory(code), .Description = description}
         Dim found As New List(Of String)
         If s.IsFormula() Then found.Add("formula")
         If s.IsInfantSpecialFormula() Then found.Add("special")
@@ -71,10 +71,10 @@ Public Class AreaC_FoodSubcategoryTests
 
     <Fact>
     Public Sub CategoryTypesAndIDByCode()
-        Assert.True(AreaCCategory("19 ").IsCashValue())
-        Assert.True(AreaCCategory("41").IsFormula())
-        Assert.True(AreaCCategory("52").IsMilk())
-        Assert.False(AreaCCategory("05").IsMilk())
+        Assert.True(MakeCategory("19 ").IsCashValue())
+        Assert.True(MakeCategory("41").IsFormula())
+        Assert.True(MakeCategory("52").IsMilk())
+        Assert.False(MakeCategory("05").IsMilk())
         Dim kept As New FoodCategory With {.CategoryCode = "08", .Description = "AreaC padded code"}
         InMemoryDataService.Keep(kept)
         FoodCategory.ClearCache()
@@ -88,9 +88,9 @@ Public Class AreaC_FoodSubcategoryTests
 
     <Fact>
     Public Sub QuantitiesAsText()
-        Dim formula = AreaCSubcat("21", 13D)
-        Dim cash As New FoodSubcategory With {.FoodCategory = AreaCCategory("19")}
-        Dim cereal As New FoodSubcategory With {.FoodCategory = AreaCCategory("09"), .Description = "Infant cereal, 8 oz", .ShortDescription = ""}
+        Dim formula = MakeSubcat("21", 13D)
+        Dim cash As New FoodSubcategory With {.FoodCategory = MakeCategory("19")}
+        Dim cereal As New FoodSubcategory With {.FoodCategory = MakeCategory("09"), .Description = "Infant cereal, 8 oz", .ShortDescription = ""}
         Assert.Equal("$3.50", cash.GetQuantityStringbyCategoryCode(350, Date.Today, Date.Today))
         Assert.Equal("5", formula.GetQuantityStringbyCategoryCode(53, Date.Today, Date.Today))
         Assert.Equal("3", cereal.GetQuantityStringbyCategoryCode(3, Date.Today, Date.Today))
@@ -110,7 +110,7 @@ Public Class AreaC_FoodSubcategoryTests
 
     <Fact>
     Public Sub AQuantityIsSplitIntoPurchaseSizesLargestFirst()
-        Dim juice = AreaCSubcat("54")
+        Dim juice = MakeSubcat("54")
         For Each size In {New FoodPurchaseSize With {.Name = "single", .ConversionFactor = 1D}, New FoodPurchaseSize With {.Name = "dozen", .ConversionFactor = 12D}, New FoodPurchaseSize With {.Name = "half dozen", .ConversionFactor = 6D}}
             size.FoodSubcategoryID = juice.ID
             size.AddFoodPurchaseSize(juice.ID)
@@ -120,15 +120,15 @@ Public Class AreaC_FoodSubcategoryTests
         Dim parts = juice.ConvertToFoodPurchaseSize(25, "units", False)
         Assert.Equal({"2 dozen", "1 single"}, parts.Select(Function(p) p.Quantity & " " & p.UoM).ToArray())
         ' Without sizes the whole quantity is one line.
-        Dim plain = AreaCSubcat("05")
+        Dim plain = MakeSubcat("05")
         Assert.Equal(7D, Assert.Single(plain.ConvertToFoodPurchaseSize(7, "units", True)).Quantity)
     End Sub
 
     <Fact>
     Public Sub SubcategoriesOfACategoryByDescriptionAndActivity()
         Dim categoryID = 7990
-        Dim b = AreaCSubcat("05", description:="AreaC B beans", categoryID:=categoryID)
-        Dim a = AreaCSubcat("05", description:="AreaC A beans", categoryID:=categoryID, timeframes:={AreaCTimeframe(#1/1/2020#, #1/31/2020#)})
+        Dim b = MakeSubcat("05", description:="AreaC B beans", categoryID:=categoryID)
+        Dim a = MakeSubcat("05", description:="AreaC A beans", categoryID:=categoryID, timeframes:={MakeTimeframe(#1/1/2020#, #1/31/2020#)})
         b.SubcategoryCode = "007"
         b.ctUnitOfMeasureID = 3
         Cache.RemoveList(GetType(FoodSubcategory), categoryID)
@@ -141,20 +141,20 @@ Public Class AreaC_FoodSubcategoryTests
 
     <Fact>
     Public Sub CategoryQuantityAsText()
-        Dim cereal As New FoodSubcategory With {.FoodCategory = AreaCCategory("09")}
-        Dim formula As New FoodSubcategory With {.FoodCategory = AreaCCategory("21")}
+        Dim cereal As New FoodSubcategory With {.FoodCategory = MakeCategory("09")}
+        Dim formula As New FoodSubcategory With {.FoodCategory = MakeCategory("21")}
         Dim plain As New CatHelper With {.CatQuantity = 2.5D, .SubCats = New List(Of SubcatHelper) From {New SubcatHelper With {.FoodSubCategory = cereal, .SubCatQuantity = 2.5D}}}
         Assert.Equal("2.50", plain.DisplayOfCatQuantity)
         Assert.Equal(2.5D, plain.DecimalCatQuantity)
         Dim cans As New CatHelper With {.CatQuantity = 4, .SubCats = New List(Of SubcatHelper) From {New SubcatHelper With {.FoodSubCategory = formula, .SubCatQuantity = 4}}}
         Assert.Equal("4", cans.DisplayOfCatQuantity)
         Assert.Equal("", New CatHelper With {.CatQuantity = 4, .SubCats = New List(Of SubcatHelper)}.DisplayOfCatQuantity)
-        Assert.Equal("$12.00", New SubcatHelper With {.FoodSubCategory = New FoodSubcategory With {.FoodCategory = AreaCCategory("19")}, .SubCatQuantity = 1200}.DisplayOfSubCatQuantity)
+        Assert.Equal("$12.00", New SubcatHelper With {.FoodSubCategory = New FoodSubcategory With {.FoodCategory = MakeCategory("19")}, .SubCatQuantity = 1200}.DisplayOfSubCatQuantity)
     End Sub
 
     <Fact>
     Public Sub ABenefitLinesTextAndDescriptions()
-        Dim cereal As New FoodSubcategory With {.FoodCategory = AreaCCategory("09", description:="Infant Cereal"), .Description = "Rice cereal"}
+        Dim cereal As New FoodSubcategory With {.FoodCategory = MakeCategory("09", description:="Infant Cereal"), .Description = "Rice cereal"}
         Dim line As New FoodIssuanceAggregation(cereal, 2.5D)
         Assert.Equal("2.50", line.QuantityString)
         Assert.Equal("Infant Cereal", line.FoodCategoryDescription)
@@ -166,11 +166,11 @@ Public Class AreaC_FoodSubcategoryTests
 
     <Fact>
     Public Sub AnEBTBalanceIsSplitRoundRobinFollowingPrescriptions()
-        Dim milk = AreaCSubcat("51")
+        Dim milk = MakeSubcat("51")
         milk.MinimumProratedQuantity = 0.5D
         Dim a As New Child With {.ID = 9401, .DateOfBirth = #1/1/2022#}
         Dim b As New Woman With {.ID = 9402, .DateOfBirth = #1/1/1990#}
-        Dim rxA = AreaCRx(9411, AreaCRxDetail(milk, 1)), rxB = AreaCRx(9412, AreaCRxDetail(milk, 3))
+        Dim rxA = MakeRx(9411, MakeRxDetail(milk, 1)), rxB = MakeRx(9412, MakeRxDetail(milk, 3))
         rxA.IndividualID = a.ID : rxA.GetFoodPrescriptionDetails()(0).FoodPrescriptionID = rxA.ID
         rxB.IndividualID = b.ID : rxB.GetFoodPrescriptionDetails()(0).FoodPrescriptionID = rxB.ID
         Dim fdtu = New List(Of Tuple(Of Integer, Date)) From {Tuple.Create(a.ID, #5/1/2024#), Tuple.Create(b.ID, #5/1/2024#)}
@@ -186,9 +186,9 @@ Public Class AreaC_FoodSubcategoryTests
     ' A person matched through two FDTU rows, with balance left once the prescription is full
     <Fact>
     Public Sub AnEBTBalanceSplitEndsWhenAPersonWithTwoFDTURowsIsFull()
-        Dim eggs = AreaCSubcat("03")
+        Dim eggs = MakeSubcat("03")
         Dim a As New Child With {.ID = 9403, .DateOfBirth = #1/1/2022#}
-        Dim rx = AreaCRx(9413, AreaCRxDetail(eggs, 2))
+        Dim rx = MakeRx(9413, MakeRxDetail(eggs, 2))
         rx.IndividualID = a.ID : rx.GetFoodPrescriptionDetails()(0).FoodPrescriptionID = rx.ID
         Dim fdtu = New List(Of Tuple(Of Integer, Date)) From {Tuple.Create(a.ID, #5/1/2024#), Tuple.Create(a.ID, #6/1/2024#)}
         Dim balance = New List(Of FoodIssuanceAggregation) From {New FoodIssuanceAggregation(eggs, 5)}
@@ -200,11 +200,11 @@ Public Class AreaC_FoodSubcategoryTests
     <Fact>
     Public Sub AlternatingQuantitiesFollowTheParticipationMonth()
         Dim classificationID = 9501
-        Dim cheese = AreaCSubcat("02")
+        Dim cheese = MakeSubcat("02")
         FoodAlternatingQuantity.SaveAlternatingQuantityDefinition(classificationID, New List(Of FoodAlternatingQuantity) From {New FoodAlternatingQuantity With {.FoodClassificationID = classificationID, .FoodSubcategoryID = cheese.ID, .Month1Quantity = 3, .Month2Quantity = 2}})
         InMemoryDataService.Keep(New ParticipationMonth With {.Year = 2031, .Month = 3}, New ParticipationMonth With {.Year = 2031, .Month = 4})
         Configuration.Current.ParticipationMonths = Nothing
-        Dim odd = AreaCRx(0, AreaCRxDetail(cheese, 4)), even = AreaCRx(0, AreaCRxDetail(cheese, 4)), small = AreaCRx(0, AreaCRxDetail(cheese, 2))
+        Dim odd = MakeRx(0, MakeRxDetail(cheese, 4)), even = MakeRx(0, MakeRxDetail(cheese, 4)), small = MakeRx(0, MakeRxDetail(cheese, 2))
         For Each p In {odd, even, small}
             p.FoodClassificationID = classificationID
         Next
@@ -253,8 +253,8 @@ Public Class AreaC_FoodSubcategoryTests
 
     <Fact>
     Public Sub AMedicallyPrescribedSubcategoryIsListedOnceForItsClassification()
-        Dim tuna = AreaCSubcat("06", categoryID:=0)
-        Dim other = AreaCSubcat("06", categoryID:=0)
+        Dim tuna = MakeSubcat("06", categoryID:=0)
+        Dim other = MakeSubcat("06", categoryID:=0)
         InMemoryDataService.Keep(New Food With {.FoodSubcategoryID = tuna.ID, .FoodClassificationID = 9601, .MaximumQuantity = 0D},
                                  New Food With {.FoodSubcategoryID = tuna.ID, .FoodClassificationID = 9602, .MaximumQuantity = 5D},
                                  New Food With {.FoodSubcategoryID = other.ID, .FoodClassificationID = 9601, .MaximumQuantity = 2D},
@@ -267,8 +267,8 @@ Public Class AreaC_FoodSubcategoryTests
 
     <Fact>
     Public Sub FormulaFromLocalInventoryIsCountedInCans()
-        Dim formula = AreaCSubcat("21", 13D, "AreaC soy formula", categoryID:=0)
-        Dim cereal = AreaCSubcat("09", categoryID:=0)
+        Dim formula = MakeSubcat("21", 13D, "AreaC soy formula", categoryID:=0)
+        Dim cereal = MakeSubcat("09", categoryID:=0)
         Dim a As New FoodInstrument With {.FirstUseDate = #5/1/2024#, .IssuedDate = #4/20/2024#}
         a.FoodInstrumentDetails.Add(New FoodInstrumentDetail With {.FoodSubcategory = formula, .Quantity = 26})
         a.FoodInstrumentDetails.Add(New FoodInstrumentDetail With {.FoodSubcategory = cereal, .Quantity = 2})

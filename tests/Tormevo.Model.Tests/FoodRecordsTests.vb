@@ -1,7 +1,7 @@
 Imports DataServices
 
 ''' <summary>Food records kept through the data service (medical documentation, formula, FI links and exceptions).</summary>
-Public Class AreaC_FoodRecordsTests
+Public Class FoodRecordsTests
 
     <Fact>
     Public Sub MedicalDocumentationIsSavedWithoutTheDetailsMarkedForDelete()
