@@ -106,7 +106,7 @@ Public Class AreaE_FileImportTests
 
     <Fact>
     Public Sub RestartingAGroupRunsItsJobAndLogsAFailureUnderTheGroupsName()
-        Dim lines = AreaDEOwnStore.RunInOwnStore(AddressOf RestartedGroups)
+        Dim lines = OwnStoreRunner.RunInOwnStore(AddressOf RestartedGroups)
         Assert.Equal({"837 False", "837 True", "835 True", "compliance True", "unknown False",
             "Batch | Error while executing restartable process group VaMedicaidClaims837File (58).",
             "System.NullReferenceException: Object reference not set to an instance of an object",

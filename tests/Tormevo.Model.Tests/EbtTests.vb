@@ -7,7 +7,7 @@ Imports DiscrepancyType = Tormevo.Utility.Enumerations.EBTRedemptionDiscrepancyT
 ''' requests, error codes, card-issuance matching, processor rules, void reasons, redemption
 ''' discrepancies).
 ''' </summary>
-Public Class AreaD_EbtTests
+Public Class EbtTests
 
     ''' <summary>Adds a lookup item to the loaded configuration list (and the store) once.</summary>
     Friend Shared Sub EnsureLookup(Of T As ModelBase)(list As IList(Of T), item As T)

@@ -1,5 +1,5 @@
 ''' <summary>EBT void records built from issuance aggregations or food instrument details (src/Enrollment.vb).</summary>
-Public Class AreaD_EbtVoidTests
+Public Class EbtVoidTests
 
     Private Shared Function Detail(v As EBTVoidDetail) As String
         Return v.FoodSubcategoryID & ":" & v.Quantity & ":" & v.ID

@@ -4,10 +4,10 @@ Imports Tormevo.Model.Lookup
 
 ''' <summary>
 ''' More EBT batch files, written by the processors' GenerateData into the typed data set
-''' MIStoEBTBatchFile. Part of AreaD_BatchFileTests so that the tests that change the EBT settings
+''' MIStoEBTBatchFile. Part of BatchFileTests so that the tests that change the EBT settings
 ''' run one after another.
 ''' </summary>
-Partial Public Class AreaD_BatchFileTests
+Partial Public Class BatchFileTests
 
     ''' <summary>Opens a processor's protected generation step to the test.</summary>
     Private Class UpcPluNteFileWriter
@@ -36,7 +36,7 @@ Partial Public Class AreaD_BatchFileTests
     End Sub
 
     ''' <summary>A subcategory of a new category code, kept through the in-memory data service for its own ID.</summary>
-    Private Shared Function AreaDSubcategory(categoryCode As String, subcategoryCode As String) As FoodSubcategory
+    Private Shared Function KeptSubcategory(categoryCode As String, subcategoryCode As String) As FoodSubcategory
         Dim category As New FoodCategory With {.CategoryCode = categoryCode, .Description = "Area D category " & categoryCode}
         DataServices.InMemoryDataService.Keep(category)
         Dim subcategory As New FoodSubcategory With {.FoodCategory = category, .SubcategoryCode = subcategoryCode, .Description = "Area D subcategory"}
@@ -44,7 +44,7 @@ Partial Public Class AreaD_BatchFileTests
         Return subcategory
     End Function
 
-    Private Shared Function AreaDUpc(code As String, codeLength As Integer, subcategory As FoodSubcategory, start As Date, [end] As Date?) As UPC
+    Private Shared Function KeptUpc(code As String, codeLength As Integer, subcategory As FoodSubcategory, start As Date, [end] As Date?) As UPC
         Dim item As New UPC With {.Code = code, .CodeLength = codeLength, .Description = "Area D item " & code, .FoodSubcategory = subcategory,
             .UpcAuthorization = New UpcAuthorization With {.StartDate = start, .EndDate = [end]}}
         DataServices.InMemoryDataService.Keep(item)
@@ -56,23 +56,23 @@ Partial Public Class AreaD_BatchFileTests
     Public Sub UpcPluNteFileHasAuthorizedItemsWithTheirNTEPerPeerGroup()
         Dim today = TormevoDate.Today
         Dim peerGroup As New PeerGroup With {.ID = 3501, .Name = "Area D UPC peer group"}
-        Dim bread = AreaDSubcategory(" 05 ", "0012")
+        Dim bread = KeptSubcategory(" 05 ", "0012")
         DataServices.InMemoryDataService.Keep(peerGroup,
             New NTEPrices With {.PeerGroupID = 3501, .FoodSubcategoryID = bread.ID, .PricingTierID = 3, .OverrideNTE = 1.2345D, .NTECycleID = 3501})
-        Dim kept = AreaDUpc("35012", 8, bread, #1/15/2024#, Nothing)
+        Dim kept = KeptUpc("35012", 8, bread, #1/15/2024#, Nothing)
         kept.Description = "Bread & Rolls, 16oz!"
         kept.BenefitQuantity = 2D
         kept.FoodSubcategoryPricingTierID = 3
         kept.IsPLU = True
         ' ends today: the start moves to the day before
-        AreaDUpc("35013", 8, bread, today, today)
+        KeptUpc("35013", 8, bread, today, today)
         ' cash-value fruit: a flat NTE of 1
-        AreaDUpc("35014", 8, AreaDSubcategory("19", "001"), #1/1/2024#, Nothing)
+        KeptUpc("35014", 8, KeptSubcategory("19", "001"), #1/1/2024#, Nothing)
         ' left out: ended 3 days ago; category 99 and 7-digit codes under Solutran; a formula without reconstituted ounces
-        AreaDUpc("35015", 8, bread, #1/1/2024#, today.AddDays(-3))
-        AreaDUpc("35016", 8, AreaDSubcategory("99", "001"), #1/1/2024#, Nothing)
-        AreaDUpc("3501700", 7, bread, #1/1/2024#, Nothing)
-        AreaDUpc("35018", 8, AreaDSubcategory("21", "001"), #1/1/2024#, Nothing)
+        KeptUpc("35015", 8, bread, #1/1/2024#, today.AddDays(-3))
+        KeptUpc("35016", 8, KeptSubcategory("99", "001"), #1/1/2024#, Nothing)
+        KeptUpc("3501700", 7, bread, #1/1/2024#, Nothing)
+        KeptUpc("35018", 8, KeptSubcategory("21", "001"), #1/1/2024#, Nothing)
 
         Dim xmlFile = Path.GetTempFileName()
         Try
@@ -164,7 +164,7 @@ Partial Public Class AreaD_BatchFileTests
     End Class
 
     ''' <summary>A kept subcategory (own category ID) with one authorization timeframe.</summary>
-    Private Shared Function AreaDActiveSubcategory(categoryID As Integer, categoryCode As String, categoryDescription As String, start As Date) As FoodSubcategory
+    Private Shared Function ActiveSubcategory(categoryID As Integer, categoryCode As String, categoryDescription As String, start As Date) As FoodSubcategory
         Dim category As New FoodCategory With {.ID = categoryID, .CategoryCode = categoryCode, .Description = categoryDescription}
         Dim subcategory As New FoodSubcategory With {.FoodCategory = category, .SubcategoryCode = "00045", .Description = "Whole milk (gallon)", .ShortDescription = "null",
             .UnitOfMeasure = New UnitOfMeasure With {.Name = "gallon", .ShortName = "gal"}}
@@ -176,9 +176,9 @@ Partial Public Class AreaD_BatchFileTests
 
     <Fact>
     Public Sub CategorySubcategoryFileCutsCodesCleansTextAndSuppressesCategory99()
-        Dim milk = AreaDActiveSubcategory(3401, " 123 ", "Milk & Eggs, Dairy!", #2/1/2024#)
+        Dim milk = ActiveSubcategory(3401, " 123 ", "Milk & Eggs, Dairy!", #2/1/2024#)
         milk.Description = "Area D Whole milk (gallon)"
-        AreaDActiveSubcategory(3402, "99", "Area D Other", #2/1/2024#).Description = "Area D suppressed"
+        ActiveSubcategory(3402, "99", "Area D Other", #2/1/2024#).Description = "Area D suppressed"
 
         WithEBTSystem(WICEBTSystemEnum.Solutran,
             Sub()

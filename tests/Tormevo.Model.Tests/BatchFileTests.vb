@@ -7,7 +7,7 @@ Imports Tormevo.Model.Lookup
 ''' data set MIStoEBTBatchFile (src/EbtBatchFileProcessor.vb and its subclasses); inbound files
 ''' are read from disk by the EbtMessageProcessor subclasses (src/CardChangeBatchFileProcessor.vb).
 ''' </summary>
-Public Class AreaD_BatchFileTests
+Public Class BatchFileTests
 
     ''' <summary>Opens the processor's protected parsing step to the test.</summary>
     Private Class CardChangeFileReader

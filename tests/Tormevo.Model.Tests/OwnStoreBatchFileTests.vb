@@ -6,7 +6,7 @@ Imports Tormevo.Model.Lookup
 ''' every VendorParent, the ACH file every payment request) sees only what it keeps itself. The
 ''' step returns plain text; the test asserts on it in its own domain.
 ''' </summary>
-Public Class AreaDEOwnStore
+Public Class OwnStoreRunner
     Inherits MarshalByRefObject
 
     Public Function Run(job As Func(Of String())) As String()
@@ -28,7 +28,7 @@ Public Class AreaDEOwnStore
         Dim setup As New AppDomainSetup With {.ApplicationBase = AppDomain.CurrentDomain.BaseDirectory, .ConfigurationFile = configFile}
         Dim domain = AppDomain.CreateDomain("Area D/E own store", Nothing, setup)
         Try
-            Dim runner = DirectCast(domain.CreateInstanceAndUnwrap(GetType(AreaDEOwnStore).Assembly.FullName, GetType(AreaDEOwnStore).FullName), AreaDEOwnStore)
+            Dim runner = DirectCast(domain.CreateInstanceAndUnwrap(GetType(OwnStoreRunner).Assembly.FullName, GetType(OwnStoreRunner).FullName), OwnStoreRunner)
             Return runner.Run(job)
         Finally
             AppDomain.Unload(domain)
@@ -45,7 +45,7 @@ Public Class AreaDEOwnStore
 End Class
 
 ''' <summary>Outbound EBT batch files whose data step reads every kept record of a kind.</summary>
-Public Class AreaD_OwnStoreTests
+Public Class OwnStoreBatchFileTests
 
     Private Class CorporationFileWriter
         Inherits WICCorporationBatchFileProcessor
@@ -62,7 +62,7 @@ Public Class AreaD_OwnStoreTests
     End Function
 
     Private Shared Function CorporationFile() As String()
-        AreaDEOwnStore.UseEBTSystem(WICEBTSystemEnum.Auxilium)
+        OwnStoreRunner.UseEBTSystem(WICEBTSystemEnum.Auxilium)
         Keep(New State With {.ID = 3601, .Abbreviation = "VA", .Name = "Virginia"})
         Dim office = Keep(New Address With {.StreetAddress1 = "1 Corporate Way", .StreetAddress2 = "", .City = "Richmond", .StateID = 3601, .ZipCode = "23219"})
         Dim phone = Keep(New Phone With {.Number = "8045550100"})
@@ -102,7 +102,7 @@ Public Class AreaD_OwnStoreTests
 
     <Fact>
     Public Sub CorporationFileHasARowPerCorporationWithItsContactAddressPhonesAndBank()
-        Dim lines = AreaDEOwnStore.RunInOwnStore(AddressOf CorporationFile)
+        Dim lines = OwnStoreRunner.RunInOwnStore(AddressOf CorporationFile)
         ' the city comes back in capitals (Address.City); the bank fields and pay flag "1" only where a store has bank information
         Assert.Equal({
             "1|Area D Grocers Inc|8045550100|8045550199|Ann|Lee|-|ann@example.org|1980-03-07|1 Corporate Way|-|RICHMOND|VA|23219|First Bank|051000017|1234|1",
@@ -120,7 +120,7 @@ Public Class AreaD_OwnStoreTests
     End Class
 
     Private Shared Function ACHFileForUnknownVendors() As String()
-        AreaDEOwnStore.UseEBTSystem(WICEBTSystemEnum.Auxilium)
+        OwnStoreRunner.UseEBTSystem(WICEBTSystemEnum.Auxilium)
         ' no vendor is kept: a request without a flag is one whose vendor was not found (see the processor)
         DataServices.InMemoryDataService.Keep(
             New EBTACHPaymentRequest With {.PaymentTraceNumber = 3811, .PayorVendorID = "3811", .VendorFlag = Nothing, .BankName = " Payee Bank ",
@@ -138,7 +138,7 @@ Public Class AreaD_OwnStoreTests
     ' A payment request whose vendor is not found is written with its own bank information, or skipped without an account
     <Fact>
     Public Sub ACHPaymentRequestOfAnUnknownVendorIsWrittenWithItsOwnBankOrSkipped()
-        Dim lines = AreaDEOwnStore.RunInOwnStore(AddressOf ACHFileForUnknownVendors)
+        Dim lines = OwnStoreRunner.RunInOwnStore(AddressOf ACHFileForUnknownVendors)
         Assert.Equal({"3811|3811|-|Payee Bank|036001808|3811", "True", "There are 1 ACH payment records missing Bank Accounts."}, lines)
     End Sub
 
@@ -159,7 +159,7 @@ Public Class AreaD_OwnStoreTests
     End Class
 
     Private Shared Function RedemptionFileOfUnknownHouseholds() As String()
-        AreaDEOwnStore.UseEBTSystem(WICEBTSystemEnum.Auxilium)
+        OwnStoreRunner.UseEBTSystem(WICEBTSystemEnum.Auxilium)
         Dim batchFile = IO.Path.GetTempFileName()
         Try
             ' eleven households that no family has
@@ -179,7 +179,7 @@ Public Class AreaD_OwnStoreTests
 
     <Fact>
     Public Sub RedemptionFileWhoseHouseholdsAreUnknownIsRejectedWhole()
-        Dim lines = AreaDEOwnStore.RunInOwnStore(AddressOf RedemptionFileOfUnknownHouseholds)
+        Dim lines = OwnStoreRunner.RunInOwnStore(AddressOf RedemptionFileOfUnknownHouseholds)
         Assert.Equal({"False", "False", CStr(CInt(TormevoBatchProcessErrorEnum.SystemError)), "0/11", "0:1020", "9700|40|11"}, lines.Take(6).ToArray())
         Assert.EndsWith(" XML file contains unmatching households with tormevo database. Check ResponseMessage.xml", lines(6))
     End Sub

@@ -2,7 +2,7 @@
 ''' EBT request messages built from a family's, clinic's and cardholder's data
 ''' (src/EBTCardIssuanceRequest.vb).
 ''' </summary>
-Public Class AreaD_EbtRequestTests
+Public Class EbtRequestTests
 
     <Fact>
     Public Sub CardRequestTakesClinicFamilyAndTheRightCardholder()

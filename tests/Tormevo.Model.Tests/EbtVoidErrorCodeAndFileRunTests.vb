@@ -1,5 +1,5 @@
 ''' <summary>Remaining balances voided without a family or an individual (src/VoidRemainingEBTBenefitsWorkflow.vb), an error code by its ID (src/Lookup/ReferenceTable.2.vb) and a saved EBT file run (src/EBTFile.vb).</summary>
-Public Class AreaD_SlipTests
+Public Class EbtVoidErrorCodeAndFileRunTests
 
     ' With neither a family nor an individual no void is made, so none is recorded or sent
     <Fact>
@@ -18,7 +18,7 @@ Public Class AreaD_SlipTests
     ' An error code's ID gives back the code, not its name
     <Fact>
     Public Sub AnErrorCodeIDGivesBackTheCodeNotItsName()
-        AreaD_EbtTests.EnsureLookup(Configuration.Current.EBTErrorCodes, New Lookup.EBTErrorCode With {.ID = 9407, .ErrorCode = "D7X2", .Name = "Area D benefit already voided", .IsActive = True})
+        EbtTests.EnsureLookup(Configuration.Current.EBTErrorCodes, New Lookup.EBTErrorCode With {.ID = 9407, .ErrorCode = "D7X2", .Name = "Area D benefit already voided", .IsActive = True})
         Assert.Equal("D7X2", Lookup.EBTErrorCode.GetErrorCode(9407))
     End Sub
 
