@@ -2,7 +2,7 @@ Imports System.Globalization
 Imports System.Threading
 
 ''' <summary>The monthly rule of AutomatedProcessingTask.IsScheduled.</summary>
-Public Class AreaE_SlipTests
+Public Class MonthlyScheduleTests
 
     Private Shared Function Monthly(dayOfMonth As Integer, lastRun As Date) As AutomatedProcessingTask
         Return New AutomatedProcessingTask With {.StartTime = TimeSpan.Zero, .EndTime = New TimeSpan(23, 59, 59),

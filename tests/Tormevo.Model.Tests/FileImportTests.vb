@@ -5,7 +5,7 @@ Imports Tormevo.Model.Lookup
 ''' Importing a potential-eligible population file (src/PotentialEligible.vb) and running
 ''' batch groups on demand (src/BatchProcessGroup.vb).
 ''' </summary>
-Public Class AreaE_FileImportTests
+Public Class FileImportTests
 
     ''' <summary>Writes the lines ("|" between them) to a new file with the given extension.</summary>
     Private Shared Function PopulationFile(extension As String, lines As String) As String
