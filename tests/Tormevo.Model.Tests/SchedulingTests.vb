@@ -1,5 +1,5 @@
 ''' <summary>Keeping and reading calendar data through the appointment data service.</summary>
-Public Class AreaF_SchedulingTests
+Public Class SchedulingTests
 
     Private Shared Sub Keep(ParamArray items As Object())
         Global.DataServices.InMemoryDataService.Keep(items)

@@ -2,7 +2,7 @@ Imports Tormevo.Framework.AppointmentExport
 
 
 ''' <summary>Availability bits, open access, calendar slots and the ICS export (pure rules).</summary>
-Public Class AreaF_CalendarTests
+Public Class CalendarTests
 
     Private Shared Function T(h As Integer, m As Integer) As TimeSpan
         Return New TimeSpan(h, m, 0)

@@ -1,5 +1,5 @@
 ''' <summary>Templates, holidays, appointment types, assets, classes, telehealth portal, pending list, workflow timing.</summary>
-Public Class AreaF_TemplatesTests
+Public Class TemplatesTests
 
     Private Shared Sub Keep(ParamArray items As Object())
         Global.DataServices.InMemoryDataService.Keep(items)
