@@ -1,7 +1,7 @@
 Imports System.Text.RegularExpressions
 
 ''' <summary>Users, passwords, SSO, clinics and agencies.</summary>
-Public Class AreaG_SecurityTests
+Public Class SecurityTests
 
     ''' <summary>Keeps objects through the in-memory data service (IDs and names 97xx / "areag.").</summary>
     Private Shared Sub Keep(ParamArray items As Object())

@@ -1,5 +1,5 @@
 ''' <summary>Work location, permissions, staff, roles, clinics and agencies (IDs 972xx).</summary>
-Public Class AreaG_StaffAndLocationTests
+Public Class StaffAndLocationTests
 
     Private Shared Sub Keep(ParamArray items As Object())
         Global.DataServices.InMemoryDataService.Keep(items)

@@ -1,7 +1,7 @@
 Imports System.Text.RegularExpressions
 
 ''' <summary>Reset IDs and verified users (src/AppUser.vb), monitoring scans (src/ClinicMonitoring.vb), agency hours (src/LocalAgencyHoursOfOperation.vb), profiles as text (src/UserProfileResponse.vb) and a new clinic's EBT save (src/Clinic.vb).</summary>
-Public Class AreaG_SlipTests
+Public Class UserAgencyAndClinicTests
 
     ' A minimum length of 16 with 3 digits and 3 capitals is a valid setting; the 20-character
     ' reset ID must still be made
