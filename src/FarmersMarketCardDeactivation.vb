@@ -59,7 +59,6 @@ Imports System.Runtime.Serialization
 
 
     Public Function IsOnHold() As Boolean
-        'Bug 19165 - Make on hold and disconnect logic more general
         For Each relevantDeacReason In SystemConfiguration.Current.EBTOnHoldDeactivationReasonIDs()
             ' The card is on hold only when its reason ID appears in the configured EBT
             ' on-hold list.
