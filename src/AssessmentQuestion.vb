@@ -125,13 +125,11 @@ Public Class AssessmentQuestion
     ''' own ID from it.
     ''' </summary>
     Public Shared Function AddOrUpdateAssessmentQuestion(ByVal _AssessmentQuestion As AssessmentQuestion) As Integer
-        Dim _service As ICertificationDataService = DataServicesFactory.GetCertificationDataService()
-        Return _service.AddOrUpdateAssessmentQuestion(_AssessmentQuestion)
+        Return DataServicesFactory.GetCertificationDataService().AddOrUpdateAssessmentQuestion(_AssessmentQuestion)
     End Function
 
     Public Shared Function AddOrUpdateAssessmentQuestionAnswer(ByVal _AssessmentQuestionAnswer As AssessmentQuestionAnswer) As Integer
-        Dim _service As ICertificationDataService = DataServicesFactory.GetCertificationDataService()
-        Return _service.AddOrUpdateAssessmentQuestionAnswer(_AssessmentQuestionAnswer)
+        Return DataServicesFactory.GetCertificationDataService().AddOrUpdateAssessmentQuestionAnswer(_AssessmentQuestionAnswer)
     End Function
 #End Region
 

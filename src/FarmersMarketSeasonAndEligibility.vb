@@ -87,14 +87,12 @@ Public Class FarmersMarketCategoryEligibility
 	End Property
 
 	Public Shared Function GetAllFarmersMarketCategories() As List(Of FarmersMarketCategoryEligibility)
-		Dim FoodDS As IFoodDataService = DataServicesFactory.GetFoodDataService
 		' ToList copies the service result into a new list, so changes to it do not affect the
 		' source.
-		Return FoodDS.GetAllFarmersMarketCategoriesEligibility.ToList
+		Return DataServicesFactory.GetFoodDataService.GetAllFarmersMarketCategoriesEligibility.ToList
 	End Function
 	Public Shared Function GetFarmersMarketCategories(ForStateEligibilityID As Integer) As List(Of FarmersMarketCategoryEligibility)
-		Dim FoodDS As IFoodDataService = DataServicesFactory.GetFoodDataService
-		Return FoodDS.GetFarmersMarketCategoryEligibilities(ForStateEligibilityID)
+		Return DataServicesFactory.GetFoodDataService.GetFarmersMarketCategoryEligibilities(ForStateEligibilityID)
 	End Function
 End Class
 
@@ -139,8 +137,7 @@ Public Class FarmersMarketLocationEligibility
 		End Set
 	End Property
 	Shared Function GetFarmersMarketLocationEligibilities(ForStateEligibilityID As Integer) As List(Of FarmersMarketLocationEligibility)
-		Dim FarmersMarketDS As IFoodDataService = DataServicesFactory.GetFoodDataService
-		Return FarmersMarketDS.GetFarmersMarketLocationEligibilities(ForStateEligibilityID)
+		Return DataServicesFactory.GetFoodDataService.GetFarmersMarketLocationEligibilities(ForStateEligibilityID)
 	End Function
 End Class
 
@@ -173,8 +170,7 @@ Public Class FarmersMarketRedemptionPeriod
 		Return DataServicesFactory.GetFoodDataService.GetAllFarmersMarketRedemptionPeriods.ToList
 	End Function
 	Shared Function GetFarmersMarketRedemptionPeriodsBySeasonID(SeasonID As Integer) As IList(Of FarmersMarketRedemptionPeriod)
-		Dim FoodDataService As IFoodDataService = DataServicesFactory.GetFoodDataService
-		Return FoodDataService.GetFarmersMarketRedemptionPeriodsBySeasonID(SeasonID).ToList
+		Return DataServicesFactory.GetFoodDataService.GetFarmersMarketRedemptionPeriodsBySeasonID(SeasonID).ToList
 	End Function
 	Shared Function DeleteFarmersMarketRedemptionPeriod(id As Integer) As Boolean
 		Return DataServicesFactory.GetFoodDataService().DeleteFarmersMarketRedemptionPeriod(id)
@@ -269,16 +265,13 @@ Public Class FarmersMarketSeason
 	End Function
 
 	Public Shared Function DetermineIfClinicIsInAFarmersMarketSeason(ClinicID As Integer) As FarmersMarketSeason
-		Dim FoodDS As IFoodDataService = DataServicesFactory.GetFoodDataService
-		Return FoodDS.DetermineIfClinicIsInAFarmersMarketSeason(ClinicID)
+		Return DataServicesFactory.GetFoodDataService.DetermineIfClinicIsInAFarmersMarketSeason(ClinicID)
 	End Function
 	Shared Function GetFarmersMarketSeason(SeasonID As Integer) As FarmersMarketSeason
-		Dim FoodDS As IFoodDataService = DataServicesFactory.GetFoodDataService
-		Return FoodDS.GetFarmersMarketSeason(SeasonID)
+		Return DataServicesFactory.GetFoodDataService.GetFarmersMarketSeason(SeasonID)
 	End Function
 	Public Shared Function GetAllFarmersMarketSeasons() As List(Of FarmersMarketSeason)
-		Dim FoodDS As IFoodDataService = DataServicesFactory.GetFoodDataService
-		Return FoodDS.GetAllFarmersMarketSeasons
+		Return DataServicesFactory.GetFoodDataService.GetAllFarmersMarketSeasons
 	End Function
 End Class
 
@@ -369,15 +362,12 @@ Public Class FarmersMarketStateEligibility
 	End Property
 
 	Public Shared Function GetFarmersMarketStateEligibility(FiscalYearID As Integer, StateAgencyID As Integer) As FarmersMarketStateEligibility
-		Dim FarmersMarketDS As IFoodDataService = DataServicesFactory.GetFoodDataService
-		Return FarmersMarketDS.GetFarmersMarketStateEligibility(FiscalYearID, StateAgencyID)
+		Return DataServicesFactory.GetFoodDataService.GetFarmersMarketStateEligibility(FiscalYearID, StateAgencyID)
 	End Function
 	Public Shared Function GetFarmersMarketStateEligibilityID(SeasonID As Integer) As Integer
-		Dim FarmersMarketDS As IFoodDataService = DataServicesFactory.GetFoodDataService
-		Return FarmersMarketDS.GetFarmersMarketStateEligibilityID(SeasonID)
+		Return DataServicesFactory.GetFoodDataService.GetFarmersMarketStateEligibilityID(SeasonID)
 	End Function
 	Public Shared Function AddOrUpdateFarmersMarketStateEligibility(StateRules As FarmersMarketStateEligibility) As Integer
-		Dim FarmersMarketDS As IFoodDataService = DataServicesFactory.GetFoodDataService
-		Return FarmersMarketDS.AddOrUpdateStateEligibility(StateRules)
+		Return DataServicesFactory.GetFoodDataService.AddOrUpdateStateEligibility(StateRules)
 	End Function
 End Class
