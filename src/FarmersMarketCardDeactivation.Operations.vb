@@ -30,22 +30,16 @@ Partial Public Class FarmersMarketCardDeactivation
 
     Public Function GetIDCardDeactivationsByFamily(ByVal FamilyID As Int32) As IList(Of FarmersMarketCardDeactivation)
 
-        Dim deactivations As IList(Of FarmersMarketCardDeactivation)
         ' If(..., False) treats an unknown EBT setting as disabled. ID card history passes 7
         ' and never asks for disconnected records, while the EBT history below passes 5 to the
         ' same calls.
-        deactivations = DataServicesFactory.GetInventoryDataservice().GetFarmersMarketCardDeactivationsByFamily(FamilyID, 7, If(Clinic.Current.IsEBTEnabled, False), False)
-
-        Return deactivations
+        Return DataServicesFactory.GetInventoryDataservice().GetFarmersMarketCardDeactivationsByFamily(FamilyID, 7, If(Clinic.Current.IsEBTEnabled, False), False)
 
     End Function
 
     Public Function GetIDCardDeactivationsByFosterIndividualID(ByVal IndividualID As Int32) As IList(Of FarmersMarketCardDeactivation)
 
-        Dim deactivations As IList(Of FarmersMarketCardDeactivation)
-        deactivations = DataServicesFactory.GetInventoryDataservice().GetFarmersMarketFosterCardDeactivations(IndividualID, 7, If(Clinic.Current.IsEBTEnabled, False), False)
-
-        Return deactivations
+        Return DataServicesFactory.GetInventoryDataservice().GetFarmersMarketFosterCardDeactivations(IndividualID, 7, If(Clinic.Current.IsEBTEnabled, False), False)
 
     End Function
 
