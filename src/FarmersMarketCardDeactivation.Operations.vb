@@ -30,16 +30,16 @@ Partial Public Class FarmersMarketCardDeactivation
 
     Public Function GetIDCardDeactivationsByFamily(ByVal FamilyID As Int32) As IList(Of FarmersMarketCardDeactivation)
 
-        ' If(..., False) treats an unknown EBT setting as disabled. ID card history passes 7
-        ' and never asks for disconnected records, while the EBT history below passes 5 to the
+        ' If(..., False) treats an unknown EBT setting as disabled. ID card history passes IDCard
+        ' and never asks for disconnected records, while the EBT history below passes EBTCard to the
         ' same calls.
-        Return DataServicesFactory.GetInventoryDataservice().GetFarmersMarketCardDeactivationsByFamily(FamilyID, 7, If(Clinic.Current.IsEBTEnabled, False), False)
+        Return DataServicesFactory.GetInventoryDataservice().GetFarmersMarketCardDeactivationsByFamily(FamilyID, ProductTypes.IDCard, If(Clinic.Current.IsEBTEnabled, False), False)
 
     End Function
 
     Public Function GetIDCardDeactivationsByFosterIndividualID(ByVal IndividualID As Int32) As IList(Of FarmersMarketCardDeactivation)
 
-        Return DataServicesFactory.GetInventoryDataservice().GetFarmersMarketFosterCardDeactivations(IndividualID, 7, If(Clinic.Current.IsEBTEnabled, False), False)
+        Return DataServicesFactory.GetInventoryDataservice().GetFarmersMarketFosterCardDeactivations(IndividualID, ProductTypes.IDCard, If(Clinic.Current.IsEBTEnabled, False), False)
 
     End Function
 
@@ -85,11 +85,11 @@ Partial Public Class FarmersMarketCardDeactivation
     Public Function GetEBTDeactivationHistory(ByVal FamilyID As Int32, ByVal IsDisconnected As Boolean) As List(Of FarmersMarketCardDeactivation)
         ' IsDisconnected is passed through, so the caller chooses whether disconnected
         ' deactivations are fetched.
-        Return DataServicesFactory.GetInventoryDataservice.GetFarmersMarketCardDeactivationsByFamily(FamilyID, 5, If(Clinic.Current.IsEBTEnabled, False), IsDisconnected)
+        Return DataServicesFactory.GetInventoryDataservice.GetFarmersMarketCardDeactivationsByFamily(FamilyID, ProductTypes.EBTCard, If(Clinic.Current.IsEBTEnabled, False), IsDisconnected)
     End Function
 
     Public Function GetFosterEBTDeactivationHistory(ByVal IndividualID As Int32, ByVal IsDisconnected As Boolean) As IList(Of FarmersMarketCardDeactivation)
-        Return DataServicesFactory.GetInventoryDataservice.GetFarmersMarketFosterCardDeactivations(IndividualID, 5, If(Clinic.Current.IsEBTEnabled, False), IsDisconnected)
+        Return DataServicesFactory.GetInventoryDataservice.GetFarmersMarketFosterCardDeactivations(IndividualID, ProductTypes.EBTCard, If(Clinic.Current.IsEBTEnabled, False), IsDisconnected)
     End Function
 
     ''' <summary>
