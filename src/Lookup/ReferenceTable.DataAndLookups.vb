@@ -53,12 +53,9 @@ Namespace Lookup
 			Using _StreamReader As New StreamReader(_Stream)
 				_XMLDocument = _StreamReader.ReadToEnd()
 			End Using
-			Dim _Result As XDocument = XDocument.Parse(_XMLDocument)
 			' This returns the first element with this name at any depth. It throws
 			' InvalidOperationException when no such element exists.
-			Dim _XElement As XElement = _Result.Descendants(NodeName).Take(1).Single()
-
-			Return _XElement
+			Return XDocument.Parse(_XMLDocument).Descendants(NodeName).Take(1).Single()
 
 		End Function
 
@@ -179,9 +176,8 @@ Namespace Lookup
 		Public Shared Function GetActualForeignTableName(sourceTable As String, columnName As String) As String
 			' Nothing means there is no mapping. Two mappings for the same table and column make
 			' SingleOrDefault throw.
-			Dim result As String = (From m In (ReferenceTable.ForeignTableMappings.Elements("Mapping")) Where String.Compare(m.Attribute("SourceTable").Value, sourceTable, True) = 0 And (
+			Return (From m In (ReferenceTable.ForeignTableMappings.Elements("Mapping")) Where String.Compare(m.Attribute("SourceTable").Value, sourceTable, True) = 0 And (
 								String.Compare(m.Attribute("ForeignKeyColumnName").Value, columnName, True) = 0) Select m.Attribute("TargetTable").Value).SingleOrDefault
-			Return result
 		End Function
 
 	End Class
