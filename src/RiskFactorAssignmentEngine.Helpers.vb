@@ -66,9 +66,7 @@ Partial Public Class RiskFactorAssignmentEngine
             If _ContactHistoryForWoman.Count > 1 Then
                 Dim _WeightContactHistoryListAfter13Wks As IEnumerable(Of WomanAnthropometricContactHistoryItem) = _ContactHistoryForWoman.Where(Function(x) x.CurrentWeeksGestation > 13)
 
-                Dim _Count As Integer = _WeightContactHistoryListAfter13Wks.Count
-
-                _RtnValue = _Count > 1
+                _RtnValue = _WeightContactHistoryListAfter13Wks.Count > 1
             End If
         End If
 

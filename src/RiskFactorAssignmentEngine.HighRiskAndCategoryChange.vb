@@ -302,8 +302,7 @@ Partial Public Class RiskFactorAssignmentEngine
                             If _CurrentRiskFactor.ID = _TranslatedRiskFactor.ID Then
                                 NewRiskContactDetails.Add(_RCD)
                             Else
-                                Dim _NewRCD As New RiskContactDetail() With {.RiskFactorID = _TranslatedRiskFactor.ID}
-                                NewRiskContactDetails.Add(_NewRCD)
+                                NewRiskContactDetails.Add(New RiskContactDetail() With {.RiskFactorID = _TranslatedRiskFactor.ID})
                             End If
                         Else
                             'A WIC risk factor existed in the old WIC category, but must not exist in the new WIC category
@@ -315,8 +314,7 @@ Partial Public Class RiskFactorAssignmentEngine
                     ' High risk is not evaluated for that default.
                     If NewRiskContactDetails.Count = 0 Then
                         Dim RiskFactorForAge = RiskContact.GetDefaultRiskFactor(NewWICCategoryCode, _Individual.DateOfBirth)
-                        Dim _NewRCD As New RiskContactDetail() With {.RiskFactorID = RiskFactorForAge.ID}
-                        NewRiskContactDetails.Add(_NewRCD)
+                        NewRiskContactDetails.Add(New RiskContactDetail() With {.RiskFactorID = RiskFactorForAge.ID})
                     Else
                         'Check for high risk assignment
                         If SystemConfiguration.Current.AssignHighRisks Then

@@ -335,8 +335,7 @@ Partial Public Class RiskFactorAssignmentEngine
     ''' less, never match.
     ''' </summary>
     Public Function GetRiskFactor(Code As String, InternalSubCode As String, AgeInMonths As Integer, WICCategoryID As Integer, UnitOfMeasureID As Integer) As RiskFactor
-        Dim _RiskFactor As RiskFactor = Nothing
-        _RiskFactor = (From _RF In m_RiskFactors
+        Return (From _RF In m_RiskFactors
                              Where _RF.RiskCode.Code = Code AndAlso
                                    _RF.RiskCode.InternalSubCode = InternalSubCode AndAlso
                                    _RF.WicCategoryID = WICCategoryID AndAlso
@@ -345,7 +344,6 @@ Partial Public Class RiskFactorAssignmentEngine
                                    _RF.AssignmentThreshold.UnitTotalMonths > 0 AndAlso
                                    _RF.AssignmentThreshold.UnitOfMeasureID = UnitOfMeasureID
                                    ).FirstOrDefault
-        Return _RiskFactor
     End Function
 
     ''' <summary>
