@@ -176,11 +176,11 @@ Partial Public Class RiskFactorAssignmentEngine
                         If _PregnancyOutcome.IsMeasurementStandard Then
                             ' SingleOrDefault throws if more than one configured threshold matches
                             ' the unit filter. The configuration must hold at most one threshold
-                            ' for units 1 or 2 together, and at most one for unit 3. If none
+                            ' for ounces or pounds together, and at most one for grams. If none
                             ' match, the birth-weight check is skipped.
-                            _WIC_39_5_0_Risk_Factor = _WIC_039_005_000.Where(Function(_R) _R.AssignmentThreshold IsNot Nothing AndAlso (_R.AssignmentThreshold.UnitOfMeasureID = 1 Or _R.AssignmentThreshold.UnitOfMeasureID = 2)).SingleOrDefault
+                            _WIC_39_5_0_Risk_Factor = _WIC_039_005_000.Where(Function(_R) _R.AssignmentThreshold IsNot Nothing AndAlso (_R.AssignmentThreshold.UnitOfMeasureID = UnitOfMeasureTypeEnum.Ounces Or _R.AssignmentThreshold.UnitOfMeasureID = UnitOfMeasureTypeEnum.Pounds)).SingleOrDefault
                         Else
-                            _WIC_39_5_0_Risk_Factor = _WIC_039_005_000.Where(Function(_R) _R.AssignmentThreshold IsNot Nothing AndAlso _R.AssignmentThreshold.UnitOfMeasureID = 3).SingleOrDefault
+                            _WIC_39_5_0_Risk_Factor = _WIC_039_005_000.Where(Function(_R) _R.AssignmentThreshold IsNot Nothing AndAlso _R.AssignmentThreshold.UnitOfMeasureID = UnitOfMeasureTypeEnum.Grams).SingleOrDefault
                         End If
 
                         If _WIC_39_5_0_Risk_Factor IsNot Nothing Then
@@ -188,12 +188,12 @@ Partial Public Class RiskFactorAssignmentEngine
                             Dim _Operator_245_007_003 As Func(Of Decimal, Decimal, Boolean) = GetOperator(_WIC_39_5_0_Risk_Factor.AssignmentThreshold.Operator.OperatorNameEnum)
                             ' Metric outcomes compare grams with the threshold, and only if this
                             ' factor is not already in the result. Standard outcomes compare
-                            ' ounces: a unit 1 threshold is used as it is, and a unit 2 threshold
-                            ' is multiplied by 16 first. Example: a unit 2 value of 5.5 becomes 88
+                            ' ounces: an ounce threshold is used as it is, and a pound threshold
+                            ' is multiplied by 16 first. Example: a pound value of 5.5 becomes 88
                             ' oz.
                             If ((Not _Return.Contains(_WIC_39_5_0_Risk_Factor)) AndAlso _PregnancyOutcome.IsMeasurementStandard = False AndAlso _Operator_245_007_003(_PregnancyOutcome.BirthWeight.TotalWeightInGrams, _WIC_39_5_0_Risk_Factor.AssignmentThreshold.Value)) _
-                                OrElse (_PregnancyOutcome.IsMeasurementStandard = True AndAlso _WIC_39_5_0_Risk_Factor.AssignmentThreshold.UnitOfMeasureID = 1 AndAlso _Operator_245_007_003(_PregnancyOutcome.BirthWeight.TotalWeightInOunces, _WIC_39_5_0_Risk_Factor.AssignmentThreshold.Value)) _
-                                OrElse (_PregnancyOutcome.IsMeasurementStandard = True AndAlso _WIC_39_5_0_Risk_Factor.AssignmentThreshold.UnitOfMeasureID = 2 AndAlso _Operator_245_007_003(_PregnancyOutcome.BirthWeight.TotalWeightInOunces, (_WIC_39_5_0_Risk_Factor.AssignmentThreshold.Value * 16))) Then
+                                OrElse (_PregnancyOutcome.IsMeasurementStandard = True AndAlso _WIC_39_5_0_Risk_Factor.AssignmentThreshold.UnitOfMeasureID = UnitOfMeasureTypeEnum.Ounces AndAlso _Operator_245_007_003(_PregnancyOutcome.BirthWeight.TotalWeightInOunces, _WIC_39_5_0_Risk_Factor.AssignmentThreshold.Value)) _
+                                OrElse (_PregnancyOutcome.IsMeasurementStandard = True AndAlso _WIC_39_5_0_Risk_Factor.AssignmentThreshold.UnitOfMeasureID = UnitOfMeasureTypeEnum.Pounds AndAlso _Operator_245_007_003(_PregnancyOutcome.BirthWeight.TotalWeightInOunces, (_WIC_39_5_0_Risk_Factor.AssignmentThreshold.Value * 16))) Then
                                 _Return.Add(_WIC_39_5_0_Risk_Factor)
                             End If
                         End If
