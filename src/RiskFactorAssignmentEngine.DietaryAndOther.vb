@@ -251,9 +251,9 @@ Partial Public Class RiskFactorAssignmentEngine
                             If AppliedCurrentParticipation IsNot Nothing Then
                                 Dim _foodClassification As FoodClassification = FoodClassification.GetByID(AppliedCurrentParticipation.FoodClassificationID)
 
-                                ' A formula given amount ID of 5 on that participation keeps
-                                ' 601 from the woman.
-                                If _foodClassification IsNot Nothing AndAlso _foodClassification.ctFormulaGivenAmountID = 5 Then
+                                ' A fully formula-fed food classification on that participation
+                                ' keeps 601 from the woman.
+                                If _foodClassification IsNot Nothing AndAlso _foodClassification.ctFormulaGivenAmountID = FormulaGivenAmountEnum.FullyFormulaFed Then
                                     AppliedCurrentFormulaID = True
                                 End If
                             End If
