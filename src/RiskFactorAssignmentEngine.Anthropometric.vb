@@ -36,9 +36,9 @@ Partial Public Class RiskFactorAssignmentEngine
                     _Child.PregnancyOutcome = _Child.Application.PregnancyOutcome
 
                     _WicCategory = _Child.WicCategory
-                    ' An infant whose application carries category ID 5 is assessed under the
+                    ' An infant whose application carries the child category ID is assessed under the
                     ' child (C) rules instead of the infant rules.
-                    If _WicCategory = WicCategory.I AndAlso .WICCategoryID = 5 Then _WicCategory = WicCategory.C
+                    If _WicCategory = WicCategory.I AndAlso .WICCategoryID = WicCategory.C Then _WicCategory = WicCategory.C
 
                     _ChildAnthropometricContact = _AnthropometricContact
                     If _ChildAnthropometricContact IsNot Nothing Then
