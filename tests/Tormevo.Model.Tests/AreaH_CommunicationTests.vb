@@ -1,5 +1,5 @@
 
-''' <summary>Area H: communication queue templates, comments, survey lists, alerts, news and outreach.</summary>
+''' <summary>Communication queue templates, comments, survey lists, alerts, news and outreach.</summary>
 Public Class AreaH_CommunicationTests
 
     Private Shared Sub Keep(ParamArray items As Object())
@@ -11,7 +11,7 @@ Public Class AreaH_CommunicationTests
     End Function
 
 
-    ' H1: clinic-level templates (TemplateManagerID 3) for communication type 9401 at clinic 9402
+    ' clinic-level templates (TemplateManagerID 3) for communication type 9401 at clinic 9402
     Private Shared ReadOnly m_Templates As CommunicationTemplate() = MakeTemplates()
 
     Private Shared Function MakeTemplates() As CommunicationTemplate()
@@ -61,7 +61,6 @@ Public Class AreaH_CommunicationTests
         Assert.Equal(2, New CommunicationQueue With {.ctCommunicationTemplateTypeID = 6}.GetPreferredMethodOfContact())
     End Sub
 
-    ' H2
     <Fact>
     Public Sub AQueueEntryCanBeSavedFoundAndDeletedByID()
         Dim q As New CommunicationQueue With {.CommunicationTypeID = 9404, .ClinicID = 9405}
@@ -74,7 +73,6 @@ Public Class AreaH_CommunicationTests
         Assert.Equal("", New CommunicationQueue With {.IndividualID = 3}.GetEmailAddress())
     End Sub
 
-    ' H9
     <Fact>
     Public Sub PlainTextIsWrappedInAFlowDocumentAndReadBack()
         Dim c As New Comment With {.Content = "a < b"}
@@ -96,7 +94,6 @@ Public Class AreaH_CommunicationTests
         Assert.Null(c.GetPlainTextFromFlowDocument(""))
     End Sub
 
-    ' H10
     <Fact>
     Public Sub AThreadShowsTheNewestActiveVersionOfEachComment()
         Dim thread As New CommentThread
@@ -114,7 +111,6 @@ Public Class AreaH_CommunicationTests
         Assert.Equal("second", thread.DisplayComment)
     End Sub
 
-    ' H11
     <Fact>
     Public Sub AnAlertNamesItsPerson()
         Dim person As New Woman With {.FirstName = "Ann", .MiddleName = "M", .LastName = "Alertson"}
@@ -123,7 +119,6 @@ Public Class AreaH_CommunicationTests
         Assert.Equal(String.Empty, New AlertFamily().GetIndividualName())
     End Sub
 
-    ' H14
     <Fact>
     Public Sub SavedNewsGetsItsIDAndIsFoundByIt()
         Dim n As New News
@@ -132,7 +127,6 @@ Public Class AreaH_CommunicationTests
         Assert.Same(n, News.GetNewsbyId(n.ID))
     End Sub
 
-    ' H15
     <Fact>
     Public Sub ARandomSampleNeverPicksAPersonTwice()
         Dim people = Enumerable.Range(1, 10).Select(Function(i) New SurveyDistributionList With {.LastName = "H15-" & i}).ToArray()
@@ -151,7 +145,6 @@ Public Class AreaH_CommunicationTests
         Assert.Throws(Of ArgumentException)(Function() SurveyDistributionList.GetSurveyDistributionList("Pets", False, New SampleLevel With {.Name = "State"}, 1, True, Nothing))
     End Sub
 
-    ' H16
     <Fact>
     Public Sub AnOutreachOrganizationIsSavedWithItsContactsAndFoundByID()
         Dim org As New OutreachOrganization With {.Name = "H16 Food Pantry"}
@@ -172,7 +165,6 @@ Public Class AreaH_CommunicationTests
         Assert.Null(location.OutreachCampaign)
     End Sub
 
-    ' H5
     Private Class RejectLetter
         Inherits PriceSurveyRejectDataDictionary
         Public Sub New(surveyID As Integer)

@@ -1,4 +1,4 @@
-''' <summary>Area H (wave 2): appointment templates with an empty status, template data, vendor letters and communications, tasks.</summary>
+''' <summary>Appointment templates with an empty status, template data, vendor letters and communications, tasks.</summary>
 Public Class AreaH_MessagingTests
 
     Private Shared Sub Keep(ParamArray items As Object())
@@ -9,7 +9,7 @@ Public Class AreaH_MessagingTests
         Return WICTask.GetTasksVisibleToUserByID(0).Where(Function(t) t.VendorID = vendorID).ToList()
     End Function
 
-    ' H1: clinic-level appointment template, with a template of no appointment status ahead of the matching one
+    ' clinic-level appointment template, with a template of no appointment status ahead of the matching one
     <Fact>
     Public Sub ATemplateWithoutAStatusIsSkippedForAnAppointmentEntry()
         Keep(New CommunicationType With {.ID = 9801, .TemplateManagerID = 3})
@@ -22,7 +22,6 @@ Public Class AreaH_MessagingTests
         Assert.Null(New CommunicationQueue With {.TemplateEnumID = 9801, .ClinicID = 9802, .AppointmentID = 5, .ctCommunicationTemplateTypeID = 4}.GetCommunicationTemplate(2))
     End Sub
 
-    ' H4
     <Theory>
     <InlineData(CommunicationTemplateType.HighRiskRemoval, GetType(HighRiskDataDictionary))>
     <InlineData(CommunicationTemplateType.ViolationWarningLetter, GetType(InvestigationDataDictionary))>
@@ -65,7 +64,7 @@ Public Class AreaH_MessagingTests
         Assert.Equal("last", d("<EXTENDED>"))
     End Sub
 
-    ' H4: a vendor with no current authorization and no physical address still gets its letter
+    ' a vendor with no current authorization and no physical address still gets its letter
     <Fact>
     Public Sub AVendorLetterIsBuiltWithoutAnAuthorizationOrAPhysicalAddress()
         Dim v As New Vendor With {.Name = "H4 Kiosk"}
@@ -83,7 +82,6 @@ Public Class AreaH_MessagingTests
         Assert.Null(CommunicationDataDictionaryFactory.GetDataDictionary(CType(99, CommunicationTemplateType), 9803, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing))
     End Sub
 
-    ' H6
     <Fact>
     Public Sub ATemplateIsSavedWithItsContentForALanguage()
         Dim type As New CommunicationType With {.Name = "H6 reminders", .TemplateManagerID = 3}
@@ -101,7 +99,6 @@ Public Class AreaH_MessagingTests
         Assert.Null(CommunicationType.GetCommunicationTypeByID(typeID))
     End Sub
 
-    ' H8
     <Fact>
     Public Sub AVendorCommunicationJoinsItsVendorAndTemplate()
         Dim template As New VendorCommunicationTemplate With {.Name = "H8 letter", .Location = "h8.docx"}
@@ -119,7 +116,6 @@ Public Class AreaH_MessagingTests
         Assert.DoesNotContain(c, template.VendorCommunications)
     End Sub
 
-    ' H12
     <Fact>
     Public Sub AnAddressChangeCreatesANotStartedVendorTask()
         WICTask.CreateVendorPhysicalAddressChangedTask(New Vendor With {.ID = 9805, .ApplicationIdentifier = 705})
@@ -137,7 +133,6 @@ Public Class AreaH_MessagingTests
         Assert.Equal("Vendor, Corner Market (A42), is due for a monitoring visit.", TasksFor(9806).Single().Description)
     End Sub
 
-    ' H13
     <Fact>
     Public Sub ASavedTaskTakesItsIDAndIsVisible()
         Dim task As New WICTask With {.VendorID = 9809, .WICTaskTypeID = 9, .Description = "H13 task"}

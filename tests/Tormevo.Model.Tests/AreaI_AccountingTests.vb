@@ -2,14 +2,14 @@ Imports System.Reflection
 Imports DataServices
 
 ''' <summary>
-''' Area I, second part: caseload assignments, state accounting (transactions, planned and
+''' Caseload assignments, state accounting (transactions, planned and
 ''' unallocated transactions, expense reports, year-end conversion and close, invoices), monthly
 ''' WIC-category totals, obligation percentages, Medicaid billing and sanctions, kept and read
-''' through the data-service stand-in. IDs and names of this part start at 92.
+''' through the data-service stand-in. IDs and names of these tests start at 92.
 ''' </summary>
 Public Class AreaI_AccountingTests
 
-    ''' <summary>A participation month of this part, kept and in the configured months.</summary>
+    ''' <summary>A participation month of these tests, kept and in the configured months.</summary>
     Private Shared Function ConfiguredMonth(id As Integer, year As Integer, month As Integer) As ParticipationMonth
         Dim months = Configuration.Current.ParticipationMonths
         Dim found = months.FirstOrDefault(Function(m) m.ID = id)
@@ -20,7 +20,6 @@ Public Class AreaI_AccountingTests
         Return found
     End Function
 
-    ' I8
     <Fact>
     Public Sub ACaseloadAssignmentIsSavedAndAMissingOneReadsAsZero()
         CaseloadStateAgency.Save(New CaseloadStateAgency With {.StateAgencyID = 9201, .FiscalYearID = 92, .CaseloadAmount = 1200})
@@ -32,7 +31,6 @@ Public Class AreaI_AccountingTests
         Assert.Equal(Tuple.Create(0, CType(0D, Decimal?), CType(0, Integer?)), CaseloadTrialStateAgency.GetCaseloadAssignmentValue(9202, 92, "AreaI other"))
     End Sub
 
-    ' I17
     <Fact>
     Public Sub TheFoodCostOfAMonthSumsOnlyThatMonthsEntries()
         Dim may = ConfiguredMonth(9203, 2094, 5)
@@ -45,7 +43,6 @@ Public Class AreaI_AccountingTests
         Assert.Equal(0D, EBCICalculationResult.GetTotalFoodCostForMonth(Nothing, #5/17/2094#))
     End Sub
 
-    ' I37
     <Fact>
     Public Sub ALocalAgencysExpenditureDetailsAreKeptUnderItsNegatedID()
         Dim local As New StateAccountingTransaction With {.StateAgencyID = -9205, .TransactionAmount = 92.05D, .AccountingString = "AreaI-9205"}
@@ -57,7 +54,6 @@ Public Class AreaI_AccountingTests
         Assert.DoesNotContain(StateAccountingTransaction.GetExpenditureDetailsByLevelinfoes(9205, 1, #10/1/2093#, #9/30/2094#), Function(t) t.ID = id)
     End Sub
 
-    ' I38
     <Fact>
     Public Sub APlannedTransactionIsSavedFoundAndDeleted()
         Dim planned As New StateAccountingPreTransaction With {.Name = "AreaI encumbrance", .Amount = 92.06D, .StartDate = #1/6/2094#}
@@ -70,7 +66,6 @@ Public Class AreaI_AccountingTests
         Assert.Null(StateAccountingPreTransaction.GetTransactionsByID(id))
     End Sub
 
-    ' I39
     <Fact>
     Public Sub UnallocatedTransactionsAreListedByYearAndDeletedTogether()
         Dim first As New StateAccountingUnallocatedTransaction With {.TransactionAmount = 92.07D, .Description = "AreaI first"}
@@ -86,7 +81,6 @@ Public Class AreaI_AccountingTests
         Assert.True(allocated.Save() > 0)
     End Sub
 
-    ' I40
     <Fact>
     Public Sub AnExpenseReportTakesItsSavedIDAndReportsOnItsMonth()
         ConfiguredMonth(9208, 2094, 8)
@@ -98,7 +92,6 @@ Public Class AreaI_AccountingTests
         Assert.Equal(#8/1/2094#, StateAccountingExpenseReport.GetByID(report.ID).ReportMonth)
     End Sub
 
-    ' I41
     <Fact>
     Public Sub AYearEndConversionIsKeptFoundAndDeleted()
         Dim conversion As New StateAccountingYearEndConversion With {.ConversionFederalFiscalYearID = 9209, .IsBackSpend = True, .CalculatedAmount = 92.09D}
@@ -109,7 +102,6 @@ Public Class AreaI_AccountingTests
         Assert.Null(StateAccountingYearEndConversion.GetByID(conversion.ID))
     End Sub
 
-    ' I42
     <Fact>
     Public Sub AYearEndCloseIsSavedForTheLoggedInUserAndFoundByYearAndAgency()
         Dim loggedIn = GetType(AppUser).GetField("m_LoggedInUser", BindingFlags.NonPublic Or BindingFlags.Static)
@@ -125,7 +117,6 @@ Public Class AreaI_AccountingTests
         Assert.Equal(9210, Assert.Single(YearEndClose.GetInRange(#10/1/2093#, #9/30/2094#, 9210)).FiscalYearID)
     End Sub
 
-    ' I43
     <Fact>
     Public Sub AnInvoiceItsSettingsAndAdjustmentsAreSaved()
         Dim invoice As New StateAgencyInvoice With {.StateAgencyID = 9211, .IsEBT = True, .LastRedemptionDate = #1/11/2094#}
@@ -136,7 +127,6 @@ Public Class AreaI_AccountingTests
         Assert.True(New StateAgencyInvoiceAdjustment().SaveAdjustment() > 0)
     End Sub
 
-    ' I45
     <Fact>
     Public Sub AMonthsWICCategoryTotalsGiveFoodExpendituresAtTheRoundedAverageCost()
         InMemoryDataService.Keep(New MonthlyTotalWICCategory With {.StateAgencyID = 9212, .ParticipationMonthID = 9212, .ParticipationCount = 120, .AverageFoodCost = 4.12345D})
@@ -148,7 +138,6 @@ Public Class AreaI_AccountingTests
         Assert.Equal(FormulaGivenAmountEnum.NotApplicable, total.FormulaGivenAmount)
     End Sub
 
-    ' I46
     <Fact>
     Public Sub RedemptionPercentagesAreSavedAndFoundByTheirCalculationDate()
         Dim percentage As New ObligationRedemptionPercentage With {.CalculationDate = #2/13/2094#, .RedemptionPercentage = 0.92D}
@@ -159,7 +148,6 @@ Public Class AreaI_AccountingTests
         Assert.Equal(92, Assert.Single(ObligationEbtRedemptionPercentage.GetLatestByDate(#2/13/2094#)).FoodCategoryID)
     End Sub
 
-    ' I51
     <Fact>
     Public Sub ABillingFileAndItsDetailsAreSavedAndFoundByFile()
         Dim file As New MedicaidBillingFile With {.StateAgencyID = 9214, .FileName = "AreaI.txt"}
@@ -182,7 +170,6 @@ Public Class AreaI_AccountingTests
         Assert.Equal(status, file.Status)
     End Sub
 
-    ' I54
     <Fact>
     Public Sub ASanctionPaymentIsSavedAndAScanBelongsToItsSanction()
         Dim payment As New SanctionToPayment With {.SanctionID = 9215, .AdjustmentAmount = 92.15D, .AdjustmentDate = #3/15/2094#}
@@ -196,7 +183,6 @@ Public Class AreaI_AccountingTests
         Assert.Same(scan, Assert.Single(vendorSanction.ScannedDocuments))
     End Sub
 
-    ' I23
     <Fact>
     Public Sub FoodCostInflatesLinearlyOverItsDurationAndThenHolds()
         Dim start = ConfiguredMonth(9220, 2095, 1)
@@ -209,7 +195,6 @@ Public Class AreaI_AccountingTests
         Assert.Equal(1D, inflation.AdjustmentToFoodCost(9220, start.ID, sixth.ID))
     End Sub
 
-    ' I24
     <Fact>
     Public Sub ParticipationGrowsByTheMonthlyRateOfItsCategoryOrWeightedByCategories()
         Dim start = ConfiguredMonth(9220, 2095, 1)
@@ -231,7 +216,6 @@ Public Class AreaI_AccountingTests
         Assert.Equal(1D, growth.AdjustmentToParticipation(9221, -9221, start.ID, CByte(1)))
     End Sub
 
-    ' I25, I27
     <Fact>
     Public Sub AWaitListComponentIsSavedAndLeavesOtherAgenciesAndEarlierMonthsAlone()
         Dim criteria As New WaitListCriteria With {.StateAgencyID = 9225, .EffectiveDate = #3/1/2095#}

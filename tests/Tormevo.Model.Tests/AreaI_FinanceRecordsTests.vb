@@ -2,10 +2,10 @@ Imports [Op] = Tormevo.Model.Lookup.AlgorithmOperator.Operator
 Imports Tormevo.Model.Lookup
 
 ''' <summary>
-''' Area I: finance jobs that keep or read their records through the data-service stand-in: saved
+''' Finance jobs that keep or read their records through the data-service stand-in: saved
 ''' formulas run as budget, caseload and rebate algorithms, and the finance records (bank transfers,
 ''' ACH requests, funds, external factors, chart-of-account levels, grants, forecast models, month-end
-''' and fund year-end closes, 798 records). IDs and names of this area start at 91.
+''' and fund year-end closes, 798 records). IDs and names of these tests start at 91.
 ''' </summary>
 Public Class AreaI_FinanceRecordsTests
 
@@ -32,7 +32,6 @@ Public Class AreaI_FinanceRecordsTests
         Return FiscalYear.SaveOrUpdateFiscalYear(New FiscalYear With {.StartDate = start, .YearTypeID = YearTypeEnum.Federal, .Description = "AreaI FY"})
     End Function
 
-    ' I6
     <Fact>
     Public Sub AFormulaIsSavedFoundAgainAndTheNCEntryIsNamedWithoutTheDatabase()
         Dim id = SavedFormula(AlgorithmDomain.Domain.Budget, "1 + 2", Num(1), Sign(Op.Plus), Num(2))
@@ -42,7 +41,6 @@ Public Class AreaI_FinanceRecordsTests
         Assert.Equal("N/A", Algorithm.GetFormula(-91))
     End Sub
 
-    ' I4
     <Fact>
     Public Sub ABudgetFormulaRunsForAnAgencyAndYear()
         ' 1000 * 5 % + [current target caseload], the caseload coming from the service (none kept: 0)
@@ -51,7 +49,6 @@ Public Class AreaI_FinanceRecordsTests
         Assert.Equal(50D, New BudgetAlgorithm(id).Execute(fy.ID, 9101))
     End Sub
 
-    ' I5
     <Fact>
     Public Sub AnAgencyPlaceholderInACaseloadFormulaNeedsAnAgency()
         ' [agency caseload assignment] + 5: without an agency the placeholder is unknown and the sum is 0
@@ -75,7 +72,6 @@ Public Class AreaI_FinanceRecordsTests
         Assert.Equal(0D, nc.Execute(fy.ID, 9103, Nothing))
     End Sub
 
-    ' I7
     <Fact>
     Public Sub ARebateFormulaGivesOneRoundedAmountPerFoodInstrument()
         ' [contract rebate] * 2 + [wholesale]
@@ -85,7 +81,6 @@ Public Class AreaI_FinanceRecordsTests
         Assert.Equal(New Integer?() {0}, New RebateAlgorithm(id).Execute(New List(Of Integer) From {9104}, 91, 1.25D, Nothing).ToArray())
     End Sub
 
-    ' I11
     <Fact>
     Public Sub BankTransfersAreSavedAndFoundByDates()
         Dim transfer As New BankTransfer With {.BankTransferDate = #1/9/2091#, .RequestedAmount = 9106D, .Comments = "AreaI transfer"}
@@ -100,7 +95,6 @@ Public Class AreaI_FinanceRecordsTests
         Assert.Equal(15, BankTransfer.CalculateEstimatedRebateInvoicePaymentDayOfMonth())
     End Sub
 
-    ' I13
     <Fact>
     Public Sub AnACHPaymentRequestGetsAnIDAndIsListed()
         ' a complete corporate request, as the ACH batch file (which takes every request) expects
@@ -114,7 +108,6 @@ Public Class AreaI_FinanceRecordsTests
         Assert.Contains(EBTACHPaymentRequest.GetAllEBTACHPaymentsRequest(), Function(r) r.PaymentTraceNumber = 9107)
     End Sub
 
-    ' I16
     <Fact>
     Public Sub AnExternalFactorAndItsCorrelationAreSavedAndFound()
         Dim factor As New ExternalFactor With {.Name = "AreaI unemployment"}
@@ -125,7 +118,6 @@ Public Class AreaI_FinanceRecordsTests
         Assert.Equal(CByte(3), ExternalFactorCorrelation.GetByID(correlation.ID).LagTimeInMonths)
     End Sub
 
-    ' I29
     <Fact>
     Public Sub AFundIsSavedAndFoundByID()
         Dim saved = Fund.SaveorUpdateFund(New Fund With {.Name = "AreaI fund", .IsBasedOnFiscalYear = True})
@@ -134,7 +126,6 @@ Public Class AreaI_FinanceRecordsTests
         Assert.Contains(Fund.GetAllFunds(), Function(f) f.Name = "AreaI fund")
     End Sub
 
-    ' I31
     <Fact>
     Public Sub CopyingAnAgencyBudgetCopiesItsDetailsButNotTheirIDs()
         Dim source As New FundBudgetAgency With {.StateAgencyID = 91, .LocalAgencyID = 9108, .FundAllocatedAmount = 500D,
@@ -150,7 +141,6 @@ Public Class AreaI_FinanceRecordsTests
         Assert.Null(New FundBudgetAgency With {.Details = New List(Of FundBudgetAgencyDetail)}.Copy().Details)
     End Sub
 
-    ' I33
     <Fact>
     Public Sub AFundYearEndCloseIsFoundByItsFund()
         Dim close As New FundYearEndClose With {.FundID = 9109, .StateAgencyID = 91, .FiscalYearID = 91}
@@ -158,7 +148,6 @@ Public Class AreaI_FinanceRecordsTests
         Assert.Equal(91, Assert.Single(FundYearEndClose.GetFundYearsEndCloseByFundID(9109)).FiscalYearID)
     End Sub
 
-    ' I34
     <Fact>
     Public Sub ASavedGrantGivesEachChildItsID()
         Dim grant As New Grant With {.GrantTypeID = 1}
@@ -176,7 +165,6 @@ Public Class AreaI_FinanceRecordsTests
         Assert.True(grant.LetterOfCredits(1).ID > grant.LetterOfCredits(0).ID)
     End Sub
 
-    ' I35
     <Fact>
     Public Sub ChartOfAccountLevelsAreSavedAndServedFromTheCache()
         Dim level As New Level1 With {.Name = "AreaI level", .Code = "I91", .IsEnabled = True}
@@ -189,7 +177,6 @@ Public Class AreaI_FinanceRecordsTests
         Assert.DoesNotContain(Level1.GetEnabledLevel1(), Function(l) l.Code = "I92")
     End Sub
 
-    ' I22
     <Fact>
     Public Sub AForecastModelIsSavedAndFoundAgain()
         Dim model As New ForecastModel With {.StateAgencyID = 9110, .Name = "AreaI forecast"}
@@ -204,7 +191,6 @@ Public Class AreaI_FinanceRecordsTests
         Assert.Equal("AreaI forecast", Assert.Single(ForecastModel.GetAllForecastModels(9110)).Name)
     End Sub
 
-    ' I20
     <Fact>
     Public Sub AForecastWithoutComponentsLeavesParticipationUnchanged()
         Dim model As New ForecastModel With {.StateAgencyID = 9111}
@@ -212,7 +198,6 @@ Public Class AreaI_FinanceRecordsTests
         Assert.Equal(1D, model.AdjustmentToParticipation(1, 1))
     End Sub
 
-    ' I44
     <Fact>
     Public Sub AMonthEndCloseIsSavedThenUpdatedAndReopenedMonthsAreNotClosed()
         Dim close As New MonthEndClose With {.StateAgencyID = 9112, .ParticipationCount = 91}
@@ -225,7 +210,6 @@ Public Class AreaI_FinanceRecordsTests
         Assert.False(close.IsMonthClosed())
     End Sub
 
-    ' I50
     <Fact>
     Public Sub AnFns798RecordTakesTheIDItIsSavedUnderAndItsFileAPath()
         Dim report As New FNS798Report With {.StateAgencyID = 91, .ParticipationMonthID = 9113, .Description = "AreaI 798"}
@@ -238,7 +222,6 @@ Public Class AreaI_FinanceRecordsTests
         Assert.Equal({9, 1, 3}, IO.File.ReadAllBytes(IO.Path.Combine(again.PathName, again.Filename)).Select(Function(b) CInt(b)))
     End Sub
 
-    ' I47
     <Fact>
     Public Sub The798ReportBelongsToTheFederalYearOfItsMonthAndNotToAFutureOne()
         Assert.Equal(2020, New Report798(91, 12, 2019).ReportFiscalYear)
@@ -247,7 +230,6 @@ Public Class AreaI_FinanceRecordsTests
         Assert.Contains("future fiscal year", ex.Message)
     End Sub
 
-    ' I30
     <Fact>
     Public Sub AFundAllocationIsSavedAndIsTheLatestOfItsFundAndYear()
         Dim allocation As New FundAllocation With {.FundID = 9114, .FiscalYearID = 91, .Version = 1, .StateAllocation = 9114D}
@@ -264,7 +246,6 @@ Public Class AreaI_FinanceRecordsTests
         Assert.Equal(9114D, FundAllocation.GetLatestAllocation(9114, 91).StateAllocation)
     End Sub
 
-    ' I10
     <Theory>
     <InlineData(1200, 1000, 200)>
     Public Sub TheVarianceAgainstThePriorVersionIsTheChangeInAmount(amount As Integer, prior As Integer, variance As Integer)
@@ -274,7 +255,6 @@ Public Class AreaI_FinanceRecordsTests
         Assert.Null(New FundAllocationDetailSearchResult With {.AllocationAmount = amount}.PriorVersionVariance)
     End Sub
 
-    ' I53
     <Fact>
     Public Sub TheRebateContractInEffectIsFoundBySupplierAndContract()
         Dim contract = RebateContract.SaveOrUpdateRebateContract(New RebateContract With {.FormulaSupplierID = 9115, .ContractId = "AreaI-C1", .ContractStartDate = #10/1/2090#, .ContractEndDate = #9/30/2093#})
@@ -283,7 +263,6 @@ Public Class AreaI_FinanceRecordsTests
         Assert.Equal("AreaI-C1", RebateContract.GetRebateContractbyId(contract.ID).ContractId)
     End Sub
 
-    ' I32
     <Fact>
     Public Sub AFundConversionIsSavedAndFoundByYearAndStateAgency()
         Dim conversion = FundConversion.SaveFundConversion(New FundConversion With {.FiscalYearID = 9116, .StateAgencyID = 91, .FundConversionTypeID = 2})

@@ -2,7 +2,7 @@ Imports [Op] = Tormevo.Model.Lookup.AlgorithmOperator.Operator
 Imports Tormevo.Model.Lookup
 
 ''' <summary>
-''' Area I: the formula parser (src/Algorithm.vb, operators in src/Lookup/ReferenceTable.2.vb) and the
+''' The formula parser (src/Algorithm.vb, operators in src/Lookup/ReferenceTable.2.vb) and the
 ''' in-memory finance arithmetic: correlation, funding projections, fiscal years, chart-of-account keys
 ''' and the fixed-width rebate lines.
 ''' </summary>
@@ -41,7 +41,6 @@ Public Class AreaI_FormulaTests
         Return f
     End Function
 
-    ' I2
     <Fact>
     Public Sub ParenthesesAreEvaluatedFirst()
         ' (2 + 3) * 4
@@ -49,7 +48,6 @@ Public Class AreaI_FormulaTests
         Assert.Equal(20D, f.Calculate())
     End Sub
 
-    ' I2, I3
     <Fact>
     Public Sub MultiplicationBindsTighterThanAdditionAndMinusIsLeftAssociative()
         Assert.Equal(10D, New Formula(Num(2), Sign(Op.Multiply), Num(3), Sign(Op.Plus), Num(4)).Calculate())
@@ -66,7 +64,6 @@ Public Class AreaI_FormulaTests
         Assert.Equal(0D, New Formula(Sign(Op.LeftParenthesis), Placeholder(9), Sign(Op.Plus), Num(5), Sign(Op.RightParenthesis), Sign(Op.Multiply), Num(3)).Calculate())
     End Sub
 
-    ' I1
     <Fact>
     Public Sub ValidateReportsAnUnclosedParenthesis()
         Dim message As String = Nothing
@@ -95,7 +92,6 @@ Public Class AreaI_FormulaTests
         Assert.Equal("Formula operators out of order.", message)
     End Sub
 
-    ' I3
     <Theory>
     <InlineData(Op.Plus, 1, AlgorithmOperator.Associativity.Left)>
     <InlineData(Op.Modulo, 2, AlgorithmOperator.Associativity.Left)>
@@ -106,7 +102,6 @@ Public Class AreaI_FormulaTests
         Assert.NotEqual(AlgorithmOperator.IsBinaryOperator(op), AlgorithmOperator.IsSpecialOperator(op))
     End Sub
 
-    ' I15
     <Theory>
     <InlineData(2, 4, 6, 1)>
     <InlineData(3, 2, 1, -1)>
@@ -124,7 +119,6 @@ Public Class AreaI_FormulaTests
         Assert.Equal({0.0F, 2.0F, 1.0F}, {fit.XSquaredCoefficient, fit.XCoefficient, fit.YIntercept})
     End Sub
 
-    ' I28
     <Fact>
     Public Sub AProjectionWorksOutTheFundsLeftToReachTheTarget()
         ' 120,000 a year = 10,000 a month; 100 participants at 90 less 1,000 rebates = 8,000 (80 %).
@@ -152,7 +146,6 @@ Public Class AreaI_FormulaTests
         Assert.Equal(0, p.AdditionalParticipants)
     End Sub
 
-    ' I14
     <Fact>
     Public Sub AFiscalYearEndsTheDayBeforeItsNextStartAndPlacesOffsetMonths()
         Dim fy As New FiscalYear With {.StartDate = #7/1/2090#, .YearTypeID = YearTypeEnum.State}
@@ -175,7 +168,6 @@ Public Class AreaI_FormulaTests
         Assert.Null(FiscalYear.FindFiscalYear(years, 2089, YearTypeEnum.Federal))
     End Sub
 
-    ' I36
     <Fact>
     Public Sub ChartOfAccountKeysKeepTheLevelsApart()
         Dim a As New LevelInfo With {.Level1ID = 1, .Level2ID = 23, .IsExpense = True}
@@ -188,7 +180,6 @@ Public Class AreaI_FormulaTests
                      LevelInfo.GetLevelInfoCodeString("A", Nothing, "", "D", False))
     End Sub
 
-    ' I52
     <Fact>
     Public Sub AnAlabamaRebateLineIsFixedWidth()
         Dim line = New RebateInvoiceDetail().FormatAL(Nothing, "Formula powder", "LA1", "42", "North Clinic", #3/4/2090#, #3/9/2090#, 12.6D, 45.5D, "V123", 9.99D)

@@ -4,7 +4,7 @@ Imports System.Reflection
 Imports Excel = Microsoft.Office.Interop.Excel
 
 ''' <summary>
-''' Area I (and issue 10): the FNS-798 workbook. FNS798Report.Generate798Report writes the report
+''' The FNS-798 workbook. FNS798Report.Generate798Report writes the report
 ''' data the finance service gives into an Excel workbook (the stand-in in stubs/Excel); the test
 ''' saves it, opens the file again and reads the cells. Report798.Upload798Report reads such a
 ''' workbook back.
@@ -70,7 +70,6 @@ Public Class AreaI_Report798Tests
                End Sub
     End Function
 
-    ' I50, issue 10
     <Fact>
     Public Sub TheFns798WorkbookHoldsTheReportDataAndItsTotals()
         Dim agency As New StateAgency With {.ID = 9120, .StateAgencyName = "AreaI State Agency"}
@@ -126,7 +125,6 @@ Public Class AreaI_Report798Tests
         Return path
     End Function
 
-    ' I48
     <Theory>
     <InlineData(Nothing, "2091", "Invalid or empty State Agency ID")>
     <InlineData(91, Nothing, "Invalid or empty Fiscal Year")>
@@ -143,7 +141,6 @@ Public Class AreaI_Report798Tests
         End Try
     End Sub
 
-    ' I48
     <Fact>
     Public Sub AnUploadKeepsEachMonthsCloseAndItsWICCategoryRows()
         Dim october As New ParticipationMonth With {.Year = 2094, .Month = 10}, november As New ParticipationMonth With {.Year = 2094, .Month = 11}
@@ -165,7 +162,6 @@ Public Class AreaI_Report798Tests
         Assert.Equal(5, Assert.Single(MonthlyTotalWICCategory.GetByParticipationMonthID(9130, november.ID)).ParticipationCount)
     End Sub
 
-    ' I50
     <Fact>
     Public Sub AnFns798RecordIsReadBackByItsID()
         Dim report As New FNS798Report With {.StateAgencyID = 9131, .Description = "AreaI 798 kept"}

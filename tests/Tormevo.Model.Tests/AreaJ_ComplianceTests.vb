@@ -1,7 +1,6 @@
-''' <summary>Area J: authorization steps and compliance events kept through the data services (IDs 76xx).</summary>
+''' <summary>Authorization steps and compliance events kept through the data services (IDs 76xx).</summary>
 Public Class AreaJ_ComplianceTests
 
-    ' J12
     <Fact>
     Public Sub CompletingAnAuthorizationStepSavesItsCommentAndReportsSuccess()
         Dim s As New VendorAuthorizationStep With {.VendorAuthorizationID = 7601, .SystemDefinedVendorAuthorizationStepID = VendorAuthorization.SystemVendorAuthorizationSteps.Endorse, .CompletedByAppUserID = 5}
@@ -23,7 +22,6 @@ Public Class AreaJ_ComplianceTests
                      VendorAuthorization.UpdateVendorAuthorizationStep(CType(7602, Integer?), VendorAuthorization.SystemVendorAuthorizationSteps.Deny))
     End Sub
 
-    ' J25
     <Fact>
     Public Sub AComplianceBuyIsTheTriggeringEventOfItsViolationsDatedWhenOpenedUntilCompleted()
         Dim buy As New ComplianceBuy With {.ID = 7603, .VendorID = 7603, .OpenedDate = #4/1/2091#}
@@ -43,7 +41,6 @@ Public Class AreaJ_ComplianceTests
         Assert.Equal("Unknown TriggeringEventType on TriggeringEvent object.", ex.Message)
     End Sub
 
-    ' J27
     <Fact>
     Public Sub ASavedMonitoringVisitTakesItsIDAndIsFoundAgain()
         Dim visit As New MonitoringVisit With {.VendorID = 7604, .DateOfVisit = #5/1/2091#}
@@ -60,7 +57,6 @@ Public Class AreaJ_ComplianceTests
         Assert.Equal(CType(7612, Integer?), row.VendorViolationID)
     End Sub
 
-    ' J55
     <Fact>
     Public Sub AClosedInventoryAuditIsSavedAndItsViolationsPointBackAtIt()
         Dim audit As New InventoryAudit With {.VendorID = 7605, .OpenedDate = #6/1/2091#}

@@ -1,6 +1,6 @@
 Imports Tormevo.Model.ValidationExceptions
 
-''' <summary>Area J (wave 3): peer-group evaluation, authorization steps, complaints, food-basket analysis and price surveys (IDs 75xx).</summary>
+''' <summary>Peer-group evaluation, authorization steps, complaints, food-basket analysis and price surveys (IDs 75xx).</summary>
 Public Class AreaJ_PriceSurveyTests
 
     Private Shared Function Scores(ParamArray pairs As Integer()) As Tuple(Of MassPeerGroupEvalItem, Dictionary(Of Integer, Integer))
@@ -11,7 +11,6 @@ Public Class AreaJ_PriceSurveyTests
         Return Tuple.Create(New MassPeerGroupEvalItem, d)
     End Function
 
-    ' J6
     <Fact>
     Public Sub PeerGroupsAreScoredByTheServiceAndListedBestFirstWithUnscoredOnesLast()
         Dim a As New PeerGroup With {.ID = 7501, .Score = 9}, b As New PeerGroup With {.ID = 7502, .Score = 9}, c As New PeerGroup With {.ID = 7503, .Score = 9}
@@ -21,7 +20,6 @@ Public Class AreaJ_PriceSurveyTests
         Assert.Equal({30, 10, 0}, ranked.Select(Function(g) CInt(g.Score)))
     End Sub
 
-    ' J7
     <Fact>
     Public Sub AVendorIsAssignedItsBestPeerGroupOnlyWithACurrentOperation()
         KeepJ(New PeerGroup With {.ID = 7504, .Name = "AreaJ auto"}, Scores(7504, 20),
@@ -31,7 +29,6 @@ Public Class AreaJ_PriceSurveyTests
         Assert.False(New PeerGroupAssignmentEvaluator(7506).AutoAssignPeerGroup())
     End Sub
 
-    ' J11
     <Fact>
     Public Sub AnAuthorizationStepIsCompletedOnceWithTheCommentGiven()
         Dim endorse As New VendorAuthorizationStep With {.VendorAuthorizationID = 7507, .SystemDefinedVendorAuthorizationStepID = VendorAuthorization.SystemVendorAuthorizationSteps.Endorse}
@@ -60,7 +57,6 @@ Public Class AreaJ_PriceSurveyTests
         Assert.Equal("The id for the vendor authorization cannot be null or zero.", missing.Item2)
     End Sub
 
-    ' J34
     <Fact>
     Public Sub AComplaintAndItsVendorPartyAreSavedAndTheVendorsPartiesListed()
         Dim issue = New CustomerServiceIssue With {.Description = "AreaJ short weight"}.Save()
@@ -73,7 +69,6 @@ Public Class AreaJ_PriceSurveyTests
         Assert.Empty(CustomerServiceIssue.GetCustomerServiceIssueByVendor(7510))
     End Sub
 
-    ' J37
     <Fact>
     Public Sub ARedemptionAnalysisKeepsTheVendorAndPeersWhoseRedemptionsCoverTheBasket()
         Dim basket As New FoodBasket
@@ -97,7 +92,6 @@ Public Class AreaJ_PriceSurveyTests
         Assert.Equal(Tuple.Create(True, CType(9.375D, Decimal?), CType(5D, Decimal?)), analysis.HasFoodSubCategoryData(redemption, 7511))
     End Sub
 
-    ' J38
     <Fact>
     Public Sub APeerGroupSummaryCountsTheSameMonthOfTwoYearsTwice()
         Dim item = Function(y As Integer, m As Integer, part As Decimal) New FoodAnalysisSummaryItem With {.VendorID = 7537, .Year = y, .Month = m, .Part = part}
@@ -122,7 +116,6 @@ Public Class AreaJ_PriceSurveyTests
         Assert.Null(stepDone.Comment)
     End Sub
 
-    ' J41
     Private Shared Function Upc(price As Decimal, Optional id As Integer = 0) As PriceSurveyUpc
         Return New PriceSurveyUpc With {.ID = id, .SurveyPrice = price}
     End Function
@@ -184,7 +177,6 @@ Public Class AreaJ_PriceSurveyTests
         End Using
     End Sub
 
-    ' J46
     <Fact>
     Public Sub SurveyLinesGetTheNteOfTheirSubcategoryAndTierForThePeerGroup()
         KeepJ(New NTEPrices With {.PeerGroupID = 7522, .FoodSubcategoryID = 7523, .PricingTierID = 2, .OverrideNTE = 4.25D},
@@ -213,7 +205,6 @@ Public Class AreaJ_PriceSurveyTests
         Assert.Null(noRules.AlternateUnitOfMeasure)
     End Sub
 
-    ' J48
     <Fact>
     Public Sub ASurveyIsOnlyFoundForItsOwnVendorAndIsGoneOnceDeleted()
         Dim survey As New PriceSurvey With {.VendorID = 7531}
@@ -224,7 +215,6 @@ Public Class AreaJ_PriceSurveyTests
         Assert.Null(PriceSurvey.GetPriceSurvey(id))
     End Sub
 
-    ' J49
     <Fact>
     Public Sub AVendorsOverpaymentIsTheSumOfItsSelectedChecks()
         Dim row As New VendorPriceSurveyOverpayment With {.Vendor = New VendorSearchResult With {.ID = 7533, .ContactEmailAddress = "a@b.c"}}
@@ -248,7 +238,6 @@ Public Class AreaJ_PriceSurveyTests
         Assert.Equal(expected, row.EmailEnabled)
     End Sub
 
-    ' J40 (slip: GetVendor threw for an unknown ID)
     <Fact>
     Public Sub NoTemplateIsMadeForAnUnknownVendor()
         Assert.Null(Vendor.GetVendor(7534))

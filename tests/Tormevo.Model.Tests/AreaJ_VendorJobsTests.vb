@@ -1,7 +1,6 @@
-''' <summary>Area J (wave 2): vendor records, buys, investigations and stock kept through the data services (IDs 78xx).</summary>
+''' <summary>Vendor records, buys, investigations and stock kept through the data services (IDs 78xx).</summary>
 Public Class AreaJ_VendorJobsTests
 
-    ' J6
     <Fact>
     Public Sub AMassEvaluationFilterSearchesItsVendorsOrElseTheActiveOnes()
         Dim ids As New List(Of Integer) From {7801, 7802}
@@ -12,7 +11,6 @@ Public Class AreaJ_VendorJobsTests
         Assert.Equal({1}, MassPeerGroupEvalFilter.ToVendorSearchFilter(Nothing).VendorStatusIDs)
     End Sub
 
-    ' J9
     <Fact>
     Public Sub ATerminationAndADisqualificationAreSavedBeforeTheirPushToEbt()
         Dim t As New VendorTermination With {.VendorID = 7803, .Comment = "AreaJ closed"}
@@ -25,7 +23,6 @@ Public Class AreaJ_VendorJobsTests
         Assert.Equal(CType(#1/1/2092#, Date?), VendorDisqualification.GetLatestDisqualification(7803).ReapplyDate)
     End Sub
 
-    ' J10
     <Fact>
     Public Sub TheVendorsWicIDIsTheHistoryEntryThatStartedLast()
         KeepJ(New VendorWICIdHistory With {.VendorID = 7804, .VendorWICId = "V7804A", .StartDate = #1/1/2090#},
@@ -35,7 +32,6 @@ Public Class AreaJ_VendorJobsTests
         Assert.Null(Vendor.GetVendorWIC(7806))
     End Sub
 
-    ' J15
     <Fact>
     Public Sub CorporateBankInfoIsFoundByItsParentAndDeletedByItsOwnID()
         Dim info As New CorporateBankInfo With {.VendorParentID = 7807}
@@ -46,7 +42,6 @@ Public Class AreaJ_VendorJobsTests
         Assert.Null(CorporateBankInfo.GetCorporateBankInfo(7807))
     End Sub
 
-    ' J17
     <Fact>
     Public Sub PortalUsersAreCountedPerVendorAndAnAccountWithoutAVendorIsUnsubmitted()
         KeepJ(New VendorPortalAppUser With {.VendorID = 7808, .AppUserID = 1}, New VendorPortalAppUser With {.VendorID = 7808, .AppUserID = 2},
@@ -58,7 +53,6 @@ Public Class AreaJ_VendorJobsTests
         Assert.Same(user, account.LoggedInUser)
     End Sub
 
-    ' J21
     <Fact>
     Public Sub AnAppealsHearingsAreListedUnderIt()
         Dim appeal = VendorAppeal.Save(New VendorAppeal With {.VendorID = 7810})
@@ -67,7 +61,6 @@ Public Class AreaJ_VendorJobsTests
         Assert.Equal({hearing.ID}, VendorAppealHearing.GetVendorAppealHearings(appeal.ID).Select(Function(h) h.ID))
     End Sub
 
-    ' J26
     <Fact>
     Public Sub AVendorIsHighRiskWhileAFlagIsCurrentAndRereadsItOnlyAfterAReset()
         KeepJ(New VendorHighRisk With {.VendorID = 7811})
@@ -80,7 +73,6 @@ Public Class AreaJ_VendorJobsTests
         Assert.True(v.IsHighRisk)
     End Sub
 
-    ' J29
     <Fact>
     Public Sub ATrainingRegistrationIsSavedAndAnswersItsID()
         Dim reg As New VendorTrainingEventHistory With {.VendorID = 7813, .StaffEventID = 7813, .Registered = True}
@@ -89,7 +81,6 @@ Public Class AreaJ_VendorJobsTests
         Assert.Equal(reg.ID, id)
     End Sub
 
-    ' J30, J31
     <Fact>
     Public Sub ANewComplianceBuyTakesItsIDAndItsViolationsPointBackAtIt()
         Dim buy As New ComplianceBuy With {.VendorID = 7814, .OpenedDate = #7/1/2091#}
@@ -103,7 +94,6 @@ Public Class AreaJ_VendorJobsTests
         Assert.True(violations(0).ID > 0)
     End Sub
 
-    ' J32
     <Fact>
     Public Sub AnEducationalBuyIsSaved()
         Dim buy = EducationalBuy.InsertOrUpdateEducationalBuy(New EducationalBuy With {.VendorID = 7815, .MockParticipantID = 7815})
@@ -111,7 +101,6 @@ Public Class AreaJ_VendorJobsTests
         Assert.Equal(7815, buy.VendorID)
     End Sub
 
-    ' J33
     <Fact>
     Public Sub AMockParticipantBecomesAParentWithItsNamesAndBirthDate()
         Dim p As New MockParticipant With {.FirstName = "Ann", .MiddleName = "B", .LastName = "Mock", .DateOfBirth = #3/4/1990#}
@@ -120,7 +109,6 @@ Public Class AreaJ_VendorJobsTests
         Assert.Equal(CType(#3/4/1990#, Date?), parent.DateOfBirth)
     End Sub
 
-    ' J35
     <Fact>
     Public Sub TheOpenInvestigationIsTheNewestOneNotClosed()
         Dim closed As New Investigation With {.VendorID = 7816, .CaseNumber = "AJ-1", .ClosedDate = #1/1/2091#}
@@ -133,7 +121,6 @@ Public Class AreaJ_VendorJobsTests
         Assert.Null(Investigation.GetOpenInvestigationByVendorID(7817))
     End Sub
 
-    ' J36 (gap: the delete answered False)
     <Fact>
     Public Sub AFoodBasketIsSavedAndItsDeleteReportsSuccess()
         Dim basket = FoodBasket.InsertOrUpdateFoodBasket(New FoodBasket With {.Name = "AreaJ basket", .IsActive = True})
@@ -142,7 +129,6 @@ Public Class AreaJ_VendorJobsTests
         Assert.DoesNotContain(FoodBasket.GetAllFoodBaskets(), Function(b) b.ID = basket.ID)
     End Sub
 
-    ' J50
     <Fact>
     Public Sub ASavedAlternateUnitTakesTheIDTheServiceGives()
         Dim uom As New AlternateUnitOfMeasure With {.AlternateUnitOfMeasureDesc = "AreaJ dozen", .ConversionFactor = 12D}
@@ -151,7 +137,6 @@ Public Class AreaJ_VendorJobsTests
         Assert.Contains(AlternateUnitOfMeasure.GetAllAlternateUOMs(), Function(u) u.ID = uom.ID)
     End Sub
 
-    ' J51 (gap: the audit minimum was always 0)
     <Fact>
     Public Sub TheAuditMinimumIsTheCurrentRequirementOfTheSubcategoryAndEmptyLinesAreDropped()
         Dim inv As New VendorMinimumInventory With {.PeerGroupID = 7818}
@@ -165,7 +150,6 @@ Public Class AreaJ_VendorJobsTests
         Assert.Equal(2, VendorMinimumInventory.GetCurrentVendorMinimumInventory(7818).VendorMinimumInventoryDetails.Count)
     End Sub
 
-    ' J52
     <Fact>
     Public Sub AnInventorySurveyIsSavedAndFoundAsTheVendorsCurrentOne()
         Dim survey = InventorySurvey.Save(New InventorySurvey With {.VendorID = 7820})
@@ -174,7 +158,6 @@ Public Class AreaJ_VendorJobsTests
         Assert.Equal(String.Empty, New InventorySurveyDetail().GetUnitOfMeasureString())
     End Sub
 
-    ' J20
     <Fact>
     Public Sub ATerminationEventTellsWhetherItHasTakenEffect()
         Dim past = New VendorEvent(New VendorTermination With {.ID = 7821, .EffectiveTerminationDate = Date.Today})
@@ -185,7 +168,6 @@ Public Class AreaJ_VendorJobsTests
         Assert.Equal($"This vendor will be terminated effective {Date.Today.AddDays(1).ToShortDateString}.", future.LongDescription)
     End Sub
 
-    ' J40
     <Fact>
     Public Sub ThePriceSurveyTemplateStartsWithTheWicIDAndTheColumnHeadings()
         KeepJ(New Vendor With {.ID = 7823, .Name = "AreaJ Template Mart"})

@@ -1,6 +1,6 @@
 Imports System.ComponentModel
 
-''' <summary>Area J helpers: objects kept in the data-service stand-in (IDs 7xxx).</summary>
+''' <summary>Helpers of the vendor tests: objects kept in the data-service stand-in (IDs 7xxx).</summary>
 Friend Module AreaJData
 
     Public Sub KeepJ(ParamArray items As Object())
@@ -13,10 +13,9 @@ Friend Module AreaJData
 
 End Module
 
-''' <summary>Area J: vendors, peer groups, violations and areas kept through the data services (IDs 7xxx).</summary>
+''' <summary>Vendors, peer groups, violations and areas kept through the data services (IDs 7xxx).</summary>
 Public Class AreaJ_VendorRecordsTests
 
-    ' J1
     <Fact>
     Public Sub SearchCriteriaBecomeParametersWithCsvListsAndASortString()
         Dim f = VendorSearchFilter.CreateNonPagingFilter()
@@ -36,7 +35,6 @@ Public Class AreaJ_VendorRecordsTests
         Assert.False(p.ContainsKey("LocalAgencyIDs"))
     End Sub
 
-    ' J3
     <Fact>
     Public Sub ADisqualifiedVendorMayReapplyOnceEveryReapplyDateHasPassed()
         KeepJ(New VendorAuthorization With {.VendorID = 7001, .VendorAuthorizationStatusID = 7})
@@ -56,7 +54,6 @@ Public Class AreaJ_VendorRecordsTests
         Assert.False(v.IsCompletelyAppealed)
     End Sub
 
-    ' J4, J5 (slip: AddNewWicId cached the ID without the "V" that WicId shows)
     <Fact>
     Public Sub ANewWicIDShowsWithItsVPrefix()
         Dim v As New Vendor With {.ID = 7003}
@@ -64,7 +61,6 @@ Public Class AreaJ_VendorRecordsTests
         Assert.Equal("V7003", v.WicId)
     End Sub
 
-    ' J8
     <Fact>
     Public Sub TheHiddenMARPeerGroupIsLeftOutOfTheLists()
         KeepJ(New PeerGroup With {.ID = 7101, .Name = "AreaJ Small"}, New PeerGroup With {.ID = 7102, .Name = "AreaJ MAR"})
@@ -84,7 +80,6 @@ Public Class AreaJ_VendorRecordsTests
         End Try
     End Sub
 
-    ' J13
     <Fact>
     Public Sub AuthorizedStatesReadAsSortedNamesAndUnknownStatesAreSkipped()
         EnsureLookupJ(Configuration.Current.AddressStates, New Lookup.State With {.ID = 7201, .Name = "Texas"})
@@ -105,7 +100,6 @@ Public Class AreaJ_VendorRecordsTests
         Assert.False(a.IsEqualTo(b))
     End Sub
 
-    ' J19 (gap: the delete answered Nothing, i.e. False)
     <Fact>
     Public Sub AManagedFormIsSavedAndItsDeleteReportsSuccess()
         Dim form = New VendorManageForm With {.ctVendorFormID = 7301, .StartDate = #1/1/2091#, .IsActive = True}.Save()
@@ -113,7 +107,6 @@ Public Class AreaJ_VendorRecordsTests
         Assert.True(VendorManageForm.DeleteManageVendorForm(form.ID))
     End Sub
 
-    ' J22
     <Fact>
     Public Sub ATypeThreeViolationIsSavedWithoutItsPenalties()
         Dim v As New Violation With {.ctViolationTypeID = 3, .ShortDescription = "AreaJ state rule"}
@@ -124,7 +117,6 @@ Public Class AreaJ_VendorRecordsTests
         Assert.Empty(v.ViolationPenalties)
     End Sub
 
-    ' J23
     <Fact>
     Public Sub SuggestedPenaltiesAreCopiedFromTheViolationPenaltyAndAssessingSaves()
         Dim vv As New VendorViolation With {.VendorID = 7005, .ViolationPenalty = New ViolationPenalty With {.Fine = 75D, .DisqualificationPeriod = 6, .SanctionPoints = 4}}
@@ -138,7 +130,6 @@ Public Class AreaJ_VendorRecordsTests
         Assert.True(saved.ID > 0)
     End Sub
 
-    ' J24
     <Theory>
     <InlineData(1, 6)>
     <InlineData(2, 9)>
@@ -179,7 +170,6 @@ Public Class AreaJ_VendorRecordsTests
         End Try
     End Sub
 
-    ' J57
     <Fact>
     Public Sub FormulaSuppliersListOtherSourceFirstThenByName()
         FormulaSupplier.InsertOrUpdateFormulaSupplier(New FormulaSupplier With {.Name = "AreaJ Zeta Supply"})
@@ -190,7 +180,6 @@ Public Class AreaJ_VendorRecordsTests
         Assert.True(names.IndexOf("AreaJ Alpha Supply") < names.IndexOf("AreaJ Zeta Supply"))
     End Sub
 
-    ' J58 (slip: a new area, ID 0, was never sent to the service)
     <Fact>
     Public Sub ANewGeographicAreaIsInsertedAndListed()
         Dim area = GeographicArea.InsertOrUpdateGeographicArea(New GeographicArea With {.Name = "AreaJ North", .IsActive = True})

@@ -1,7 +1,6 @@
-''' <summary>Area J: vendor rules computed in memory (sorting, display text, audits, survey lines, hours).</summary>
+''' <summary>Vendor rules computed in memory (sorting, display text, audits, survey lines, hours).</summary>
 Public Class AreaJ_VendorRulesTests
 
-    ' J2
     <Fact>
     Public Sub VendorResultsSortByTheChosenKeyAndShowNameWicIDAndAddress()
         Dim a As New VendorSearchResult With {.ID = 2, .WicID = "V200", .Name = "Zed Market", .Address1 = "1 Elm St", .City = "Salem", .StateName = "Oregon", .ZipCode = "97301"}
@@ -20,7 +19,6 @@ Public Class AreaJ_VendorRulesTests
         Assert.Equal("Bend, Oregon", b.FullAddress)
     End Sub
 
-    ' J14
     <Fact>
     Public Sub AVendorBundleListsEveryAddressItHoldsAndItsAnsweredQuestions()
         Dim parentHome As New Address With {.StreetAddress1 = "parent owner"}
@@ -36,7 +34,6 @@ Public Class AreaJ_VendorRulesTests
         Assert.Empty(New VendorInformation().GetAddresses())
     End Sub
 
-    ' J18 (slip: the bodies closed with </html></body>)
     <Fact>
     Public Sub PortalEmailBodiesNameTheUserAndCloseTheBodyBeforeTheHtml()
         Dim setup = VendorPortalAppUser.GetNewUserSetupEmailBody("Ann Lee", "alee", "Pw-1")
@@ -49,7 +46,6 @@ Public Class AreaJ_VendorRulesTests
         Assert.EndsWith("</body></html>", reset)
     End Sub
 
-    ' J28
     <Theory>
     <InlineData(1, 7, "F007")>
     <InlineData(2, 7, "S007")>
@@ -57,7 +53,6 @@ Public Class AreaJ_VendorRulesTests
         Assert.Equal(expected, New MandatoryTrainingVendor With {.ViolationTypeID = typeID, .ViolationID = violationID}.ViolationIdentifier)
     End Sub
 
-    ' J45
     <Fact>
     Public Sub ASurveyLineScalesPricesByUnitsAndPackageAndBackSolvesTheUnitPrice()
         Dim item As New PriceSurveyItemVM With {.UnitCount = 2D, .PackageSize = 16D, .UnitPrice = 0.1D, .NTEUnitPrice = 0.125D, .BaseUnitOfMeasureID = 3, .AlternateUnitOfMeasureID = 3}
@@ -83,7 +78,6 @@ Public Class AreaJ_VendorRulesTests
         Assert.True(item.IsValid)
     End Sub
 
-    ' J53
     <Fact>
     Public Sub AuditSummariesMayChangeOnlyWhileOpenWithBothDatesSourceAndLevel()
         Dim audit As New InventoryAudit With {.Date1 = #1/2/2091#, .Date2 = #2/2/2091#, .lkInventoryAuditDataSourceID = InventoryAuditDataSourceEnum.PriceSurvey, .lkInventoryAuditPriceFactorLevelID = InventoryAuditPriceFactorLevelEnum.Low}
@@ -115,7 +109,6 @@ Public Class AreaJ_VendorRulesTests
         Assert.False(InventoryAudit.CanAddUpcByID(Nothing, Nothing))
     End Sub
 
-    ' J54 and J53 (TotalOverRedeemedPrice)
     <Fact>
     Public Sub AuditLinesNetStockAndInvoicesAgainstRedemptionsAtThePriceFactor()
         Dim over As New InventoryAuditDetail With {.PriceFactor = 2.5D, .ShelfQuantity1 = 10D, .StorageQuantity1 = 5D, .InvoicedTotal = 20D, .ShelfQuantity2 = 8D, .StorageQuantity2 = 2D, .RedeemedTotal = 30D}
@@ -131,7 +124,6 @@ Public Class AreaJ_VendorRulesTests
         Assert.Equal(12.5D, audit.TotalOverRedeemedPrice())
     End Sub
 
-    ' J59
     <Theory>
     <InlineData(True, True, 570S, 1020S, "Closed")>
     <InlineData(False, True, 570S, 1020S, "24 Hours")>
@@ -143,7 +135,6 @@ Public Class AreaJ_VendorRulesTests
         Assert.Equal(expected, h.GetTimeSpanString())
     End Sub
 
-    ' J59 (slip: the VendorOperation setter never ran its fixup)
     <Fact>
     Public Sub HoursSetOnAnOperationJoinItsListAndTakeItsID()
         Dim op As New VendorOperation With {.ID = 7301}
@@ -153,7 +144,6 @@ Public Class AreaJ_VendorRulesTests
         Assert.Contains(h, op.HoursOfOperations)
     End Sub
 
-    ' J39
     <Fact>
     Public Sub AnUploadWithAnUnknownWicIDAndMissingColumnsListsEveryError()
         Dim csv = """OH"",""V79999""" & vbCrLf & """UPC Code"",""Price""" & vbCrLf
@@ -164,7 +154,6 @@ Public Class AreaJ_VendorRulesTests
         End Using
     End Sub
 
-    ' J42
     <Fact>
     Public Sub ValidationRulesDecideTheSurveyStatus()
         Dim r As New PriceSurveyValidationSearchResult
@@ -201,7 +190,6 @@ Public Class AreaJ_VendorRulesTests
         End Try
     End Sub
 
-    ' J47
     <Theory>
     <InlineData(2, 1, Nothing, "Pending")>
     <InlineData(2, -30, -1, "Expired")>
@@ -236,7 +224,6 @@ Public Class AreaJ_VendorRulesTests
         Assert.True(copy.IsACopy)
     End Sub
 
-    ' J16
     <Fact>
     Public Sub ARepresentativeShowsNameAddressAndPhoneAndClonesWithThem()
         Dim home As New Address With {.StreetAddress1 = "2 Oak Rd", .City = "DAYTON", .ZipCode = "45402", .State = New Lookup.State With {.ID = 7951, .Abbreviation = "OH"}}

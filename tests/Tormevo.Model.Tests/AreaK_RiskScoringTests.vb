@@ -1,5 +1,5 @@
 ''' <summary>
-''' Area K: vendor high-risk scoring in memory (src/VendorHighRiskAnalyzer*.vb): an indicator scores
+''' Vendor high-risk scoring in memory (src/VendorHighRiskAnalyzer*.vb): an indicator scores
 ''' the vendors from the food instruments or summaries handed in and weighs those that reach its
 ''' threshold.
 ''' </summary>
@@ -17,7 +17,6 @@ Public Class AreaK_RiskScoringTests
         Return New VendorHighRiskAnalyzer.FoodInstrumentSummary With {.VendorID = vendorID, .Part = part, .PartAverage = partAverage, .PartStDevP = partStDevP, .Weight = weight, .Year = year}
     End Function
 
-    ' K5 (taken over from VendorRiskTests.vb)
     <Fact>
     Public Sub HighPercentAtSamePriceFlagsTheVendorOverTheThreshold()
         Dim list = Vendors(1, 2, 3)
@@ -35,8 +34,6 @@ Public Class AreaK_RiskScoringTests
         Assert.Equal("HighPercentAtSamePriceScore", list(0).ExceptionDetails)
     End Sub
 
-    ' K5 (slips: the vendors at risk were selected and then dropped, so no weight; and a low
-    ' variance was taken for one at or above the threshold)
     <Fact>
     Public Sub LowVarianceInPriceScoresTheWeightedRelativeDeviationAndWeighsThoseAtOrBelowTheThreshold()
         Dim list = Vendors(11, 12)
@@ -47,7 +44,6 @@ Public Class AreaK_RiskScoringTests
         Assert.Equal({0D, 4D}, list.Select(Function(v) v.TotalHighRiskAssessment))
     End Sub
 
-    ' K5 (slip: prices close to the maximum, a low score, were taken as no risk)
     <Fact>
     Public Sub PricesCloseToTheMaximumAreWeighedAtOrBelowTheThreshold()
         Dim list = Vendors(13, 14, 15)
@@ -58,7 +54,6 @@ Public Class AreaK_RiskScoringTests
         Assert.Equal({True, False, False}, list.Select(Function(v) v.IsHighRisk))
     End Sub
 
-    ' K6
     <Fact>
     Public Sub AnInappropriateVolumeChangeAddsTheWeightOnlyAboveTheThreshold()
         Dim list = Vendors(21, 22)
@@ -72,7 +67,6 @@ Public Class AreaK_RiskScoringTests
         Assert.Equal({5D, 0D}, list.Select(Function(v) v.TotalHighRiskAssessment))
     End Sub
 
-    ' K6 (slips: the percent threshold was compared with the share, and the weight replaced the score)
     <Fact>
     Public Sub AHighShareOfTheCountyAddsTheWeightToTheScore()
         Dim list = Vendors(24, 25, 26)
@@ -87,10 +81,8 @@ Public Class AreaK_RiskScoringTests
         Assert.Equal({5D, 2D, Nothing}, list.Select(Function(v) v.Score))
     End Sub
 
-    ' K7
     <Fact>
     Public Sub WicToTotalSalesPoolsTheYearsAndTakesProjectedSalesWhereActualAreMissing()
-        ' (slip: the flag read a per-vendor threshold that nothing sets, so no vendor was flagged)
         Dim list = Vendors(31, 32)
         Dim sales = {Row(31, part:=30, weight:=1, year:=2090), Row(31, part:=20, weight:=1, year:=2091), Row(32, part:=4, weight:=1, year:=2091)}
         Dim ops = {New VendorOperation With {.VendorID = 31, .SalesYear = "2090", .ActualTotalSales = 100D},
@@ -101,7 +93,6 @@ Public Class AreaK_RiskScoringTests
         Assert.Equal({True, False}, list.Select(Function(v) v.HighWICToTotalSalesRatioScoreFlag))
     End Sub
 
-    ' K8
     <Fact>
     Public Sub ComplaintsScoreTheirCountAndAreWeightedFromTheThreshold()
         Dim list = Vendors(41, 42, 43)
@@ -109,8 +100,8 @@ Public Class AreaK_RiskScoringTests
         Assert.Equal({8D, 2D, 0D}, list.Select(Function(v) v.MultipleParticipantComplaintsScore.Value))
     End Sub
 
-    ' K8 (slips: a vendor without consecutive checks started at 100, and a vendor in two peer
-    ' groups had its consecutive checks counted twice)
+    ' a vendor without consecutive checks scores 0, and a vendor in two peer groups has its
+    ' consecutive checks counted once
     <Fact>
     Public Sub ConsecutiveChecksScoreTheirShareOfTheVendorsChecks()
         Dim list = Vendors(46, 47)
@@ -122,7 +113,6 @@ Public Class AreaK_RiskScoringTests
         Assert.Equal(50D, list(0).ConsecutiveCheckNumbersAmount)
     End Sub
 
-    ' K8 (gap: the check-error and investigation scores were never weighed)
     <Fact>
     Public Sub CheckErrorsAndRecordedInvestigationsAddTheWeightFromTheThreshold()
         Dim list = Vendors(44, 45)
@@ -136,7 +126,6 @@ Public Class AreaK_RiskScoringTests
         Assert.Equal({2D, 5D}, list.Select(Function(v) v.TotalHighRiskAssessment))
     End Sub
 
-    ' K9
     <Fact>
     Public Sub ARandomlySelectedVendorIsFlaggedOnlyWhenTheIndicatorCarriesWeight()
         Dim list = Vendors(51, 52)

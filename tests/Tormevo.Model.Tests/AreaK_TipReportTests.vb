@@ -1,6 +1,6 @@
 Imports System.IO
 
-''' <summary>Area K: risk-analysis records and settings, and TIP report files (IDs 74xx).</summary>
+''' <summary>Risk-analysis records and settings, and TIP report files (IDs 74xx).</summary>
 Public Class AreaK_TipReportTests
 
     Private Shared Function Detail(reportID As Integer, wicID As String, name As String) As TIPReportDetail
@@ -11,7 +11,6 @@ Public Class AreaK_TipReportTests
         Return Path.Combine(Path.GetTempPath(), "areak-" & Guid.NewGuid().ToString("N") & ".txt")
     End Function
 
-    ' K1
     <Fact>
     Public Sub ASavedRiskAnalysisTakesItsIDAndIsFoundAgain()
         Dim a As New VendorRiskAnalysis With {.StartDate = #1/1/2091#, .EndDate = #3/31/2091#, .VendorRiskAnalysisSettingsID = 7401}
@@ -20,7 +19,6 @@ Public Class AreaK_TipReportTests
         Assert.Equal(#3/31/2091#, VendorRiskAnalysis.GetVendorRiskAnalysisByID(a.ID).EndDate)
     End Sub
 
-    ' K2
     <Fact>
     Public Sub MissingRiskSettingsAreBuiltFromTheTipCatalogueWithFormattedCodes()
         Global.DataServices.InMemoryDataService.Keep(
@@ -33,7 +31,6 @@ Public Class AreaK_TipReportTests
         Assert.Equal("[A]", s.LowVarianceInPriceCode)
     End Sub
 
-    ' K3
     <Fact>
     Public Sub StandardDeviationIsThePopulationOneAndZeroForNoData()
         Dim a As New VendorRiskAnalysis
@@ -41,7 +38,6 @@ Public Class AreaK_TipReportTests
         Assert.Equal(0.0R, a.CalculateStandardDeviation(New Double() {}))
     End Sub
 
-    ' K10
     <Fact>
     Public Sub ATipReportAndItsDetailsAreSavedFoundAndPaddedOnlyInStore()
         Dim report = New TIPReport With {.FiscalYear = 2091}.Save()
@@ -52,7 +48,6 @@ Public Class AreaK_TipReportTests
         Assert.Equal("Corner Market", Assert.Single(TIPReportDetail.GetTIPReportDetails(report.ID)).VendorName)
     End Sub
 
-    ' K11 (slip: ReadTXTFile stopped after the first buffer and dropped records)
     <Fact>
     Public Sub TipDetailsExportToFixedWidthTextAndReadBack()
         Dim report = New TIPReport With {.FiscalYear = 2091}.Save()
@@ -90,7 +85,6 @@ Public Class AreaK_TipReportTests
         End Try
     End Sub
 
-    ' K12 (gap: answered placeholder text)
     <Fact>
     Public Sub TheFnsTextFileHoldsTheReportsFixedWidthRecords()
         Dim report = New TIPReport With {.FiscalYear = 2091}.Save()

@@ -1,10 +1,9 @@
 ''' <summary>
-''' Area L (issue 24): farmers' market instruments, participations, seasons, vendors and EBT
+''' Farmers' market instruments, participations, seasons, vendors and EBT
 ''' records. Data kept through the in-memory data service uses IDs of the 882xxx range.
 ''' </summary>
 Public Class AreaL_FarmersMarketTests
 
-    ' L24
     <Fact>
     Public Sub FarmersMarketInstrumentIsSavedAndFoundByFamilyAndSerial()
         Dim instrument As New FarmersMarketFoodInstrument With {.FamilyID = 882240, .SerialNumber = 882241D, .ObligationAmount = 30D}
@@ -16,7 +15,7 @@ Public Class AreaL_FarmersMarketTests
         Assert.Equal(30D, FarmersMarketFoodInstrument.GetFarmersMarketFoodInstrumentbySerialNumber(882241).ObligationAmount)
     End Sub
 
-    ' L25: the saved instruments and participations take the IDs the service returns, by position
+    ' the saved instruments and participations take the IDs the service returns, by position
     <Fact>
     Public Sub ReturnedIDsAreFilledIntoInstrumentsParticipationsAndTheirLinks()
         Dim instruments As New List(Of FarmersMarketFoodInstrument) From {New FarmersMarketFoodInstrument, New FarmersMarketFoodInstrument}
@@ -48,7 +47,7 @@ Public Class AreaL_FarmersMarketTests
         Assert.Equal(0D, instruments(0).SerialNumber)
     End Sub
 
-    ' L26: delayed-signature links grouped into one participation per parent
+    ' delayed-signature links grouped into one participation per parent
     <Fact>
     Public Sub DelayedSignatureLinksAreGroupedUnderTheirParticipation()
         Dim parent As New DelayedSignatureFarmersMarketParticipation With {.ID = 882260, .IndividualID = 882261, .ClinicID = 5}
@@ -81,7 +80,7 @@ Public Class AreaL_FarmersMarketTests
         Assert.Equal(882263, created.FarmersMarketParticipationToFarmersMarketFoodInstruments.Single().FarmersMarketFoodInstrumentID)
     End Sub
 
-    ' L27: seasons sharing a time frame are shown once, in order of their start
+    ' seasons sharing a time frame are shown once, in order of their start
     ' (GetSeasonIdsWithTimeFrame reads GetFarmersMarketSeason(SeasonID), which the stand-in cannot match)
     <Fact>
     Public Sub DuplicateSeasonTimeFramesAreShownOnceInStartOrder()
@@ -104,7 +103,6 @@ Public Class AreaL_FarmersMarketTests
         Assert.Null(FarmersMarketStateEligibility.GetFarmersMarketStateEligibility(882271, 882273))
     End Sub
 
-    ' L28
     <Fact>
     Public Sub MarketAndVendorAreReadByID()
         Dim market As New FarmersMarket With {.Code = "LM1", .Name = "LM Riverside Market"}
@@ -116,7 +114,6 @@ Public Class AreaL_FarmersMarketTests
         Assert.Contains(FarmersMarketVendor.GetAllFarmersMarketVendors(), Function(v) v.Name = "LM Orchard")
     End Sub
 
-    ' L29
     <Fact>
     Public Sub EbaNumberIsSavedAndFoundByFamily()
         Assert.True(FarmersMarketEBANumber.SaveFarmersMarketEBANumber(New FarmersMarketEBANumber(882290, Nothing, "LM-EBA-1")))

@@ -2,12 +2,11 @@ Imports System.IO
 Imports DataServices
 
 ''' <summary>
-''' Area L: inventory, cards, UPC and farmers' market jobs (issue 24). Data kept through the
+''' Inventory, cards, UPC and farmers' market jobs. Data kept through the
 ''' in-memory data service uses IDs and names of the 88xxxx / "LM " range.
 ''' </summary>
 Public Class AreaL_InventoryTests
 
-    ' L5
     <Theory>
     <InlineData("59", True)>
     <InlineData("4111111111111112", False)>
@@ -18,7 +17,6 @@ Public Class AreaL_InventoryTests
         Assert.Equal(valid, CardIssuance.IsValidLuhnCheckDigit(number))
     End Sub
 
-    ' L6
     <Theory>
     <InlineData(1, 1, 3, "Primary Card Holder", "Active", "Replaced")>
     <InlineData(2, 2, 4, "Secondary Card Holder", "InActive", "Damaged")>
@@ -30,7 +28,7 @@ Public Class AreaL_InventoryTests
         Assert.Equal(reasonText, row.CardStatusReason)
     End Sub
 
-    ' L12: Issue_Debit = 7, Maintenance_Credit = 10, Inventory_Debit = 15, Transfer_Debit = 17.
+    ' Issue_Debit = 7, Maintenance_Credit = 10, Inventory_Debit = 15, Transfer_Debit = 17.
     <Theory>
     <InlineData(TransactionTypes.Inventory_Debit, 1, 0)>
     <InlineData(TransactionTypes.Available, 1, -1)>
@@ -42,7 +40,6 @@ Public Class AreaL_InventoryTests
         Assert.Equal(reserved, InventoryTransaction.GetReservedTransactionCoefficient(type))
     End Sub
 
-    ' L13
     <Fact>
     Public Sub ReservedItemBelongsToItsIssuanceFamilyUntilReleasedAsOftenAsIssued()
         Const itemID As Integer = 880013
@@ -57,7 +54,6 @@ Public Class AreaL_InventoryTests
         Assert.Equal(0, InventoryTransaction.GetCurrentlyReservedFamilyID(itemID))
     End Sub
 
-    ' L15 (slip: the success path never returned True)
     <Fact>
     Public Sub LoweringReservationCountsReportsWhetherThereWereItems()
         Dim items = {New Item With {.ProductID = 880015}, New Item With {.ProductID = 880015}, New Item With {.ProductID = 880016}}
@@ -65,7 +61,6 @@ Public Class AreaL_InventoryTests
         Assert.False(Item.LowerWarehouseReservationCounts(880001, New List(Of Item)))
     End Sub
 
-    ' L16
     <Theory>
     <InlineData(0, "New or N/A")>
     <InlineData(1, "Request New")>
@@ -74,7 +69,6 @@ Public Class AreaL_InventoryTests
         Assert.Equal(name, request.InventoryTransferRequestStatusName)
     End Sub
 
-    ' L19
     <Fact>
     Public Sub ItemRowClonesAndYieldsAnEmptyProductRow()
         Dim row As New ProductInventoryItemSearchResult With {.ItemID = 77, .ProductName = "LM Pump", .QuantityOnHand = 4, .WarehouseID = 880002}
@@ -93,7 +87,6 @@ Public Class AreaL_InventoryTests
         Assert.Empty(product.ItemSearchResults)
     End Sub
 
-    ' L21
     <Theory>
     <InlineData("12345", "012345")>
     <InlineData("123456", "123456")>
@@ -108,7 +101,6 @@ Public Class AreaL_InventoryTests
         Assert.Equal("42 LM Eggs", New UPC With {.Code = "42", .CodeLength = 6, .Description = "LM Eggs"}.UpcDisplay())
     End Sub
 
-    ' L22 (slip: DownloadUPCFileD4/D6 never set their result)
     <Fact>
     Public Sub D4FileHasOneFixedWidthRecordPerAuthorizedUpc()
         Dim category As New FoodCategory With {.CategoryCode = "19", .Description = "LM Fruit"}
@@ -132,7 +124,6 @@ Public Class AreaL_InventoryTests
         End Try
     End Sub
 
-    ' L30
     <Fact>
     Public Sub FarmersMarketFailureLogBecomesAnEbtFailureLogWithItsAuditNamesSwapped()
         Dim creator As New AppUser With {.UserName = "lm-creator"}, editor As New AppUser With {.UserName = "lm-editor"}

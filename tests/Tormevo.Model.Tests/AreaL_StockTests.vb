@@ -1,7 +1,7 @@
 Imports DataServices
 
 ''' <summary>
-''' Area L (issue 24), second part: card issuance look-ups, warehouses, stock movements and
+''' Card issuance look-ups, warehouses, stock movements and
 ''' breast-pump stock. Data kept through the in-memory data service uses IDs of the 881xxx range
 ''' and names starting with "LM ".
 ''' </summary>
@@ -11,7 +11,7 @@ Public Class AreaL_StockTests
         Return Tuple.Create("LM " & id, New CardIssuance With {.ID = id, .CreatedDate = created, .ParentGuardianCareTakerID = guardianID})
     End Function
 
-    ' L3: the newest issuance; with MustBeActive, deactivated ones drop out unless put on hold
+    ' the newest issuance; with MustBeActive, deactivated ones drop out unless put on hold
     <Fact>
     Public Sub LatestCardIssuanceSkipsDeactivatedCardsOnlyWhenItMustBeActive()
         Dim onHold = SystemConfiguration.Current.EBTOnHoldDeactivationReasonIDs()(0)
@@ -48,7 +48,6 @@ Public Class AreaL_StockTests
         Assert.Equal(expected, If(guardian Is Nothing, Nothing, guardian.FirstName))
     End Sub
 
-    ' L4
     <Fact>
     Public Sub DeactivationIsOnHoldOnlyForTheConfiguredReasons()
         Dim onHold = SystemConfiguration.Current.EBTOnHoldDeactivationReasonIDs()(0)
@@ -58,7 +57,7 @@ Public Class AreaL_StockTests
         Assert.False(New FarmersMarketCardDeactivation With {.lkDeactivateReasonID = onHold + 100}.IsOnHold())
     End Sub
 
-    ' L7: a multi-user pump (product type 3) back in stock adds one to the product's first inventory
+    ' a multi-user pump (product type 3) back in stock adds one to the product's first inventory
     <Fact>
     Public Sub MultiUserPumpReturnAddsOneToOnHand()
         Dim inventory As New ProductInventory With {.ProductID = 881070, .WarehouseID = 881001, .QuantityOnHand = 2}
@@ -97,7 +96,6 @@ Public Class AreaL_StockTests
         Assert.Equal({2, 0}, saved.Select(Function(a) a.BreastPumpIssuanceQuestionAnswerID).ToArray())
     End Sub
 
-    ' L9
     <Fact>
     Public Sub SavedWarehouseIsFoundByIDAndClinic()
         Dim warehouse As New Warehouse With {.ClinicID = 881090}
@@ -113,7 +111,7 @@ Public Class AreaL_StockTests
         Assert.Equal("LM State", New Warehouse With {.StateAgencyID = 881092}.Name)
     End Sub
 
-    ' L10: ordering raises on-order; receiving lowers it, never below zero
+    ' ordering raises on-order; receiving lowers it, never below zero
     <Fact>
     Public Sub OrderRaisesOnOrderAndReceivingLowersItToZeroAtMost()
         Dim warehouse As New Warehouse With {.ID = 881100}
@@ -138,7 +136,7 @@ Public Class AreaL_StockTests
             Assert.Throws(Of Exception)(Function() warehouse.ExecuteInventoryTransaction(New InventoryTransaction With {.ItemID = 5}, New InventoryTransactionDetail)).Message)
     End Sub
 
-    ' L11: a non-serialized product never counts as already in stock
+    ' a non-serialized product never counts as already in stock
     <Fact>
     Public Sub NonSerializedProductIsNeverAlreadyInStock()
         InMemoryDataService.Keep(New ProductType With {.ID = 881110, .Name = "LM Bottles", .IsSerialized = False},
@@ -147,7 +145,6 @@ Public Class AreaL_StockTests
         Assert.False(Warehouse.CheckforManufacturerSlNo(881111, 12345UL, False))
     End Sub
 
-    ' L14
     <Fact>
     Public Sub TransactionDetailAndSetAreRecordedAndReadBack()
         Dim detail = InventoryTransactionDetail.SaveOrUpdateInventoryTransactionDetail(New InventoryTransactionDetail With {.InventoryTransactionID = 881140, .Quantity = 4, .ItemID = 881141})
@@ -163,7 +160,7 @@ Public Class AreaL_StockTests
         Assert.Equal(TransactionTypes.Inventory_Debit, CType(InventoryTransaction.GetInventoryTransaction(id).ctTransactionTypeID, TransactionTypes))
     End Sub
 
-    ' L20: products, on-hand counts, issuances, manufacturers, bulk items
+    ' products, on-hand counts, issuances, manufacturers, bulk items
     <Fact>
     Public Sub ProductCatalogueKeepsProductsStockAndIssuances()
         Dim product As New Product With {.Name = "LM Pump Kit", .ProductTypeID = 881200}
@@ -186,7 +183,7 @@ Public Class AreaL_StockTests
         Assert.Equal({"LM-1", "LM-2"}, Item.GetItems(product.ID).Select(Function(i) i.WICSerialNumber).ToArray())
     End Sub
 
-    ' L23: a UPC saved with its authorization, then found by ID and subcategory
+    ' a UPC saved with its authorization, then found by ID and subcategory
     <Fact>
     Public Sub UpcIsSavedWithItsAuthorizationAndFoundBySubcategory()
         ' complete enough for the UPC download file, which lists every kept UPC

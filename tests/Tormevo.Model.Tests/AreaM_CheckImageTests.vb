@@ -4,7 +4,7 @@ Imports System.IO
 Imports iTextSharp.text.pdf
 
 ''' <summary>
-''' Area M: the redeemed-check preview table (M11). It is a plain iTextSharp PdfPTable (not a
+''' The redeemed-check preview table. It is a plain iTextSharp PdfPTable (not a
 ''' PDFDocumentStream), so it is written to a PDF and the drawn images are read back.
 ''' </summary>
 Public Class AreaM_CheckImageTests
@@ -40,7 +40,7 @@ Public Class AreaM_CheckImageTests
         End Try
     End Function
 
-    ' M11: front image in the first row, back image in the second, each fitted to the full width
+    ' front image in the first row, back image in the second, each fitted to the full width
     <Fact>
     Public Sub CheckPreviewDrawsTheFrontThenTheBackAtFullWidth()
         Dim table As New PDFRedeemedCheckPreviewTable(Png(40, 20), Png(30, 10))

@@ -3,13 +3,12 @@ Imports Microsoft.Office.Interop.Excel
 Imports PdfSharp.Wrapper
 
 ''' <summary>
-''' Area M (issue 25), second part: Excel start-up and shutdown (through stubs/Excel), the
+''' Excel start-up and shutdown (through stubs/Excel), the
 ''' Excel-template reports' refusal outside an interactive session, assessment question tables
 ''' in a PDF, and the saved authorization printout's path. IDs of the 883xxx range.
 ''' </summary>
 Public Class AreaM_OfficeAndSurveyTests
 
-    ' M4
     <Fact>
     Public Sub HiddenExcelHasNoPromptsAndClosesItsWorkbooks()
         Dim excel = OfficeAutomation.CreateExcel()
@@ -36,7 +35,7 @@ Public Class AreaM_OfficeAndSurveyTests
         Assert.Equal(rows, OfficeAutomation.GetExcelMaximumRows(format))
     End Sub
 
-    ' M2/M3: Excel automation is refused outside an interactive session (always so under Mono),
+    ' Excel automation is refused outside an interactive session (always so under Mono),
     ' before any file or Excel instance is made.
     <Fact>
     Public Sub InventoryAuditWorkbookIsRefusedOutsideAnInteractiveSession()
@@ -45,7 +44,6 @@ Public Class AreaM_OfficeAndSurveyTests
         Assert.Equal("ExcelAutomation is not supported in service layer processes.", refused.Message)
     End Sub
 
-    ' M14
     <Fact>
     Public Sub AssessmentTableNumbersThePrintedQuestionsWithTheirAnswers()
         Dim questions As New List(Of AssessmentQuestion) From {
@@ -79,7 +77,7 @@ Public Class AreaM_OfficeAndSurveyTests
         PDFSurveyUtility.AddQuestionRow(Nothing, Nothing, Nothing, "LM")
     End Sub
 
-    ' M17: the newest saved application printout (document key 4) of the authorization
+    ' the newest saved application printout (document key 4) of the authorization
     <Fact>
     Public Sub SavedPrintoutPathIsTheNewestApplicationDocument()
         Dim vendor As New Vendor With {.ID = 883170}

@@ -49,13 +49,13 @@ Friend Module AreaMPdfReader
 End Module
 
 ''' <summary>
-''' Area M: reports and documents (issue 25) and the PDF jobs of issue 9. PDFReportTable and the
+''' Reports, documents and PDF jobs. PDFReportTable and the
 ''' other PDFDocumentStream/PrintDocumentStream jobs are WPF-blocked under Mono (Thickness).
-''' ImageDocumentStream (M20) cannot run here: libgdiplus reloads its BMP with 0 dpi.
+''' ImageDocumentStream cannot run here: libgdiplus reloads its BMP with 0 dpi.
 ''' </summary>
 Public Class AreaM_ReportTests
 
-    ' M19: blank compliance-buy log
+    ' blank compliance-buy log
     <Fact>
     Public Sub ComplianceBuyLogPrintsTitleDateAndThirtyNumberedRows()
         Dim pdf = Worksheets.PrintComplianceBuyLog()
@@ -70,7 +70,7 @@ Public Class AreaM_ReportTests
         Assert.DoesNotContain("31", lines)
     End Sub
 
-    ' M19: training sign-in roster
+    ' training sign-in roster
     <Fact>
     Public Sub TrainingRosterHasCapacityRowsWithAttendeesFirst()
         Dim training As New StaffEvent With {.Title = "LM Vendor Training", .Capacity = 3, .ScheduledDate = #5/6/2024#,
@@ -88,7 +88,7 @@ Public Class AreaM_ReportTests
         Assert.DoesNotContain("4.", lines)
     End Sub
 
-    ' M16 + M15: the printout as a flow document, saved as PDF by the wrapper
+    ' the printout as a flow document, saved as PDF by the wrapper
     <Fact>
     Public Sub VendorApplicationPrintoutShowsTheVendorSections()
         Dim model As New VendorInformation With {
@@ -116,7 +116,7 @@ Public Class AreaM_ReportTests
         Assert.Contains("Cost Containment", text)
     End Sub
 
-    ' M19: price-survey worksheet, whose running page header starts on page 2
+    ' price-survey worksheet, whose running page header starts on page 2
     <Fact>
     Public Sub PriceSurveyPageHeaderHasItsBlankLineAndVendorNameOnce()
         Dim vendor As New Vendor With {.ID = 880180, .Name = "LM Header Market", .VendorStoreType = New Lookup.VendorStoreType With {.Name = "LM store"}}
@@ -133,7 +133,6 @@ Public Class AreaM_ReportTests
         Assert.Equal({" ", "LM Header Market", "Applicant ID: A0"}, header)
     End Sub
 
-    ' M10
     <Fact>
     Public Sub OverpaymentTableEndsWithTotalsOfItsRows()
         Dim items As New List(Of FoodInstrumentOverpayment) From {
@@ -159,7 +158,6 @@ Public Class AreaM_ReportTests
         Assert.Contains("04/02/2024", lines)
     End Sub
 
-    ' M12
     <Fact>
     Public Sub ImageBytesBecomeAPdfImageAndConvertToJpeg()
         Dim png As Byte()
@@ -180,7 +178,6 @@ Public Class AreaM_ReportTests
         End Using
     End Sub
 
-    ' M18 (slip: the ID was never applied)
     <Fact>
     Public Sub MonitorVisitFormAndDocsAreFoundByTheirID()
         Dim forms = {New VendorPDFForms With {.ID = 5, .Name = "LM five"}, New VendorPDFForms With {.ID = 9, .Name = "LM nine"}}
@@ -191,7 +188,6 @@ Public Class AreaM_ReportTests
         Assert.Equal("LM nine", Queries.GetVendorMonitorVisitDocsByID(9, docs).VenName)
     End Sub
 
-    ' M21 (slip: 24 bpp rows were walked across their padding)
     <Fact>
     Public Sub GrayscaleOfA24BitImageTurnsEveryPixelGray()
         ' One pixel wide: 3 bytes of colour and 1 byte of padding per row.
@@ -214,7 +210,6 @@ Public Class AreaM_ReportTests
         End Using
     End Sub
 
-    ' M22
     <Fact>
     Public Sub ReportsAreKeptAndListedWithAShortDescription()
         Dim report As New Reports With {.Name = "LM_Stock", .DisplayName = "LM Stock Report", .Description = New String("d"c, 250)}

@@ -5,14 +5,13 @@ Imports System.Net.Sockets
 Imports System.Xml.Linq
 Imports Tormevo.Framework
 
-''' <summary>Area N: data services, clock, lookups, network and shared utilities (IDs 98xx).</summary>
+''' <summary>Data services, clock, lookups, network and shared utilities (IDs 98xx).</summary>
 Public Class AreaN_InfrastructureTests
 
     Private Shared Sub Keep(ParamArray items As Object())
         Global.DataServices.InMemoryDataService.Keep(items)
     End Sub
 
-    ' N1
     <Fact>
     Public Sub DataServiceAssemblyPathIsJoinedToTheModelsFolder()
         Dim folder = Path.GetDirectoryName(GetType(ModelBase).Assembly.Location)
@@ -29,7 +28,6 @@ Public Class AreaN_InfrastructureTests
         Assert.NotSame(login, DataServicesFactory.GetLoginDataservice())
     End Sub
 
-    ' N8
     <Fact>
     Public Sub ServerClockGivesTheLastDayOfTheMonthAndCapsAdditions()
         Dim today = Date.Today
@@ -38,7 +36,6 @@ Public Class AreaN_InfrastructureTests
         Assert.Equal(Date.MaxValue, TormevoDate.AddDays(5000000))
     End Sub
 
-    ' N11
     <Fact>
     Public Sub CountyIsFoundByFipsCodeAndClonedWithoutItsID()
         Keep(New County With {.FIPSCode = "98001", .CountyName = "AreaN County", .State = "TX"})
@@ -49,14 +46,12 @@ Public Class AreaN_InfrastructureTests
         Assert.Equal(0, copy.ID)
     End Sub
 
-    ' N12
     <Fact>
     Public Sub StateZipCodesAreThoseOfThatState()
         Keep(New ZipCode With {.Code = "98101", .StateID = 9801}, New ZipCode With {.Code = "98102", .StateID = 9801}, New ZipCode With {.Code = "98201", .StateID = 9802})
         Assert.Equal({"98101", "98102"}, ZipCode.GetStateZipcodes(9801).Select(Function(z) z.Code).OrderBy(Function(c) c))
     End Sub
 
-    ' N13
     <Theory>
     <InlineData("12 Main St", "Suite 4", "Austin", "787011234", "12 Main St Suite 4, AUSTIN, TX 78701-1234")>
     <InlineData("12 Main St", Nothing, Nothing, "78701", "12 Main St, TX 78701")>
@@ -65,7 +60,6 @@ Public Class AreaN_InfrastructureTests
         Assert.Equal(expected, address.GetFullAddress())
     End Sub
 
-    ' N14
     <Fact>
     Public Sub GeocodingAsksTheServiceAboutTheGivenAddress()
         ' the test's App.config points GeoCoder_BaseAddress at the stand-in's loopback port
@@ -82,7 +76,6 @@ Public Class AreaN_InfrastructureTests
         Assert.Null(GeoCoder.GetGeocodeData("1 Capitol Ave, Austin, TX"))
     End Sub
 
-    ' N15
     <Theory>
     <InlineData("server at 10.20.30.40 port 80", True)>
     <InlineData("256.1.1.1", False)>
@@ -104,7 +97,6 @@ Public Class AreaN_InfrastructureTests
         Assert.False(TCPIPCommunications.IsServerAvailable("127.0.0.1", port, 1000))
     End Sub
 
-    ' N21
     <Fact>
     Public Sub StoreParametersSkipEmptyValuesAndNameThemWithAt()
         Dim parameters As New ObjectParameters
@@ -119,7 +111,6 @@ Public Class AreaN_InfrastructureTests
         Assert.Equal(1, CInt(sql(0).Value))
     End Sub
 
-    ' N24
     <Fact>
     Public Sub IsInComparesStringsWithoutCaseAndMergeRangeAddsOnlyNewItems()
         Assert.True("wic".IsIn("SNAP", "WIC"))
@@ -130,7 +121,6 @@ Public Class AreaN_InfrastructureTests
         Assert.Equal({1, 2, 3}, list)
     End Sub
 
-    ' N25
     <Fact>
     Public Sub NullTolerantHelpersReplacePadAndCast()
         Assert.Equal("a+b-c", NullableExtensions.ReplaceFirst("a-b-c", "-", "+"))
@@ -148,7 +138,6 @@ Public Class AreaN_InfrastructureTests
         Assert.Equal(Guid.Empty, NullableExtensions.SafeCastToType(Of Guid)("x"))
     End Sub
 
-    ' N26, N27
     <Fact>
     Public Sub CountyFilterAndQueriesFindCountiesByID()
         Dim a As New County With {.ID = 9811, .CountyName = "A"}
@@ -158,7 +147,6 @@ Public Class AreaN_InfrastructureTests
         Assert.Same(b, Queries.GetCountyByID(9812, New List(Of County) From {a, b, c}))
     End Sub
 
-    ' N27 (slip: these ten had no IQueryable overload, so their IEnumerable overload called itself until the stack overflowed)
     <Fact>
     Public Sub EachKindIsFoundByIDAmongTheGivenItemsAndNothingInNothing()
         Assert.True(FoundByID(Of Vendor)(AddressOf Queries.GetVendorByID))
@@ -180,7 +168,6 @@ Public Class AreaN_InfrastructureTests
         Return find(9822, {New T With {.ID = 9821}, wanted}) Is wanted AndAlso find(9822, Nothing) Is Nothing
     End Function
 
-    ' N28
     <Fact>
     Public Sub EntitiesCompareByIDAndTheFixupCollectionIgnoresDuplicates()
         Dim comparer As New EntityEqualityComparer
@@ -191,7 +178,6 @@ Public Class AreaN_InfrastructureTests
         Assert.Equal(1, collection.Count)
     End Sub
 
-    ' N29
     <Fact>
     Public Sub ValidationMessagesSplitIntoErrorsAndWarnings()
         Dim model As New ModelBaseWithBindingNotification
@@ -207,7 +193,6 @@ Public Class AreaN_InfrastructureTests
         Assert.True(model.IsValid)
     End Sub
 
-    ' N30
     <Fact>
     Public Sub TimeOfDayIsStoredAsUtcAndReadBackLocal()
         Dim span As New TimespanBase With {.StartTime = New TimeSpan(8, 30, 0), .EndTime = New TimeSpan(17, 0, 0)}
@@ -216,7 +201,6 @@ Public Class AreaN_InfrastructureTests
         Assert.Equal(DateTimeKind.Utc, span.StartUTCTime.Kind)
     End Sub
 
-    ' N31
     <Fact>
     Public Sub EnumDescriptionsMapBothWays()
         Assert.Equal("Agency Level", Enums.GetDescription(Enums.CommunicationLevel.AgencyLevel))
@@ -225,7 +209,6 @@ Public Class AreaN_InfrastructureTests
         Assert.Throws(Of InvalidOperationException)(Function() Enums.FromEnumStringValue(Of Enums.CommunicationLevel)("Nobody"))
     End Sub
 
-    ' N32
     <Fact>
     Public Sub SortDescriptionsBecomeAnOrderByString()
         Dim sorts As New List(Of SortDescription) From {New SortDescription("Name", ListSortDirection.Ascending), New SortDescription("Date", ListSortDirection.Descending)}
@@ -235,7 +218,7 @@ Public Class AreaN_InfrastructureTests
         Assert.Throws(Of ArgumentNullException)(Function() New SortDescription(" ", ListSortDirection.Ascending))
     End Sub
 
-    ' Issue 8: a CSV line written by WriteCSVValue (TIP report detail line)
+    ' a CSV line written by WriteCSVValue (TIP report detail line)
     <Fact>
     Public Sub TipDetailLineIsWrittenAsCsvWithQuotedCommas()
         Dim detail As New TIPReportDetail With {.AgencyCode = " TX ", .FiscalYear = "2024", .VendorName = "Joe's, Market"}

@@ -1,14 +1,13 @@
 Imports System.Data
 Imports Tormevo.Framework
 
-''' <summary>Area N (second part): cache, configuration, lookups, reference tables and services (IDs 981xx).</summary>
+''' <summary>Cache, configuration, lookups, reference tables and services (IDs 981xx).</summary>
 Public Class AreaN_ServicesTests
 
     Private Shared Sub Keep(ParamArray items As Object())
         Global.DataServices.InMemoryDataService.Keep(items)
     End Sub
 
-    ' N3
     <Fact>
     Public Sub CachedItemIsCreatedOnceAndReloadedWhenTheSourceIsNewer()
         Dim created As Integer = 0
@@ -30,7 +29,6 @@ Public Class AreaN_ServicesTests
         Assert.Equal("AreaN 3", cache.Retrieve(Of County)(98101).CountyName)
     End Sub
 
-    ' N4
     <Fact>
     Public Sub ApplicationCacheLoadsTheAgencyListFromTheService()
         Keep(New LocalAgency With {.ID = 98110, .LocalAgencyName = "AreaN Agency"})
@@ -38,7 +36,6 @@ Public Class AreaN_ServicesTests
         Assert.Equal("AreaN Agency", LocalAgency.GetLocalAgency(98110).LocalAgencyName)
     End Sub
 
-    ' N5, N10
     <Fact>
     Public Sub RefreshedLookupGivesTheBatchProcessNameByID()
         Keep(New Lookup.BatchProcess With {.ID = 98120, .Name = "AreaN nightly run"})
@@ -47,7 +44,7 @@ Public Class AreaN_ServicesTests
         Assert.Null(Lookup.BatchProcess.GetName(CType(98129, Lookup.BatchProcessEnum)))
     End Sub
 
-    ' N5 slip: the clean copy must leave the cached lookup alone
+    ' the clean copy must leave the cached lookup alone
     <Fact>
     Public Sub CleanCopyOfHealthConditionsLeavesTheCachedLookupsCommentThread()
         Keep(New Lookup.HealthCondition With {.ID = 98130, .Name = "AreaN anemia", .HealthConditionTypeID = 98131, .CommentThreadID = 7})
@@ -58,7 +55,6 @@ Public Class AreaN_ServicesTests
         Assert.Equal(CType(7, Integer?), Configuration.Current.HealthConditions.Single(Function(h) h.ID = 98130).CommentThreadID)
     End Sub
 
-    ' N6
     <Fact>
     Public Sub BooleanFlagIsReadByNameAndUnknownNamesCountAsEnabled()
         Dim current = SystemConfiguration.Current
@@ -83,7 +79,6 @@ Public Class AreaN_ServicesTests
         Assert.Equal(SystemConfiguration.Current.EMailFromAddress, back.EMailFromAddress)
     End Sub
 
-    ' N7
     <Theory>
     <InlineData(True, 90)>
     <InlineData(False, 0)>
@@ -93,7 +88,6 @@ Public Class AreaN_ServicesTests
         Assert.Equal("no-reply@WIC.com", configuration.EMailFromAddress)
     End Sub
 
-    ' N9
     <Fact>
     Public Sub ForeignTableRecordsKeepTheirKeyButDropAuditColumns()
         Dim table As New DataTable("AreaNRegion")
@@ -109,7 +103,6 @@ Public Class AreaN_ServicesTests
         Assert.Null(Lookup.ReferenceTable.GetActualForeignTableName("FormulaSupplier", "MailingAddressID"))
     End Sub
 
-    ' N16
     <Fact>
     Public Sub FtpSettingsAreSavedAndABlankPasswordClearsTheStoredOne()
         Dim ftp As New FtpConfig With {.FtpConfigTypeID = 98160, .UserName = "arean"}
@@ -120,7 +113,7 @@ Public Class AreaN_ServicesTests
         Assert.Equal("arean", FtpConfig.GetFtpConfig(98160).UserName)
     End Sub
 
-    ' N16: a password cleared and then given again is stored again
+    ' a password cleared and then given again is stored again
     <Fact>
     Public Sub AnFtpPasswordClearedAndSetAgainIsStoredAgain()
         Dim ftp As New FtpConfig With {.FtpConfigTypeID = 98161}
@@ -132,13 +125,11 @@ Public Class AreaN_ServicesTests
         Assert.NotNull(ftp.PasswordE)
     End Sub
 
-    ' N22
     <Fact>
     Public Sub AMachineNeverForcedToCheckInIsNotReportedSo()
         Assert.False(ForcedCheckIn.CheckIfMachineWasForceCheckedIn("AREAN-LAPTOP"))
     End Sub
 
-    ' N23
     <Theory>
     <InlineData(120.0, 4L, 30.0)>
     <InlineData(Nothing, 4L, Nothing)>
@@ -154,7 +145,7 @@ Public Class AreaN_ServicesTests
         Assert.Equal(9819.0, row.AverageFunctionTime)
     End Sub
 
-    ' G33 (per-clinic configuration through the cache)
+    ' per-clinic configuration through the cache
     <Fact>
     Public Sub ClinicConfigurationIsReadThroughTheCacheByClinic()
         Keep(New ClinicConfiguration With {.ClinicID = 98170})
@@ -164,7 +155,7 @@ Public Class AreaN_ServicesTests
         Assert.Equal("", configuration.PrinterPassword)
     End Sub
 
-    ' G33: a printer password set again after it was cleared is stored again
+    ' a printer password set again after it was cleared is stored again
     <Fact>
     Public Sub APrinterPasswordSetAgainAfterClearingIsStored()
         Dim configuration As New ClinicConfiguration
@@ -175,7 +166,6 @@ Public Class AreaN_ServicesTests
         Assert.NotNull(configuration.PrinterPasswordE)
     End Sub
 
-    ' G38
     <Fact>
     Public Sub MonitoringAreasAreListedPerClinicMonitoring()
         Keep(New ClinicMonitoringToMonitoringFunctionalArea With {.ClinicMonitoringID = 98180}, New ClinicMonitoringToMonitoringFunctionalArea With {.ClinicMonitoringID = 98181})
