@@ -7,7 +7,7 @@ Imports DataServices
 ''' WIC-category totals, obligation percentages, Medicaid billing and sanctions, kept and read
 ''' through the data-service stand-in. IDs and names of these tests start at 92.
 ''' </summary>
-Public Class AreaI_AccountingTests
+Public Class AccountingTests
 
     ''' <summary>A participation month of these tests, kept and in the configured months.</summary>
     Private Shared Function ConfiguredMonth(id As Integer, year As Integer, month As Integer) As ParticipationMonth

@@ -1,5 +1,5 @@
 ''' <summary>Appointment templates with an empty status, template data, vendor letters and communications, tasks.</summary>
-Public Class AreaH_MessagingTests
+Public Class MessagingTests
 
     Private Shared Sub Keep(ParamArray items As Object())
         Global.DataServices.InMemoryDataService.Keep(items)

@@ -5,7 +5,7 @@ Imports DataServices
 ''' Inventory, cards, UPC and farmers' market jobs. Data kept through the
 ''' in-memory data service uses IDs and names of the 88xxxx / "LM " range.
 ''' </summary>
-Public Class AreaL_InventoryTests
+Public Class InventoryTests
 
     <Theory>
     <InlineData("59", True)>

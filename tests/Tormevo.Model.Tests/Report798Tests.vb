@@ -9,7 +9,7 @@ Imports Excel = Microsoft.Office.Interop.Excel
 ''' saves it, opens the file again and reads the cells. Report798.Upload798Report reads such a
 ''' workbook back.
 ''' </summary>
-Public Class AreaI_Report798Tests
+Public Class Report798Tests
 
     ''' <summary>
     ''' The report data the finance service answers GenerateReport with: the stand-in finds it by

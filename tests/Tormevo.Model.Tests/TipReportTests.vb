@@ -1,7 +1,7 @@
 Imports System.IO
 
 ''' <summary>Risk-analysis records and settings, and TIP report files (IDs 74xx).</summary>
-Public Class AreaK_TipReportTests
+Public Class TipReportTests
 
     Private Shared Function Detail(reportID As Integer, wicID As String, name As String) As TIPReportDetail
         Return New TIPReportDetail With {.TIPReportID = reportID, .AgencyCode = "K1", .FiscalYear = "2091", .WICID = wicID, .VendorName = name, .FNSNumber = "1234", .RedemptionMonths = "05"}

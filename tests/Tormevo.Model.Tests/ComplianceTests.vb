@@ -1,5 +1,5 @@
 ''' <summary>Authorization steps and compliance events kept through the data services (IDs 76xx).</summary>
-Public Class AreaJ_ComplianceTests
+Public Class ComplianceTests
 
     <Fact>
     Public Sub CompletingAnAuthorizationStepSavesItsCommentAndReportsSuccess()

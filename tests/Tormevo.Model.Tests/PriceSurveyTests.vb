@@ -1,7 +1,7 @@
 Imports Tormevo.Model.ValidationExceptions
 
 ''' <summary>Peer-group evaluation, authorization steps, complaints, food-basket analysis and price surveys (IDs 75xx).</summary>
-Public Class AreaJ_PriceSurveyTests
+Public Class PriceSurveyTests
 
     Private Shared Function Scores(ParamArray pairs As Integer()) As Tuple(Of MassPeerGroupEvalItem, Dictionary(Of Integer, Integer))
         Dim d As New Dictionary(Of Integer, Integer)

@@ -1,6 +1,6 @@
 
 ''' <summary>Communication queue templates, comments, survey lists, alerts, news and outreach.</summary>
-Public Class AreaH_CommunicationTests
+Public Class CommunicationTests
 
     Private Shared Sub Keep(ParamArray items As Object())
         Global.DataServices.InMemoryDataService.Keep(items)

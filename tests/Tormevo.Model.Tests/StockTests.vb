@@ -5,7 +5,7 @@ Imports DataServices
 ''' breast-pump stock. Data kept through the in-memory data service uses IDs of the 881xxx range
 ''' and names starting with "LM ".
 ''' </summary>
-Public Class AreaL_StockTests
+Public Class StockTests
 
     Private Shared Function Issuance(id As Integer, created As Date, Optional guardianID As Integer? = Nothing) As Tuple(Of String, CardIssuance)
         Return Tuple.Create("LM " & id, New CardIssuance With {.ID = id, .CreatedDate = created, .ParentGuardianCareTakerID = guardianID})

@@ -3,7 +3,7 @@
 ''' the vendors from the food instruments or summaries handed in and weighs those that reach its
 ''' threshold.
 ''' </summary>
-Public Class AreaK_RiskScoringTests
+Public Class RiskScoringTests
 
     Private Shared Function Check(vendorID As Integer, paid As Decimal) As FoodInstrument
         Return New FoodInstrument With {.VendorID = vendorID, .FoodInstrumentTypeID = 1, .PaidAmount = paid}

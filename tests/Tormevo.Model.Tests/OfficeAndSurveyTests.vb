@@ -7,7 +7,7 @@ Imports PdfSharp.Wrapper
 ''' Excel-template reports' refusal outside an interactive session, assessment question tables
 ''' in a PDF, and the saved authorization printout's path. IDs of the 883xxx range.
 ''' </summary>
-Public Class AreaM_OfficeAndSurveyTests
+Public Class OfficeAndSurveyTests
 
     <Fact>
     Public Sub HiddenExcelHasNoPromptsAndClosesItsWorkbooks()

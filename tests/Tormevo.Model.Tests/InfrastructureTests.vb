@@ -6,7 +6,7 @@ Imports System.Xml.Linq
 Imports Tormevo.Framework
 
 ''' <summary>Data services, clock, lookups, network and shared utilities (IDs 98xx).</summary>
-Public Class AreaN_InfrastructureTests
+Public Class InfrastructureTests
 
     Private Shared Sub Keep(ParamArray items As Object())
         Global.DataServices.InMemoryDataService.Keep(items)

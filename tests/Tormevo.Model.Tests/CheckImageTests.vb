@@ -7,7 +7,7 @@ Imports iTextSharp.text.pdf
 ''' The redeemed-check preview table. It is a plain iTextSharp PdfPTable (not a
 ''' PDFDocumentStream), so it is written to a PDF and the drawn images are read back.
 ''' </summary>
-Public Class AreaM_CheckImageTests
+Public Class CheckImageTests
 
     Private Shared Function Png(width As Integer, height As Integer) As Byte()
         Using bitmap As New Bitmap(width, height), stream As New MemoryStream

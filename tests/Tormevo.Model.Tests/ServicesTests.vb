@@ -2,7 +2,7 @@ Imports System.Data
 Imports Tormevo.Framework
 
 ''' <summary>Cache, configuration, lookups, reference tables and services (IDs 981xx).</summary>
-Public Class AreaN_ServicesTests
+Public Class ServicesTests
 
     Private Shared Sub Keep(ParamArray items As Object())
         Global.DataServices.InMemoryDataService.Keep(items)

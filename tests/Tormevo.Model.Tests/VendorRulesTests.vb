@@ -1,5 +1,5 @@
 ''' <summary>Vendor rules computed in memory (sorting, display text, audits, survey lines, hours).</summary>
-Public Class AreaJ_VendorRulesTests
+Public Class VendorRulesTests
 
     <Fact>
     Public Sub VendorResultsSortByTheChosenKeyAndShowNameWicIDAndAddress()

@@ -53,7 +53,7 @@ End Module
 ''' other PDFDocumentStream/PrintDocumentStream jobs are WPF-blocked under Mono (Thickness).
 ''' ImageDocumentStream cannot run here: libgdiplus reloads its BMP with 0 dpi.
 ''' </summary>
-Public Class AreaM_ReportTests
+Public Class ReportTests
 
     ' blank compliance-buy log
     <Fact>

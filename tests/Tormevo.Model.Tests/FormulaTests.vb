@@ -6,7 +6,7 @@ Imports Tormevo.Model.Lookup
 ''' in-memory finance arithmetic: correlation, funding projections, fiscal years, chart-of-account keys
 ''' and the fixed-width rebate lines.
 ''' </summary>
-Public Class AreaI_FormulaTests
+Public Class FormulaTests
 
     ''' <summary>Opens the protected evaluation to the test; placeholder 7 is worth 1000.</summary>
     Private Class Formula

@@ -14,7 +14,7 @@ Friend Module AreaJData
 End Module
 
 ''' <summary>Vendors, peer groups, violations and areas kept through the data services (IDs 7xxx).</summary>
-Public Class AreaJ_VendorRecordsTests
+Public Class VendorRecordsTests
 
     <Fact>
     Public Sub SearchCriteriaBecomeParametersWithCsvListsAndASortString()

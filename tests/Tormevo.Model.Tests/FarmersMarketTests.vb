@@ -2,7 +2,7 @@
 ''' Farmers' market instruments, participations, seasons, vendors and EBT
 ''' records. Data kept through the in-memory data service uses IDs of the 882xxx range.
 ''' </summary>
-Public Class AreaL_FarmersMarketTests
+Public Class FarmersMarketTests
 
     <Fact>
     Public Sub FarmersMarketInstrumentIsSavedAndFoundByFamilyAndSerial()

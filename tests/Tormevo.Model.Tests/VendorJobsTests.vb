@@ -1,5 +1,5 @@
 ''' <summary>Vendor records, buys, investigations and stock kept through the data services (IDs 78xx).</summary>
-Public Class AreaJ_VendorJobsTests
+Public Class VendorJobsTests
 
     <Fact>
     Public Sub AMassEvaluationFilterSearchesItsVendorsOrElseTheActiveOnes()

@@ -7,7 +7,7 @@ Imports Tormevo.Model.Lookup
 ''' ACH requests, funds, external factors, chart-of-account levels, grants, forecast models, month-end
 ''' and fund year-end closes, 798 records). IDs and names of these tests start at 91.
 ''' </summary>
-Public Class AreaI_FinanceRecordsTests
+Public Class FinanceRecordsTests
 
     Private Shared Function Num(value As Decimal) As AlgorithmStack
         Return New AlgorithmStack With {.Operand = value}
