@@ -14,7 +14,7 @@ Public Class PriceSurveyTests
     <Fact>
     Public Sub PeerGroupsAreScoredByTheServiceAndListedBestFirstWithUnscoredOnesLast()
         Dim a As New PeerGroup With {.ID = 7501, .Score = 9}, b As New PeerGroup With {.ID = 7502, .Score = 9}, c As New PeerGroup With {.ID = 7503, .Score = 9}
-        KeepJ(Scores(7502, 30, 7501, 10, 7599, 50))
+        KeepVendorData(Scores(7502, 30, 7501, 10, 7599, 50))
         Dim ranked = Vendor.EvaluatePeerGroups(7500, New List(Of PeerGroup) From {a, b, c})
         Assert.Equal({7502, 7501, 7503}, ranked.Select(Function(g) g.ID))
         Assert.Equal({30, 10, 0}, ranked.Select(Function(g) CInt(g.Score)))
@@ -22,7 +22,7 @@ Public Class PriceSurveyTests
 
     <Fact>
     Public Sub AVendorIsAssignedItsBestPeerGroupOnlyWithACurrentOperation()
-        KeepJ(New PeerGroup With {.ID = 7504, .Name = "AreaJ auto"}, Scores(7504, 20),
+        KeepVendorData(New PeerGroup With {.ID = 7504, .Name = "AreaJ auto"}, Scores(7504, 20),
               New PeerGroupCriteriaSetting With {.PopulationCenterActive = True, .PopulationCenterPriority = 1},
               New VendorOperation With {.VendorID = 7505})
         Assert.True(New PeerGroupAssignmentEvaluator(7505).AutoAssignPeerGroup())
@@ -33,7 +33,7 @@ Public Class PriceSurveyTests
     Public Sub AnAuthorizationStepIsCompletedOnceWithTheCommentGiven()
         Dim endorse As New VendorAuthorizationStep With {.VendorAuthorizationID = 7507, .SystemDefinedVendorAuthorizationStepID = VendorAuthorization.SystemVendorAuthorizationSteps.Endorse}
         Dim deny As New VendorAuthorizationStep With {.VendorAuthorizationID = 7507, .SystemDefinedVendorAuthorizationStepID = VendorAuthorization.SystemVendorAuthorizationSteps.Deny}
-        KeepJ(endorse, deny)
+        KeepVendorData(endorse, deny)
         Dim result = VendorAuthorization.UpdateVendorAuthorizationStep(CType(7507, Integer?), VendorAuthorization.SystemVendorAuthorizationSteps.Endorse, "checked")
         Assert.True(result.Item1)
         Assert.Equal("checked", endorse.Comment)
@@ -72,12 +72,12 @@ Public Class PriceSurveyTests
     <Fact>
     Public Sub ARedemptionAnalysisKeepsTheVendorAndPeersWhoseRedemptionsCoverTheBasket()
         Dim basket As New FoodBasket
-        KeepJ(basket)
-        KeepJ(New FoodBasketDetail With {.FoodBasketID = basket.ID, .FoodSubcategoryID = 7511, .Quantity = 2, .Size = 16, .RequiredRedemptionCount = 5},
+        KeepVendorData(basket)
+        KeepVendorData(New FoodBasketDetail With {.FoodBasketID = basket.ID, .FoodSubcategoryID = 7511, .Quantity = 2, .Size = 16, .RequiredRedemptionCount = 5},
               New FoodBasketDetail With {.FoodBasketID = basket.ID, .FoodSubcategoryID = 7512, .Quantity = 1, .Size = 1, .RequiredRedemptionCount = 3})
         Dim row = Function(v As Integer, s As Integer, w As Decimal) New FoodAnalysisSummaryItem With {.VendorID = v, .FoodSubCategoryID = s, .Weight = w, .PartAverage = 1D}
         ' 7513 (the vendor) falls short in 7511 (100 < 5*2*16), 7514 covers both, 7515 falls short in 7512 (2 < 3)
-        KeepJ(Tuple.Create(New List(Of FoodAnalysisSummaryItem) From {row(7513, 7511, 100), row(7513, 7512, 4), row(7514, 7511, 200), row(7514, 7512, 5), row(7515, 7511, 170), row(7515, 7512, 2)},
+        KeepVendorData(Tuple.Create(New List(Of FoodAnalysisSummaryItem) From {row(7513, 7511, 100), row(7513, 7512, 4), row(7514, 7511, 200), row(7514, 7512, 5), row(7515, 7511, 170), row(7515, 7512, 2)},
                            New List(Of FoodAnalysisSummaryItem) From {New FoodAnalysisSummaryItem With {.VendorID = 7514}}))
         Dim analysis As New FoodBasketAnalysis With {.VendorID = 7513}
         analysis.Analyze(basket.ID, FoodBasketAnalysis.DataSourceEnum.Redemption)
@@ -105,9 +105,9 @@ Public Class PriceSurveyTests
     <Fact>
     Public Sub SubmittingAnAnalysisCompletesTheFoodBasketStepOfTheCurrentAuthorization()
         Dim auth As New VendorAuthorization With {.VendorID = 7516, .VendorAuthorizationStatusID = 2}
-        KeepJ(New Vendor With {.ID = 7516, .Name = "AreaJ basket mart"}, auth)
+        KeepVendorData(New Vendor With {.ID = 7516, .Name = "AreaJ basket mart"}, auth)
         Dim stepDone As New VendorAuthorizationStep With {.VendorAuthorizationID = auth.ID, .SystemDefinedVendorAuthorizationStepID = VendorAuthorization.SystemVendorAuthorizationSteps.FoodBasketAnalyses, .Comment = "old"}
-        KeepJ(stepDone)
+        KeepVendorData(stepDone)
         Dim analysis As New FoodBasketAnalysis With {.VendorID = 7516}
         Dim id = analysis.Submit()
         Assert.True(id > 0)
@@ -143,14 +143,14 @@ Public Class PriceSurveyTests
         Assert.Equal(CInt(PriceSurvey.PriceSurveyStatuses.Submitted), plain.PriceSurveyStatusID)
         Assert.True(plain.ID > 0)
 
-        KeepJ(New PriceSurveyValidationSearchResult With {.VendorID = 7520, .ValidationRules = New List(Of Integer) From {PriceSurvey.PriceSurveyValidationRules.EarlySubmission}})
+        KeepVendorData(New PriceSurveyValidationSearchResult With {.VendorID = 7520, .ValidationRules = New List(Of Integer) From {PriceSurvey.PriceSurveyValidationRules.EarlySubmission}})
         Dim early As New PriceSurvey With {.VendorID = 7520}
         early.Submit(False, False)
         Assert.Equal(CInt(PriceSurvey.PriceSurveyStatuses.DeniedEarlySubmission), early.PriceSurveyStatusID)
         Assert.True(early.ID > 0)
 
         Dim missing As New Dictionary(Of String, String) From {{"000111", "AreaJ milk"}}
-        KeepJ(New PriceSurveyValidationSearchResult With {.VendorID = 7521, .MissingMinimumInventoryUPCs = missing,
+        KeepVendorData(New PriceSurveyValidationSearchResult With {.VendorID = 7521, .MissingMinimumInventoryUPCs = missing,
               .ValidationRules = New List(Of Integer) From {PriceSurvey.PriceSurveyValidationRules.MissingMinimumInventory}})
         Dim short1 As New PriceSurvey With {.VendorID = 7521}
         Dim ex = Assert.Throws(Of PriceSurveyValidationException)(Sub() short1.Submit(False, False))
@@ -179,7 +179,7 @@ Public Class PriceSurveyTests
 
     <Fact>
     Public Sub SurveyLinesGetTheNteOfTheirSubcategoryAndTierForThePeerGroup()
-        KeepJ(New NTEPrices With {.PeerGroupID = 7522, .FoodSubcategoryID = 7523, .PricingTierID = 2, .OverrideNTE = 4.25D},
+        KeepVendorData(New NTEPrices With {.PeerGroupID = 7522, .FoodSubcategoryID = 7523, .PricingTierID = 2, .OverrideNTE = 4.25D},
               New NTEPrices With {.PeerGroupID = 7522, .FoodSubcategoryID = 7523, .PricingTierID = 3, .OverrideNTE = 9D})
         Dim tiered As New PriceSurveyUpc With {.UPC = New UPC With {.ID = 7524, .FoodSubcategoryID = 7523, .FoodSubcategoryPricingTierID = 2}}
         Dim untiered As New PriceSurveyUpc With {.UPC = New UPC With {.ID = 7525, .FoodSubcategoryID = 7523}}
@@ -193,7 +193,7 @@ Public Class PriceSurveyTests
         Dim uom As New AlternateUnitOfMeasure With {.ID = 7526, .IsActive = True}
         Dim inv As New VendorMinimumInventory With {.PeerGroupID = 7527}
         inv.VendorMinimumInventoryDetails.Add(New VendorMinimumInventoryDetail With {.FoodSubCategoryID = 7528, .AlternateUnitOfMeasureID = 7526})
-        KeepJ(uom, inv)
+        KeepVendorData(uom, inv)
         Dim ruled As New PriceSurveyUpc With {.UPC = New UPC With {.FoodSubcategoryID = 7528}}
         Dim own As New AlternateUnitOfMeasure
         Dim other As New PriceSurveyUpc With {.UPC = New UPC With {.FoodSubcategoryID = 7529}, .AlternateUnitOfMeasure = own}
@@ -222,7 +222,7 @@ Public Class PriceSurveyTests
             New FoodInstrumentOverpayment With {.AmountOverPS = 2.5D, .IsSelected = True},
             New FoodInstrumentOverpayment With {.AmountOverPS = 1D, .IsSelected = False},
             New FoodInstrumentOverpayment With {.AmountOverPS = 4D, .IsSelected = True}}
-        KeepJ(row)
+        KeepVendorData(row)
         Dim found = VendorPriceSurveyOverpayment.GetVendorFoodInstrumentOverpayment(#1/1/2020#, #12/31/2020#).Single(Function(o) o.Vendor.ID = 7533)
         Assert.Equal(6.5D, found.Overpayment)
         Assert.True(found.EmailEnabled)

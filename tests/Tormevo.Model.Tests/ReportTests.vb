@@ -6,7 +6,7 @@ Imports iTextSharp.text.pdf
 Imports PdfSharp.Wrapper
 
 ''' <summary>Reads a written PDF back: page count, and the text shown on a page.</summary>
-Friend Module AreaMPdfReader
+Friend Module PdfTextReader
 
     Public Function PageCount(pdf As Byte()) As Integer
         Dim reader As New PdfReader(pdf)

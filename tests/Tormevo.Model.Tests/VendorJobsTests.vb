@@ -25,7 +25,7 @@ Public Class VendorJobsTests
 
     <Fact>
     Public Sub TheVendorsWicIDIsTheHistoryEntryThatStartedLast()
-        KeepJ(New VendorWICIdHistory With {.VendorID = 7804, .VendorWICId = "V7804A", .StartDate = #1/1/2090#},
+        KeepVendorData(New VendorWICIdHistory With {.VendorID = 7804, .VendorWICId = "V7804A", .StartDate = #1/1/2090#},
               New VendorWICIdHistory With {.VendorID = 7804, .VendorWICId = "V7804B", .StartDate = #1/1/2091#},
               New VendorWICIdHistory With {.VendorID = 7805, .VendorWICId = "V7805", .StartDate = #1/1/2095#})
         Assert.Equal("V7804B", Vendor.GetVendorWIC(7804).VendorWICId)
@@ -44,7 +44,7 @@ Public Class VendorJobsTests
 
     <Fact>
     Public Sub PortalUsersAreCountedPerVendorAndAnAccountWithoutAVendorIsUnsubmitted()
-        KeepJ(New VendorPortalAppUser With {.VendorID = 7808, .AppUserID = 1}, New VendorPortalAppUser With {.VendorID = 7808, .AppUserID = 2},
+        KeepVendorData(New VendorPortalAppUser With {.VendorID = 7808, .AppUserID = 1}, New VendorPortalAppUser With {.VendorID = 7808, .AppUserID = 2},
               New VendorPortalAppUser With {.VendorID = 7809, .AppUserID = 3})
         Assert.Equal(2, VendorPortalAppUser.GetCountOfVendorPortalAppUsers(7808, Nothing))
         Dim user As New AppUser
@@ -63,7 +63,7 @@ Public Class VendorJobsTests
 
     <Fact>
     Public Sub AVendorIsHighRiskWhileAFlagIsCurrentAndRereadsItOnlyAfterAReset()
-        KeepJ(New VendorHighRisk With {.VendorID = 7811})
+        KeepVendorData(New VendorHighRisk With {.VendorID = 7811})
         Assert.True(New Vendor With {.ID = 7811}.IsHighRisk)
         Dim v As New Vendor With {.ID = 7812}
         Assert.False(v.IsHighRisk)
@@ -114,10 +114,10 @@ Public Class VendorJobsTests
         Dim closed As New Investigation With {.VendorID = 7816, .CaseNumber = "AJ-1", .ClosedDate = #1/1/2091#}
         Dim older As New Investigation With {.VendorID = 7816, .CaseNumber = "AJ-2"}
         Dim newer As New Investigation With {.VendorID = 7816, .CaseNumber = "AJ-3"}
-        KeepJ(closed, older, newer)
+        KeepVendorData(closed, older, newer)
         Dim newest = {older, newer}.OrderByDescending(Function(i) i.ID).First()
         Assert.Equal(newest.CaseNumber, Investigation.GetOpenInvestigationByVendorID(7816).CaseNumber)
-        KeepJ(New Investigation With {.VendorID = 7817, .ClosedDate = #1/1/2091#})
+        KeepVendorData(New Investigation With {.VendorID = 7817, .ClosedDate = #1/1/2091#})
         Assert.Null(Investigation.GetOpenInvestigationByVendorID(7817))
     End Sub
 
@@ -143,7 +143,7 @@ Public Class VendorJobsTests
         inv.VendorMinimumInventoryDetails.Add(New VendorMinimumInventoryDetail With {.FoodSubCategoryID = 71, .Quantity = 4})
         inv.VendorMinimumInventoryDetails.Add(New VendorMinimumInventoryDetail With {.FoodSubCategoryID = 71, .Quantity = 2})
         inv.VendorMinimumInventoryDetails.Add(New VendorMinimumInventoryDetail With {.FoodSubCategoryID = 72, .Quantity = 0})
-        KeepJ(inv)
+        KeepVendorData(inv)
         Assert.Equal(6, VendorMinimumInventory.GetInventoryAuditMinimumAllowedQuantity(7818, 71))
         Assert.Equal(0, VendorMinimumInventory.GetInventoryAuditMinimumAllowedQuantity(7818, 72))
         Assert.Equal(0, VendorMinimumInventory.GetInventoryAuditMinimumAllowedQuantity(7819, 71))
@@ -170,7 +170,7 @@ Public Class VendorJobsTests
 
     <Fact>
     Public Sub ThePriceSurveyTemplateStartsWithTheWicIDAndTheColumnHeadings()
-        KeepJ(New Vendor With {.ID = 7823, .Name = "AreaJ Template Mart"})
+        KeepVendorData(New Vendor With {.ID = 7823, .Name = "AreaJ Template Mart"})
         Dim text = System.Text.Encoding.UTF8.GetString(PriceSurvey.DownloadTemplate(7823))
         Dim lines = text.Split({vbCrLf}, StringSplitOptions.None)
         Assert.Equal(""""",""" & New Vendor With {.ID = 7823}.WicId & """", lines(0))

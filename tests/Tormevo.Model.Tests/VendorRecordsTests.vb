@@ -1,13 +1,13 @@
 Imports System.ComponentModel
 
 ''' <summary>Helpers of the vendor tests: objects kept in the data-service stand-in (IDs 7xxx).</summary>
-Friend Module AreaJData
+Friend Module VendorTestData
 
-    Public Sub KeepJ(ParamArray items As Object())
+    Public Sub KeepVendorData(ParamArray items As Object())
         Global.DataServices.InMemoryDataService.Keep(items)
     End Sub
 
-    Public Sub EnsureLookupJ(Of T As ModelBase)(list As IList(Of T), item As T)
+    Public Sub EnsureLookupItem(Of T As ModelBase)(list As IList(Of T), item As T)
         If Not list.Any(Function(o) o.ID = item.ID) Then list.Add(item)
     End Sub
 
@@ -37,7 +37,7 @@ Public Class VendorRecordsTests
 
     <Fact>
     Public Sub ADisqualifiedVendorMayReapplyOnceEveryReapplyDateHasPassed()
-        KeepJ(New VendorAuthorization With {.VendorID = 7001, .VendorAuthorizationStatusID = 7})
+        KeepVendorData(New VendorAuthorization With {.VendorID = 7001, .VendorAuthorizationStatusID = 7})
         Dim v As New Vendor With {.ID = 7001}
         v.VendorDisqualifications.Add(New VendorDisqualification With {.VendorID = 7001, .EffectiveDate = Date.Today.AddYears(-1), .ReapplyDate = Date.Today})
         v.VendorAppeals.Add(New VendorAppeal With {.VendorAppealOutcomeID = 2})
@@ -63,7 +63,7 @@ Public Class VendorRecordsTests
 
     <Fact>
     Public Sub TheHiddenMARPeerGroupIsLeftOutOfTheLists()
-        KeepJ(New PeerGroup With {.ID = 7101, .Name = "AreaJ Small"}, New PeerGroup With {.ID = 7102, .Name = "AreaJ MAR"})
+        KeepVendorData(New PeerGroup With {.ID = 7101, .Name = "AreaJ Small"}, New PeerGroup With {.ID = 7102, .Name = "AreaJ MAR"})
         Dim settings = SystemConfiguration.Current
         Dim saved = {settings.HiddenMARPeerGroupID, If(settings.IsDedicatedAbove50PctPeerGroup, 1, 0)}
         Try
@@ -82,8 +82,8 @@ Public Class VendorRecordsTests
 
     <Fact>
     Public Sub AuthorizedStatesReadAsSortedNamesAndUnknownStatesAreSkipped()
-        EnsureLookupJ(Configuration.Current.AddressStates, New Lookup.State With {.ID = 7201, .Name = "Texas"})
-        EnsureLookupJ(Configuration.Current.AddressStates, New Lookup.State With {.ID = 7202, .Name = "Ohio"})
+        EnsureLookupItem(Configuration.Current.AddressStates, New Lookup.State With {.ID = 7201, .Name = "Texas"})
+        EnsureLookupItem(Configuration.Current.AddressStates, New Lookup.State With {.ID = 7202, .Name = "Ohio"})
         Dim op As New VendorOperation With {.ID = 7201}
         op.VendorOperationToStates.Add(New VendorOperationToState With {.StateID = 7201})
         op.VendorOperationToStates.Add(New VendorOperationToState With {.StateID = 7299})
