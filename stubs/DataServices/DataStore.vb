@@ -93,9 +93,9 @@ Namespace DataServices
             Dim idListType = GetType(List(Of Integer)).MakeByRefType()
             Dim idLists = parameters.Count(Function(p) p.ParameterType Is idListType)
             For i = 0 To parameters.Length - 1
-                Dim byRefType = parameters(i).ParameterType
+                Dim parameterType = parameters(i).ParameterType
                 Dim name = ParameterName(parameters(i))
-                Dim children = If(byRefType Is idListType, ChildList(kept, name, idLists = 1), Nothing)
+                Dim children = If(parameterType Is idListType, ChildList(kept, name, idLists = 1), Nothing)
                 If children IsNot Nothing Then
                     ' the IDs of the children kept, in list order; a child MarkedForDelete is dropped instead
                     Dim dropped = children.Where(Function(c) True.Equals(FindProperty(c.GetType(), "MarkedForDelete")?.GetValue(c, Nothing))).ToList()
@@ -105,12 +105,12 @@ Namespace DataServices
                         Keep(child)
                     Next
                     args(i) = children.Select(Function(c) c.ID).ToList()
-                ElseIf byRefType Is GetType(String).MakeByRefType() AndAlso name.EndsWith("Path", StringComparison.OrdinalIgnoreCase) Then
+                ElseIf parameterType Is GetType(String).MakeByRefType() AndAlso name.EndsWith("Path", StringComparison.OrdinalIgnoreCase) Then
                     args(i) = If(KeptFile(kept(0), args), args(i))
                 End If
-                If Not byRefType.IsByRef OrElse Not IsNumberType(byRefType.GetElementType()) Then Continue For
+                If Not parameterType.IsByRef OrElse Not IsNumberType(parameterType.GetElementType()) Then Continue For
                 Dim owner = kept.OfType(Of ModelBase)().FirstOrDefault(Function(o) name.Equals("ID", StringComparison.OrdinalIgnoreCase) OrElse name.Equals(o.GetType().Name & "ID", StringComparison.OrdinalIgnoreCase))
-                If owner IsNot Nothing Then args(i) = ChangeType(owner.ID, byRefType.GetElementType())
+                If owner IsNot Nothing Then args(i) = ChangeType(owner.ID, parameterType.GetElementType())
             Next
 
             Dim first = kept(0)
