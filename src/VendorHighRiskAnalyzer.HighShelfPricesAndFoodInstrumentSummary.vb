@@ -12,7 +12,7 @@ Partial Public NotInheritable Class VendorHighRiskAnalyzer
 #End Region
 
 #Region "High Shelf Prices Analyzer"
-    'US #1546 323 Vendor Risk Scoring: CAF High Shelf Prices of Eligible Items in Peer Groups
+    'Vendor Risk Scoring: CAF High Shelf Prices of Eligible Items in Peer Groups
     Public Shared Function CalculateHighShelfPricesInPeerGroupsScore(Vendors As List(Of VendorToVendorRiskAnalysis), Threshold As Decimal?, Weight As Decimal?, HighShelfPricesInPeerGroups As IEnumerable(Of FoodInstrumentSummary)) As List(Of VendorToVendorRiskAnalysis)
         If Vendors IsNot Nothing AndAlso Vendors.Count > 0 Then
             ' Resets every vendor first, so a vendor with no summary row ends with a score of 0.

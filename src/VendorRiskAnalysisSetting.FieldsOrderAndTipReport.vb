@@ -140,7 +140,6 @@ Partial Public Class VendorRiskAnalysisSetting
 
 #End Region
 
-    'Issue 313
     <DataMember()>
     Public Property HighPercentOfManualFoodInstrumentsActive As Boolean
 
@@ -153,7 +152,6 @@ Partial Public Class VendorRiskAnalysisSetting
     <DataMember()>
     Public Property HighPercentOfManualFoodInstrumentsWeight As Nullable(Of Decimal)
 
-    'Issue 412
     <DataMember()>
     Public Property AssociationsWithKnownViolatorsActive As Boolean
 
