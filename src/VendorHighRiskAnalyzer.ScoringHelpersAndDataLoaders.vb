@@ -58,7 +58,7 @@ Partial Public NotInheritable Class VendorHighRiskAnalyzer
                 Join p In PeerAverages On t.PeerGroupID Equals p.PeerGroupID
                 Where p.Average <> 0
                 Group t, p By t.VendorID Into g = Group
-                Select VendorID, Part = CType(g.Sum(Function(m) m.t.Part) / g.Sum(Function(m) m.p.Average), Double?)).ToDictionary(Function(m) m.VendorID, Function(m) m.Part)
+                Select VendorID, Part = g.Sum(Function(m) m.t.Part) / g.Sum(Function(m) m.p.Average)).ToDictionary(Function(m) m.VendorID, Function(m) m.Part)
     End Function
 
     ''' <summary>
@@ -108,7 +108,7 @@ Partial Public NotInheritable Class VendorHighRiskAnalyzer
                 Group s By s.VendorID Into Part = Sum(s.Part)
                 Join t In Totals On VendorID Equals t.VendorID
                 Where t.Total <> 0
-                Select VendorID, Share = CType(Part / CDbl(t.Total), Double?)).ToDictionary(Function(m) m.VendorID, Function(m) m.Share)
+                Select VendorID, Share = Part / CDbl(t.Total)).ToDictionary(Function(m) m.VendorID, Function(m) m.Share)
     End Function
 
 #End Region

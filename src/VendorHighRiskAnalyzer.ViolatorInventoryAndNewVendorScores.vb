@@ -19,7 +19,7 @@ Partial Public NotInheritable Class VendorHighRiskAnalyzer
                 (From v In Vendors
                  Join s In scoreByVendor
                  On v.VendorID Equals s.Key
-                 Select New With {.Vendor = v, .Value = CType(s.Value, Double?)}).ToList()
+                 Select New With {.Vendor = v, .Value = s.Value}).ToList()
 
             ' Vendors below Threshold keep only this rounded raw value, without the weight.
             vendorScores.ForEach(Sub(m) m.Vendor.AssociationsWithKnownViolatorsScore = SafeRound(CType(m.Value, Decimal?)))
@@ -64,7 +64,7 @@ Partial Public NotInheritable Class VendorHighRiskAnalyzer
                 (From v In Vendors
                  Join s In scoreByVendor
                  On v.VendorID Equals s.Key
-                 Select New With {.Vendor = v, .Value = CType(s.Value, Double?)}).ToList()
+                 Select New With {.Vendor = v, .Value = s.Value}).ToList()
 
             vendorScores.ForEach(Sub(m) m.Vendor.OwnershipsWithKnownViolatorsScore = SafeRound(CType(m.Value, Decimal?)))
 
@@ -103,7 +103,7 @@ Partial Public NotInheritable Class VendorHighRiskAnalyzer
                 (From v In Vendors
                  Join s In scoreByVendor
                  On v.VendorID Equals s.Key
-                 Select New With {.Vendor = v, .Value = CType(s.Value, Double?)}).ToList()
+                 Select New With {.Vendor = v, .Value = s.Value}).ToList()
 
             vendorScores.ForEach(Sub(m) m.Vendor.OccurencesWithInsufficientInventoryScore = SafeRound(CType(m.Value, Decimal?)))
 
@@ -143,7 +143,7 @@ Partial Public NotInheritable Class VendorHighRiskAnalyzer
                 (From v In Vendors
                  Join s In scoreByVendor
                  On v.VendorID Equals s.Key
-                 Select New With {.Vendor = v, .Value = CType(s.Value, Double?)}).ToList()
+                 Select New With {.Vendor = v, .Value = s.Value}).ToList()
 
             vendorScores.ForEach(Sub(m) m.Vendor.NewVendorScore = SafeRound(CType(m.Value, Decimal?)))
 
