@@ -48,9 +48,7 @@ Partial Public NotInheritable Class VendorHighRiskAnalyzer
         Dim SELECT_MANY_WHERE = GROUP_BY.Select(Function(m) New With {m.VendorID, .Part = m.g.Sum(Function(a) a.fies.Weight), .Total = m.g.Sum(Function(a) a.fi.Weight)})
         ' Zero totals are dropped to avoid dividing by zero, so those vendors keep a zero score.
         Dim [SELECT] = SELECT_MANY_WHERE.Where(Function(m) m.Total <> 0)
-        Dim x = [SELECT].ToDictionary(Function(m) m.VendorID, Function(m) m.Part / m.Total)
-
-        Return x
+        Return [SELECT].ToDictionary(Function(m) m.VendorID, Function(m) m.Part / m.Total)
 
     End Function
 

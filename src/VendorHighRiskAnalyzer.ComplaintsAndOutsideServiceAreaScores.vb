@@ -76,10 +76,9 @@ Partial Public NotInheritable Class VendorHighRiskAnalyzer
     Private Shared Function CalculateCountOfSalesOutsideServiceAreaScore(FoodInstrumentOutOfAreaSales As IEnumerable(Of FoodInstrumentSummary)) As IDictionary(Of Integer?, Double?)
         ' Grouping by VendorID makes keys unique before ToDictionary, and each vendor's value is
         ' the sum of its rows' Weight.
-        Dim rslt = (From fi In FoodInstrumentOutOfAreaSales
-                    Group fi By fi.VendorID Into Part = Sum(fi.Weight)).ToDictionary(Function(m) m.VendorID,
-                                                                                     Function(m) m.Part)
-        Return rslt
+        Return (From fi In FoodInstrumentOutOfAreaSales
+                Group fi By fi.VendorID Into Part = Sum(fi.Weight)).ToDictionary(Function(m) m.VendorID,
+                                                                                 Function(m) m.Part)
     End Function
 #End Region
 

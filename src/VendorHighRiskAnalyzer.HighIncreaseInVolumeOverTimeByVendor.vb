@@ -30,9 +30,7 @@ Partial Public NotInheritable Class VendorHighRiskAnalyzer
                                 Group t1, t2 By t1.VendorID Into g = Group
                                 Select VendorID, Part = g.Sum(Function(m) m.t2.Weight) / totalWeight).ToList()
 
-        Dim highIncreaseInVolumeOverTime As Dictionary(Of Int32?, Double?) = vendorsWithScore.ToDictionary(Function(m) m.VendorID, Function(m) m.Part)
-
-        Return highIncreaseInVolumeOverTime
+        Return vendorsWithScore.ToDictionary(Function(m) m.VendorID, Function(m) m.Part)
     End Function
 
 End Class

@@ -61,8 +61,7 @@ Partial Public NotInheritable Class VendorHighRiskAnalyzer
 
         ' tt. events in sample that occur randomly
 
-        Dim ok = (From m In RandomVendors).ToDictionary(Function(d) d.VendorID, Function(v) v.Part)
-        Return ok
+        Return (From m In RandomVendors).ToDictionary(Function(d) d.VendorID, Function(v) v.Part)
 
     End Function
 
@@ -112,8 +111,7 @@ Partial Public NotInheritable Class VendorHighRiskAnalyzer
 
         ' get
 
-        Dim ok = (From m In MonitoringVisitIssues).ToDictionary(Function(d) d.VendorID, Function(v) v.Weight)
-        Return ok
+        Return (From m In MonitoringVisitIssues).ToDictionary(Function(d) d.VendorID, Function(v) v.Weight)
 
     End Function
 
@@ -162,8 +160,7 @@ Partial Public NotInheritable Class VendorHighRiskAnalyzer
 
         ' get
 
-        Dim ok = (From m In VendorWithSanctions).ToDictionary(Function(d) d.VendorID, Function(v) v.Weight)
-        Return ok
+        Return (From m In VendorWithSanctions).ToDictionary(Function(d) d.VendorID, Function(v) v.Weight)
 
     End Function
 
@@ -215,8 +212,7 @@ Partial Public NotInheritable Class VendorHighRiskAnalyzer
 
         ' get
 
-        Dim ok = (From m In MissedTrainings).ToDictionary(Function(d) d.VendorID, Function(v) v.Weight)
-        Return ok
+        Return (From m In MissedTrainings).ToDictionary(Function(d) d.VendorID, Function(v) v.Weight)
 
     End Function
 

@@ -40,10 +40,9 @@ Partial Public NotInheritable Class VendorHighRiskAnalyzer
     End Function
 
     Private Shared Function CalculateAssociationsWithKnownViolatorsScore(AssociationsWithKnownViolators As IEnumerable(Of FoodInstrumentSummary)) As IDictionary(Of Integer?, Double?)
-        Dim vendors = AssociationsWithKnownViolators
         ' Throws if two summaries share a VendorID, or if a VendorID or the source sequence is
         ' Nothing. Each vendor must appear at most once.
-        Return vendors.ToDictionary(Function(m) m.VendorID, Function(m) m.Weight)
+        Return AssociationsWithKnownViolators.ToDictionary(Function(m) m.VendorID, Function(m) m.Weight)
     End Function
 
 #End Region
@@ -80,9 +79,8 @@ Partial Public NotInheritable Class VendorHighRiskAnalyzer
     End Function
 
     Private Shared Function CalculateOwnershipsWithKnownViolatorsScore(OwnershipsWithKnownViolators As IEnumerable(Of FoodInstrumentSummary)) As IDictionary(Of Integer?, Double?)
-        Dim vendors = OwnershipsWithKnownViolators
         ' Duplicate or Nothing VendorIDs throw here as well.
-        Return vendors.ToDictionary(Function(m) m.VendorID, Function(m) m.Weight)
+        Return OwnershipsWithKnownViolators.ToDictionary(Function(m) m.VendorID, Function(m) m.Weight)
     End Function
 
 #End Region
@@ -119,9 +117,8 @@ Partial Public NotInheritable Class VendorHighRiskAnalyzer
     End Function
 
     Private Shared Function CalculateOccurencesWithInsufficientInventoryScore(OccurencesWithInsufficientInventory As IEnumerable(Of FoodInstrumentSummary)) As IDictionary(Of Integer?, Double?)
-        Dim vendors = OccurencesWithInsufficientInventory
         ' Duplicate or Nothing VendorIDs throw here as well.
-        Return vendors.ToDictionary(Function(m) m.VendorID, Function(m) m.Weight)
+        Return OccurencesWithInsufficientInventory.ToDictionary(Function(m) m.VendorID, Function(m) m.Weight)
     End Function
 
 #End Region
@@ -159,9 +156,8 @@ Partial Public NotInheritable Class VendorHighRiskAnalyzer
     End Function
 
     Private Shared Function CalculateNewVendorsScore(NewVendors As IEnumerable(Of FoodInstrumentSummary)) As IDictionary(Of Integer?, Double?)
-        Dim vendors = NewVendors
         ' Duplicate or Nothing VendorIDs throw here as well.
-        Return vendors.ToDictionary(Function(m) m.VendorID, Function(m) m.Weight)
+        Return NewVendors.ToDictionary(Function(m) m.VendorID, Function(m) m.Weight)
     End Function
 
 #End Region

@@ -891,8 +891,7 @@ Partial Public Class VendorRiskAnalysisSetting
     ''' the data service returns, and nothing from it is copied into Me.
     ''' </summary>
     Public Function GetCurrentRiskAnalysisSetting() As VendorRiskAnalysisSetting
-        Dim riskAnalysisSetting As VendorRiskAnalysisSetting = DataServicesFactory.GetVendorDataservice.GetCurrentRiskAnalysisSetting()
-        Return riskAnalysisSetting
+        Return DataServicesFactory.GetVendorDataservice.GetCurrentRiskAnalysisSetting()
     End Function
 
     ''' <summary>
@@ -900,8 +899,7 @@ Partial Public Class VendorRiskAnalysisSetting
     ''' number leaves this instance's ID and values unchanged.
     ''' </summary>
     Public Function GetRiskAnalysisSettingByID(ByVal _ID As Integer) As VendorRiskAnalysisSetting
-        Dim riskAnalysisSetting As VendorRiskAnalysisSetting = DataServicesFactory.GetVendorDataservice.GetRiskAnalysisSettingByID(_ID)
-        Return riskAnalysisSetting
+        Return DataServicesFactory.GetVendorDataservice.GetRiskAnalysisSettingByID(_ID)
     End Function
 
 #End Region
