@@ -43,12 +43,12 @@ Partial Public NotInheritable Class VendorHighRiskAnalyzer
     ''' </summary>
     Private Shared Function CalculateExcessiveNumberOfCheckErrorsScore(ByVal FIVendorSummary As IEnumerable(Of FoodInstrumentSummary), ByVal FIExceptionSummary As IEnumerable(Of FoodInstrumentSummary)) As IDictionary(Of Integer?, Double?)
 
-        Dim INNER_JOIN = FIVendorSummary.Join(FIExceptionSummary, Function(fi) fi.VendorID, Function(fies) fies.VendorID, Function(fi, fies) New With {fi, fies})
-        Dim GROUP_BY = INNER_JOIN.GroupBy(Function(a) a.fi.VendorID, Function(a) New With {a.fi, a.fies}, Function(VendorID, g) New With {VendorID, g})
-        Dim SELECT_MANY_WHERE = GROUP_BY.Select(Function(m) New With {m.VendorID, .Part = m.g.Sum(Function(a) a.fies.Weight), .Total = m.g.Sum(Function(a) a.fi.Weight)})
+        Dim vendorExceptionPairs = FIVendorSummary.Join(FIExceptionSummary, Function(fi) fi.VendorID, Function(fies) fies.VendorID, Function(fi, fies) New With {fi, fies})
+        Dim pairsByVendor = vendorExceptionPairs.GroupBy(Function(a) a.fi.VendorID, Function(a) New With {a.fi, a.fies}, Function(VendorID, g) New With {VendorID, g})
+        Dim weightsByVendor = pairsByVendor.Select(Function(m) New With {m.VendorID, .Part = m.g.Sum(Function(a) a.fies.Weight), .Total = m.g.Sum(Function(a) a.fi.Weight)})
         ' Zero totals are dropped to avoid dividing by zero, so those vendors keep a zero score.
-        Dim [SELECT] = SELECT_MANY_WHERE.Where(Function(m) m.Total <> 0)
-        Return [SELECT].ToDictionary(Function(m) m.VendorID, Function(m) m.Part / m.Total)
+        Dim nonZeroTotals = weightsByVendor.Where(Function(m) m.Total <> 0)
+        Return nonZeroTotals.ToDictionary(Function(m) m.VendorID, Function(m) m.Part / m.Total)
 
     End Function
 
@@ -58,9 +58,9 @@ Partial Public NotInheritable Class VendorHighRiskAnalyzer
 
             Vendors.ForEach(Sub(Vendor) Vendor.RecordedInvestigationsScore = Decimal.Zero)
 
-            Dim K = CalculateRecordedInvestigationsScore(VendorViolations)
+            Dim scoreByVendor = CalculateRecordedInvestigationsScore(VendorViolations)
 
-            Dim Scores = (From Vendor In Vendors Join KV In K On Vendor.VendorID Equals KV.Key Select Vendor, KV.Value).ToList
+            Dim Scores = (From Vendor In Vendors Join KV In scoreByVendor On Vendor.VendorID Equals KV.Key Select Vendor, KV.Value).ToList
 
             ' Unlike the check-errors score, the weight is stored unscaled.
             Scores.ForEach(Sub(kv) kv.Vendor.RecordedInvestigationsScore = SafeRound(kv.Value))

@@ -37,16 +37,16 @@ Partial Public NotInheritable Class VendorHighRiskAnalyzer
 
         ' Totals every vendor's Part within each county, so each county total is the
         ' denominator for the shares of the vendors selling there.
-        Dim totalFiSalesByCountyVendor = From fiq In totalFiSalesByCounty _
-                                         Group fiq _
-                                             By fiq.CountyID _
-                                         Into g = Group _
-                                          Select CountyID, _
-                                                 Total = g.Sum(Function(m) m.Part)
+        Dim totalFiSalesPerCounty = From fiq In totalFiSalesByCounty _
+                                    Group fiq _
+                                        By fiq.CountyID _
+                                    Into g = Group _
+                                     Select CountyID, _
+                                            Total = g.Sum(Function(m) m.Part)
         'Get assistance entity group part for every grouped
         'By CountyID and VendorID
-        Dim totalFiSalesByCountyVendor1 = From v In totalFiSalesByCounty _
-                               Join pg In totalFiSalesByCountyVendor _
+        Dim vendorShareOfCountySales = From v In totalFiSalesByCounty _
+                               Join pg In totalFiSalesPerCounty _
                                   On v.CountyID Equals pg.CountyID _
                                Where pg.Total <> 0 _
                                Group v, pg _
@@ -60,7 +60,7 @@ Partial Public NotInheritable Class VendorHighRiskAnalyzer
         ' 50 in another gives 40/150, about 0.267. Keys are unique because the rows are
         ' grouped by VendorID. A vendor whose counties all total zero is filtered out above,
         ' so it has no entry here.
-        Return totalFiSalesByCountyVendor1.ToDictionary(Of Nullable(Of Integer), Nullable(Of Double))( _
+        Return vendorShareOfCountySales.ToDictionary(Of Nullable(Of Integer), Nullable(Of Double))( _
           Function(m) m.VendorID, _
           Function(m) m.Part _
         )

@@ -13,7 +13,7 @@ Partial Public NotInheritable Class VendorHighRiskAnalyzer
         ) As IEnumerable(Of FoodInstrumentSummary)
         Dim sd As Date = FixStartDate(StartDate, False)
         Dim ed As Date = FixEndDate(EndDate, False)
-        Dim fiTypes2 = FixFITypes(FITypes)
+        Dim FITypesString = FixFITypes(FITypes)
 
         ' Instruments are priced two ways and merged per vendor at the end. Those without a manual
         ' template are priced by type (FoodInstrumentTypeDetail); those with one are priced by
@@ -160,7 +160,7 @@ Partial Public NotInheritable Class VendorHighRiskAnalyzer
 
         ' {0} and {1} become quoted date literals and {2} goes inside IN (...) as text, so the
         ' date format and the type list shape the SQL itself.
-        query = String.Format(query, sd.ToString(DateInputFormat), ed.ToString(DateInputFormat), fiTypes2)
+        query = String.Format(query, sd.ToString(DateInputFormat), ed.ToString(DateInputFormat), FITypesString)
 
         Return dbo.ExecuteSQLQuery(Of FoodInstrumentSummary)(query, Nothing)
 
@@ -174,7 +174,7 @@ Partial Public NotInheritable Class VendorHighRiskAnalyzer
         ) As IEnumerable(Of FoodInstrumentSummary)
         Dim sd As Date = FixStartDate(StartDate, False)
         Dim ed As Date = FixEndDate(EndDate, False)
-        Dim fiTypes2 = FixFITypes(FITypes)
+        Dim FITypesString = FixFITypes(FITypes)
 
         Dim query As String = New XCData(
                     "
@@ -203,7 +203,7 @@ Partial Public NotInheritable Class VendorHighRiskAnalyzer
         ' {3} is 1. An instrument counts only when the lowest priority level among family members
         ' certified on its paid date is 1. Part is the vendor's total paid amount for those
         ' instruments.
-        query = String.Format(query, sd.ToString(DateInputFormat), ed.ToString(DateInputFormat), fiTypes2, 1)
+        query = String.Format(query, sd.ToString(DateInputFormat), ed.ToString(DateInputFormat), FITypesString, 1)
 
         Return dbo.ExecuteSQLQuery(Of FoodInstrumentSummary)(query, Nothing)
 
@@ -217,7 +217,7 @@ Partial Public NotInheritable Class VendorHighRiskAnalyzer
         ) As IEnumerable(Of FoodInstrumentSummary)
         Dim sd As Date = FixStartDate(StartDate, False)
         Dim ed As Date = FixEndDate(EndDate, False)
-        Dim fiTypes2 = FixFITypes(FITypes)
+        Dim FITypesString = FixFITypes(FITypes)
 
         ' Each row is an instrument that starts three consecutive IDs with consecutive serial
         ' numbers at the same vendor. A run of four is counted twice. Only the first instrument is
@@ -238,7 +238,7 @@ Partial Public NotInheritable Class VendorHighRiskAnalyzer
 			GROUP BY FI.VendorID
 			").Value
 
-        query = String.Format(query, sd.ToString(DateInputFormat), ed.ToString(DateInputFormat), fiTypes2)
+        query = String.Format(query, sd.ToString(DateInputFormat), ed.ToString(DateInputFormat), FITypesString)
 
         Return dbo.ExecuteSQLQuery(Of FoodInstrumentSummary)(query, Nothing)
 

@@ -169,24 +169,24 @@ Partial Public NotInheritable Class VendorHighRiskAnalyzer
     ''' </summary>
     Private Sub GradeHighVolumeOfWICBusiness()
 
-        Dim dt = (From ps In Me.PeerGroupSetCollection
-                  Join c1 In Me.CountBySetCollection On c1.SetID Equals ps.SetID
-                  Where Not c1.IsFruitVeg
-                  Select VendorID = ps.VendorID, Total = CType(c1.Count, Double?))
+        Dim itemCounts = (From ps In Me.PeerGroupSetCollection
+                          Join c1 In Me.CountBySetCollection On c1.SetID Equals ps.SetID
+                          Where Not c1.IsFruitVeg
+                          Select VendorID = ps.VendorID, Total = CType(c1.Count, Double?))
 
-        ' This is the house-priced subset of the rows counted in dt, with the same fruit and
+        ' This is the house-priced subset of the rows counted in itemCounts, with the same fruit and
         ' vegetable exclusion, so both sides of the ratio cover the same item kinds.
-        Dim dtp = (From ps In Me.PeerGroupSetCollection
-                   Join c1 In Me.CountBySetCollection On c1.SetID Equals ps.SetID
-                   Where c1.IsHousePriced AndAlso Not c1.IsFruitVeg
-                   Select VendorID = ps.VendorID, Part = CType(c1.Count, Double?))
+        Dim housePricedCounts = (From ps In Me.PeerGroupSetCollection
+                                 Join c1 In Me.CountBySetCollection On c1.SetID Equals ps.SetID
+                                 Where c1.IsHousePriced AndAlso Not c1.IsFruitVeg
+                                 Select VendorID = ps.VendorID, Part = CType(c1.Count, Double?))
 
         ' GroupJoin followed by SelectMany over DefaultIfEmpty is a left outer join, so a vendor
         ' with no house-priced rows still gets an entry, with ratio 0. Rows with a zero Total are
         ' dropped to avoid dividing by zero. ToDictionary throws if a VendorID appears twice, so
         ' the join must yield one row per vendor.
-        Dim volumeRatios As Dictionary(Of Integer?, Double?) = dt.
-        GroupJoin(dtp, Function(fi) fi.VendorID, Function(siz) siz.VendorID, Function(fi, g) New With {fi, g}
+        Dim volumeRatios As Dictionary(Of Integer?, Double?) = itemCounts.
+        GroupJoin(housePricedCounts, Function(fi) fi.VendorID, Function(housePriced) housePriced.VendorID, Function(fi, g) New With {fi, g}
         ).
         SelectMany(Function(fi) fi.g.DefaultIfEmpty(),
                      Function(fi, i) New With {

@@ -106,10 +106,10 @@ Partial Public NotInheritable Class VendorHighRiskAnalyzer
 
         If Not Vendors Is Nothing AndAlso Vendors.Count > 0 Then
 
-            Dim HighVarianceInFormulaPriceScore0 = CalculateHighVarianceInFormulaPriceScore(FoodInstruments)
+            Dim FormulaPriceVariancePerVendor = CalculateHighVarianceInFormulaPriceScore(FoodInstruments)
 
             Dim HighVarianceInFormulaPriceScore = (From v In Vendors
-                                                   Join rel In HighVarianceInFormulaPriceScore0
+                                                   Join rel In FormulaPriceVariancePerVendor
                                                    On v.VendorID Equals rel.Key
                                                    Select Vendor = v, rel.Value).ToList
 

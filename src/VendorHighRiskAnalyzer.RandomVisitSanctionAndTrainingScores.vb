@@ -23,12 +23,12 @@ Partial Public NotInheritable Class VendorHighRiskAnalyzer
 
             ' get events in sample that occurred randomly
 
-            Dim ok = CalculateRandomlySelectedScore(RandomVendors)
+            Dim scoreByVendor = CalculateRandomlySelectedScore(RandomVendors)
 
             ' calculate
 
             Dim res = (From v In Vendors
-                       Join d In ok On v.VendorID Equals d.Key
+                       Join d In scoreByVendor On v.VendorID Equals d.Key
                        Select New With {.Vendor = v, .Value = d.Value}).ToList
 
             ' map calculated score to real
@@ -38,12 +38,12 @@ Partial Public NotInheritable Class VendorHighRiskAnalyzer
 
             ' determine high risk vendors
 
-            Dim hr = (From v In res
-                      Where HasHighRisk(v.Value, Threshold, Weight)).ToList
+            Dim highRiskVendors = (From v In res
+                                   Where HasHighRisk(v.Value, Threshold, Weight)).ToList
 
             ' IsHighRisk is only ever set to True, never cleared, so a flag from another factor
             ' survives and the four calls can run in any order.
-            hr.ForEach(Sub(v) v.Vendor.IsHighRisk = True)
+            highRiskVendors.ForEach(Sub(v) v.Vendor.IsHighRisk = True)
 
         End If
 
@@ -84,9 +84,9 @@ Partial Public NotInheritable Class VendorHighRiskAnalyzer
 
             ' calculate
 
-            Dim ok = CalculateMonitoringVisitIssuesScore(MonitoringVisitIssues)
+            Dim scoreByVendor = CalculateMonitoringVisitIssuesScore(MonitoringVisitIssues)
             Dim res = (From v In Vendors
-                       Join d In ok On v.VendorID Equals d.Key
+                       Join d In scoreByVendor On v.VendorID Equals d.Key
                        Select New With {.Vendor = v, .Value = d.Value}).ToList
 
             ' map calculated value to real
@@ -96,10 +96,10 @@ Partial Public NotInheritable Class VendorHighRiskAnalyzer
 
             ' determine high risk vendors
 
-            Dim hr = (From v In res
-                      Where HasHighRisk(v.Value, Threshold, Weight)).ToList
+            Dim highRiskVendors = (From v In res
+                                   Where HasHighRisk(v.Value, Threshold, Weight)).ToList
 
-            hr.ForEach(Sub(v) v.Vendor.IsHighRisk = True)
+            highRiskVendors.ForEach(Sub(v) v.Vendor.IsHighRisk = True)
 
         End If
 
@@ -133,9 +133,9 @@ Partial Public NotInheritable Class VendorHighRiskAnalyzer
 
             ' calculate
 
-            Dim ok = CalculateVendorWithSanctionsScore(VendorWithSanctions)
+            Dim scoreByVendor = CalculateVendorWithSanctionsScore(VendorWithSanctions)
             Dim res = (From v In Vendors
-                       Join d In ok On v.VendorID Equals d.Key
+                       Join d In scoreByVendor On v.VendorID Equals d.Key
                        Select New With {.Vendor = v, .Value = d.Value}).ToList
 
             ' map calculated value to real
@@ -145,10 +145,10 @@ Partial Public NotInheritable Class VendorHighRiskAnalyzer
 
             ' determine high risk vendors
 
-            Dim hr = (From v In res
-                      Where HasHighRisk(v.Value, Threshold, Weight)).ToList
+            Dim highRiskVendors = (From v In res
+                                   Where HasHighRisk(v.Value, Threshold, Weight)).ToList
 
-            hr.ForEach(Sub(v) v.Vendor.IsHighRisk = True)
+            highRiskVendors.ForEach(Sub(v) v.Vendor.IsHighRisk = True)
 
         End If
 
@@ -182,9 +182,9 @@ Partial Public NotInheritable Class VendorHighRiskAnalyzer
 
             ' calculate
 
-            Dim ok = CalculateMissedTrainingsScore(MissedTrainings)
+            Dim scoreByVendor = CalculateMissedTrainingsScore(MissedTrainings)
             Dim res = (From v In Vendors
-                       Join d In ok On v.VendorID Equals d.Key
+                       Join d In scoreByVendor On v.VendorID Equals d.Key
                        Select New With {.Vendor = v, .Value = d.Value}).ToList
 
             ' map calculated value to real
@@ -194,10 +194,10 @@ Partial Public NotInheritable Class VendorHighRiskAnalyzer
 
             ' determine high risk vendors
 
-            Dim hr = (From v In res
-                      Where HasHighRisk(v.Value, Threshold, Weight)).ToList
+            Dim highRiskVendors = (From v In res
+                                   Where HasHighRisk(v.Value, Threshold, Weight)).ToList
 
-            hr.ForEach(Sub(v) v.Vendor.IsHighRisk = True)
+            highRiskVendors.ForEach(Sub(v) v.Vendor.IsHighRisk = True)
 
         End If
 

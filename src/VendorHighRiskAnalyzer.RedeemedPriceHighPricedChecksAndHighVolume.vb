@@ -22,14 +22,14 @@ Partial Public NotInheritable Class VendorHighRiskAnalyzer
 
             Dim score = CalculateHighPercentOfHighPricedChecksScore(FoodInstruments, NTEValue)
 
-            Dim x = (From v In Vendors
-                      Join d In score On v.VendorID Equals d.Key
-                      Select New With {.Vendor = v, .Value = d.Value}).ToList()
+            Dim vendorScores = (From v In Vendors
+                                 Join d In score On v.VendorID Equals d.Key
+                                 Select New With {.Vendor = v, .Value = d.Value}).ToList()
 
-            x.ForEach(Sub(m) m.Vendor.HighPercentOfHighPricedChecksScore = SafeRound(100.0 * m.Value))
+            vendorScores.ForEach(Sub(m) m.Vendor.HighPercentOfHighPricedChecksScore = SafeRound(100.0 * m.Value))
             ' Threshold is tested against the rounded percentage; only vendors at or above it are
             ' weighted.
-            x.Where(Function(m) m.Vendor.HighPercentOfHighPricedChecksScore >= Threshold).ToList().ForEach(Sub(m) m.Vendor.HighPercentOfHighPricedChecksScore *= Weight)
+            vendorScores.Where(Function(m) m.Vendor.HighPercentOfHighPricedChecksScore >= Threshold).ToList().ForEach(Sub(m) m.Vendor.HighPercentOfHighPricedChecksScore *= Weight)
         End If
 
         Return Vendors
@@ -42,13 +42,13 @@ Partial Public NotInheritable Class VendorHighRiskAnalyzer
 
             Dim score = CalculateHighVolumeOfWICBusinessScore(FoodInstruments)
 
-            Dim x = (From v In Vendors
-                      Join d In score On v.VendorID Equals d.Key
-                      Select New With {.Vendor = v, .Value = d.Value}).ToList()
+            Dim vendorScores = (From v In Vendors
+                                 Join d In score On v.VendorID Equals d.Key
+                                 Select New With {.Vendor = v, .Value = d.Value}).ToList()
 
             ' Scores only the excess over 100%, e.g. a ratio of 1.35 gives 35 and 0.9 gives -10.
-            x.ForEach(Sub(m) m.Vendor.HighVolumeOfWICBusinessScore = SafeRound(100.0 * m.Value - 100.0))
-            x.Where(Function(m) m.Vendor.HighVolumeOfWICBusinessScore >= Threshold).ToList().ForEach(Sub(m) m.Vendor.HighVolumeOfWICBusinessScore *= Weight)
+            vendorScores.ForEach(Sub(m) m.Vendor.HighVolumeOfWICBusinessScore = SafeRound(100.0 * m.Value - 100.0))
+            vendorScores.Where(Function(m) m.Vendor.HighVolumeOfWICBusinessScore >= Threshold).ToList().ForEach(Sub(m) m.Vendor.HighVolumeOfWICBusinessScore *= Weight)
         End If
 
         Return Vendors
