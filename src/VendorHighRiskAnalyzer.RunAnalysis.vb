@@ -168,7 +168,7 @@ Partial Public NotInheritable Class VendorHighRiskAnalyzer
             If (settings.HighPercentOfHighPricedChecksActive) Then
                 LogStart(logger, VendorHighRiskAnalyzer.LogStep.HighPercentOfHighPricedChecks)
                 vendors = CalculateHighPercentOfHighPricedChecksScore(vendors, settings.HighPercentOfHighPricedChecksThreshold,
-                                                        settings.HighPercentOfHighPricedChecksWeight, foodInstruments, 50)
+                                                        settings.HighPercentOfHighPricedChecksWeight, foodInstruments, HighPricedCheckNTE)
                 LogEnd(logger, VendorHighRiskAnalyzer.LogStep.HighPercentOfHighPricedChecks)
             End If
 
