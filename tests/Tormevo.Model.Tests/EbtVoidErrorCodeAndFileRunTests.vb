@@ -1,4 +1,4 @@
-''' <summary>Remaining balances voided without a family or an individual (src/VoidRemainingEBTBenefitsWorkflow.vb), an error code by its ID (src/Lookup/ReferenceTable.2.vb) and a saved EBT file run (src/EBTFile.vb).</summary>
+''' <summary>Remaining balances voided without a family or an individual (src/VoidRemainingEBTBenefitsWorkflow.vb), an error code by its ID (src/Lookup/ReferenceTable.DataAndLookups.vb) and a saved EBT file run (src/EBTFile.vb).</summary>
 Public Class EbtVoidErrorCodeAndFileRunTests
 
     ' With neither a family nor an individual no void is made, so none is recorded or sent

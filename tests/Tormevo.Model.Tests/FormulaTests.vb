@@ -2,7 +2,7 @@ Imports [Op] = Tormevo.Model.Lookup.AlgorithmOperator.Operator
 Imports Tormevo.Model.Lookup
 
 ''' <summary>
-''' The formula parser (src/Algorithm.vb, operators in src/Lookup/ReferenceTable.2.vb) and the
+''' The formula parser (src/Algorithm.vb, operators in src/Lookup/ReferenceTable.DataAndLookups.vb) and the
 ''' in-memory finance arithmetic: correlation, funding projections, fiscal years, chart-of-account keys
 ''' and the fixed-width rebate lines.
 ''' </summary>

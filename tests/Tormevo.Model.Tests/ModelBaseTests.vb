@@ -1,6 +1,6 @@
 Imports Tormevo.Framework
 
-''' <summary>The model base classes and certification (src/ModelBase.vb, src/Certification.2.vb).</summary>
+''' <summary>The model base classes and certification (src/ModelBase.vb, src/Certification.vb).</summary>
 Public Class ModelBaseTests
 
     <Fact>
