@@ -768,7 +768,7 @@ Partial Public Class LocalAgency
 
     End Sub
 
-    'DE33908 - (US#34851) Integrated with EBT, For Billing purposes - Get LocalAgency
+    'Integrated with EBT, For Billing purposes - Get LocalAgency
     Public Shared Function GetLocalAgencybyFinanceBillingCode(billingCode As String) As LocalAgency
         Return DataServicesFactory.GetCommonDataservice.GetLocalAgencybyFinanceBillingCode(billingCode)
     End Function

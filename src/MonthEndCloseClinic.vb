@@ -59,7 +59,7 @@ Public Class MonthEndCloseClinic
   Private _MonthClosedOnDateTime As Date
 
   ''' <summary>
-  '''  EVT-434 to allow for month-reopen functionality at clinic level
+  ''' To allow for month-reopen functionality at clinic level
   ''' </summary>
   <DataMember()> Public Property IsMonthReopen() As Boolean
     Get

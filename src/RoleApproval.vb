@@ -112,7 +112,7 @@ Public Class RoleApproval
          RoleID = Roles.Item(0).ID
       End If
 
-      'V1-205 - Updated to use appuser ids from app user approvals gathered previously.
+      'Updated to use appuser ids from app user approvals gathered previously.
       Return DataServicesFactory.GetSecurityDataservice.GetAppUserAppRoleClinicApprovalsByQuery(UserID, ExactUserID, FirstName, ExactFirstName, LastName, ExactLastName, SelectedRoles, SelectedLocations, SelectedClinics, IncludeState)
 
    End Function
@@ -123,7 +123,7 @@ Public Class RoleApproval
    ''' </summary>
    Public Sub UpdateLocatonLists()
 
-      'V1-229 RFC - Changed to only receive returned states, the user is currently signed in state
+      'Changed to only receive returned states, the user is currently signed in state
       Locals = New ThreadSafeObservableCollection(Of LocalAgency)(DataServicesFactory.GetSecurityDataservice().GetLocalAgenciesForUser(AppUser.LoggedInUser.ID))
 
       Dim roleData As List(Of AppRole) = DataServicesFactory.GetSecurityDataservice.GetAppRoles

@@ -13,7 +13,6 @@ Imports Tormevo.Common.Server.Utilities
 
     <DataMember()> Public Property PasswordExpirationInDays() As Integer
 
-    'PON-243
     <DataMember()> Public Property ExpirationNotificationInDays() As Integer
 
     <DataMember()> Public Property UniquePasswordPeriodInDays() As Integer
@@ -55,7 +54,7 @@ Imports Tormevo.Common.Server.Utilities
         Dim objDB As ISecurityDataService = DataServicesFactory.GetSecurityDataservice()
         ' Passes the whole instance to the update, so any property left at its default of 0
         ' goes with it.
-        Return objDB.UpdateSecurityConfiguration(Me) 'PON- 959
+        Return objDB.UpdateSecurityConfiguration(Me)
     End Function
 
     ''' <summary>
@@ -63,7 +62,7 @@ Imports Tormevo.Common.Server.Utilities
     ''' </summary>
     ''' <param name="UserTypeID">The user type whose configuration is retrieved.</param>
     Public Shared Function GetSecurityConfiguration(UserTypeID As Integer) As SecurityConfiguration
-        Dim objDB As ISecurityDataService = DataServicesFactory.GetSecurityDataservice() 'PON-959
+        Dim objDB As ISecurityDataService = DataServicesFactory.GetSecurityDataservice()
         Return objDB.GetSecurityConfiguration(UserTypeID)
     End Function
 

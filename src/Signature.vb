@@ -251,9 +251,6 @@ Imports System.Runtime.Serialization
 #End Region
 
 #Region "Shared methods"
-    ''' <summary>
-    ''' PON-958
-    ''' </summary>
     Public Shared Function GetAllSignaturesForCertification(CertificationID As Integer) As List(Of Signature)
         Dim objDB As ICertificationDataService = DataServicesFactory.GetCertificationDataService()
         Return objDB.GetAllSignaturesForCertification(CertificationID)

@@ -8,7 +8,6 @@ Imports Tormevo.Model.Lookup
 ''' </summary>
 <Serializable(), DataContract()> Public Class StateAgency
     Inherits ModelBase
-    'Definition for task 351
 
 #Region " Private Members "
 
@@ -43,7 +42,6 @@ Imports Tormevo.Model.Lookup
     ''' <summary>
     ''' Gets / Sets the State Agency
     ''' </summary>
-    ''' <remarks>Task 351</remarks>
     <DataMember()> Public Property StateAgencyName As String
         Get
             Return m_StateAgencyName
@@ -57,7 +55,6 @@ Imports Tormevo.Model.Lookup
     ''' <summary>
     ''' Gets / Sets the System Title
     ''' </summary>
-    ''' <remarks>Task 351</remarks>
     <DataMember()> Public Property SystemTitle As String
         Get
             Return m_SystemTitle
@@ -70,7 +67,6 @@ Imports Tormevo.Model.Lookup
     ''' <summary>
     ''' Gets / Sets the Logo
     ''' </summary>
-    ''' <remarks>Task 351</remarks>
     <DataMember()> Public Property Logo As Byte()
         Get
             Return m_Logo
@@ -83,7 +79,6 @@ Imports Tormevo.Model.Lookup
     ''' <summary>
     ''' Gets / Sets the Logo Path
     ''' </summary>
-    ''' <remarks>Task 351</remarks>
     <DataMember()> Public Property LogoPath As String
         Get
             Return m_LogoPath
@@ -96,7 +91,6 @@ Imports Tormevo.Model.Lookup
     ''' <summary>
     ''' Gets / Sets the Email Address
     ''' </summary>
-    ''' <remarks>Task 351</remarks>
     <DataMember()> Public Property EmailAddress As String
         Get
             Return m_EmailAddress
@@ -110,7 +104,6 @@ Imports Tormevo.Model.Lookup
     ''' <summary>
     ''' Gets / Sets the StateID.
     ''' </summary>
-    ''' <remarks>Task 347</remarks>
     <DataMember()> Public Property StateID As Integer
         Get
             Return m_StateID
@@ -181,7 +174,6 @@ Imports Tormevo.Model.Lookup
 
 #Region "EF related methods and relationships"
 
-    ' Task 351.Begin
     Private _WICTasks As WICTask
     ''' <summary>
     ''' Indicates a one-to-one reciprocal association between WICTask and StateAgency. 
@@ -195,7 +187,6 @@ Imports Tormevo.Model.Lookup
             _WICTasks = value
         End Set
     End Property
-    ' Task 351.End
 
     ''' <summary>
     ''' The collection of Local Agencies associated with the State Agency.
@@ -329,15 +320,13 @@ Imports Tormevo.Model.Lookup
     ''' IsFullyRolledOutToEBT is the separate, date-dependent check.
     ''' </summary>
     Public Shared Function IsEbt(stateAgencyID As Integer) As Boolean
-        '18486 Task.Begin
         Return Not IsFoodInstrument(stateAgencyID)
-        '18486 Task.End
     End Function
 
     ''' <summary>
     ''' Get all clinics associated with a State
     ''' </summary>
-    ''' <remarks>Task 18452 - Program Summary</remarks>
+    ''' <remarks>Program Summary</remarks>
     Public Shared Function GetClinicIDs(stateAgencyID As Integer) As List(Of Integer)
         Dim objDB As ISecurityDataService = DataServicesFactory.GetSecurityDataservice()
         Return objDB.GetClinicIDsByState(stateAgencyID)
@@ -357,7 +346,6 @@ Imports Tormevo.Model.Lookup
     ''' <summary>
     ''' Retrieve allLocalAgenciesbyState.
     ''' </summary>
-    ''' <remarks>Needed for logic in Task 18803 </remarks>
     Public Shared Function GetAllLocalAgenciesbyState(stateAgencyId As Integer) As List(Of LocalAgency)
         Dim objDB As ISecurityDataService = DataServicesFactory.GetSecurityDataservice()
         Return objDB.GetAllLocalAgenciesbyState(stateAgencyId)

@@ -103,7 +103,7 @@ Public Class SurveyDistributionList : Inherits ModelBase
         'Get a count of the survey distribution list
         Dim intCount As Integer = DistributionList.Count
 
-        'Convert Percentage into its decimal equivalent, Bug 30213
+        'Convert Percentage into its decimal equivalent
         SamplePercentage = Percentage * 0.01D
 
         'Calculate the number of records to randomly select from the survey distribution list

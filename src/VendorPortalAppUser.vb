@@ -295,7 +295,7 @@ Partial Public Class VendorPortalAppUser : Inherits ModelBase
         Dim appUsers As List(Of VendorPortalAppUser)
         appUsers = DataService.GetVendorPortalAppUsers(VendorID, VendorParentID)
 
-        'Bug 27576 - NCID User Portal Integration
+        'NCID User Portal Integration
         NumberOfAppUsers = appUsers.Count
 
         Return NumberOfAppUsers

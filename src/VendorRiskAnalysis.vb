@@ -19,8 +19,6 @@ Public Class VendorRiskAnalysis
     <DataMember()> Public Overridable Property EndDate As Date
     <DataMember()> Public Overridable Property VendorRiskAnalysisSettingsID As Integer
 
-    'Dev Enhancement #1687
-    '------------------------------------------
     Private _VendorRiskAnalysisFISettingsID As Integer
     <DataMember()> Public Overridable Property VendorRiskAnalysisFISettingsID As Integer
         Get
@@ -97,7 +95,6 @@ Public Class VendorRiskAnalysis
     End Property
 
     'Related Investigations
-    'Added 5/6/2015 - 25296
     Private _Investigations As ICollection(Of Investigation)
     <DataMember()> Public Overridable Property Investigations As ICollection(Of Investigation)
         Get
@@ -226,9 +223,7 @@ Public Class VendorRiskAnalysis
     ''' this having run first.
     ''' </summary>
     Public Sub SaveRiskAnalysis()
-        '#Add Start 2022.05.09 Task 36021
         ID = DataServicesFactory.GetVendorDataservice.SaveRiskAnalysis(Me)
-        '#Add End 2022.05.09 Task 36021
     End Sub
 
     Public Sub CreateInvestigations(ByVal VendorIDs As List(Of Integer))
@@ -244,9 +239,7 @@ Public Class VendorRiskAnalysis
     End Function
 
     Public Shared Function GetRiskSettings(ByVal VendorRiskAnalysisSettingsID As Integer?, Optional ByVal RiskCodeFormat As String = Nothing) As VendorRiskAnalysisSetting
-        '#Add Start 2022.05.09 Task 36021
         Dim _VendorRiskAnalysisSetting As VendorRiskAnalysisSetting = Nothing
-        '#Add End 2022.05.09 Task 36021
 
         If VendorRiskAnalysisSettingsID.GetValueOrDefault(0) = 0 Then
             ' A null or zero ID means the current settings.
@@ -335,28 +328,20 @@ Public Class VendorRiskAnalysis
     ' Calc the Relative Standard Deviation of the vendor's price for similar fi types against the FI Type's NTE amount. 
     ' This will help identify abnormalities in the vendor signing prices.  
     Private Function CalcLowVarianceCompareToNTE(ByVal VendorFIs As List(Of FoodInstrument), ByVal FITypes As List(Of Integer?), ByVal PeerGroupID As Integer, ByVal StartDate As Date) As Double
-        'Dev Enhancement #1687
         Dim dblAverage As Double
         ' i indexes dblFITypeNTEs in the same order as FITypes.
         Dim i As Integer
-        'End Dev Enhancement #1687
 
-        'Dev Enhancement #1687
-        '------------------------------------------
         ' Loop though each food instrument type
         Dim dblFITypeNTEs(FITypes.Count - 1) As Double
 
         ' A Nothing entry in FITypes fails the conversion to Integer.
         For Each FIType As Integer In FITypes
-            'End Dev Enhancement #1687
 
-            'Dev Enhancement #1687
-            '---------------------------------------------------------
             ' Get the NTE for the FI Type
             'In some instances, .03415 is returned from the below call.
             Dim dblFITypeNTE As Decimal
             dblFITypeNTE = NTEFoodInstrumentType.GetNteAmount(FIType, PeerGroupID, StartDate)
-            'End Dev Enhancement #1687
 
             ' Get a list of the fi's with the current fi type
             Dim FIsPerFIType As IOrderedEnumerable(Of FoodInstrument) = From f As FoodInstrument In VendorFIs Where f.FoodInstrumentTypeID = FIType Order By f.PaidAmount
@@ -364,13 +349,9 @@ Public Class VendorRiskAnalysis
             ' Store all the prices paid for FIs of the same FI type in an array
             Dim dblFITypePrices As Double() = FIsPerFIType.Select(Function(f) Convert.ToDouble(f.PaidAmount.Value)).ToArray()
 
-            'Dev Enhancement #1687
             dblAverage = Average(dblFITypePrices)
-            'End Dev Enhancement #1687
 
             If dblFITypeNTE > 0 Then
-                'Dev Enhancement #1687
-                '--------------------------------------
                 ' Calc how different the average price paid for a fi type is from the NTE of that same fi type                           
                 dblFITypeNTEs(i) = (Math.Abs((dblAverage / dblFITypeNTE) - 1)) * 100
             End If
@@ -387,7 +368,6 @@ Public Class VendorRiskAnalysis
         ' with no NTE adds 0, so the result is 20 / 3, about 6.67. A type with an NTE but no
         ' checks averages 0 and scores 100.
         Return dblAllFITypeNTEs
-        'End Dev Enhancement #1687
     End Function
 
     ' Calc the Average FI Price Compared to FI Type NTE.  If a vendor's average price is 90% or more of the NTE, then increase the risk score.
@@ -432,8 +412,6 @@ Public Class VendorRiskAnalysis
 
     End Function
 
-    'Dev Enhancement #1687
-    '-----------------------------------------------------
     'Added New Function CalcHighPercentAtSamePrice
     ' Calc the High Percent At The Same Price.  The vendor's checks with the same OR slightly differing values 
     '  MUST sum up to be 30% or higher of that vendor's total payments for that fi type.
@@ -501,8 +479,6 @@ Public Class VendorRiskAnalysis
         Return intHighPercentAtSamePrice
 
     End Function
-    'End Dev Enhancement
-    '-----------------------------------------------------
 
     Private Function GetQuartlyWICSales(ByVal VendorID As Integer, ByVal Quarter As Integer, ByVal Year As String) As Decimal
         Dim result As Decimal

@@ -17,13 +17,13 @@ Public Class VendorTrainingEventType
     <DataMember>
     Public Property IsNutritionEducationSubType As Boolean
     <DataMember>
-    Public Property DefaultTime As Integer 'TW-6574
+    Public Property DefaultTime As Integer
     <DataMember>
-    Public Property MinimumTime As Integer 'TW-6574
+    Public Property MinimumTime As Integer
     <DataMember>
-    Public Property MaximumTime As Integer 'TW-6574
+    Public Property MaximumTime As Integer
     <DataMember>
-    Public Property IncreamentalDuration As Integer 'TW-6574
+    Public Property IncreamentalDuration As Integer
     <DataMember>
     Public Property IsAvailableOnline As Boolean
     <DataMember>
@@ -31,9 +31,9 @@ Public Class VendorTrainingEventType
     <DataMember>
     Public Property IsAvailableOpenAccess As Boolean
     <DataMember>
-    Public Property ProviderStartTime As Integer? 'TW-6963
+    Public Property ProviderStartTime As Integer?
     <DataMember>
-    Public Property ProviderEndTime As Integer? 'TW-6963
+    Public Property ProviderEndTime As Integer?
     <DataMember>
     Public Property IsNonWic As Boolean
     ''' <summary>

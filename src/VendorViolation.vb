@@ -269,7 +269,7 @@ Public Class VendorViolation
         End Get
     End Property
 
-    'Expiration hybrid logic to satisfy requirement 8505 and MA-98
+    'Expiration hybrid logic
     Public ReadOnly Property VendorViolationExpiresDate As Date?
         Get
             Dim expiresDate As Date? = New Date?()

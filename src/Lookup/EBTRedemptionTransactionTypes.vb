@@ -16,6 +16,6 @@ Public Enum EBTRedemptionTransactionTypeCode
     ''' </summary>
     Purchase = 305 'Secured comes as unallocated money, requested
     ReversalCancellation = 411 'does not require authorization. This void is secured even though it will try not to settle should the issuance become converted to a manual authorization.  So, void is secured currently in the 411 file.  Requires that MCH void the transaction within 24 hours.
-    CurrentManualAuthorizationHold = 104 'The hold is automatically created when the manual approval comes through to MCH, money moves without exception process. No void coming thru yet for that transaction. TAF-1495
+    CurrentManualAuthorizationHold = 104 'The hold is automatically created when the manual approval comes through to MCH, money moves without exception process. No void coming thru yet for that transaction.
 End Enum
 End Namespace
