@@ -105,11 +105,11 @@ Public Class WICElementRangeValidation
                 ' test value of 4 gives 4 < 5, which is True, so it fails. An operator that
                 ' GetOperator does not map gives Nothing, and Invoke then throws.
                 _IPMin = GetOperator(_WICElementRangeValidation.ImplausableMinThreshold.Operator.OperatorNameEnum)
-                _IPMinResult = _IPMin.Invoke(CDec(TestValue), CDec(_WICElementRangeValidation.ImplausableMinThreshold.Value))
+                _IPMinResult = _IPMin.Invoke(TestValue, _WICElementRangeValidation.ImplausableMinThreshold.Value)
             End If
             If Not _WICElementRangeValidation.ImplausableMaxThreshold Is Nothing Then
                 _IPMax = GetOperator(_WICElementRangeValidation.ImplausableMaxThreshold.Operator.OperatorNameEnum)
-                _IPMaxResult = _IPMax.Invoke(CDec(TestValue), CDec(_WICElementRangeValidation.ImplausableMaxThreshold.Value))
+                _IPMaxResult = _IPMax.Invoke(TestValue, _WICElementRangeValidation.ImplausableMaxThreshold.Value)
             End If
             ' This flag records that at least one implausible threshold was evaluated. The
             ' impossible checks below read it so that a passing impossible check does not
@@ -119,11 +119,11 @@ Public Class WICElementRangeValidation
             End If
             If Not _WICElementRangeValidation.ImpossibleMinThreshold Is Nothing Then
                 _IPPMin = GetOperator(_WICElementRangeValidation.ImpossibleMinThreshold.Operator.OperatorNameEnum)
-                _IPPMinResult = _IPPMin.Invoke(CDec(TestValue), CDec(_WICElementRangeValidation.ImpossibleMinThreshold.Value))
+                _IPPMinResult = _IPPMin.Invoke(TestValue, _WICElementRangeValidation.ImpossibleMinThreshold.Value)
             End If
             If Not _WICElementRangeValidation.ImpossibleMaxThreshold Is Nothing Then
                 _IPPMax = GetOperator(_WICElementRangeValidation.ImpossibleMaxThreshold.Operator.OperatorNameEnum)
-                _IPPMaxResult = _IPPMax.Invoke(CDec(TestValue), CDec(_WICElementRangeValidation.ImpossibleMaxThreshold.Value))
+                _IPPMaxResult = _IPPMax.Invoke(TestValue, _WICElementRangeValidation.ImpossibleMaxThreshold.Value)
             End If
             ' This flag records that an impossible threshold was evaluated. It stops the
             ' implausible block from writing Valid when impossible checks exist.
