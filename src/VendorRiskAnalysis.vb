@@ -292,7 +292,7 @@ Public Class VendorRiskAnalysis
 
 #End Region
 
-#Region "Enhancement 30004 Adds investigation count to vendor risk analysis"
+#Region "Adds investigation count to vendor risk analysis"
     ''' <summary>
     ''' Calculate the standard deviation
     ''' </summary>

@@ -648,7 +648,7 @@ Partial Public Class WomanAnthropometricContact
         End Get
     End Property
 
-#Region "JIRA-941"
+#Region "Age at measurement"
     Public ReadOnly Property AgeAtMeasurement As Age
         Get
             Dim ageDate As Date = Me.MeasurementDate
@@ -703,7 +703,7 @@ Partial Public Class WomanAnthropometricContact
         ' An unsaved contact (ID 0 or less) returns Nothing without calling the service.
         Return If(ID > 0, DataServicesFactory.GetCertificationDataService().GetWomanAnthropometricAuditDetails(ID), Nothing)
     End Function
-#Region "##21372 Add calculation to determine percentile for Weight to Gestation"
+#Region "Add calculation to determine percentile for Weight to Gestation"
 
 
     Public Shared ReadOnly Property GetWeightToGestationStatistics() As List(Of WeightToGestation)
