@@ -260,8 +260,7 @@ Public Class OutreachCampaign
     ''' and the argument is not updated here.
     ''' </summary>
     Public Shared Function Save(ByVal OutreachCampaign As OutreachCampaign) As OutreachCampaign
-        Dim result = DataServicesFactory.GetInventoryDataservice().InsertOrUpdateOutreachCampaign(OutreachCampaign)
-        Return result
+        Return DataServicesFactory.GetInventoryDataservice().InsertOrUpdateOutreachCampaign(OutreachCampaign)
     End Function
     ''' <summary>
     ''' Returns a list of statistic results for the campaign, not a single total.

@@ -203,9 +203,7 @@ Public Class PeerGroup
     End Function
 
     Public Function GetActiveSettings() As PeerGroupCriteriaSetting
-        Dim _r = DataServicesFactory.GetVendorDataservice.GetActivePeerGroupCriteriaSettings()
-
-        Return _r
+        Return DataServicesFactory.GetVendorDataservice.GetActivePeerGroupCriteriaSettings()
     End Function
 
     Public Shared Function GetVendorCountByPeerGroup(PeerGroupID As Integer) As Integer

@@ -220,39 +220,31 @@ Partial Public Class PriceSurvey
     End Function
 
     Public Shared Function GetUnsubmittedPriceSurvey(AnyVendorID As Integer) As PriceSurvey
-        Dim Dat = DataServicesFactory.GetVendorDataservice().GetUnsubmittedPriceSurvey(AnyVendorID)
-        Return Dat
+        Return DataServicesFactory.GetVendorDataservice().GetUnsubmittedPriceSurvey(AnyVendorID)
     End Function
 
     Public Shared Function GetPriceSurveysByVendor(AnyVendorID As Integer) As List(Of PriceSurveySearchResult)
-        Dim Dat = DataServicesFactory.GetVendorDataservice().GetPriceSurveysByVendor(AnyVendorID)
-        Return Dat
+        Return DataServicesFactory.GetVendorDataservice().GetPriceSurveysByVendor(AnyVendorID)
     End Function
 
     Public Shared Function SearchPriceSurveys(PriceSurveySearch As PriceSurveySearch) As List(Of PriceSurveySearchResult)
-        Dim Dat = DataServicesFactory.GetVendorDataservice().SearchPriceSurveys(PriceSurveySearch)
-        Return Dat
+        Return DataServicesFactory.GetVendorDataservice().SearchPriceSurveys(PriceSurveySearch)
     End Function
 
     Public Shared Function GetSubmittedPriceSurveysByVendor(AnyVendorID As Integer) As List(Of PriceSurveySearchResult)
-        Dim Dat = DataServicesFactory.GetVendorDataservice().GetSubmittedPriceSurveysByVendor(AnyVendorID)
-        Return Dat
+        Return DataServicesFactory.GetVendorDataservice().GetSubmittedPriceSurveysByVendor(AnyVendorID)
     End Function
     Public Shared Function GetUpcByUpcCode(UpcCode As String) As UPC
-        Dim Dat As UPC = DataServicesFactory.GetFoodDataService.GetUPCByCode(UpcCode)
-        Return Dat
+        Return DataServicesFactory.GetFoodDataService.GetUPCByCode(UpcCode)
     End Function
     Public Shared Function GetLocalAgencies() As List(Of LocalAgency)
-        Dim Dat As List(Of LocalAgency) = DataServicesFactory.GetCommonDataservice.GetLocalAgencies
-        Return Dat
+        Return DataServicesFactory.GetCommonDataservice.GetLocalAgencies
     End Function
     Public Function GetRequiredFoodCategories(PeerGroupId As Integer) As List(Of FoodCategory)
-        Dim Dat As List(Of FoodCategory) = DataServicesFactory.GetVendorDataservice.GetRequiredFoodCategories(PeerGroupId)
-        Return Dat
+        Return DataServicesFactory.GetVendorDataservice.GetRequiredFoodCategories(PeerGroupId)
     End Function
     Public Function GetRequiredFoodSubcategories(PeerGroupId As Integer) As List(Of FoodSubcategory)
-        Dim Dat As List(Of FoodSubcategory) = DataServicesFactory.GetVendorDataservice.GetRequiredFoodSubcategories(PeerGroupId)
-        Return Dat
+        Return DataServicesFactory.GetVendorDataservice.GetRequiredFoodSubcategories(PeerGroupId)
     End Function
     Public Shared Function GetCurrentPeerGroupAssignment(VendorID As Integer) As PeerGroupAssignment
         Return DataServicesFactory.GetVendorDataservice.GetCurrentPeerGroupAssignment(VendorID)

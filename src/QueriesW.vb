@@ -792,9 +792,7 @@ Partial Public NotInheritable Class Queries
 
         ' MAX returns NULL when the audit has no investigation, which comes back as Nothing. When
         ' several are linked, the highest InvestigationID is returned.
-        Dim result = dbo.ExecuteScalar(Of Integer?)(String.Format(sql.ToString(), InventoryAuditID), Nothing, False)
-
-        Return result
+        Return dbo.ExecuteScalar(Of Integer?)(String.Format(sql.ToString(), InventoryAuditID), Nothing, False)
     End Function
 
 

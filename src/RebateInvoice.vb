@@ -224,13 +224,11 @@ Public Class RebateInvoice
     End Function
     Public Shared Function SaveOrUpdateRebateInvoice(ByVal RebateInvoice As RebateInvoice, ByVal LastInvoiceDate As Nullable(Of Date), ByVal IsEBT As Boolean) As RebateInvoice
         Dim FDS = DataServicesFactory.GetFinanceDataService
-        Dim result = FDS.SaveOrUpdateRebateInvoice(RebateInvoice, LastInvoiceDate, IsEBT)
-        Return result
+        Return FDS.SaveOrUpdateRebateInvoice(RebateInvoice, LastInvoiceDate, IsEBT)
     End Function
     Public Shared Function GetAllRebateInvoices() As List(Of RebateInvoice)
         Dim FDS = DataServicesFactory.GetFinanceDataService
-        Dim result = FDS.GetAllRebateInvoices()
-        Return result
+        Return FDS.GetAllRebateInvoices()
     End Function
     ''' <summary>
     ''' Loads every rebate invoice and keeps only those that are not mid-month, filtering in
@@ -242,8 +240,7 @@ Public Class RebateInvoice
     End Function
 
     Public Shared Function GetNextRebateContractInvoiceNumber(redemptiondate As Date) As String
-        Dim result As String = DataServicesFactory.GetFinanceDataService.GetNextRebateContractInvoiceNumber(redemptiondate)
-        Return result
+        Return DataServicesFactory.GetFinanceDataService.GetNextRebateContractInvoiceNumber(redemptiondate)
 
     End Function
 

@@ -306,14 +306,12 @@ Imports Tormevo.Model.Lookup
 
     Public Shared Function IsFoodInstrument(stateAgencyID As Integer) As Boolean
         Dim objDB As ISecurityDataService = DataServicesFactory.GetSecurityDataservice()
-        Dim result As Boolean = objDB.IsStateFoodInstrument(stateAgencyID)
-        Return result
+        Return objDB.IsStateFoodInstrument(stateAgencyID)
     End Function
 
     Public Shared Function IsFullyRolledOutToEBT(stateAgencyID As Integer, AsOfDate As Date) As Boolean
         Dim objDB As ISecurityDataService = DataServicesFactory.GetSecurityDataservice()
-        Dim result As Boolean = objDB.IsStateFullyEBT(stateAgencyID, AsOfDate)
-        Return result
+        Return objDB.IsStateFullyEBT(stateAgencyID, AsOfDate)
     End Function
     ''' <summary>
     ''' Any agency that is not a food-instrument agency counts as EBT, with no date involved.
@@ -339,8 +337,7 @@ Imports Tormevo.Model.Lookup
         Dim objDB As ISecurityDataService = DataServicesFactory.GetSecurityDataservice()
         ' Year is passed separately from the holidays; this class does not check the holiday
         ' dates against it.
-        Dim result As Boolean = objDB.AddorUpdateStateHolidays(stateAgencyID, Holidays, Year)
-        Return result
+        Return objDB.AddorUpdateStateHolidays(stateAgencyID, Holidays, Year)
     End Function
 
     ''' <summary>

@@ -1608,9 +1608,7 @@ Partial Public Class Vendor
 
     Public Shared Function FindDuplicateVendors(ByVal VendorID As Integer?, ByVal VendorName As String, ByVal Address As Address) As List(Of Vendor)
 
-        Dim _Result As List(Of Vendor) = DataServicesFactory.GetVendorDataservice().FindDuplicateVendors(VendorID, Address, VendorName)
-
-        Return _Result
+        Return DataServicesFactory.GetVendorDataservice().FindDuplicateVendors(VendorID, Address, VendorName)
 
     End Function
 
@@ -1731,16 +1729,11 @@ Partial Public Class Vendor
 
         End If
 
-        Dim _Result As Vendor = DataServicesFactory.GetVendorDataservice().GetVendorByWicID(WicID)
-
-
-        Return _Result
+        Return DataServicesFactory.GetVendorDataservice().GetVendorByWicID(WicID)
 
     End Function
     Public Shared Function GetVendorBySNAPID(ByVal SNAPID As String) As Vendor
-        Dim _Result As Vendor = DataServicesFactory.GetVendorDataservice().GetVendorBySNAPID(SNAPID)
-
-        Return _Result
+        Return DataServicesFactory.GetVendorDataservice().GetVendorBySNAPID(SNAPID)
 
     End Function
 
@@ -1783,9 +1776,7 @@ Partial Public Class Vendor
 
     Public Shared Function Update(ByVal Vendor As Tormevo.Model.Vendor) As Vendor
 
-        Dim _Result = DataServicesFactory.GetVendorDataservice().UpdateVendor(Vendor)
-
-        Return _Result
+        Return DataServicesFactory.GetVendorDataservice().UpdateVendor(Vendor)
 
     End Function
 
@@ -2636,9 +2627,7 @@ Partial Public Class Vendor
             _Filter.VendorIDs = VendorIDs.ToList()
         End If
 
-        Dim _Result As List(Of VendorSearchResult) = Vendor.SearchVendors(_Filter)
-
-        Return _Result
+        Return Vendor.SearchVendors(_Filter)
     End Function
 
 

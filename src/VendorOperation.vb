@@ -269,9 +269,7 @@ Public Class VendorOperation
     End Property
 
     Private Function GetCurrentPeerGroupAssignment() As PeerGroupAssignment
-        Dim retVal As PeerGroupAssignment = DataServicesFactory.GetVendorDataservice.GetCurrentPeerGroupAssignment(Me.VendorID)
-
-        Return retVal
+        Return DataServicesFactory.GetVendorDataservice.GetCurrentPeerGroupAssignment(Me.VendorID)
     End Function
 
     Public Function GetAuthorizedStates() As List(Of VendorOperationToState)

@@ -553,8 +553,7 @@ Public Class WICTask
 
     Public Shared Function GetTasksVisibleToUserByID(UserID As Integer) As List(Of WICTask)
         Dim _ds = DataServicesFactory.GetCommonDataservice()
-        Dim list = _ds.GetTasksVisibleToUserByID(UserID)
-        Return list
+        Return _ds.GetTasksVisibleToUserByID(UserID)
     End Function
 
     Public Shared Function GetTasksVisibleToCurrentUser() As List(Of WICTask)

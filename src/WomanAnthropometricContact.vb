@@ -709,8 +709,7 @@ Partial Public Class WomanAnthropometricContact
     Public Shared ReadOnly Property GetWeightToGestationStatistics() As List(Of WeightToGestation)
         Get
 
-            Dim _list = Cache.RetrieveList(Of WeightToGestation)(0)
-            Return _list
+            Return Cache.RetrieveList(Of WeightToGestation)(0)
         End Get
     End Property
 
