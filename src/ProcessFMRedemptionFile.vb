@@ -201,7 +201,7 @@ Public Class ProcessFMRedemptionFile
 
 
         ' Only records with a paid amount can raise this; instruments with status 1 or 2 do.
-        If (exception.PaidAmount > Decimal.Zero) AndAlso (foodInstrument.FICreationStatusID = 1 Or foodInstrument.FICreationStatusID = 2) Then
+        If (exception.PaidAmount > Decimal.Zero) AndAlso (foodInstrument.FICreationStatusID = Lookup.FICreationStatusEnum.Printing Or foodInstrument.FICreationStatusID = Lookup.FICreationStatusEnum.Pending) Then
             exception.ID = 0
             exception.ExceptionDate = Tormevo.Model.TormevoDate.Today.Date
             exception.IsCompleted = False
@@ -216,7 +216,7 @@ Public Class ProcessFMRedemptionFile
 
         ' Statuses 6, 7 and 8 are what MarkFmfiAsRedeemed sets for a payment; a prior paid amount
         ' with any of those statuses raises a duplicate.
-        If (exception.PaidAmount > Decimal.Zero) AndAlso ((foodInstrument.FICreationStatusID = 6 Or foodInstrument.FICreationStatusID = 7 Or foodInstrument.FICreationStatusID = 8) AndAlso (foodInstrument.PaidAmount > Decimal.Zero)) Then
+        If (exception.PaidAmount > Decimal.Zero) AndAlso ((foodInstrument.FICreationStatusID = Lookup.FICreationStatusEnum.Redeemed Or foodInstrument.FICreationStatusID = Lookup.FICreationStatusEnum.RedeemedAfterLDTS Or foodInstrument.FICreationStatusID = Lookup.FICreationStatusEnum.RedeemedAfterExpiration) AndAlso (foodInstrument.PaidAmount > Decimal.Zero)) Then
             exception.ID = 0
             exception.ExceptionDate = Tormevo.Model.TormevoDate.Today.Date
             exception.IsCompleted = False
@@ -253,11 +253,11 @@ Public Class ProcessFMRedemptionFile
         ' Paid after ExpirationDate gives 8, after LastUseDate but not past ExpirationDate gives
         ' 7, otherwise 6; an unparsed paid date (Date.MinValue) gives 6.
         If FMFI.PaidDate > FMFI.ExpirationDate Then
-            FMFI.FICreationStatusID = 8
+            FMFI.FICreationStatusID = Lookup.FICreationStatusEnum.RedeemedAfterExpiration
         ElseIf FMFI.PaidDate > FMFI.LastUseDate AndAlso FMFI.PaidDate <= FMFI.ExpirationDate Then
-            FMFI.FICreationStatusID = 7
+            FMFI.FICreationStatusID = Lookup.FICreationStatusEnum.RedeemedAfterLDTS
         Else
-            FMFI.FICreationStatusID = 6
+            FMFI.FICreationStatusID = Lookup.FICreationStatusEnum.Redeemed
         End If
 
         DataServicesFactory.GetFoodDataService().SaveorUpdateFarmersMarketFoodInstrument(FMFI)
