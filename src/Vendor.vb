@@ -1020,7 +1020,7 @@ Partial Public Class Vendor
                 Return False
             End If
 
-            Return CurrentVendorAuthorization.VendorAuthorizationStatusID = 1 AndAlso Me.ReauthorizationVendorAuthorization IsNot Nothing
+            Return CurrentVendorAuthorization.VendorAuthorizationStatusID = VendorAuthorizationStatuses.Authorized AndAlso Me.ReauthorizationVendorAuthorization IsNot Nothing
         End Get
     End Property
     ''' <summary>
@@ -1139,7 +1139,7 @@ Partial Public Class Vendor
     ''' </summary>
     Public ReadOnly Property IsAuthorizeReauthorizeEnabled As Boolean
         Get
-            If Not Me.IsReAuthorizing AndAlso Me.CurrentVendorAuthorization IsNot Nothing AndAlso Me.CurrentVendorAuthorization.VendorAuthorizationStatusID = 1 Then
+            If Not Me.IsReAuthorizing AndAlso Me.CurrentVendorAuthorization IsNot Nothing AndAlso Me.CurrentVendorAuthorization.VendorAuthorizationStatusID = VendorAuthorizationStatuses.Authorized Then
                 Dim ExpirationDateMinusReauthorizeThreshold As Date = Me.CurrentVendorAuthorization.ExpirationDate.GetValueOrDefault(Date.MaxValue)
                 ' The threshold is negated so that AddDays moves back from the expiration date.
                 Dim ReauthorizeDaysThresholdToSubtract As Integer = (-1 * SystemConfiguration.Current.VendorReauthorizeDaysThreshold.GetValueOrDefault(0))

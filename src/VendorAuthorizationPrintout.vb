@@ -832,7 +832,7 @@ Public NotInheritable Class VendorAuthorizationPrintout
         ' Authorization status ID 1 selects the six-month invoice question. Any other status,
         ' or no authorization at all, asks the general invoice question instead. Only one of
         ' the two answers is ever printed.
-        If m.VendorAuthorization Is Nothing OrElse m.VendorAuthorization.VendorAuthorizationStatusID <> 1 Then
+        If m.VendorAuthorization Is Nothing OrElse m.VendorAuthorization.VendorAuthorizationStatusID <> Vendor.VendorAuthorizationStatuses.Authorized Then
             Dim InventoryAnnually = If(vo Is Nothing, Nothing, vo.Percent50InveInvoAvail)
             PDFSurveyUtility.AddQuestionRow(table, SectionStyle, ColumnStyle, "Do you have inventory invoices available for food items purchased and currently stocked in your store?")
             PDFSurveyUtility.AddYesNoRadioButtonRow(table, SectionStyle, ColumnStyle, InventoryAnnually)
