@@ -25,7 +25,7 @@ Partial Public Class WICVendorBatchFileProcessor
         FileName = GetFileNameFormat(BatchProcessType.VENDOR)
         ' This constructor fixes the file name, BatchProcessID 52 and the file group for this
         ' batch.
-        BatchProcessID = 52
+        BatchProcessID = Lookup.BatchProcessEnum.GenerateEBTWICVendorBatchFile
         BatchGroup = BatchProcessType.VENDOR
     End Sub
 
