@@ -506,7 +506,7 @@ Partial Public Class Warehouse
         InventoryTransaction.InventoryTransactionSetID = ts.ID
         InventoryTransaction.ItemID = ItemID
         AddItemInventoryTransactionDetail.Quantity = Quantity
-        InventoryTransaction.ctTransactionTypeID = 15
+        InventoryTransaction.ctTransactionTypeID = TransactionTypes.Inventory_Debit
 
         Return ExecuteInventoryTransaction(InventoryTransaction, AddItemInventoryTransactionDetail)
     End Function
@@ -548,7 +548,7 @@ Partial Public Class Warehouse
         Dim InventoryTransaction As New InventoryTransaction()
         Dim DeactivateItemInventoryTransactionDetail As New InventoryTransactionDetail()
         InventoryTransaction.ItemID = ItemID
-        InventoryTransaction.ctTransactionTypeID = 19
+        InventoryTransaction.ctTransactionTypeID = TransactionTypes.Deactivate_Debit
         DeactivateItemInventoryTransactionDetail.Quantity = Quantity
         DeactivateItemInventoryTransactionDetail.lkDisposeReasonID = lkDisposeReasonID
         DeactivateItemInventoryTransactionDetail.CommentThreadID = CommentThreadID
@@ -560,7 +560,7 @@ Partial Public Class Warehouse
         InventoryTransaction.ItemID = ItemID
 
         DeactivateItemInventoryTransactionDetail.Quantity = Quantity
-        InventoryTransaction.ctTransactionTypeID = 16
+        InventoryTransaction.ctTransactionTypeID = TransactionTypes.Inventory_Credit
         Return ExecuteInventoryTransaction(InventoryTransaction, DeactivateItemInventoryTransactionDetail)
     End Function
 
@@ -645,7 +645,7 @@ Partial Public Class Warehouse
             End If
 
             InventoryTransaction.ItemID = ItemID
-            InventoryTransaction.ctTransactionTypeID = 7 ' Transfer (Serialized items transfer to the client and on the backend we mark item as issued)
+            InventoryTransaction.ctTransactionTypeID = TransactionTypes.Issue_Debit ' Transfer (Serialized items transfer to the client and on the backend we mark item as issued)
             InventoryTransaction.InventoryTransactionSetID = its.ID '20160824 added inventorytranasctionSetID to fix >1 issuance from the same IT
             IssueItemInventoryTransactionDetail.Quantity = Quantity
 
@@ -682,7 +682,7 @@ Partial Public Class Warehouse
             AddItemToInventoryFromNoWhere(ToIssueItem.ProductID, NewItemId, Quantity)
             InventoryTransaction = New InventoryTransaction With {
                 .ItemID = NewItemId,
-                .ctTransactionTypeID = 16, ' issue out of inventory
+                .ctTransactionTypeID = TransactionTypes.Inventory_Credit, ' issue out of inventory
                 .TransactionDatetime = TormevoDateTime.Now,
                 .WarehouseID = Me.ID
             }
@@ -696,7 +696,7 @@ Partial Public Class Warehouse
 
             InventoryTransaction = New InventoryTransaction With {
                     .ItemID = NewItemId,
-                    .ctTransactionTypeID = 7, ' transfer into client hand
+                    .ctTransactionTypeID = TransactionTypes.Issue_Debit, ' transfer into client hand
                     .TransactionDatetime = TormevoDateTime.Now,
                     .WarehouseID = Me.ID
                 }
@@ -741,7 +741,7 @@ Partial Public Class Warehouse
 
             InventoryTransaction = New InventoryTransaction With {
                 .ItemID = NewItemId,
-                .ctTransactionTypeID = 19, ' Make sure it removes the product
+                .ctTransactionTypeID = TransactionTypes.Deactivate_Debit, ' Make sure it removes the product
                 .TransactionDatetime = TormevoDateTime.Now,
                 .WarehouseID = Me.ID
             }
@@ -787,7 +787,7 @@ Partial Public Class Warehouse
             its = InventoryTransactionSet.InsertOrUpdateInventoryTransactionSet(its) 'Need to save first to return ID
 
             InventoryTransaction.ItemID = ItemID
-            InventoryTransaction.ctTransactionTypeID = 2 ' Reserve
+            InventoryTransaction.ctTransactionTypeID = TransactionTypes.Reserved ' Reserve
             InventoryTransaction.InventoryTransactionSetID = its.ID
 
             ReserveItemInventoryTransactionDetail.Quantity = Quantity
@@ -818,7 +818,7 @@ Partial Public Class Warehouse
             Dim its As New InventoryTransactionSet
             its = InventoryTransactionSet.InsertOrUpdateInventoryTransactionSet(its) 'Need to save first to return ID
             InventoryTransaction.ItemID = NewItemId
-            InventoryTransaction.ctTransactionTypeID = 2 ' Reserve
+            InventoryTransaction.ctTransactionTypeID = TransactionTypes.Reserved ' Reserve
             InventoryTransaction.InventoryTransactionSetID = its.ID
             ReserveItemInventoryTransactionDetail.Quantity = Quantity
 
@@ -832,7 +832,7 @@ Partial Public Class Warehouse
             its = InventoryTransactionSet.InsertOrUpdateInventoryTransactionSet(its) 'Need to save first to return ID
             InventoryTransaction = New InventoryTransaction
             InventoryTransaction.ItemID = ItemID
-            InventoryTransaction.ctTransactionTypeID = 16
+            InventoryTransaction.ctTransactionTypeID = TransactionTypes.Inventory_Credit
             InventoryTransaction.InventoryTransactionSetID = its.ID
             ' The same detail object sent with the clone's reservation is sent again for the
             ' original item's type 16 record.
@@ -862,7 +862,7 @@ Partial Public Class Warehouse
         If PI IsNot Nothing AndAlso PI.ID > 0 Then
 
             ReturnItemInventoryTransaction.ItemID = PI.ItemID
-            ReturnItemInventoryTransaction.ctTransactionTypeID = 8 ' Return
+            ReturnItemInventoryTransaction.ctTransactionTypeID = TransactionTypes.Issue_Credit ' Return
             ReturnItemInventoryTransactionDetail.Quantity = Quantity
             ReturnItemInventoryTransactionDetail.lkInventoryReturnStatusID = lkInventoryReturnStatusID
             ReturnItemInventoryTransactionDetail.CommentThreadID = CommentThreadID
@@ -896,7 +896,7 @@ Partial Public Class Warehouse
         Dim InventoryTransaction As New InventoryTransaction()
         Dim IssueItemInventoryTransactionDetail As New InventoryTransactionDetail()
         InventoryTransaction.ItemID = ItemID
-        InventoryTransaction.ctTransactionTypeID = 9 ' IssueForMaintenance
+        InventoryTransaction.ctTransactionTypeID = TransactionTypes.Maintenance_Debit ' IssueForMaintenance
         IssueItemInventoryTransactionDetail.Quantity = Quantity
         Return ExecuteInventoryTransaction(InventoryTransaction, IssueItemInventoryTransactionDetail)
     End Function
@@ -906,7 +906,7 @@ Partial Public Class Warehouse
         Dim InventoryTransaction As New InventoryTransaction()
         Dim ReturnItemMaintenance As New InventoryTransactionDetail()
         InventoryTransaction.ItemID = ItemID
-        InventoryTransaction.ctTransactionTypeID = 10 ' ReturnToInventoryFromMaintenance
+        InventoryTransaction.ctTransactionTypeID = TransactionTypes.Maintenance_Credit ' ReturnToInventoryFromMaintenance
         ReturnItemMaintenance.Quantity = Quantity
         Return ExecuteInventoryTransaction(InventoryTransaction, ReturnItemMaintenance)
     End Function
@@ -954,7 +954,7 @@ Partial Public Class Warehouse
         Dim InventoryTransaction As New InventoryTransaction()
         Dim TransferOutItemInventoryTransactionDetail As New InventoryTransactionDetail()
         InventoryTransaction.ItemID = ItemID
-        InventoryTransaction.ctTransactionTypeID = 17
+        InventoryTransaction.ctTransactionTypeID = TransactionTypes.Transfer_Debit
         InventoryTransaction.TransferToWarehouseID = ToWarehouseID
         TransferOutItemInventoryTransactionDetail.Quantity = Quantity
         ExecuteInventoryTransaction(InventoryTransaction, TransferOutItemInventoryTransactionDetail)
@@ -965,7 +965,7 @@ Partial Public Class Warehouse
         InventoryTransaction.ItemID = ItemID
         InventoryTransaction.WarehouseID = ID
         TransferOutItemInventoryTransactionDetail.Quantity = Quantity
-        InventoryTransaction.ctTransactionTypeID = 16
+        InventoryTransaction.ctTransactionTypeID = TransactionTypes.Inventory_Credit
         Return ExecuteInventoryTransaction(InventoryTransaction, TransferOutItemInventoryTransactionDetail)
     End Function
 
@@ -977,7 +977,7 @@ Partial Public Class Warehouse
         Dim InventoryTransactionIn As New InventoryTransaction()
         Dim TransferInItemInventoryTransactionDetail As New InventoryTransactionDetail()
         InventoryTransactionIn.ItemID = ItemID
-        InventoryTransactionIn.ctTransactionTypeID = 18
+        InventoryTransactionIn.ctTransactionTypeID = TransactionTypes.Transfer_Credit
         InventoryTransactionIn.TransferToWarehouseID = ID
 
 
@@ -988,7 +988,7 @@ Partial Public Class Warehouse
         Dim AddItemInventoryTransactionDetail As New InventoryTransactionDetail()
         InventoryTransaction.ItemID = ItemID
         AddItemInventoryTransactionDetail.Quantity = Quantity
-        InventoryTransaction.ctTransactionTypeID = 15
+        InventoryTransaction.ctTransactionTypeID = TransactionTypes.Inventory_Debit
         Return ExecuteInventoryTransaction(InventoryTransaction, AddItemInventoryTransactionDetail)
 
     End Function
