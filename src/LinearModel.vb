@@ -17,15 +17,15 @@ Public Class LinearModel
         End If
         Dim x = Points.Average(Function(e) e.X)
         Dim y = Points.Average(Function(e) e.Y)
-        Dim sub1 As Double = 0
+        Dim sumXY As Double = 0
         For i As Integer = 0 To Points.Count - 1
-            sub1 += (Points(i).X - x) * (Points(i).Y - y)
+            sumXY += (Points(i).X - x) * (Points(i).Y - y)
         Next
-        Dim sub2 = Points.Sum(Function(e) (e.X - x) * (e.X - x))
-        Dim sub3 = Points.Sum(Function(e) (e.Y - y) * (e.Y - y))
+        Dim sumXX = Points.Sum(Function(e) (e.X - x) * (e.X - x))
+        Dim sumYY = Points.Sum(Function(e) (e.Y - y) * (e.Y - y))
         ' Result lies in -1..1. If every X or every Y is equal, the denominator is zero and
         ' 0/0 returns NaN.
-        Return sub1 / Math.Sqrt(sub2 * sub3)
+        Return sumXY / Math.Sqrt(sumXX * sumYY)
     End Function
     Public Class LinearCoefficients
         Public Property XCoefficient As Single

@@ -54,9 +54,9 @@ Partial Public Class MaintainFarmersMarketBankTransfers
 
         Public Function WeekOfYear(dt As Date) As Decimal
             ' Week of year is ceiling(day of year / 7), giving 1 to 53. January 8 is week 2.
-            Dim nn As Integer = CInt(Math.Ceiling(dt.DayOfYear / 7))
-            If WeekOfYearAverages.ContainsKey(nn) Then
-                Return WeekOfYearAverages(nn).GetValueOrDefault
+            Dim week As Integer = CInt(Math.Ceiling(dt.DayOfYear / 7))
+            If WeekOfYearAverages.ContainsKey(week) Then
+                Return WeekOfYearAverages(week).GetValueOrDefault
             Else
                 Return 0.0
             End If
@@ -64,9 +64,9 @@ Partial Public Class MaintainFarmersMarketBankTransfers
 
         Public Function WeekOfMonth(dt As Date) As Decimal
             ' Days 1–7 are week 1 and days 29–31 are week 5.
-            Dim nn As Integer = CInt(Math.Ceiling(dt.Day / 7))
-            If WeekOfMonthAverages.ContainsKey(nn) Then
-                Return WeekOfMonthAverages(nn).GetValueOrDefault
+            Dim week As Integer = CInt(Math.Ceiling(dt.Day / 7))
+            If WeekOfMonthAverages.ContainsKey(week) Then
+                Return WeekOfMonthAverages(week).GetValueOrDefault
             Else
                 Return 0.0
             End If
@@ -161,19 +161,19 @@ Partial Public Class MaintainFarmersMarketBankTransfers
             CalculateFMFoodRedemptionTotals(dtBDate, dtBDate.AddDays(iAdditionalDaysForLookBack))
 
         For NumberOfDaysWithNoRecounrds As Integer = 1 To iAdditionalDaysForLookBack
-            Dim zz As Date = dtBDate.AddDays(NumberOfDaysWithNoRecounrds)
-            If zz.DayOfWeek = DayOfWeek.Saturday Or zz.DayOfWeek = DayOfWeek.Sunday Then Continue For
-            Dim _FMBT As FarmersMarketBankTransfer = _Context.FarmersMarketBankTransfers.Where(Function(_bt) _bt.BankTransferDate = zz).Select(Function(_bt) _bt).FirstOrDefault
+            Dim transferDate As Date = dtBDate.AddDays(NumberOfDaysWithNoRecounrds)
+            If transferDate.DayOfWeek = DayOfWeek.Saturday Or transferDate.DayOfWeek = DayOfWeek.Sunday Then Continue For
+            Dim _FMBT As FarmersMarketBankTransfer = _Context.FarmersMarketBankTransfers.Where(Function(_bt) _bt.BankTransferDate = transferDate).Select(Function(_bt) _bt).FirstOrDefault
             If _FMBT IsNot Nothing Then
                 Dim RedeemedAmount As Decimal
                 ' A Monday record also takes the Saturday and Sunday totals, because no
                 ' weekend records exist. A date missing from the totals adds 0.
-                If zz.DayOfWeek = DayOfWeek.Monday Then
-                    RedeemedAmount = FMFoodRedemptionTotals.Where(Function(_t) _t.Key = zz).Select(Function(_t) _t.Value).SingleOrDefault +
-                                                FMFoodRedemptionTotals.Where(Function(_t) _t.Key = zz.AddDays(-1)).Select(Function(_t) _t.Value).SingleOrDefault +
-                                                FMFoodRedemptionTotals.Where(Function(_t) _t.Key = zz.AddDays(-2)).Select(Function(_t) _t.Value).SingleOrDefault
+                If transferDate.DayOfWeek = DayOfWeek.Monday Then
+                    RedeemedAmount = FMFoodRedemptionTotals.Where(Function(_t) _t.Key = transferDate).Select(Function(_t) _t.Value).SingleOrDefault +
+                                                FMFoodRedemptionTotals.Where(Function(_t) _t.Key = transferDate.AddDays(-1)).Select(Function(_t) _t.Value).SingleOrDefault +
+                                                FMFoodRedemptionTotals.Where(Function(_t) _t.Key = transferDate.AddDays(-2)).Select(Function(_t) _t.Value).SingleOrDefault
                 Else
-                    RedeemedAmount = FMFoodRedemptionTotals.Where(Function(_t) _t.Key = zz).Select(Function(_t) _t.Value).SingleOrDefault
+                    RedeemedAmount = FMFoodRedemptionTotals.Where(Function(_t) _t.Key = transferDate).Select(Function(_t) _t.Value).SingleOrDefault
                 End If
                 ' A zero total leaves the stored redeemed amount as it was, but ACHPayment is
                 ' reset for every matched record.

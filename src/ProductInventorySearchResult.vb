@@ -407,11 +407,11 @@ Public Class ProductInventorySearchResult
 
             ' A throwaway instance is needed only because the split methods are instance
             ' members. Its own properties are not used for the split.
-            Dim ff As ProductInventorySearchResult = New ProductInventorySearchResult()
+            Dim splitter As ProductInventorySearchResult = New ProductInventorySearchResult()
 
             ' The split runs per inventory, so each call only sees the rows of one
             ' ProductInventoryID.
-            ProductInventoryItemSearchResults = ff.BreakProductInventoryItemSearchResults_ByInventoryStatus(SearchCriteria.InventoryStatusID, ProductInventoryItemSearchResults)
+            ProductInventoryItemSearchResults = splitter.BreakProductInventoryItemSearchResults_ByInventoryStatus(SearchCriteria.InventoryStatusID, ProductInventoryItemSearchResults)
 
 
             If ReservedCheckBox = True Then
@@ -464,8 +464,8 @@ Public Class ProductInventorySearchResult
 
             Dim ProductInventoryItemSearchResults As List(Of ProductInventoryItemSearchResult) = results.Where(Function(_Var) _Var.ProductInventoryID = ProductInventoryID).ToList()
 
-            Dim ff As ProductInventorySearchResult = New ProductInventorySearchResult()
-            ProductInventoryItemSearchResults = ff.BreakProductInventoryItemSearchResults_ByInventoryStatusByIsSerilized(IsSerialized, SearchCriteria.InventoryStatusID, ProductInventoryItemSearchResults)
+            Dim splitter As ProductInventorySearchResult = New ProductInventorySearchResult()
+            ProductInventoryItemSearchResults = splitter.BreakProductInventoryItemSearchResults_ByInventoryStatusByIsSerilized(IsSerialized, SearchCriteria.InventoryStatusID, ProductInventoryItemSearchResults)
 
 
             If ProductInventoryItemSearchResults IsNot Nothing AndAlso ProductInventoryItemSearchResults.Count > 0 Then

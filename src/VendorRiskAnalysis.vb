@@ -419,11 +419,11 @@ Public Class VendorRiskAnalysis
     'e.g. A vendor has 100 WIC checks. Twenty six checks of type "Infant Formula" are paid @ Something like $10. Eventhough the values did not
     '       match, but since they are very close to each other (within .25) their total sum is 30% or higher than all other "Infant Formula" paid @ $10.
     Private Function CalcHighPercentAtSamePrice(ByVal VendorFIs As List(Of FoodInstrument), ByVal FITypes As List(Of Integer?)) As Decimal
-        Dim dblVendorFIsHigherThanNTE90 As Double
+        Dim bandPercent As Double
         Dim intHighPercentAtSamePrice As Decimal
-        Dim store1 As Double
-        Dim store2 As Double
-        Dim Round As Double
+        Dim price As Double
+        Dim lastCountedPrice As Double
+        Dim cents As Double
 
 
         For Each FIType As Integer In FITypes
@@ -435,42 +435,42 @@ Public Class VendorRiskAnalysis
 
 
             Dim dblVendorFIsWithSamePrice As Double() = New Double(0) {}
-            store2 = 0
+            lastCountedPrice = 0
             For Each f As Double In FIPrice
 
-                store1 = f
-                If (store1 + 0.25 > store2) Then
-                    store2 = store1
+                price = f
+                If (price + 0.25 > lastCountedPrice) Then
+                    lastCountedPrice = price
                     'get the cents portion of the price
-                    Round = store1 - Fix(store1)
+                    cents = price - Fix(price)
 
                     ' The cents part picks a quarter-dollar band within the same whole dollar,
                     ' and every price of this type in that band is counted. For example, 12.40
                     ' picks the band above 12.25 and below 12.51, which takes 12.30, 12.40,
                     ' 12.45 and 12.50.
-                    Select Case Round
+                    Select Case cents
                         Case Is <= 0.25
                             'add all 0 values found together
-                            dblVendorFIsWithSamePrice = FIPrice.Where(Function(c) c >= Fix(store1) And c < Fix(store1) + 0.26).ToArray()
+                            dblVendorFIsWithSamePrice = FIPrice.Where(Function(c) c >= Fix(price) And c < Fix(price) + 0.26).ToArray()
                         Case Is <= 0.5
                             'add all .25 values found together
-                            dblVendorFIsWithSamePrice = FIPrice.Where(Function(c) c > Fix(store1) + 0.25 And c < Fix(store1) + 0.51).ToArray()
+                            dblVendorFIsWithSamePrice = FIPrice.Where(Function(c) c > Fix(price) + 0.25 And c < Fix(price) + 0.51).ToArray()
                         Case Is <= 0.75
                             'add all .5 values found together
-                            dblVendorFIsWithSamePrice = FIPrice.Where(Function(c) c > Fix(store1) + 0.5 And c < Fix(store1) + 0.76).ToArray()
+                            dblVendorFIsWithSamePrice = FIPrice.Where(Function(c) c > Fix(price) + 0.5 And c < Fix(price) + 0.76).ToArray()
                         Case Else
                             'add all .75 values found together
-                            dblVendorFIsWithSamePrice = FIPrice.Where(Function(c) c > Fix(store1) + 0.75 And c < Fix(store1) + 1).ToArray()
+                            dblVendorFIsWithSamePrice = FIPrice.Where(Function(c) c > Fix(price) + 0.75 And c < Fix(price) + 1).ToArray()
                     End Select
 
                     ' This is the band's share of this FI type's checks, as a percent: 4 of 10
                     ' checks gives 40. Only the highest share over every price and every FI
                     ' type is kept.
-                    dblVendorFIsHigherThanNTE90 = dblVendorFIsWithSamePrice.Count / FIPrice.Count * 100
+                    bandPercent = dblVendorFIsWithSamePrice.Count / FIPrice.Count * 100
                     'get the sums of all 0 values together, .25 together, .5 together, and .75 together and compare the sum as a percentage of total
                     'Checks paid that pay type fi. Return the sum that matches the highest percentage as a percentage value
-                    If dblVendorFIsHigherThanNTE90 > intHighPercentAtSamePrice Then
-                        intHighPercentAtSamePrice = dblVendorFIsHigherThanNTE90
+                    If bandPercent > intHighPercentAtSamePrice Then
+                        intHighPercentAtSamePrice = bandPercent
                     End If
                 End If
             Next

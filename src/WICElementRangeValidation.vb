@@ -91,8 +91,8 @@ Public Class WICElementRangeValidation
         ' Valid is the default. It stays Valid when no threshold is set or when every check
         ' passes.
         Dim _WICElementValidationResultItem As New WICElementValidationResultItem() With {.Result = WICElementValidationResult.Valid}
-        Dim _IPMin As Func(Of Decimal, Decimal, Boolean), _IPMax As Func(Of Decimal, Decimal, Boolean), _IPMinResult As Nullable(Of Boolean) = Nothing, _IPMaxResult As Nullable(Of Boolean) = Nothing, _IPP_IPB_Min_Max As Boolean = False
-        Dim _IPPMin As Func(Of Decimal, Decimal, Boolean), _IPPMax As Func(Of Decimal, Decimal, Boolean), _IPPMinResult As Nullable(Of Boolean) = Nothing, _IPPMaxResult As Nullable(Of Boolean) = Nothing, _IP_IPP_Min_Max As Boolean = False
+        Dim _IPMin As Func(Of Decimal, Decimal, Boolean), _IPMax As Func(Of Decimal, Decimal, Boolean), _IPMinResult As Nullable(Of Boolean) = Nothing, _IPMaxResult As Nullable(Of Boolean) = Nothing, _ImplausibleChecked As Boolean = False
+        Dim _IPPMin As Func(Of Decimal, Decimal, Boolean), _IPPMax As Func(Of Decimal, Decimal, Boolean), _IPPMinResult As Nullable(Of Boolean) = Nothing, _IPPMaxResult As Nullable(Of Boolean) = Nothing, _ImpossibleChecked As Boolean = False
 
         'Fetch the specific WICElementRangeValidation object
         Dim _WICElementRangeValidation As WICElementRangeValidation = (From _RV In WICElementRangeValidations Where _RV.ID = WICElement).SingleOrDefault
@@ -115,7 +115,7 @@ Public Class WICElementRangeValidation
             ' impossible checks below read it so that a passing impossible check does not
             ' reset an implausible failure to Valid.
             If _IPMaxResult.HasValue OrElse _IPMinResult.HasValue Then
-                _IPP_IPB_Min_Max = True
+                _ImplausibleChecked = True
             End If
             If Not _WICElementRangeValidation.ImpossibleMinThreshold Is Nothing Then
                 _IPPMin = GetOperator(_WICElementRangeValidation.ImpossibleMinThreshold.Operator.OperatorNameEnum)
@@ -128,7 +128,7 @@ Public Class WICElementRangeValidation
             ' This flag records that an impossible threshold was evaluated. It stops the
             ' implausible block from writing Valid when impossible checks exist.
             If _IPPMaxResult.HasValue OrElse _IPPMinResult.HasValue Then
-                _IP_IPP_Min_Max = True
+                _ImpossibleChecked = True
             End If
 
         Else
@@ -146,7 +146,7 @@ Public Class WICElementRangeValidation
                     .MinValue = _WICElementRangeValidation.ImplausableMinThreshold.Value,
                     .MaxValue = _WICElementRangeValidation.ImplausableMaxThreshold.Value
                     }
-            ElseIf Not _IP_IPP_Min_Max Then
+            ElseIf Not _ImpossibleChecked Then
                 _WICElementValidationResultItem = New WICElementValidationResultItem() With {.Result = WICElementValidationResult.Valid}
             End If
         ElseIf _IPMinResult.HasValue Then
@@ -155,7 +155,7 @@ Public Class WICElementRangeValidation
                     .Result = WICElementValidationResult.Failed_Implausable_Min,
                     .MinValue = _WICElementRangeValidation.ImplausableMinThreshold.Value
                     }
-            ElseIf Not _IP_IPP_Min_Max Then
+            ElseIf Not _ImpossibleChecked Then
                 _WICElementValidationResultItem = New WICElementValidationResultItem() With {.Result = WICElementValidationResult.Valid}
             End If
         ElseIf _IPMaxResult.HasValue Then
@@ -164,7 +164,7 @@ Public Class WICElementRangeValidation
                     .Result = WICElementValidationResult.Failed_Implausable_Max,
                     .MaxValue = _WICElementRangeValidation.ImplausableMaxThreshold.Value
                     }
-            ElseIf Not _IP_IPP_Min_Max Then
+            ElseIf Not _ImpossibleChecked Then
                 _WICElementValidationResultItem = New WICElementValidationResultItem() With {.Result = WICElementValidationResult.Valid}
             End If
         End If
@@ -180,7 +180,7 @@ Public Class WICElementRangeValidation
                     .MinValue = _WICElementRangeValidation.ImpossibleMinThreshold.Value,
                     .MaxValue = _WICElementRangeValidation.ImpossibleMaxThreshold.Value
                     }
-            ElseIf Not _IPP_IPB_Min_Max Then
+            ElseIf Not _ImplausibleChecked Then
                 _WICElementValidationResultItem = New WICElementValidationResultItem() With {.Result = WICElementValidationResult.Valid}
             End If
         ElseIf _IPPMinResult.HasValue Then
@@ -189,7 +189,7 @@ Public Class WICElementRangeValidation
                     .Result = WICElementValidationResult.Failed_Impossible_Min,
                     .MinValue = _WICElementRangeValidation.ImpossibleMinThreshold.Value
                     }
-            ElseIf Not _IPP_IPB_Min_Max Then
+            ElseIf Not _ImplausibleChecked Then
                 _WICElementValidationResultItem = New WICElementValidationResultItem() With {.Result = WICElementValidationResult.Valid}
             End If
         ElseIf _IPPMaxResult.HasValue Then
@@ -198,7 +198,7 @@ Public Class WICElementRangeValidation
                     .Result = WICElementValidationResult.Failed_Impossible_Max,
                     .MaxValue = _WICElementRangeValidation.ImpossibleMaxThreshold.Value
                     }
-            ElseIf Not _IPP_IPB_Min_Max Then
+            ElseIf Not _ImplausibleChecked Then
                 _WICElementValidationResultItem = New WICElementValidationResultItem() With {.Result = WICElementValidationResult.Valid}
             End If
         End If

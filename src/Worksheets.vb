@@ -18,7 +18,7 @@ Public Class Worksheets
             MyBase.OnEndPage(writer, document)
 
             ' This is the page count of the whole document, starting at 1.
-            Dim uhhhPageNumber As String = "Page " & document.PageNumber
+            Dim pageText As String = "Page " & document.PageNumber
 
             Dim content As PdfContentByte = writer.DirectContent
             content.BeginText()
@@ -29,7 +29,7 @@ Public Class Worksheets
             ' Letter (612 points wide), Right is 592, so the text starts at x = 296 and runs
             ' rightward from mid-page rather than centred on it.
             content.SetTextMatrix(document.Right / 2.0F, document.Bottom - 30)
-            content.ShowText(uhhhPageNumber)
+            content.ShowText(pageText)
             content.EndText()
             content = Nothing
         End Sub
