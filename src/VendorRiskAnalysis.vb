@@ -270,11 +270,11 @@ Public Class VendorRiskAnalysis
     ''' <summary>
     ''' Returns 0 rather than dividing by zero. A zero numerator gives 0 either way.
     ''' </summary>
-    Private Function SafeDivide(ByVal dbl1 As Double, ByVal dbl2 As Double) As Double
-        If (dbl1 = 0 Or dbl2 = 0) Then
+    Private Function SafeDivide(ByVal numerator As Double, ByVal denominator As Double) As Double
+        If (numerator = 0 Or denominator = 0) Then
             Return 0
         Else
-            Return dbl1 / dbl2
+            Return numerator / denominator
         End If
     End Function
 
@@ -282,12 +282,12 @@ Public Class VendorRiskAnalysis
     ''' An empty array returns 0. {2, 4, 9} gives 15 / 3 = 5.
     ''' </summary>
     Private Function Average(ByVal dblData() As Double) As Double
-        Dim lngItems As Double = 0
+        Dim total As Double = 0
         For i As Integer = 0 To dblData.Length - 1
-            lngItems = lngItems + dblData(i)
+            total = total + dblData(i)
         Next
 
-        Return SafeDivide(lngItems, dblData.Length)
+        Return SafeDivide(total, dblData.Length)
     End Function
 
 #End Region
