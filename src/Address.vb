@@ -142,7 +142,7 @@ Public Class Address
             Else
                 ' Clearing the state also resets StateID, so an address can be saved with a
                 ' zip code and no configured state.
-                Me.StateID = 0 'V1-357 TFS-3007 Added to save zip code with foreign state
+                Me.StateID = 0 'Added to save zip code with foreign state
             End If
         End Set
     End Property
@@ -361,12 +361,12 @@ Public Class Address
             .County = Me.m_County
             ' StateID and ctStateID fill in for each other when one is 0. For example, StateID
             ' 0 and ctStateID 12 gives 12 for both on the target.
-            If Me.StateID = 0 AndAlso Me.ctStateID > 0 Then ' V1-260: Updating other copy location protections
+            If Me.StateID = 0 AndAlso Me.ctStateID > 0 Then ' Updating other copy location protections
                 .StateID = ctStateID
             Else
                 .StateID = Me.StateID
             End If
-            If Me.ctStateID = 0 AndAlso Me.StateID > 0 Then ' V1-260
+            If Me.ctStateID = 0 AndAlso Me.StateID > 0 Then
                 .ctStateID = StateID
             Else
                 .ctStateID = Me.ctStateID

@@ -175,7 +175,7 @@ Partial Public Class Algorithm
         Dim retVal As Dictionary(Of Integer, String) = DataServicesFactory.GetFinanceDataService().GetAlgorithmNamesByDomainID(domainID)
 
         '**How hacky.  I swear we will come up with something to have client enhancements automated in the future.
-        '**This is for SC-1235.  DO NOT REMOVE!
+        '**DO NOT REMOVE!
 
         '**Here is the hack: NC caseloads have largely been handled by making changes to the underlying legacy algorithm
         '**stored procedures on the database.  This has worked with legacy algorithms IDs by minimizing the changes to

@@ -502,7 +502,7 @@ Partial Public Class BatchProcessGroup
                     ' Only the first state agency returned decides the state. For any other
                     ' state nothing runs and the result is True.
                     Dim agency = DataServicesFactory.GetCommonDataservice.GetStateAgencies().Take(1).SingleOrDefault
-                    'CPC-4594 Only for Virginia.
+                    'Only for Virginia.
                     If agency.StateID = StateID.VA Then
                         Return DataServicesFactory.GetFinanceDataService.GenerateAndTransmitMedicaidClaims837File()
                     End If
@@ -510,7 +510,7 @@ Partial Public Class BatchProcessGroup
                     ' Same rule as the claims file: only the first state agency decides, and
                     ' another state returns True without running.
                     Dim agency = DataServicesFactory.GetCommonDataservice.GetStateAgencies().Take(1).SingleOrDefault
-                    'CPC-4594 Only for Virginia.
+                    'Only for Virginia.
                     If agency.StateID = StateID.VA Then
                         Return DataServicesFactory.GetFinanceDataService.RetrieveAndProcessMedicaidAdvice835File()
                     End If

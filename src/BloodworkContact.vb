@@ -154,7 +154,6 @@ Imports System.Runtime.Serialization
             End If
         End If
 
-        'Tormevo-684
         'The defer and exempt reason should appear for any child over 9 months old but less than 12 months, unless there is already another blood work result in the certification that was used to certify the child so it can't go over 1 year unless there is a new result.
         If aChild IsNot Nothing Then
             ' Only category C children are checked against the 9-month rule. Other children
@@ -184,14 +183,12 @@ Imports System.Runtime.Serialization
 
 #End Region
 
-    'Tormevo-469
     Public Shared HemoglobinMaxValue As Decimal = 23.9D
     Public Shared HemoglobinMinValue As Decimal = 6
 
     Public Shared HematocritMaxValue As Decimal = 71.9D
     Public Shared HematocritMinValue As Decimal = 18
 
-    'Tormevo-733
     Public Shared HemoglobinMaxValueForRemark As Decimal = 18
     Public Shared HematocritMaxValueForRemark As Decimal = 47
 
@@ -321,7 +318,7 @@ Imports System.Runtime.Serialization
         End Get
     End Property
 
-    ' New properties for high risk values..Tormevo-626
+    ' New properties for high risk values
     Public ReadOnly Property IsHemoglobinAboveHighRiskThreshold As Boolean
         Get
             Dim retVal As Boolean = False
@@ -354,9 +351,6 @@ Imports System.Runtime.Serialization
 
 #Region "Security "
 
-    '6/8/2018
-    'Tormevo-535
-    'Tormevo-530/531
     Private _cutOff As Lookup.AnemiaCutOff
 
     ''' <summary>
@@ -645,7 +639,6 @@ Imports System.Runtime.Serialization
 
     '==============================================================================================================
     ' GetAllBloodworkContacts
-    ' 11/6/2012 - Tormevo-56 - Removed Comment Table from Query
     '==============================================================================================================
     Public Shared Function GetAllBloodworkContacts(ByVal IndividualID As Integer) As IList(Of BloodworkContact)
 
@@ -655,7 +648,6 @@ Imports System.Runtime.Serialization
     End Function
 
     '==============================================================================================================
-    ' 11/6/2012 - Tormevo-56 - Removed Comment Table from Query
     '==============================================================================================================
     Public Function GetPreviousBloodworkContacts() As IList(Of BloodworkContact)
         Dim CertificationDataService As ICertificationDataService = DataServicesFactory.GetCertificationDataService()

@@ -295,7 +295,7 @@ Public Module EF6Extensions
 													   document.Comment,
 													   document.ServerFilePath)
 
-		'TFS 13858: Maintain the LastModified and CreatedBy fields on the object so that Activity Feed Logging logic will work correctly
+		'Maintain the LastModified and CreatedBy fields on the object so that Activity Feed Logging logic will work correctly
 		document.LastModifiedByAppUserID = dbo.DataService.LoggedInUserID
 		document.LastModifiedDate = TormevoDateTime.Now
 		If (isNewRecord) Then

@@ -500,7 +500,6 @@ Partial Public Class FoodClassificationCalculation
             Dim _MaxFormulaAmountInOunces As Integer = DataServicesFactory.GetFoodDataService.GetMaxFormulaAmountInOuncesByAgeCategory(FoodAgeCategoryID)
 
             'UPDATE: 11/8/2016 - This code was updated to determine the 1/2 FNB based on the Food Age Category ID coming in if it is parent(4) it will be 0-5, all else 6-12.
-            'Rally US1489
             'Get the 1/2 FNB in Ounces
             Dim _HalfFNB As Integer = Me.DetermineOneHalfOfFNB(FoodAgeCategoryID)
 
@@ -570,7 +569,6 @@ Partial Public Class FoodClassificationCalculation
 
         'Determine Half of the Baby Food Package (Full Nutiritonal Budget)
         'UPDATE: 11/8/2016 - This code was updated to include the calculation if Food Category is 4=Parent and an Infant is between 0-5 in which the entire DOFP will be ALL the DOFM for the given Post Partum Age Category.  So its either 0=LOT_CODE:H9000(<=5m)/1=LOT_CODE:H9001(6-8m)/2=LOT_CODE:H9002(9-11m)
-        'Rally US1489
         Dim _HalfFNB As Integer
         Select Case AgeCategoryID
             Case 1, 2
@@ -598,7 +596,7 @@ Partial Public Class FoodClassificationCalculation
         Dim _PregnancyOutcomes As List(Of PregnancyOutcome)
         Dim drmMomsFormulaGivenAmountList As List(Of Lookup.FormulaGivenAmount)
 
-        'NOTE: Rally Case US 1016 states when calculating a Formula Given Amount for CPW we should consider the Date of Delivery of the YOUNGEST linked Child less then one year of age who is in the same Household and if there is no linked children less then a year old then the mother will need to be certified as pregnant(Currently).  Prior to this effort logic would just get the Pregnancy Outcomes with a DOD of Null, in which it was correct since the pregnancy was ongoing. Depending on the Child is the WIC CATEGORY, we need to determine if the since the Pregnancies actual outcome are now Linked.  In which the Pregnancies Linked Baby Outcomes should be weighted alone.  
+        'NOTE: When calculating a Formula Given Amount for CPW we should consider the Date of Delivery of the YOUNGEST linked Child less then one year of age who is in the same Household and if there is no linked children less then a year old then the mother will need to be certified as pregnant(Currently).  Prior to this effort logic would just get the Pregnancy Outcomes with a DOD of Null, in which it was correct since the pregnancy was ongoing. Depending on the Child is the WIC CATEGORY, we need to determine if the since the Pregnancies actual outcome are now Linked.  In which the Pregnancies Linked Baby Outcomes should be weighted alone.  
         'If WIC CATEGORY is Prenatal, then potentially there are linked infants and you have to find the youngest one of age of BOTH this family, and the Mothers DOD and Data from the Pregnancy Outcomes.  Otherwise it is a Breastfeeding Contact for the given Infant & Data received from the Prior Pregnancy Outcomes.
         If wCategory = WicCategory.P Then
 

@@ -106,7 +106,6 @@ Partial Public Class FoodInstrument
     Public Property IsExcludedFromNTE() As Boolean
 
 
-    'US814
     <DataMember()> _
 Public Property MockParticipantID() As Nullable(Of Integer)
 

@@ -236,7 +236,7 @@ Partial Public Class ForecastModel
         End Get
         Set(value As ForecastComponentRebateContractChange)
             m_ForecastComponentRebateContract = value
-            'In past, we have issues related to ID = 0; TK1432 was the link created for this fix
+            'In past, we have issues related to ID = 0
             ForecastComponentRebateContractChangeID = GetID(value)
         End Set
     End Property

@@ -68,7 +68,7 @@ Public Class ImmunizationContact
         Return (CertificationDataService.GetImmunizationContact(IndividualID, ID))
     End Function
 
-    'US#2185: Calls the method to insert scanned documents for an existing contact, if contact is null calls the method to 
+    'Calls the method to insert scanned documents for an existing contact, if contact is null calls the method to 
     'insert contact with scanned documents
     Public Function AddOrUpdateImmunizationContact(ApplicationID As Integer) As Integer
         Dim CertificationDataService = DataServicesFactory.GetCertificationDataService

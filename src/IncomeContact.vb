@@ -796,7 +796,6 @@ Public Class IncomeContact
             lOldContact.ContactStaffAppUserID = 1   'System_Admin
             lOldContact.LastModifiedByAppUserID = 1
 
-            'Defect 1821
             Dim lOldAdjuncts As List(Of AdjunctDetail) = lOldContact.AdjunctDetails.Where(Function(_AD) _AD.IndividualID = IndividualID).Select(Function(_AD) New AdjunctDetail() With {.ID = _AD.ID, .IncomeContactID = _AD.IncomeContactID, .IndividualID = _AD.IndividualID, .lkAdjunctProofID = _AD.lkAdjunctProofID, .AdjunctProgramID = _AD.AdjunctProgramID, .AdjunctProgram = _AD.AdjunctProgram, .AdjunctProof = _AD.AdjunctProof, .ctWICCategoryID = _AD.ctWICCategoryID, .IsVerified = _AD.IsVerified, .VerifiedByAppUserID = _AD.VerifiedByAppUserID, .VerificationDate = _AD.VerificationDate, .ExternalProgramIdentifier = _AD.ExternalProgramIdentifier, .WICCategory = _AD.WICCategory}).ToList()
 
             ' RemoveAdjunctDetail matches by individual and program, not by reference, so these
@@ -861,7 +860,6 @@ Public Class IncomeContact
             lOldContact.ContactStaffAppUserID = 1   'System_Admin
             lOldContact.LastModifiedByAppUserID = 1
 
-            'Defect 1821
             Dim lOldAdjuncts As List(Of AdjunctDetail) = lOldContact.AdjunctDetails.Where(Function(_AD) _AD.IndividualID = IndividualID).Select(Function(_AD) New AdjunctDetail() With {.ID = _AD.ID, .IncomeContactID = _AD.IncomeContactID, .IndividualID = _AD.IndividualID, .lkAdjunctProofID = _AD.lkAdjunctProofID, .AdjunctProgramID = _AD.AdjunctProgramID, .AdjunctProgram = _AD.AdjunctProgram, .AdjunctProof = _AD.AdjunctProof, .ctWICCategoryID = _AD.ctWICCategoryID, .IsVerified = _AD.IsVerified, .VerifiedByAppUserID = _AD.VerifiedByAppUserID, .VerificationDate = _AD.VerificationDate, .ExternalProgramIdentifier = _AD.ExternalProgramIdentifier, .WICCategory = _AD.WICCategory}).ToList()
 
             For Each _AD As AdjunctDetail In lOldAdjuncts
@@ -931,7 +929,6 @@ Public Class IncomeContact
             lOldContact.ContactStaffAppUserID = 1   'System_Admin
             lOldContact.LastModifiedByAppUserID = 1
 
-            'Defect 1821
             Dim lOldAdjuncts As List(Of AdjunctDetail) = lOldContact.AdjunctDetails.Where(Function(_AD) IndividualIDs.Contains(_AD.IndividualID)).Select(Function(_AD) New AdjunctDetail() With {.ID = _AD.ID, .IncomeContactID = _AD.IncomeContactID, .IndividualID = _AD.IndividualID, .lkAdjunctProofID = _AD.lkAdjunctProofID, .AdjunctProgramID = _AD.AdjunctProgramID, .AdjunctProgram = _AD.AdjunctProgram, .AdjunctProof = _AD.AdjunctProof, .ctWICCategoryID = _AD.ctWICCategoryID, .IsVerified = _AD.IsVerified, .VerifiedByAppUserID = _AD.VerifiedByAppUserID, .VerificationDate = _AD.VerificationDate, .ExternalProgramIdentifier = _AD.ExternalProgramIdentifier, .WICCategory = _AD.WICCategory}).ToList()
 
             For Each _AD As AdjunctDetail In lOldAdjuncts
@@ -979,7 +976,6 @@ Public Class IncomeContact
             lOldContact.ContactStaffAppUserID = 1   'System_Admin
             lOldContact.LastModifiedByAppUserID = 1
 
-            'Defect 1821
             Dim lOldAdjuncts As List(Of AdjunctDetail) = lOldContact.AdjunctDetails.Where(Function(_AD) _AD.IndividualID = IndividualID).Select(Function(_AD) New AdjunctDetail() With {.ID = _AD.ID, .IncomeContactID = _AD.IncomeContactID, .IndividualID = _AD.IndividualID, .lkAdjunctProofID = _AD.lkAdjunctProofID, .AdjunctProgramID = _AD.AdjunctProgramID, .AdjunctProgram = _AD.AdjunctProgram, .AdjunctProof = _AD.AdjunctProof, .ctWICCategoryID = _AD.ctWICCategoryID, .IsVerified = _AD.IsVerified, .VerifiedByAppUserID = _AD.VerifiedByAppUserID, .VerificationDate = _AD.VerificationDate, .ExternalProgramIdentifier = _AD.ExternalProgramIdentifier, .WICCategory = _AD.WICCategory}).ToList()
 
             ' These details must be removed first. Otherwise AddAdjunctDetail would drop the
