@@ -444,7 +444,7 @@ Public Class Length
             ' number with CInt (ties go to even), then divides by 8. The result is always a
             ' multiple of 1/8 inch. For example, 100 cm gives 39.3701 in, then 314.96, then
             ' 315, then 39.375.
-            lengthInInches = CInt(CDec((CDec(m_Length / 2.54D) * 1000 / 125))) * 125 / 1000
+            lengthInInches = CInt((m_Length / 2.54D) * 1000 / 125) * 125 / 1000
             Return lengthInInches
         End Get
     End Property

@@ -697,7 +697,7 @@ Partial Public Class Clinic
     Public Sub AddOrUpdateWICStaff(ByVal AppUser As AppUser)
         If Not WICStaffs Is Nothing AndAlso WICStaffs.Count > 0 Then
             Dim _WICStaff = (From _A As WICStaff In m_WICStaffs
-                Where CInt(_A.ID) = AppUser.ID).FirstOrDefault
+                Where _A.ID = AppUser.ID).FirstOrDefault
 
             If Not _WICStaff Is Nothing Then
                 m_WICStaffs.Remove(_WICStaff)
@@ -715,7 +715,7 @@ Partial Public Class Clinic
     Public Sub DeleteWICStaff(ByVal AppUser As AppUser)
         If Not WICStaffs Is Nothing AndAlso WICStaffs.Count > 0 Then
             Dim _WICStaff = (From _A As WICStaff In m_WICStaffs
-                Where CInt(_A.ID) = AppUser.ID).FirstOrDefault
+                Where _A.ID = AppUser.ID).FirstOrDefault
 
             If Not _WICStaff Is Nothing Then
                 m_WICStaffs.Remove(_WICStaff)

@@ -429,7 +429,7 @@ Public Module EF6Extensions
 		If ParmeterValue.HasValue Then
 			Return New ObjectParameter(ParameterName, ParmeterValue.Value)
 		Else
-			Return New ObjectParameter(ParameterName, CInt(0))
+			Return New ObjectParameter(ParameterName, 0)
 		End If
 	End Function
 
@@ -438,7 +438,7 @@ Public Module EF6Extensions
 			Return New ObjectParameter(ParameterName, ParmeterValue.Value)
 		Else
 			' A missing Boolean is sent as Integer 0, not as False.
-			Return New ObjectParameter(ParameterName, CInt(0))
+			Return New ObjectParameter(ParameterName, 0)
 		End If
 	End Function
 

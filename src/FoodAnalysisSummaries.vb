@@ -285,7 +285,7 @@ Public NotInheritable Class FoodAnalysisSummaries
                             .Year = Year,
                             .Month = Month,
                             .VendorID = VendorID,
-                            .Part = CType(g.Sum(Function(m) m.Part), Decimal?)
+                            .Part = g.Sum(Function(m) m.Part)
                            }).ToList
             Return Summary
         Else
@@ -320,7 +320,7 @@ Public NotInheritable Class FoodAnalysisSummaries
                        Into g = Group
                        Select New FoodAnalysisSummaryItem With {
                             .VendorID = VendorID,
-                            .Part = CType(g.Sum(Function(m) m.Part), Decimal?),
+                            .Part = g.Sum(Function(m) m.Part),
                             .Weight = CType((From q1 In g Select New With {Key .Y = q1.Year.Value, Key .M = q1.Month.Value}).Distinct.Count, Decimal?)
                            }).ToList
         Return Summary

@@ -243,7 +243,7 @@ Partial Public Class FoodBasketAnalysis
             ' of size 16 need a weight of at least 160.
             Dim VendorsWithAllDetails = (From d In Items
                                          Join fbd In Me.FoodBasket.FoodBasketDetails On d.FoodSubCategoryID Equals fbd.FoodSubcategoryID
-                                         Where CBool(d.VendorID IsNot Nothing) AndAlso
+                                         Where d.VendorID IsNot Nothing AndAlso
                                                (Not IsRedemptionSummary OrElse Not ((fbd.RequiredRedemptionCount * fbd.Quantity * fbd.Size) > d.Weight.GetValueOrDefault()))
                                          Group By d.VendorID Into Count()
                                          Where Count >= DetailCount

@@ -138,9 +138,9 @@ Partial Public Class ForecastComponentFoodCostInflation
                     ElseIf OverallInflationRate.HasValue And DurationInMonths.HasValue Then
                         'Calculate cost using the default inflation rate
                         If DurationInMonths.Value < DurationFromStartParticipationMonth Then
-                            ActualCost = ActualCost + _CurrentCost + (_CurrentCost * CDec(OverallInflationRate.Value))
+                            ActualCost = ActualCost + _CurrentCost + (_CurrentCost * OverallInflationRate.Value)
                         Else
-                            ActualCost = ActualCost + _CurrentCost + (_CurrentCost * ((CDec(OverallInflationRate.Value) / CDec(DurationInMonths.Value)) * CDec(DurationFromStartParticipationMonth)))
+                            ActualCost = ActualCost + _CurrentCost + (_CurrentCost * ((OverallInflationRate.Value / CDec(DurationInMonths.Value)) * CDec(DurationFromStartParticipationMonth)))
                         End If
                     Else
                         ' A category with no rate of its own and no overall rate keeps its cost

@@ -698,7 +698,7 @@ Public Class IncomeContact
 
         ' Expected infants count toward household size. For example, FamilyCount 3 with twins
         ' expected looks up the row for size 5.
-        m_TotalFamilyCount = CInt(Me.m_FamilyCount) + (If(Not m_ExpectedInfantCount.HasValue, 0, m_ExpectedInfantCount.Value))
+        m_TotalFamilyCount = Me.m_FamilyCount + (If(Not m_ExpectedInfantCount.HasValue, 0, m_ExpectedInfantCount.Value))
         ' FindByFamilySize reads m_TotalFamilyCount because a Predicate takes no extra argument.
         ' The field must be assigned before Find runs.
         Dim lIncomeEligibilityAmount As IncomeEligibilityAmount = IncomeEligibilityAmounts.Find(AddressOf FindByFamilySize)
