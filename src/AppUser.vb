@@ -617,8 +617,7 @@ Partial Public Class AppUser
             Using enc As New System.Security.Cryptography.MD5CryptoServiceProvider
                 byt = enc.ComputeHash(Encoding.UTF8.GetBytes(Username.ToLower() & strPassword))
             End Using
-            Dim ret As String = Convert.ToBase64String(byt)
-            Password = ret
+            Password = Convert.ToBase64String(byt)
             FailedAttempts = 0
             IsAccountLocked = False
             If (ID > 0) Then
@@ -643,8 +642,7 @@ Partial Public Class AppUser
             Using enc As New System.Security.Cryptography.MD5CryptoServiceProvider
                 byt = enc.ComputeHash(Encoding.UTF8.GetBytes(UserName.ToLower() & Me.Password))
             End Using
-            Dim ret As String = Convert.ToBase64String(byt)
-            Password = ret
+            Password = Convert.ToBase64String(byt)
 
             If (ID > 0) Then
                 DataServicesFactory.GetSecurityDataservice.SaveResetPasswordRequest(Me)
@@ -1463,8 +1461,7 @@ Partial Public Class AppUser
         If Not (filter.ManageableAppUserTypeIDs IsNot Nothing AndAlso filter.ManageableAppUserTypeIDs.Count > 0) Then
             Return New List(Of AppUser)
         End If
-        Dim temp = DataServicesFactory.GetSecurityDataservice.GetUsersByCriteria(filter).ToList()
-        Return temp
+        Return DataServicesFactory.GetSecurityDataservice.GetUsersByCriteria(filter).ToList()
     End Function
 
     Public Shared Function GetUserCountByCriteria(filter As AppUserSearchFilter) As Integer
@@ -1472,8 +1469,7 @@ Partial Public Class AppUser
             Return 0
         End If
 
-        Dim temp = DataServicesFactory.GetSecurityDataservice.GetUserCountByCriteria(filter)
-        Return temp
+        Return DataServicesFactory.GetSecurityDataservice.GetUserCountByCriteria(filter)
     End Function
 
     Public Shared Function GetUserByUserName(ByVal UserName As String) As AppUser

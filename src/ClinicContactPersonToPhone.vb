@@ -66,8 +66,7 @@ Partial Public Class ClinicContactPersonToPhone
     ''' Returns a new instance with default values. No data service is called.
     ''' </summary>
     Public Shared Function GetClinicContactPersonToPhone(ClinicContactPersonToPhoneID As Integer) As ClinicContactPersonToPhone
-        Dim x As New ClinicContactPersonToPhone
-        Return x
+        Return New ClinicContactPersonToPhone
     End Function
 
 End Class

@@ -146,8 +146,7 @@ Public Module CndsPersonHelper
         If String.IsNullOrEmpty(ethnicityName) Then
             Throw New ArgumentException("The parameter ethnicityName is required")
         End If
-        Dim e As String = ethnicityName.Trim.ToLower
-        Select Case e
+        Select Case ethnicityName.Trim.ToLower
             Case "hispanic or latino (other)", "hispanic"
                 Return "H"
             Case "hispanic cuban"

@@ -34,8 +34,7 @@ Partial Public Class Configuration
     Private Function DeserializeLookup(Of Type1)(Bytes As Byte()) As Type1
         Dim bf As Runtime.Serialization.Formatters.Binary.BinaryFormatter = New Runtime.Serialization.Formatters.Binary.BinaryFormatter()
         Dim ms As System.IO.MemoryStream = New System.IO.MemoryStream(Bytes)
-        Dim list As Type1 = bf.Deserialize(ms)
-        Return list
+        Return bf.Deserialize(ms)
     End Function
 
     Public Sub RequestRefreshLookup(ChangedProperty As String)
@@ -1475,9 +1474,8 @@ Partial Public Class Configuration
 
     Private Function GetLookup(Of T)(EntitySetName As String) As List(Of T)
         Dim lookupObjects = DeserializeLookup(Of List(Of Object))(DataServicesFactory.GetCommonDataservice.GetConfigurationLookup2(GetType(T).AssemblyQualifiedName, EntitySetName))
-        Dim r = lookupObjects
 
-        Return r.ConvertAll(Function(o) CType(o, T))
+        Return lookupObjects.ConvertAll(Function(o) CType(o, T))
     End Function
 
     Private m_VendorOwnershipTypes As IList(Of VendorOwnershipType)

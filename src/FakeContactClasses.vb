@@ -110,9 +110,7 @@ Public Class Weight
 
     Public ReadOnly Property Grams As Integer
         Get
-            Dim tmpP1 As Decimal
-            tmpP1 = (m_Weight Mod 1000)
-            Return CInt(Int(tmpP1))
+            Return CInt(Int(m_Weight Mod 1000))
         End Get
     End Property
 

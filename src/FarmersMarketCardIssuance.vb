@@ -211,7 +211,7 @@ Public Class FarmersMarketCardIssuance
             If IsNothing(NewItem) Then
                 NewItem = New Item() With {.Name = P.Name, .ProductID = P.ID, .WICSerialNumber = CardNumber}
                 NewItem.ID = NewItem.Save()
-                Dim temp3 = W.AddItemToInventoryFromNoWhere(P.ID, NewItem.ID, 1)
+                W.AddItemToInventoryFromNoWhere(P.ID, NewItem.ID, 1)
             End If
 
             Dim _IndividualID As Integer

@@ -37,17 +37,13 @@ Public Class FarmersMarketEBTActivityHistory
 
         ' An individual ID of 0 makes this a family-only lookup. The result is
         ' EBTActivityHistory, not this type.
-        Dim lst = DataServicesFactory.GetFoodDataService().GetAllEBTActivityHistoryforFamily(familyid, 0)
-
-        Return lst
+        Return DataServicesFactory.GetFoodDataService().GetAllEBTActivityHistoryforFamily(familyid, 0)
     End Function
 
     Public Shared Function GetFosterChildEBTActivityHistory(IndividualID As Integer) As List(Of Model.EBTActivityHistory)
 
         ' A family ID of 0 makes this a lookup for one individual only.
-        Dim lst = DataServicesFactory.GetFoodDataService().GetAllEBTActivityHistoryforFamily(0, IndividualID)
-
-        Return lst
+        Return DataServicesFactory.GetFoodDataService().GetAllEBTActivityHistoryforFamily(0, IndividualID)
     End Function
 
     Public Shared Function ReprocessEBTFailures(FailureLogID As Integer, MessageTypeID As Integer) As String

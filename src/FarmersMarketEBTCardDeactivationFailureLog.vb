@@ -44,7 +44,7 @@ Public Class FarmersMarketEBTCardDeactivationFailureLog
 	''' needs a matching change here.
 	''' </summary>
 	Public Function ConvertToEBTCardDeactivationFailureLog() As EBTCardDeactivationFailureLog
-		Dim o As New EBTCardDeactivationFailureLog With {
+		Return New EBTCardDeactivationFailureLog With {
 			.CardDeactivationID = CardDeactivationID,
 			.CreatedByAppUser = CreatedByUser,
 			.CreatedDate = CreatedDate,
@@ -56,7 +56,6 @@ Public Class FarmersMarketEBTCardDeactivationFailureLog
 			.LastModifiedDate = LastModifiedDate,
 			.LastModifiedByUser = LastModifiedByAppUser
 		}
-		Return o
 	End Function
 #End Region
 

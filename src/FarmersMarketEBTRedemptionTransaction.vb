@@ -173,13 +173,11 @@ Public Property VendorWicId As String
     End Function
 
     Public Shared Function GetFarmersMarketEBTRedemptionTransaction(IndividualID As Integer, FamilyID As Integer, StartDate As Date, EndDate As Date) As List(Of FarmersMarketEBTRedemptionTransaction)
-        Dim _list As List(Of FarmersMarketEBTRedemptionTransaction) = DataServicesFactory.GetFoodDataService().GetFarmersMarketEBTRedemptionTransaction(IndividualID, FamilyID, StartDate, EndDate)
-        Return _list
+        Return DataServicesFactory.GetFoodDataService().GetFarmersMarketEBTRedemptionTransaction(IndividualID, FamilyID, StartDate, EndDate)
     End Function
 
     Public Shared Function GetFarmersMarketEBTRedemptionTransactionByFoodInstrumentID(FoodInstrumentID As Integer, FamilyID As Integer, IndividualID As Integer) As List(Of FarmersMarketEBTRedemptionTransaction)
-        Dim _list As List(Of FarmersMarketEBTRedemptionTransaction) = DataServicesFactory.GetFoodDataService().GetFarmersMarketEBTRedemptionTransactionByFoodInstrumentID(FoodInstrumentID, FamilyID, IndividualID)
-        Return _list
+        Return DataServicesFactory.GetFoodDataService().GetFarmersMarketEBTRedemptionTransactionByFoodInstrumentID(FoodInstrumentID, FamilyID, IndividualID)
     End Function
 
 #End Region

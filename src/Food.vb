@@ -144,8 +144,7 @@ Partial Public Class Food
         Dim foodList As New List(Of Food)
         ' The returned list is new, so adding or removing items leaves the cached list
         ' unchanged. The Food items in it are the ones the cache returned.
-        Dim templist = Cache.RetrieveList(Of Food)(FoodCategory.DetermineFoodTypeID(FoodCategoryID))
-        foodList.AddRange(templist)
+        foodList.AddRange(Cache.RetrieveList(Of Food)(FoodCategory.DetermineFoodTypeID(FoodCategoryID)))
         Return foodList
     End Function
     Public Shared Sub RemoveFoodsForAllSubcategories()

@@ -920,8 +920,7 @@ Public Property ShortDescription As String
 
                 If Me.IsFormula Then
                     ' Formula amounts show as whole cans, rounded up by ConvertToCans.
-                    Dim x As Decimal = ConvertToCans(quantity, AsOfDate, IssueDate)
-                    Return (CInt(x)).ToString
+                    Return (CInt(ConvertToCans(quantity, AsOfDate, IssueDate))).ToString
                 Else
                     ' Whole amounts print without decimals; others are rounded to two.
                     If quantity Mod 1 = 0 Then
@@ -969,8 +968,7 @@ Public Property ShortDescription As String
                 If Me.IsFormula Then
                     ' Cans back to fluid ounces. With no fluid-ounce value this gives 0, unlike
                     ' ConvertToOunces, which returns the quantity unchanged.
-                    Dim x As Decimal = quantity * Me.ReconstitutedFluidOunces(AsOfDate, AsOfIssueDate)
-                    Return x
+                    Return quantity * Me.ReconstitutedFluidOunces(AsOfDate, AsOfIssueDate)
                 Else
                     Return quantity
 
