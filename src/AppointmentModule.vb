@@ -636,9 +636,9 @@ Partial Public Module AppointmentModule
         If AppUser.SelectedStateAgency Is Nothing Then
             ' Take(1) keeps SingleOrDefault from throwing when several agencies are returned.
             Dim stateAgency = Clinic.GetAllStateAgencies().Take(1).SingleOrDefault
-            If stateAgency.StateID = 21 AndAlso SystemConfiguration.Current.PhalconIntegrated Then SendAppointmentChangeToPhalcon(Appts)
+            If stateAgency.StateID = StateID.AL AndAlso SystemConfiguration.Current.PhalconIntegrated Then SendAppointmentChangeToPhalcon(Appts)
         Else
-            If AppUser.SelectedStateAgency.StateID = 21 AndAlso SystemConfiguration.Current.PhalconIntegrated Then SendAppointmentChangeToPhalcon(Appts)
+            If AppUser.SelectedStateAgency.StateID = StateID.AL AndAlso SystemConfiguration.Current.PhalconIntegrated Then SendAppointmentChangeToPhalcon(Appts)
         End If
         Return Result
 #End Region
@@ -1037,7 +1037,7 @@ Partial Public Module AppointmentModule
         ' Unlike AddOrUpdateAppointments, this forwards on the calling thread with only the
         ' IDs. It reads AppUser.SelectedStateAgency without the fallback to the first state
         ' agency.
-        If AppUser.SelectedStateAgency.StateID = 21 AndAlso SystemConfiguration.Current.PhalconIntegrated Then SendAppointmentChangeToPhalcon(AppUser.LoggedInUser.UserName, Nothing, AppointmentIDs)
+        If AppUser.SelectedStateAgency.StateID = StateID.AL AndAlso SystemConfiguration.Current.PhalconIntegrated Then SendAppointmentChangeToPhalcon(AppUser.LoggedInUser.UserName, Nothing, AppointmentIDs)
 
         Return _Result
 #End Region

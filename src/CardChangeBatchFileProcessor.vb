@@ -61,7 +61,7 @@ Public Class CardChangeBatchFileProcessor
                                 ' The transaction history lookup runs only when the configured
                                 ' state FIPS code is 37.
                                 If fosterIndividualId = 0 AndAlso
-                                    SystemConfiguration.Current.StateFipsCode = 37 Then
+                                    SystemConfiguration.Current.StateFipsCode = StateFIPSCodeEnum.NorthCarolina Then
                                     fosterIndividualId = Individual.GetIDFromCndsTransactionHistory(datarow.HouseholdID)
                                 End If
                                 If fosterIndividualId <> 0 Then

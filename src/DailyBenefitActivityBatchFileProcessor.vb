@@ -486,7 +486,7 @@ ORDER BY E.RowID, E.[Rank]
 
         If (nodes.Count = 0) Then
             'No daily benefit activities to process
-            BatchProcessError = 7
+            BatchProcessError = Lookup.BatchProcessErrorEnum.NoDatatoProcess
             IsSuccessful = True
             RecordCount = 0
             RejectedCount = 0
@@ -615,7 +615,7 @@ ORDER BY E.RowID, E.[Rank]
                 Return False
             End If
         Else
-            BatchProcessError = 7
+            BatchProcessError = Lookup.BatchProcessErrorEnum.NoDatatoProcess
             IsSuccessful = False
             RecordCount = 0
             RejectedCount = 0
@@ -624,7 +624,7 @@ ORDER BY E.RowID, E.[Rank]
             Return False
         End If
 
-        BatchProcessError = 0
+        BatchProcessError = Lookup.BatchProcessErrorEnum.Success
         IsSuccessful = True
         InnerException = ""
         Return True

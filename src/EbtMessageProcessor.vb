@@ -97,11 +97,11 @@ Public MustInherit Class EbtMessageProcessor
                         ' Error 13 is an unreadable file, 16 is already processed and 7 comes from
                         ' the processor. All of these still get a confirmation file, which is then
                         ' archived and removed from the FTP server.
-                        If BatchProcessError = 7 Or BatchProcessError = 13 Or BatchProcessError = 16 Then
+                        If BatchProcessError = Lookup.BatchProcessErrorEnum.NoDatatoProcess Or BatchProcessError = Lookup.BatchProcessErrorEnum.InvalidDataEncounteredinXMLFile Or BatchProcessError = Lookup.BatchProcessErrorEnum.HasAlreadySuccessfullyProcessedFile Then
                             GetRedemptionDataService().LogBatchProcess(intFileID, BatchProcessID, BatchProcessError, Path.GetFileName(FileName), InnerException, BatchRecordCount, IsSuccessful)
                             GenerateResponseXMLFile(IsReprocessed)
                             intFileID = intFileID + 1
-                        ElseIf BatchProcessError = 15 Then
+                        ElseIf BatchProcessError = Lookup.BatchProcessErrorEnum.AlreadyCurrentlyExecuting Then
                             GetRedemptionDataService().LogBatchProcess(intFileID, BatchProcessID, BatchProcessError, Path.GetFileName(FileName), InnerException, BatchRecordCount, IsSuccessful)
                             intFileID = intFileID + 1
                         Else
@@ -144,7 +144,7 @@ Public MustInherit Class EbtMessageProcessor
             BatchData.BatchFileHeader.ReadXml(FileName)
         Catch ex As Exception
             InnerException = ex.ToString()
-            BatchProcessError = 13
+            BatchProcessError = Lookup.BatchProcessErrorEnum.InvalidDataEncounteredinXMLFile
             blnIsFileCurrentlyExecuting = True
             Return blnIsFileCurrentlyExecuting
         End Try
@@ -161,10 +161,10 @@ Public MustInherit Class EbtMessageProcessor
                 fileToBeCheck.WICEBTSystemId = row.WICEBTSystemID
 
                 If fileToBeCheck.IsFileCurrentlyExecuting Then
-                    BatchProcessError = 15
+                    BatchProcessError = Lookup.BatchProcessErrorEnum.AlreadyCurrentlyExecuting
                     blnIsFileCurrentlyExecuting = True
                 ElseIf fileToBeCheck.IsFileAlreadySuccessfullyProcessed Then
-                    BatchProcessError = 16
+                    BatchProcessError = Lookup.BatchProcessErrorEnum.HasAlreadySuccessfullyProcessedFile
                     blnIsFileCurrentlyExecuting = True
                     ' A file that was already processed gets rejected detail "0013" in its
                     ' confirmation.
@@ -224,7 +224,7 @@ Public MustInherit Class EbtMessageProcessor
             Else
                 ' These codes archive the incoming file and delete it from the FTP server, and the
                 ' file record is marked unsuccessful.
-                If BatchProcessError = 7 Or BatchProcessError = 13 Or BatchProcessError = 16 Or BatchProcessError = 15 Then
+                If BatchProcessError = Lookup.BatchProcessErrorEnum.NoDatatoProcess Or BatchProcessError = Lookup.BatchProcessErrorEnum.InvalidDataEncounteredinXMLFile Or BatchProcessError = Lookup.BatchProcessErrorEnum.HasAlreadySuccessfullyProcessedFile Or BatchProcessError = Lookup.BatchProcessErrorEnum.AlreadyCurrentlyExecuting Then
                     SaveFile()
                     SendFile()
                     ArchiveFile()
@@ -270,7 +270,7 @@ Public MustInherit Class EbtMessageProcessor
     Protected Sub UpdateEBTFileRecord()
         ' Records for files that are already processed or currently executing are not given an end
         ' date or saved here.
-        If BatchProcessError <> 16 And BatchProcessError <> 15 Then
+        If BatchProcessError <> Lookup.BatchProcessErrorEnum.HasAlreadySuccessfullyProcessedFile And BatchProcessError <> Lookup.BatchProcessErrorEnum.AlreadyCurrentlyExecuting Then
             EBTInterfaceFile.ProcessEndDate = TormevoDateTime.Now
             EBTInterfaceFile.Save()
         End If

@@ -94,17 +94,17 @@ Partial Public Class FoodInstrumentQuantityValidator
         ' split further by their WIC category.
         Select Case AgeCatID
             Case FoodAgeCategoryEnum.Months0To3, FoodAgeCategoryEnum.Months4To5, FoodAgeCategoryEnum.MedicalUnder12, FoodAgeCategoryEnum.Months6To12
-                ClassificationsForThisFI = (From fc In AllClassifications Where fc.ctWicCategoryID = 4 Select fc).ToList()
+                ClassificationsForThisFI = (From fc In AllClassifications Where fc.ctWicCategoryID = WicCategory.I Select fc).ToList()
             Case FoodAgeCategoryEnum.AgeOver12, FoodAgeCategoryEnum.MedicalOver12
-                ClassificationsForThisFI = (From fc In AllClassifications Where fc.ctWicCategoryID = 5 Select fc).ToList()
+                ClassificationsForThisFI = (From fc In AllClassifications Where fc.ctWicCategoryID = WicCategory.C Select fc).ToList()
             Case FoodAgeCategoryEnum.WIC
                 Select Case WicCatID
                     Case WicCategory.P
-                        ClassificationsForThisFI = (From m In AllClassifications Where m.ctWicCategoryID = 1).ToList
+                        ClassificationsForThisFI = (From m In AllClassifications Where m.ctWicCategoryID = WicCategory.P).ToList
                     Case WicCategory.B
-                        ClassificationsForThisFI = (From m In AllClassifications Where m.ctWicCategoryID = 2).ToList
+                        ClassificationsForThisFI = (From m In AllClassifications Where m.ctWicCategoryID = WicCategory.B).ToList
                     Case WicCategory.N
-                        ClassificationsForThisFI = (From m In AllClassifications Where m.ctWicCategoryID = 3).ToList
+                        ClassificationsForThisFI = (From m In AllClassifications Where m.ctWicCategoryID = WicCategory.N).ToList
                 End Select
         End Select
 

@@ -530,7 +530,7 @@ Public Class FoodIssuance
 
                 If result.IsSuccessfullyCommunicated Then
                     issuedFIs.Add(FoodInstrument)
-                    FoodInstrument.ctFICreationStatusID = 3                   '  FoodInstrument Creation Status - confirmed
+                    FoodInstrument.ctFICreationStatusID = Lookup.FICreationStatusEnum.Issued                   '  FoodInstrument Creation Status - confirmed
                     ' The in-memory detail list, including any details attached above, is
                     ' dropped before Save.
                     FoodInstrument.FoodInstrumentDetails = Nothing

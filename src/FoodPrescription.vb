@@ -231,17 +231,17 @@ Public Class FoodPrescription
 			Return False
 		End If
 		If (InfantFoodPrescription IsNot Nothing) Then
-			If (InfantFoodPrescription.FoodClassification.ctFormulaGivenAmountID = 5) Then	'5 formula amount given more than 2.5 quantity
+			If (InfantFoodPrescription.FoodClassification.ctFormulaGivenAmountID = FormulaGivenAmountEnum.FullyFormulaFed) Then	'5 formula amount given more than 2.5 quantity
 				If (MotherFoodPrescription IsNot Nothing) Then
-					If ((MotherFoodPrescription.IsFoodPrescriptionEstablished() = False) AndAlso (MotherFoodPrescription.FoodClassification.ctWicCategoryID = 2)) Then
+					If ((MotherFoodPrescription.IsFoodPrescriptionEstablished() = False) AndAlso (MotherFoodPrescription.FoodClassification.ctWicCategoryID = WicCategory.B)) Then
 						Return True
 					End If
-					If (MotherFoodPrescription.FoodClassification.ctWicCategoryID = 1) Then
+					If (MotherFoodPrescription.FoodClassification.ctWicCategoryID = WicCategory.P) Then
 						Return False
 					End If
 				End If
 			End If
-			If ((InfantFoodPrescription.FoodClassification.ctFormulaGivenAmountID = 4) Or (InfantFoodPrescription.FoodClassification.ctFormulaGivenAmountID = 5)) Then	'4 formula amount given 2 or less quantity
+			If ((InfantFoodPrescription.FoodClassification.ctFormulaGivenAmountID = FormulaGivenAmountEnum.PartiallyBreastfedMoreThan50) Or (InfantFoodPrescription.FoodClassification.ctFormulaGivenAmountID = FormulaGivenAmountEnum.FullyFormulaFed)) Then	'4 formula amount given 2 or less quantity
 				' AddMonths clamps to the month's last day. An infant born on the 31st, whose
 				' sixth month has 30 days, qualifies on the 30th.
 				If (infant.DateOfBirth.AddMonths(6) <= AsOfThisDate) Then
@@ -261,9 +261,9 @@ Public Class FoodPrescription
 		End If
 		' With no infant prescription, this returns False.
 		If (InfantFoodPrescription IsNot Nothing) Then
-			If ((InfantFoodPrescription.FoodClassification.ctFormulaGivenAmountID = 4) Or (InfantFoodPrescription.FoodClassification.ctFormulaGivenAmountID = 5)) Then
+			If ((InfantFoodPrescription.FoodClassification.ctFormulaGivenAmountID = FormulaGivenAmountEnum.PartiallyBreastfedMoreThan50) Or (InfantFoodPrescription.FoodClassification.ctFormulaGivenAmountID = FormulaGivenAmountEnum.FullyFormulaFed)) Then
 				If (infant.DateOfBirth.AddMonths(6) <= AsOfThisDate) Then
-					If ((MotherFoodPrescription IsNot Nothing) AndAlso (MotherFoodPrescription.FoodClassification.ctWicCategoryID = 1)) Then
+					If ((MotherFoodPrescription IsNot Nothing) AndAlso (MotherFoodPrescription.FoodClassification.ctWicCategoryID = WicCategory.P)) Then
 						Return False
 					End If
 					Return True
@@ -280,7 +280,7 @@ Public Class FoodPrescription
 		If (Mom.IsCertifiedAsOfThisDate(AsOfThisDate) = False) Then
 			Return False
 		End If
-		If (MomsCertification.ctWICCategoryID <> 2) Then			  'B
+		If (MomsCertification.ctWICCategoryID <> WicCategory.B) Then			  'B
 			Return False
 		End If
 		Dim deliveryDate As Date
@@ -292,7 +292,7 @@ Public Class FoodPrescription
 			Return False
 		End If
 		If (MomsFoodPrescription IsNot Nothing) Then
-			If ((MomsFoodPrescription.FoodClassification.ctFormulaGivenAmountID = 5) AndAlso (deliveryDate.AddMonths(6) <= AsOfThisDate)) Then	 '5 formula amount given more than 2.5 quantity
+			If ((MomsFoodPrescription.FoodClassification.ctFormulaGivenAmountID = FormulaGivenAmountEnum.FullyFormulaFed) AndAlso (deliveryDate.AddMonths(6) <= AsOfThisDate)) Then	 '5 formula amount given more than 2.5 quantity
 				Return True
 			End If
 		End If
@@ -312,7 +312,7 @@ Public Class FoodPrescription
 		If (mother.IsCertifiedAsOfThisDate(AsOfThisDate) = False) Then
 			Return False
 		End If
-		If (MotherCertification.ctWICCategoryID <> 2) Then			   'B
+		If (MotherCertification.ctWICCategoryID <> WicCategory.B) Then			   'B
 			Return False
 		End If
 		Dim deliveryDate As Date
@@ -322,7 +322,7 @@ Public Class FoodPrescription
 			Return False
 		End If
 		If (MotherFoodPrescription IsNot Nothing) Then
-			If ((MotherFoodPrescription.FoodClassification.ctFormulaGivenAmountID = 4) AndAlso (deliveryDate.AddMonths(6) <= AsOfThisDate)) Then	'4 formula amount given 2 or less quantity
+			If ((MotherFoodPrescription.FoodClassification.ctFormulaGivenAmountID = FormulaGivenAmountEnum.PartiallyBreastfedMoreThan50) AndAlso (deliveryDate.AddMonths(6) <= AsOfThisDate)) Then	'4 formula amount given 2 or less quantity
 				Return True
 			End If
 		End If
@@ -422,7 +422,7 @@ Public Class FoodPrescription
 					Dim NewFormulaItem As Food = (From _food As Food In m_DefaultRx Where _food.GetFoodSubcategory().IsFormula() Select _food).FirstOrDefault()
 					If (NewFormulaItem IsNot Nothing) Then
 						Dim calc As New FoodClassificationCalculation(Me.Individual, m_IndividualsCertification, Me.PrescriptionDate)
-						If (fc.ctFormulaGivenAmountID = 5) Then 'the infant gets more than 2.5 cans
+						If (fc.ctFormulaGivenAmountID = FormulaGivenAmountEnum.FullyFormulaFed) Then 'the infant gets more than 2.5 cans
 							NewFormulaItem.InitialQuantity = CType(calc.DetermineNumberOfOuncesOfFormulaAMonthBasedOnAmountReportedOnMostRecentBFContact(Me.Individual.ID, False), Decimal)
 							' This is capped at the maximum. For example, 900 reported ounces
 							' against a maximum of 806 gives 806.
