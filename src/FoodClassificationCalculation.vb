@@ -784,12 +784,12 @@ Partial Public Class FoodClassificationCalculation
                         'FORCE RESET FOR ANY PRENATAL THAT ISN'T CURRENTLY BF. FIXED FOR FUTURE COMPLICATION PROBLEMS.
                         m_FormulaGivenAmount = FormulaGivenAmountEnum.NotApplicable
                         If IsNothing(IndividualsCertification) = False Then
-                            Dim mthyPregnancy As Pregnancy = IndividualsCertification.Pregnancy
-                            If mthyPregnancy IsNot Nothing AndAlso
-                               mthyPregnancy.InfantFetusCount.HasValue Then
+                            Dim certificationPregnancy As Pregnancy = IndividualsCertification.Pregnancy
+                            If certificationPregnancy IsNot Nothing AndAlso
+                               certificationPregnancy.InfantFetusCount.HasValue Then
                                 ' HasValue was checked, so the lifted comparison has a value. A
                                 ' count of 2 gives True and a count of 1 gives False.
-                                m_MotherOfMultiples = (mthyPregnancy.InfantFetusCount > 1).Value
+                                m_MotherOfMultiples = (certificationPregnancy.InfantFetusCount > 1).Value
                             End If
                         End If
 

@@ -243,11 +243,11 @@ Partial Public Class FoodIssuanceAggregation
 					While BenefitQuantity > 0
 						For index = 0 To FPDetailList.Count - 1
 							'Get FPDetail
-							Dim jj = FPDetailList(index)
+							Dim fpDetailEntry = FPDetailList(index)
 							'Check to see if FPDetail field has a value and is greater than the value of the corresponding FPD in the SelectedList
-							Dim SelectedParticipant = AggregatedSelectedEBTBalance.Where(Function(_Q) _Q.IndividualID = jj._IndividualID).FirstOrDefault
+							Dim SelectedParticipant = AggregatedSelectedEBTBalance.Where(Function(_Q) _Q.IndividualID = fpDetailEntry._IndividualID).FirstOrDefault
 							If SelectedParticipant IsNot Nothing Then
-								If (jj._FPDetail.Quantity > SelectedParticipant.Quantity) Then
+								If (fpDetailEntry._FPDetail.Quantity > SelectedParticipant.Quantity) Then
 									If BenefitQuantity - conversionFactor >= 0 Then
 										SelectedParticipant.Quantity += conversionFactor
 										BenefitQuantity -= conversionFactor
@@ -258,18 +258,18 @@ Partial Public Class FoodIssuanceAggregation
 										BenefitQuantity = 0
 									End If
 								Else
-									If Not SelectedIndividualIDsWithEBTBalance.Contains(jj._IndividualID) Then
-										SelectedIndividualIDsWithEBTBalance.Add(jj._IndividualID)
+									If Not SelectedIndividualIDsWithEBTBalance.Contains(fpDetailEntry._IndividualID) Then
+										SelectedIndividualIDsWithEBTBalance.Add(fpDetailEntry._IndividualID)
 									End If
 								End If
 							Else
-								Dim NewParticipant = AggregatedNewEBTBalance.Where(Function(_O) _O.IndividualID = jj._IndividualID).FirstOrDefault
+								Dim NewParticipant = AggregatedNewEBTBalance.Where(Function(_O) _O.IndividualID = fpDetailEntry._IndividualID).FirstOrDefault
 								If NewParticipant Is Nothing Then
 									' Throws if a matched individual is in neither list,
 									' instead of looping with no way to record progress.
 									Throw New System.Exception("Avoid Infinite Loop, for some reason couldn't match to a Participant.")
 								End If
-								If jj._FPDetail.Quantity > NewParticipant.Quantity Then
+								If fpDetailEntry._FPDetail.Quantity > NewParticipant.Quantity Then
 
 									If BenefitQuantity - conversionFactor >= 0 Then
 										NewParticipant.Quantity += conversionFactor
@@ -278,8 +278,8 @@ Partial Public Class FoodIssuanceAggregation
 										BenefitQuantity = 0
 									End If
 								Else
-									If Not SelectedIndividualIDsWithEBTBalance.Contains(jj._IndividualID) Then
-										SelectedIndividualIDsWithEBTBalance.Add(jj._IndividualID)
+									If Not SelectedIndividualIDsWithEBTBalance.Contains(fpDetailEntry._IndividualID) Then
+										SelectedIndividualIDsWithEBTBalance.Add(fpDetailEntry._IndividualID)
 									End If
 								End If
 							End If

@@ -569,10 +569,10 @@ Public Class FoodPrescription
 		'Reset the ID on the details for new food prescription objects
 		If (m_FoodPrescriptionDetails IsNot Nothing) Then
 			For Each fsd In m_FoodPrescriptionDetails
-				Dim barTargetID As Integer = fsd.FoodSubcategoryID
+				Dim detailSubcategoryID As Integer = fsd.FoodSubcategoryID
 				' Saved IDs are matched by subcategory. Two details with the same subcategory both
 				' get the first ID, and a detail with no match gets 0.
-				fsd.ID = (From _D As FoodPrescriptionDetailSaveResultObject In Result.Details Where _D.SubcategoryID = barTargetID Select _D.DetailID).FirstOrDefault()
+				fsd.ID = (From _D As FoodPrescriptionDetailSaveResultObject In Result.Details Where _D.SubcategoryID = detailSubcategoryID Select _D.DetailID).FirstOrDefault()
 				fsd.FoodPrescriptionID = Result.PrescriptionID
 
 				'Change the fsd.Food.FoodSubcategoryID back to the subcategory, Go through The Food Category Items, Find the Subcategory ID whatever it is, whatever BrowseItems Option box it
@@ -580,9 +580,9 @@ Public Class FoodPrescription
 				If (fsd.IsAlternateSelected = True) OrElse (fsd.IsOrOptionSelected = True) Then
 					Dim SubcategoryID As Integer
 					If (fsd.IsAlternateSelected = True) Then
-						SubcategoryID = FoodPrescriptionDetail.DetermineCorrectedFoodSubcategoryIDBasedOnAlternate(barTargetID)
+						SubcategoryID = FoodPrescriptionDetail.DetermineCorrectedFoodSubcategoryIDBasedOnAlternate(detailSubcategoryID)
 					Else
-						SubcategoryID = FoodPrescriptionDetail.DetermineCorrectedFoodSubcategoryIDBasedOnOrOption(barTargetID)
+						SubcategoryID = FoodPrescriptionDetail.DetermineCorrectedFoodSubcategoryIDBasedOnOrOption(detailSubcategoryID)
 					End If
 					Dim FoundInFood As IList(Of FoodSubcategory) = fsd.FoodSubcategory.FoodCategory.FoodSubcategories
 					Dim newSubcategory As FoodSubcategory = (From _fs As FoodSubcategory In FoundInFood Where _fs.ID = SubcategoryID).FirstOrDefault()

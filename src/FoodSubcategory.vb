@@ -71,8 +71,8 @@ Public Property ShortDescription As String
         End Get
         Set(value As Decimal?)
             ' Nothing becomes 0, which the getter reports back as Nothing.
-            Dim intValue As Decimal = If(value.HasValue, value.Value, 0)
-            FoodDistributionRuleMaximumQuantityPerFI.MaximumQuantityPerFI.MaximumQuantity = intValue
+            Dim maximumQuantity As Decimal = If(value.HasValue, value.Value, 0)
+            FoodDistributionRuleMaximumQuantityPerFI.MaximumQuantityPerFI.MaximumQuantity = maximumQuantity
 
         End Set
 

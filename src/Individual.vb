@@ -1143,34 +1143,34 @@ Public MustInherit Class Individual
     ''' <returns>The certification status name as string.</returns>
     ''' <remarks></remarks>
     Public Shared Function GetWICStatusName(ByVal Status As String) As String
-        Dim WIS As String = Nothing
+        Dim StatusName As String = Nothing
         ' Matching is exact and case-sensitive, and "X" and "X1" are separate codes. Nothing
         ' or any unlisted code returns Nothing.
         Select Case Status
             Case "N"
-                WIS = "Applicant"
+                StatusName = "Applicant"
             Case "A"
-                WIS = "Active/Certified"
+                StatusName = "Active/Certified"
             Case "T"
-                WIS = "Certification Terminated"
+                StatusName = "Certification Terminated"
             Case "E"
-                WIS = "Enrolled (Certified but not receiving benefits)"
+                StatusName = "Enrolled (Certified but not receiving benefits)"
             Case "X"
-                WIS = "Certification Expired"
+                StatusName = "Certification Expired"
             Case "I"
-                WIS = "Application Ineligible"
+                StatusName = "Application Ineligible"
             Case "D"
-                WIS = "Deceased"
+                StatusName = "Deceased"
             Case "W"
-                WIS = "On Waitlist"
+                StatusName = "On Waitlist"
             Case "X1"
-                WIS = "Application Expired"
+                StatusName = "Application Expired"
             Case "DQ"
-                WIS = "Disqualified"
+                StatusName = "Disqualified"
             Case Else
         End Select
 
-        Return WIS
+        Return StatusName
     End Function
 
 #End Region
