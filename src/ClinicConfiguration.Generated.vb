@@ -80,8 +80,7 @@ Partial Public Class ClinicConfiguration
 	End Function
 
 	Public Shared Function GetClinicConfiguration(ClinicID As Integer) As ClinicConfiguration
-		Dim m_clinicconfig As ClinicConfiguration = Cache.Retrieve(Of ClinicConfiguration)(ClinicID)
-		Return m_clinicconfig
+		Return Cache.Retrieve(Of ClinicConfiguration)(ClinicID)
 	End Function
 
 #End If

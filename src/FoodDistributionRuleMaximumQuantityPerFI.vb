@@ -110,8 +110,7 @@ Public Class FoodDistributionRuleMaximumQuantityPerFI
             MaxID = MaxQuantity.ID
         End If
         Dim ds As IFoodDataService = DataServicesFactory.GetFoodDataService()
-        Dim rslt = ds.AddOrGetFoodDistributionRuleMaximumQuantityPerFI(foodDistributionRule.ID, MaxID)
-        Return rslt
+        Return ds.AddOrGetFoodDistributionRuleMaximumQuantityPerFI(foodDistributionRule.ID, MaxID)
     End Function
 
     Public Shared Function GetFoodDistributionRuleMaximumQuantityPerFI(ByVal ID As Integer) As FoodDistributionRuleMaximumQuantityPerFI

@@ -171,8 +171,7 @@ Partial Public Class FoodInstrumentIssuanceHelper
     ''' </summary>
     Public Property IssuanceFrequency As Lookup.IssuanceFrequency
         Get
-            Dim cfol = (From _Item In Configuration.Current.IssuanceFrequency Select _Item Where _Item.ID = m_FoodInstrumentIssuance.IssuanceFrequency.ID).FirstOrDefault
-            Return cfol
+            Return (From _Item In Configuration.Current.IssuanceFrequency Select _Item Where _Item.ID = m_FoodInstrumentIssuance.IssuanceFrequency.ID).FirstOrDefault
         End Get
         Set(ByVal value As Lookup.IssuanceFrequency)
             m_FoodInstrumentIssuance.IssuanceFrequency = value
