@@ -255,13 +255,13 @@ Public Class AutomatedProcessingTask
     ''' </summary>
     Public ReadOnly Property TaskName As String
         Get
-            Dim m_Name As String = Lookup.AutomatedProcessingType.GetByID(m_AutomatedProcessingTypeID).Name
+            Dim displayName As String = Lookup.AutomatedProcessingType.GetByID(m_AutomatedProcessingTypeID).Name
             ' Only the first mapping for this task is used.
             Dim suppXProc As FormulaSupplierToAutomatedProcess = FormulaSupplierToAutomatedProcess.GetFirstByProcessID(ID)
             If suppXProc IsNot Nothing Then
-                m_Name = String.Concat(m_Name, " - ", FormulaSupplier.GetFormulaSupplierByID(suppXProc.FormulaSupplierID).Name)
+                displayName = String.Concat(displayName, " - ", FormulaSupplier.GetFormulaSupplierByID(suppXProc.FormulaSupplierID).Name)
             End If
-            Return m_Name
+            Return displayName
         End Get
     End Property
 

@@ -71,12 +71,12 @@ Partial Public Class ClinicConfiguration
 
 #If Not Silverlight Then
 	Public Shared Function GetCurrentClinicConfiguration() As ClinicConfiguration
-		Dim m_clinicconfig As ClinicConfiguration = Nothing
+		Dim clinicConfig As ClinicConfiguration = Nothing
 		' With no current clinic, returns Nothing without consulting the cache.
 		If Clinic.Current IsNot Nothing Then
-			m_clinicconfig = Cache.Retrieve(Of ClinicConfiguration)(Clinic.Current.ID)
+			clinicConfig = Cache.Retrieve(Of ClinicConfiguration)(Clinic.Current.ID)
 		End If
-		Return m_clinicconfig
+		Return clinicConfig
 	End Function
 
 	Public Shared Function GetClinicConfiguration(ClinicID As Integer) As ClinicConfiguration

@@ -292,8 +292,8 @@ Public Class Investigation
 	''' loads by the given ID, like the shared GetInvestigation.
 	''' </summary>
 	Public Function GetInvestigationVisitByID(ByRef InvestigationID As Integer) As Investigation
-		Dim m_VendorDataservice As IVendorDataService = DataServicesFactory.GetVendorDataservice
-		Dim Investigation As Investigation = m_VendorDataservice.GetInvestigation(InvestigationID)
+		Dim vendorDataService As IVendorDataService = DataServicesFactory.GetVendorDataservice
+		Dim Investigation As Investigation = vendorDataService.GetInvestigation(InvestigationID)
 		Return Investigation
 	End Function
 
@@ -346,8 +346,8 @@ Public Class Investigation
 		'Output  : Investigation 
 		'Date    : 2020-09-25
 
-		Dim m_VendorDataservice As IVendorDataService = DataServicesFactory.GetVendorDataservice
-		Dim Investigation As Investigation = m_VendorDataservice.GetInvestigationByComplianceBuy(ComplianceBuyID)
+		Dim vendorDataService As IVendorDataService = DataServicesFactory.GetVendorDataservice
+		Dim Investigation As Investigation = vendorDataService.GetInvestigationByComplianceBuy(ComplianceBuyID)
 
 		Return Investigation
 
@@ -358,8 +358,8 @@ Public Class Investigation
 		'Output  : Investigation 
 		'Date    : 2020-09-25
 
-		Dim m_VendorDataservice As IVendorDataService = DataServicesFactory.GetVendorDataservice
-		Dim Investigation As Investigation = m_VendorDataservice.GetInvestigationByInventoryAudit(InventoryAuditID)
+		Dim vendorDataService As IVendorDataService = DataServicesFactory.GetVendorDataservice
+		Dim Investigation As Investigation = vendorDataService.GetInvestigationByInventoryAudit(InventoryAuditID)
 
 		Return Investigation
 
@@ -371,18 +371,18 @@ Public Class Investigation
 	''' <returns>List(Of InvestigationPerson)</returns>
 	''' <remarks></remarks>
 	Public Shared Function GetInvestigators() As List(Of InvestigationPerson)
-		Dim m_VendorDataservice As IVendorDataService = DataServicesFactory.GetVendorDataservice
-		GetInvestigators = m_VendorDataservice.GetInvestigators()
+		Dim vendorDataService As IVendorDataService = DataServicesFactory.GetVendorDataservice
+		GetInvestigators = vendorDataService.GetInvestigators()
 	End Function
 
 	Public Shared Sub DeleteVendorInvestigationAction(InvestigationID As Integer, InvestigationAction As InvestigationAction)
-		Dim m_VendorDataservice As IVendorDataService = DataServicesFactory.GetVendorDataservice
-		m_VendorDataservice.DeleteVendorInvestigationAction(InvestigationID, InvestigationAction)
+		Dim vendorDataService As IVendorDataService = DataServicesFactory.GetVendorDataservice
+		vendorDataService.DeleteVendorInvestigationAction(InvestigationID, InvestigationAction)
 	End Sub
 
 	Public Shared Function GetInvestigations(ByVal VendorID As Integer) As List(Of Investigation)
-		Dim m_VendorDataservice As IVendorDataService = DataServicesFactory.GetVendorDataservice
-		GetInvestigations = m_VendorDataservice.GetInvestigations(VendorID)
+		Dim vendorDataService As IVendorDataService = DataServicesFactory.GetVendorDataservice
+		GetInvestigations = vendorDataService.GetInvestigations(VendorID)
 	End Function
 
 	Public Shared Function GetOpenInvestigations(ByVal VendorID As Integer) As List(Of Investigation)
@@ -394,8 +394,8 @@ Public Class Investigation
 		'Input   : InvestigationID
 		'Output  : Investigation 
 		'Date    : 2020-09-23
-		Dim m_VendorDataservice As IVendorDataService = DataServicesFactory.GetVendorDataservice
-		Dim Investigation As Investigation = m_VendorDataservice.GetInvestigation(InvestigationID)
+		Dim vendorDataService As IVendorDataService = DataServicesFactory.GetVendorDataservice
+		Dim Investigation As Investigation = vendorDataService.GetInvestigation(InvestigationID)
 		Return Investigation
 	End Function
 
@@ -412,10 +412,10 @@ Public Class Investigation
 		'Input   : VendorID
 		'Output  : Investigation 
 		'Date    : 2020-09-23
-		Dim m_VendorDataservice As IVendorDataService = DataServicesFactory.GetVendorDataservice
+		Dim vendorDataService As IVendorDataService = DataServicesFactory.GetVendorDataservice
 		' Every investigation of the vendor is loaded, then the chosen one is loaded again by
 		' its ID.
-		Dim Investigations As List(Of Investigation) = m_VendorDataservice.GetInvestigations(VendorID)
+		Dim Investigations As List(Of Investigation) = vendorDataService.GetInvestigations(VendorID)
 		Dim InvestigationID As Integer
 		If Investigations.Count > 0 Then
 			' Open means ClosedDate is Nothing; lkInvestigationStatusID is not consulted.
@@ -430,7 +430,7 @@ Public Class Investigation
 			' case. The method then returns Nothing, as it does for a vendor with no
 			' investigations.
 			If (InvestigationID > 0) Then
-				Dim Investigation As Investigation = m_VendorDataservice.GetInvestigation(InvestigationID)
+				Dim Investigation As Investigation = vendorDataService.GetInvestigation(InvestigationID)
 				Return Investigation
 			End If
 		End If
@@ -445,15 +445,15 @@ Public Class Investigation
 	''' <param name="ScannedDocument"></param>
 	''' <remarks></remarks>
 	Public Shared Sub SaveScannedFileInformation(ByVal ScannedDocument As InvestigationToScannedDocument)
-		Dim m_VendorDataservice As IVendorDataService = DataServicesFactory.GetVendorDataservice
-		m_VendorDataservice.SaveInvestigationScannedFileInformation(ScannedDocument)
+		Dim vendorDataService As IVendorDataService = DataServicesFactory.GetVendorDataservice
+		vendorDataService.SaveInvestigationScannedFileInformation(ScannedDocument)
 	End Sub
 
 #End Region
 
 	Public Shared Function IsInvestigationClosed(ByVal _InvestigationID As Integer) As Boolean
-		Dim m_VendorDataservice As IVendorDataService = DataServicesFactory.GetVendorDataservice
-		IsInvestigationClosed = m_VendorDataservice.IsInvestigationClosed(_InvestigationID)
+		Dim vendorDataService As IVendorDataService = DataServicesFactory.GetVendorDataservice
+		IsInvestigationClosed = vendorDataService.IsInvestigationClosed(_InvestigationID)
 	End Function
 
 	Public Shared Function GetAppUsersAppPermission(ByVal AppPermissionCode As Integer) As List(Of AppUser)
