@@ -37,8 +37,8 @@ Public Class FamilyAggregationHelper
     ''' <summary>
     ''' The prepared instruments must be set before the headers and Initialize read them, and
     ''' Initialize must build FoodIssuanceMembers before aggregation and selection use them.
-    ''' PreparedFoodInstruments must hold at least one instrument, because Initialize reads the
-    ''' first one.
+    ''' PreparedFoodInstruments and ParticipationMonths must each hold at least one entry, because
+    ''' Initialize reads the first of each.
     ''' </summary>
     Public Sub New(ByVal FoodIssuanceMembers As IList(Of FoodInstrumentIssuance), _
                             ByVal PreparedFoodInstruments As IList(Of PrepareFoodInstument), _
@@ -74,7 +74,9 @@ Public Class FamilyAggregationHelper
     Private m_AutoBenefitsIssuanceFrequency As Integer
 
     ''' <summary>
-    ''' If in EFIT and the Family Issuance History has no issuance to current first month or second month
+    ''' Set at construction when every certified member has issuance in the first participation month,
+    ''' the family was not issued today and the first month's LDTU, less NumberOfDaysPriorToFDTS, is
+    ''' before today. Issuance then covers months 1 to 3 instead of 0 to 2.
     ''' </summary>
     Public Property AllowFourthMonthOfIssuance As Boolean
         Get
@@ -622,7 +624,7 @@ Public Class FamilyAggregationHelper
         ' Going through the property setter recomputes the start and end month indexes, which
         ' AddFoodPrescriptions (EndIssuanceMonthIndex) and the per-woman loop (start index) read
         ' below.
-        AllowFourthMonthOfIssuance = False
+        AllowFourthMonthOfIssuance = AllCertifiedFamilyMembersIssuedToInMonth1(FoodIssuanceMembers, Participations, ParticipationMonths)
 
 
         If HasThisFamilyBeenIssuedToToday(Participations) Then

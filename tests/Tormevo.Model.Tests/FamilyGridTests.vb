@@ -132,6 +132,25 @@ Public Class FamilyGridTests
         Assert.Equal("09=2", Quantities(grid.PreparedFoodInstruments(3)))
     End Sub
 
+    ' Once the first month has run out, a family whose certified members all had it (not today) is allowed the fourth month
+    <Fact>
+    Public Sub AFamilyIssuedTheFirstMonthIsAllowedAFourthMonthOnceThatMonthHasRunOut()
+        Dim prepared As List(Of PrepareFoodInstument) = Nothing
+        Dim months = Months2096(prepared)
+        Dim rxs As New List(Of Tuple(Of Date, FoodPrescription))
+        Dim dana = GridChild(61041, prepared, rxs, Tuple.Create(MakeSubcat("09"), 2D))
+        ' The first FI ran out long ago (its month is configured for the headers).
+        prepared(0).LDTU = #1/31/2001#
+        If Not Configuration.Current.ParticipationMonths.Any(Function(m) m.Year = 2001 AndAlso m.Month = 1) Then Configuration.Current.ParticipationMonths.Add(New ParticipationMonth With {.Year = 2001, .Month = 1})
+        Dim issued As New Participation With {.IndividualID = 61041, .OperationalParticipationMonthID = months(0).ID, .CreatedDate = #1/2/2001#}
+
+        Dim grid As New FamilyAggregationHelper(New List(Of FoodInstrumentIssuance) From {dana}, prepared,
+            New List(Of Participation) From {issued}, New List(Of DelayedSignatureParticipation), months, rxs)
+
+        Assert.True(grid.AllowFourthMonthOfIssuance)
+        Assert.Equal({1, 3}, {grid.StartIssuanceMonthIndex, grid.EndIssuanceMonthIndex})
+    End Sub
+
     ''' <summary>The configured name of a formula given amount, added to the configuration when missing.</summary>
     Private Shared Function FormulaAmountName(id As Integer) As String
         Dim amount = Configuration.Current.FormulaGivenAmount.FirstOrDefault(Function(a) a.ID = id)
