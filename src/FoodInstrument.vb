@@ -319,8 +319,7 @@ Public Property MockParticipantID() As Nullable(Of Integer)
         If FoodInstrumentList.Count = 1 Then
             Return FoodInstrumentList(0).SerialNumber.ToString()
         End If
-        ' From here on the list must hold at least one instrument, because the last step reads
-        ' FoodInstruments(i - 1).
+        ' An empty list gives an empty string.
         FoodInstruments = (From _fI As FoodInstrument In FoodInstrumentList _
                             Order By _fI.SerialNumber).ToList()
         FINumberString = ""
@@ -337,7 +336,7 @@ Public Property MockParticipantID() As Nullable(Of Integer)
 
             i += 1
         Loop
-        FINumberString = FINumberString & FoodInstruments(i - 1).SerialNumber.ToString()
+        If i > 0 Then FINumberString = FINumberString & FoodInstruments(i - 1).SerialNumber.ToString()
         Return FINumberString
     End Function
 

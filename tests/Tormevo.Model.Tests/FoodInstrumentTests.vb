@@ -18,6 +18,11 @@ Public Class FoodInstrumentTests
     End Sub
 
     <Fact>
+    Public Sub AnEmptyListGivesAnEmptyFINumberString()
+        Assert.Equal("", FoodInstrument.CreateFINumberString(New List(Of FoodInstrument)))
+    End Sub
+
+    <Fact>
     Public Sub RemainingBenefitsAfterATransfer()
         Dim current = FI(0, 1)
         current.FoodInstrumentDetails.AddRange({Detail(5, 4), Detail(6, 2), Detail(7, 3, True)})
