@@ -709,13 +709,13 @@ Public Class CacheFramework
         Thread.Sleep(m_CleanupIntervalInSeconds.Value * 1000)
         Dim DeadItemsBag As New ConcurrentBag(Of Tuple(Of Type, Integer))
         Try
-            Dim Groups = From _Group In m_MemoryCacheWithID
+            Dim Groups = From _Group In m_MemoryCacheListsWithID
                          Let Type = _Group.Key.Item1
                          Group _Group By Type Into g = Group
                          Select g, Type
             Groups.AsParallel() _
                   .ForAll(Sub(Group)
-                              Dim CachingConfigurationItem As CacheConfigurationItem = GetCachingConfigurationItem(Group.Type)
+                              Dim CachingConfigurationItem As CacheConfigurationListItem = GetCachingConfigurationListItem(Group.Type)
                               If Group.g.Count > CachingConfigurationItem.MaximumItemCount Then _
                                    Group.g.OrderByDescending(Function(_Item) _Item.Value.CacheTime) _
                                           .Skip(CachingConfigurationItem.MaximumItemCount) _
