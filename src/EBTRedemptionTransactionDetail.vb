@@ -105,10 +105,13 @@ Partial Public Class EBTRedemptionTransactionDetail
 			Return m_UpcID
 		End Get
 		Set(value As Integer)
-			' Only the cached UPC text is reset here. The cached model, code and description keep
-			' whatever they held before.
+			' The cached model, text, code and description are reset so the next reads load the
+			' UPC for the new ID.
 			m_UpcID = value
+			m_UPCModel = Nothing
 			m_UPC = Nothing
+			m_UPCCode = Nothing
+			m_UPCDescription = Nothing
 		End Set
 	End Property
 
@@ -152,11 +155,12 @@ Partial Public Class EBTRedemptionTransactionDetail
 			Return m_UPCModel
 		End Get
 		Set(value As UPC)
-			' Clears the cached text and code so they are taken from the new model.
-			' m_UPCDescription is not cleared. Assigning Nothing leaves UPCID unchanged.
+			' Clears the cached text, code and description so they are taken from the new model.
+			' Assigning Nothing leaves UPCID unchanged.
 			m_UPCModel = value
 			m_UPC = Nothing
 			m_UPCCode = Nothing
+			m_UPCDescription = Nothing
 			If m_UPCModel IsNot Nothing Then
 				m_UpcID = m_UPCModel.ID
 			End If

@@ -140,6 +140,18 @@ Public Class EbtTests
     End Sub
 
     <Fact>
+    Public Sub RedemptionDetailGivenANewUpcIDReadsThatUpc()
+        DataServices.InMemoryDataService.Keep(New UPC With {.ID = 8811, .Code = "0881100000", .Description = "Whole milk 1 gal"},
+                                              New UPC With {.ID = 8812, .Code = "0881200000", .Description = "Eggs 1 dozen"})
+        Dim detail As New EBTRedemptionTransactionDetail With {.UPCID = 8811}
+        Assert.Equal("Whole milk 1 gal", detail.UPCDescription)
+        detail.UPCID = 8812
+        Assert.Equal("Eggs 1 dozen", detail.UPC)
+        Assert.Equal("0881200000", detail.UPCCode)
+        Assert.Equal("Eggs 1 dozen", detail.UPCDescription)
+    End Sub
+
+    <Fact>
     Public Sub RedemptionDiscrepancyIsDescribedByItsType()
         Dim purchase = #5/4/2024 9:30:00 PM#
         Dim transaction As New EBTRedemptionTransaction With {.VendorTransactionDateTime = purchase, .EBTUniqueTransactionID = "D28-77"}
