@@ -402,12 +402,13 @@ Public Module EF6Extensions
 	End Function
 
 	<Extension()>
-	Public Sub WithNoTracking(ByVal query As IQueryable)
+	Public Function WithNoTracking(ByVal query As IQueryable) As IQueryable
 		Dim dbQuery = TryCast(query, DbQuery)
 		If dbQuery IsNot Nothing Then
-			dbQuery.AsNoTracking()
+			Return dbQuery.AsNoTracking()
 		End If
-	End Sub
+		Return query
+	End Function
 
 	<Extension()>
 	Public Sub ClearChangeTracking(ByVal dbo As ContextBase)
