@@ -1159,7 +1159,7 @@ Partial Public Class Clinic
     End Function
 
     Public Shared Function GetClinicsAppointmentsCountByIndividuals(ByVal CurrentMonthToDate As Boolean, ByVal Year As FiscalYear, ByVal Month As Integer, ByVal ShowForAllMonths As Boolean, ByVal ModelClinicID As Integer) As List(Of Tuple(Of String, Integer, Integer?))
-        Return DataServicesFactory.GetSecurityDataservice.GetClinicsAppointmentsCountByFamilies(CurrentMonthToDate, Year, Month, ShowForAllMonths, ModelClinicID)
+        Return DataServicesFactory.GetSecurityDataservice.GetClinicsAppointmentsCountByIndividuals(CurrentMonthToDate, Year, Month, ShowForAllMonths, ModelClinicID)
     End Function
 
     Public Shared Function GetClinicTotalCertificationsAverageLocalAgencyStateAgencyCertificationsByReportingPeriod(ByVal CurrentMonthToDate As Boolean, ByVal Year As FiscalYear, ByVal Month As Integer, ByVal ShowForAllMonths As Boolean, ByVal ModelClinicID As Integer) As Tuple(Of List(Of Tuple(Of Integer, Integer)), Double, Double)

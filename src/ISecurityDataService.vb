@@ -652,6 +652,9 @@ Public Interface ISecurityDataService
     Function GetClinicsAppointmentsCountByFamilies(CurrentMonthToDate As Boolean, Year As FiscalYear, Month As Integer, ShowForAllMonths As Boolean, ModelClinicID As Integer) As List(Of Tuple(Of String, Integer, Integer?))
 
     <OperationContract()>
+    Function GetClinicsAppointmentsCountByIndividuals(CurrentMonthToDate As Boolean, Year As FiscalYear, Month As Integer, ShowForAllMonths As Boolean, ModelClinicID As Integer) As List(Of Tuple(Of String, Integer, Integer?))
+
+    <OperationContract()>
     Function GetClinicsAppointmentsCountByReportingPeriod(CurrentMonthToDate As Boolean, Year As FiscalYear, Month As Integer, ShowForAllMonths As Boolean, ModelClinicID As Integer) As List(Of Tuple(Of Integer, Integer, Integer?))
 
     <OperationContract()>
