@@ -23,7 +23,7 @@ Public Property PaidQuantity As Decimal
 
 Private m_UpcID As Integer
 ''' <summary>
-''' Changing the ID clears the cached UPC text, so the next UPC read loads it for the new
+''' Changing the ID clears the cached UPC model and texts, so the next reads load them for the new
 ''' ID.
 ''' </summary>
 <DataMember()>
@@ -36,6 +36,7 @@ m_UpcID = value
 m_UPCModel = Nothing
 m_UPC = Nothing
 m_UPCCode = Nothing
+m_UPCDescription = Nothing
 End Set
 End Property
 
@@ -92,11 +93,12 @@ End If
 Return m_UPCModel
 End Get
 Set(value As UPC)
-' The text caches are cleared so UPC and UPCCode reload from the new model.
+' The text caches are cleared so UPC, UPCCode and UPCDescription reload from the new model.
 ' Assigning Nothing leaves the stored ID unchanged.
 m_UPCModel = value
 m_UPC = Nothing
 m_UPCCode = Nothing
+m_UPCDescription = Nothing
 
 If m_UPCModel IsNot Nothing Then
 	m_UpcID = m_UPCModel.ID

@@ -149,6 +149,10 @@ Public Class EbtTests
         Assert.Equal("Eggs 1 dozen", detail.UPC)
         Assert.Equal("0881200000", detail.UPCCode)
         Assert.Equal("Eggs 1 dozen", detail.UPCDescription)
+        Dim marketDetail As New FarmersMarketEBTRedemptionTransactionDetail With {.UPCID = 8811}
+        Assert.Equal("Whole milk 1 gal", marketDetail.UPCDescription)
+        marketDetail.UPCID = 8812
+        Assert.Equal("Eggs 1 dozen", marketDetail.UPCDescription)
     End Sub
 
     <Fact>
