@@ -78,7 +78,7 @@ Partial Public Class SSO
 
         Try
             ReturnedBytes = TripleDES.DecryptToByteArray(SSOPasskey, "")
-            DeserializedObject = Binary.Deserialize(ReturnedBytes)
+            DeserializedObject = Binary.Deserialize(ReturnedBytes, New PasskeyBinder)
             MySSO = DirectCast(DeserializedObject, SSO)
 
             Me.UserName = MySSO.UserName
@@ -91,5 +91,19 @@ Partial Public Class SSO
             Return False
         End Try
     End Function
+
+    ''' <summary>
+    ''' Lets a pass key build only an SSO; AppUser is the declared type of ModelBase's user
+    ''' fields. Any other type is refused before an object of it is made.
+    ''' </summary>
+    Private Class PasskeyBinder
+        Inherits SerializationBinder
+
+        Public Overrides Function BindToType(assemblyName As String, typeName As String) As Type
+            If typeName = GetType(SSO).FullName Then Return GetType(SSO)
+            If typeName = GetType(AppUser).FullName Then Return GetType(AppUser)
+            Throw New SerializationException(typeName)
+        End Function
+    End Class
 
 End Class
