@@ -36,8 +36,9 @@ Partial Public Class AutomatedProcessing
             'check for customized classes
             Dim customProcess = CType(process.AutomatedProcessingTypeID, AutomatedProcessingType)
             ' Types with a delegate are handled here and skipped past the Select Case below. A
-            ' type listed in both places only ever runs its delegate.
-            Dim pDelegate = GetAutomatedProcessDelegate(customProcess)
+            ' type listed in both places only ever runs its delegate. A background task takes its
+            ' delegate from its own instance, so the ProcessId it reads is not that of a later task.
+            Dim pDelegate = If(process.IsMultithreadingUtilized, New AutomatedProcessing(Log) With {.ProcessId = process.ID}, Me).GetAutomatedProcessDelegate(customProcess)
             If pDelegate IsNot Nothing Then
                 ' The lambda turns the ExecuteTaskDelegate into the Func(Of Boolean) that
                 ' ExecuteAutomatedProcessingTask expects.
@@ -127,7 +128,8 @@ Partial Public Class AutomatedProcessing
         process.LastExecutionDate = executionTime
         process.Save()
         ' GenerateAndUploadRebateFile reads ProcessId to find its formula supplier, so it must
-        ' be set before performTask is invoked.
+        ' be set before performTask is invoked. A background task reads the ProcessId of its
+        ' own instance instead, as this one changes with the next task.
         ProcessId = process.ID
         If process.IsMultithreadingUtilized Then
             ' A background task's result is never returned to the caller. Its failure only
