@@ -139,7 +139,7 @@ Public Property VendorWicId As String
         If FarmersMarketVendorID > 0 Then
             Dim vendor As FarmersMarketVendor = FarmersMarketVendor.GetFarmersMarketVendorbyID(FarmersMarketVendorID)
             If vendor IsNot Nothing Then
-                VendorWicId = ""
+                VendorWicId = vendor.Stamp
                 m_VendorName = vendor.Name
             End If
         End If

@@ -115,6 +115,16 @@ Public Class FarmersMarketTests
     End Sub
 
     <Fact>
+    Public Sub EbtTransactionShowsItsVendorsWicID()
+        Dim vendor As New FarmersMarketVendor With {.Name = "LM Hillside Farm", .Stamp = "4417"}
+        DataServices.InMemoryDataService.Keep(vendor)
+
+        Dim transaction As New FarmersMarketEBTRedemptionTransaction With {.FarmersMarketVendorID = vendor.ID}
+
+        Assert.Equal("4417", transaction.VendorWicIdForDisplay)
+    End Sub
+
+    <Fact>
     Public Sub EbaNumberIsSavedAndFoundByFamily()
         Assert.True(FarmersMarketEBANumber.SaveFarmersMarketEBANumber(New FarmersMarketEBANumber(882290, Nothing, "LM-EBA-1")))
 
