@@ -147,11 +147,14 @@ Public Class PeerGroupAssignment
             Return _PeerGroup
         End Get
         Set(value As PeerGroup)
-            ' Only the reference is stored. PeerGroupID keeps its old value, and the group's
-            ' collections are not touched.
+            ' A new group's ID is copied into PeerGroupID; setting Nothing leaves PeerGroupID
+            ' unchanged. The group's collections are not touched.
             If Not ReferenceEquals(_PeerGroup, value) Then
                 Dim previousValue As PeerGroup = _PeerGroup
                 _PeerGroup = value
+                If value IsNot Nothing Then
+                    Me.PeerGroupID = value.ID
+                End If
             End If
         End Set
     End Property

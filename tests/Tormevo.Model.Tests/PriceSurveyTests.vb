@@ -30,6 +30,13 @@ Public Class PriceSurveyTests
     End Sub
 
     <Fact>
+    Public Sub AnAssignmentGivenAnotherPeerGroupTakesItsID()
+        Dim assignment As New PeerGroupAssignment With {.PeerGroupID = 7540}
+        assignment.PeerGroup = New PeerGroup With {.ID = 7541}
+        Assert.Equal(7541, assignment.PeerGroupID)
+    End Sub
+
+    <Fact>
     Public Sub AnAuthorizationStepIsCompletedOnceWithTheCommentGiven()
         Dim endorse As New VendorAuthorizationStep With {.VendorAuthorizationID = 7507, .SystemDefinedVendorAuthorizationStepID = VendorAuthorization.SystemVendorAuthorizationSteps.Endorse}
         Dim deny As New VendorAuthorizationStep With {.VendorAuthorizationID = 7507, .SystemDefinedVendorAuthorizationStepID = VendorAuthorization.SystemVendorAuthorizationSteps.Deny}
