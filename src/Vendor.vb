@@ -2332,7 +2332,7 @@ Partial Public Class Vendor
                                 .SNAPID = SNAPID, _
                                 .Phone = Phone, _
                                 .Address = Address, _
-                                .OwnerLastName = OwnerLastName, .ContractExpiresInDays = Nothing, .StartRow = 1, _
+                                .OwnerLastName = OwnerLastName, .ContractExpiresInDays = ContractExpiresInDays, .StartRow = 1, _
                                 .Probationable = Probationable, _
                                 .RecordsPerPage = -1} 'If Page Size is less than Zero then GET ALL (NO PAGING) RECORDS.
         Return Vendor.SearchVendors(_searchFilter)
