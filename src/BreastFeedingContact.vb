@@ -260,7 +260,7 @@ Public Class BreastFeedingContact
     Public Shared Function LoadByIndividualAndDate(ByVal IndividualID As Integer, ByVal IsWoman As Boolean, ByVal ContactDate As DateTime, ByVal LinkedChildID As Integer) As BreastFeedingContact
         Dim dataSerivce = DataServicesFactory.GetCertificationDataService
 
-        Return dataSerivce.GetBreastfeedingContactByIndividualAndDate(IndividualID, ContactDate, LinkedChildID)
+        Return dataSerivce.GetBreastfeedingContactByIndividualAndDate(IndividualID, IsWoman, ContactDate, LinkedChildID)
     End Function
 
     Public Shared Function LoadLatestContactByIndividual(ByVal IndividualID As Integer, ByVal LinkedChildID As Integer) As BreastFeedingContact

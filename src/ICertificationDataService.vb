@@ -793,7 +793,7 @@ Public Interface ICertificationDataService
     Function GetBreastfeedingContactsByIndividual(ByVal IndividualID As Integer, ByVal IsWoman As Boolean) As List(Of BreastFeedingContact)
 
     <OperationContract()>
-    Function GetBreastfeedingContactByIndividualAndDate(ByVal IndividualID As Integer, ByVal ContactDate As DateTime, ByVal LinkedChildID As Integer) As BreastFeedingContact
+    Function GetBreastfeedingContactByIndividualAndDate(ByVal IndividualID As Integer, ByVal IsWoman As Boolean, ByVal ContactDate As DateTime, ByVal LinkedChildID As Integer) As BreastFeedingContact
 
     <OperationContract()>
     Function GetLatestBreastfeedingContactByIndividual(ByVal IndividualID As Integer, ByVal LinkedChildID As Integer) As BreastFeedingContact
