@@ -457,7 +457,7 @@ Public Interface IFamilyDataService
     Function GetIndividualsByClinicIDList(ByVal ClinicIDs As List(Of Integer)) As List(Of Individual)
 
     <OperationContract()>
-    Function FindDuplicates(ByVal FirstName As String, ByVal LastName As String, ByVal DateOfBirth As Date, ByVal Address As String, ByVal ZipCode As String, ByVal SSN As String) As List(Of IndividualDuplicateSearchResult)
+    Function FindDuplicates(ByVal FirstName As String, ByVal LastName As String, ByVal MaidenName As String, ByVal DateOfBirth As Date, ByVal Address As String, ByVal ZipCode As String, ByVal SSN As String) As List(Of IndividualDuplicateSearchResult)
 
     <OperationContract()>
     Function GetSearchResults(ByVal IsParentGuardianSearch As Boolean, ByVal IsIndividualSearch As Boolean, ByVal IsCaretakerSearch As Boolean, ByVal IsProxySearch As Boolean,

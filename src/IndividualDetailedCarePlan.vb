@@ -382,6 +382,6 @@ Public Class IndividualDuplicateSearchResult
     '----------------------------------------------------------------------------------------
     Public Shared Function FindDuplicates(FirstName As String, LastName As String, MaidenName As String, DateOfBirth As Date, Address As String, ZipCode As String, SSN As String) As IList(Of IndividualDuplicateSearchResult)
         ' The search itself runs in the family data service, and its list is returned as is.
-        Return DataServicesFactory.GetFamilyDataservice().FindDuplicates(FirstName, LastName, DateOfBirth, Address, ZipCode, SSN)
+        Return DataServicesFactory.GetFamilyDataservice().FindDuplicates(FirstName, LastName, MaidenName, DateOfBirth, Address, ZipCode, SSN)
     End Function
 End Class
