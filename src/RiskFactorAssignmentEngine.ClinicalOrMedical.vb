@@ -297,7 +297,7 @@ Partial Public Class RiskFactorAssignmentEngine
                             If _Pregnancy.PregnancyOutcomes.Count > 0 Then
                                 ' Categories B and N look only at the current pregnancy's
                                 ' outcomes, not at the full history used for P.
-                                Dim _PregnancyOutComes = _Pregnancy.PregnancyOutcomes.Where(Function(_Item) ((_Item.WeeksGestation.HasValue AndAlso (_Item.PregnancyBirthResultID = PregnancyBirthResultEnum.LiveTermBirth)) OrElse (_Item.PregnancyBirthResultID = PregnancyBirthResultEnum.FetalDeath))).Select(Function(_Item) _Item.WeeksGestation).ToList
+                                Dim _PregnancyOutComes = _Pregnancy.PregnancyOutcomes.Where(Function(_Item) (_Item.WeeksGestation.HasValue AndAlso ((_Item.PregnancyBirthResultID = PregnancyBirthResultEnum.LiveTermBirth) OrElse (_Item.PregnancyBirthResultID = PregnancyBirthResultEnum.FetalDeath)))).Select(Function(_Item) _Item.WeeksGestation).ToList
                                 For Each item As Integer? In _PregnancyOutComes
                                     If _PreTermNoAssistedBirth IsNot Nothing Then
                                         Dim PBirthOutcomeCHK As Func(Of Decimal, Decimal, Boolean) = GetOperator(_PreTermNoAssistedBirth.AssignmentThreshold.Operator.OperatorNameEnum)

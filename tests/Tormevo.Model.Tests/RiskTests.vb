@@ -108,6 +108,17 @@ Public Class RiskTests
         Assert.Empty(Engine().AssignClinicalOrMedicalRiskFactors(young, False))
     End Sub
 
+    <Fact>
+    Public Sub PretermBirthOfABreastfeedingWomanBesideAStillbirthWithoutWeeks()
+        ' 311 for category B: a live term birth under 37 weeks; a stillbirth with no weeks is passed over.
+        Dim woman As New Woman With {.WicCategory = WicCategory.B, .DateOfBirth = Today().AddYears(-28), .Family = New Family}
+        Dim current As New Pregnancy With {.DeliveryDate = Today().AddMonths(-1), .Woman = woman}
+        current.PregnancyOutcomes.Add(New PregnancyOutcome With {.WeeksGestation = 35, .PregnancyBirthResult = New Lookup.PregnancyBirthResult With {.ID = PregnancyBirthResultEnum.LiveTermBirth}})
+        current.PregnancyOutcomes.Add(New PregnancyOutcome With {.PregnancyBirthResult = New Lookup.PregnancyBirthResult With {.ID = PregnancyBirthResultEnum.FetalDeath, .IsResultDeath = True}})
+        woman.Application = New Application With {.Pregnancy = current}
+        Assert.Equal({"311"}, Codes(Engine().AssignClinicalOrMedicalRiskFactors(woman, False)))
+    End Sub
+
     ' ---- Household and social ----
 
     <Fact>
@@ -314,6 +325,8 @@ Friend Module RiskSetup
             ' 201 low Hct/Hb (pregnant women); 321.2 stillbirth weight (category N): < 5.5 lb.
             Add(9383, Code(9330, "201", "1", True), 1, 9301, Nothing, True, 1)
             Add(9384, Code(9331, "321", "2", False), 3, 9301, Threshold(9332, "Less Than", 5.5D, UnitOfMeasureTypeEnum.Pounds), True, 1)
+            ' 311 preterm delivery (category B): < 37 weeks.
+            Add(9386, Code(9334, "311", "1", False), 2, 9301, Threshold(9335, "Less Than", 37D, 0), True, 1)
             Dim condition As New Lookup.HealthCondition With {.ID = 9361, .RiskCodeID = 9324}
             DataServices.InMemoryDataService.Keep(condition)
             If Not Configuration.Current.HealthConditions.Any(Function(h) h.ID = 9361) Then Configuration.Current.HealthConditions.Add(condition)
