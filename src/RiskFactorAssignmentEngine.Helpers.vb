@@ -15,7 +15,7 @@ Partial Public Class RiskFactorAssignmentEngine
             ' SingleOrDefault returns Nothing when no row matches and throws when more than
             ' one row matches, including rows that differ only by minimum age.
             _RiskFactor = (From _RF In m_RiskFactors
-                               Where (_RF.RiskCode.Code = Code) AndAlso (_RF.RiskAgeCategory.LowValue <= AgeInMonths) AndAlso (_RF.WICCategoryID = WICCategoryID) AndAlso (_RF.PriorityLevelID = PriorityLevelId)).SingleOrDefault()
+                               Where (_RF.RiskCode.Code = Code) AndAlso (_RF.RiskAgeCategory.LowValue <= AgeInMonths) AndAlso (_RF.WICCategoryID = WICCategoryID) AndAlso (_RF.PriorityLevelID = PriorityLevelId) AndAlso _RF.IsSystemAssigned).SingleOrDefault()
         Else
             _RiskFactor = (From _RF In m_RiskFactors
                                Where (_RF.RiskCode.Code = Code) AndAlso (_RF.RiskAgeCategory.LowValue <= AgeInMonths) AndAlso (_RF.WICCategoryID = WICCategoryID) AndAlso (_RF.PriorityLevelID = PriorityLevelId)).SingleOrDefault()
