@@ -266,11 +266,11 @@ Public Class WaitListCriteriaNode
                     ' A HighRisk of Nothing counts as False.
                     If Not criteria.HighRisk.GetValueOrDefault() And child.CompareType = 4 Then Exit For
             End Select
-            ' Recursion goes into givenNode, which may be the relaxed copy. A childless node above
-            ' maxDepth adds nothing, and only nodes at maxDepth add their stored count.
+            ' Recursion goes into givenNode, which may be the relaxed copy. A childless node, such
+            ' as a child of the relaxed copy above maxDepth, adds its stored count as the leaves do.
             If depth < maxDepth AndAlso child.Children IsNot Nothing AndAlso child.Children.Count > 0 Then
                 sum += CalculateNodeParticipationCount(givenNode, givenCriteria, depth + 1, maxDepth)
-            ElseIf depth = maxDepth Then
+            Else
                 sum += child.ParticipationCount
             End If
         Next

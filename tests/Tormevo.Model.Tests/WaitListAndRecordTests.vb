@@ -43,6 +43,23 @@ Public Class WaitListAndRecordTests
     End Sub
 
     <Fact>
+    Public Sub AForecastOnThreeLevelsCountsAllOfAPriorityRankedAhead()
+        ' Priority, risk score and high risk: priority 2 ranks ahead of the asked-for 1, so all 7
+        ' under it count; under priority 1 only the 4 who are not high risk.
+        Dim setting As New WaitListCriteriaSetting With {.PriorityLevelActive = True, .PriorityLevelPriority = 1, .RiskScoreActive = True, .RiskScorePriority = 2, .HighRiskActive = True, .HighRiskPriority = 3}
+        Dim branch = Function(priorityID As Integer) As WaitListCriteriaNode
+                         Dim scores As New WaitListCriteriaNode With {.NodeType = WaitListCriteria.NodeType.RiskScore, .NodeTypeValue = 0, .CompareType = 3, .ParticipationCount = 7}
+                         scores.Children.Add(New WaitListCriteriaNode With {.NodeType = WaitListCriteria.NodeType.HighRisk, .CompareType = 5, .ParticipationCount = 4})
+                         scores.Children.Add(New WaitListCriteriaNode With {.NodeType = WaitListCriteria.NodeType.HighRisk, .CompareType = 4, .ParticipationCount = 3})
+                         Dim top As New WaitListCriteriaNode With {.NodeType = WaitListCriteria.NodeType.Priority, .NodeTypeValue = priorityID, .ParticipationCount = 7}
+                         top.Children.Add(scores)
+                         Return top
+                     End Function
+        Dim criteria As New WaitOrCallListCriteria With {.PriorityLevelID = 1}
+        Assert.Equal(11, WaitListCriteriaNode.CalculateParticipationCount(New List(Of WaitListCriteriaNode) From {branch(2), branch(1)}, criteria, setting))
+    End Sub
+
+    <Fact>
     Public Sub AnIncomeContactIsSavedAndLoadedWithItsLines()
         Dim c As New IncomeContact With {.FamilyID = 82003, .FamilyCount = 3}
         c.AddIncomeDetail(Detail(3, 4, 400D, 4))
