@@ -77,8 +77,8 @@ Public Class WaitListCriteriaNode
                     Next
                 Else
                     ' An inactive criterion adds no level, and the same parent is handed to the
-                    ' next position.
-                    NodeCount = BuildTree(parent, depth + 1, criteria, setting, maxDepth)
+                    ' next position, with the leaf position moved one on to match.
+                    NodeCount = BuildTree(parent, depth + 1, criteria, setting, maxDepth + 1)
                 End If
             Case setting.PriorityLevelPriority
                 If setting.PriorityLevelActive Then
@@ -95,7 +95,7 @@ Public Class WaitListCriteriaNode
                         End If
                     Next
                 Else
-                    NodeCount = BuildTree(parent, depth + 1, criteria, setting, maxDepth)
+                    NodeCount = BuildTree(parent, depth + 1, criteria, setting, maxDepth + 1)
                 End If
             Case setting.RiskScorePriority
                 If setting.RiskScoreActive Then
@@ -119,7 +119,7 @@ Public Class WaitListCriteriaNode
                         NodeCount += RiskScoreNode.ParticipationCount
                     End If
                 Else
-                    NodeCount = BuildTree(parent, depth + 1, criteria, setting, maxDepth)
+                    NodeCount = BuildTree(parent, depth + 1, criteria, setting, maxDepth + 1)
                 End If
             Case setting.HighRiskPriority
                 If setting.HighRiskActive Then
@@ -133,7 +133,7 @@ Public Class WaitListCriteriaNode
                     HighRiskNode.ParticipationCount = SetNodeParticipationCount(HighRiskNode, depth, criteria, setting, maxDepth)
                     NodeCount += HighRiskNode.ParticipationCount + HighRiskNode2.ParticipationCount
                 Else
-                    NodeCount = BuildTree(parent, depth + 1, criteria, setting, maxDepth)
+                    NodeCount = BuildTree(parent, depth + 1, criteria, setting, maxDepth + 1)
                 End If
 
             Case setting.AgePriority
@@ -161,7 +161,7 @@ Public Class WaitListCriteriaNode
                         NodeCount += AgeNode.ParticipationCount
                     End If
                 Else
-                    NodeCount = BuildTree(parent, depth + 1, criteria, setting, maxDepth)
+                    NodeCount = BuildTree(parent, depth + 1, criteria, setting, maxDepth + 1)
                 End If
         End Select
         Return NodeCount

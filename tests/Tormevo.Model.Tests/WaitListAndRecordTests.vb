@@ -60,6 +60,16 @@ Public Class WaitListAndRecordTests
     End Sub
 
     <Fact>
+    Public Sub AnInactiveCriterionBetweenActiveOnesKeepsTheLastLevelInTheTree()
+        ' Risk score, then category (inactive), then high risk and age: the age level is still built.
+        Dim setting As New WaitListCriteriaSetting With {.RiskScoreActive = True, .RiskScorePriority = 1, .WICCategoryActive = False, .WICCategoryPriority = 2,
+                                                         .HighRiskActive = True, .HighRiskPriority = 3, .AgeActive = True, .AgePriority = 4}
+        Dim scores = Assert.Single(WaitListCriteriaNode.CreateWaitListTree(New WaitOrCallListCriteria With {.ClinicID = 8201}, setting))
+        Assert.Equal({"Not High Risk", "High Risk"}, scores.Children.Select(Function(n) n.PriorityLevel).ToArray())
+        Assert.All(scores.Children, Sub(n) Assert.Equal("All Ages", Assert.Single(n.Children).PriorityLevel))
+    End Sub
+
+    <Fact>
     Public Sub AnIncomeContactIsSavedAndLoadedWithItsLines()
         Dim c As New IncomeContact With {.FamilyID = 82003, .FamilyCount = 3}
         c.AddIncomeDetail(Detail(3, 4, 400D, 4))
