@@ -24,6 +24,7 @@ Partial Public NotInheritable Class VendorHighRiskAnalyzer
             Dim vendorsWithFoodBenefits = (From av In foodInstrumentTotalsByVendor
                                      Where HighRiskScoreGreaterThanThreshold(av.Value, Threshold)).ToList
             vendorsWithFoodBenefits.ForEach(Sub(a) a.Vendor.HighWICToTotalSalesRatioScoreFlag = True)
+            vendorsWithFoodBenefits.ForEach(Sub(a) ApplyWeight(a.Vendor, Weight))
         End If
 
         ' The same list is returned with its items changed in place.

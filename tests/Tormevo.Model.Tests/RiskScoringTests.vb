@@ -91,6 +91,7 @@ Public Class RiskScoringTests
         VendorHighRiskAnalyzer.CalculateHighWICToTotalSalesRatioScore(list, 5D, 1D, sales, ops)
         Assert.Equal({10D, 4D}, list.Select(Function(v) v.HighWICToTotalSalesRatioScore.Value))
         Assert.Equal({True, False}, list.Select(Function(v) v.HighWICToTotalSalesRatioScoreFlag))
+        Assert.Equal({1D, 0D}, list.Select(Function(v) v.TotalHighRiskAssessment))
     End Sub
 
     <Fact>
