@@ -19,9 +19,9 @@ Partial Public NotInheritable Class VendorHighRiskAnalyzer
             ' Scales the fraction to a score, e.g. 0.375 becomes 37.5 before SafeRound.
             vendorScoreMap.ForEach(Sub(x) x.Vendor.HighAveragePriceInPeerGroupScore = VendorHighRiskAnalyzer.SafeRound(CType((100D * x.Value), Decimal?)))
 
-            ' Tests the unscaled value, so this selects scores above 40.
-            Dim itemsAbove40Cents = vendorScoreMap.Where(Function(x) x.Value > 0.4).ToList()
-            itemsAbove40Cents.ForEach(Sub(x) System.Diagnostics.Debug.WriteLine(x.Vendor.VendorID.ToString() + " = " + x.Vendor.HighAveragePriceInPeerGroupScore.ToString()))
+            ' ExceedsThreshold takes the unscaled value and compares it as a percentage.
+            Dim itemsAboveThreshold = vendorScoreMap.Where(Function(x) ExceedsThreshold(x.Value, Threshold)).ToList()
+            itemsAboveThreshold.ForEach(Sub(x) ApplyWeight(x.Vendor, Weight))
 
         End If
 

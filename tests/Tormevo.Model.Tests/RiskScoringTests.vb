@@ -95,6 +95,19 @@ Public Class RiskScoringTests
     End Sub
 
     <Fact>
+    Public Sub APeerGroupShareOverTheThresholdAddsTheWeight()
+        Dim list = Vendors(35, 36)
+        ' peer group 1 averages 10, 20 and 30: 2 of 3 lie above vendor 35, 1 of 3 above vendor 36
+        Dim summary = {Row(35, partAverage:=10, weight:=1), Row(36, partAverage:=20, weight:=1), Row(37, partAverage:=30, weight:=1)}
+        For Each r In summary
+            r.PeerGroupID = 1
+        Next
+        VendorHighRiskAnalyzer.CalculateHighAverageInPeerGroupScore(list, 50D, 4D, summary)
+        Assert.Equal({66.67D, 33.33D}, list.Select(Function(v) v.HighAveragePriceInPeerGroupScore.Value))
+        Assert.Equal({4D, 0D}, list.Select(Function(v) v.TotalHighRiskAssessment))
+    End Sub
+
+    <Fact>
     Public Sub ComplaintsScoreTheirCountAndAreWeightedFromTheThreshold()
         Dim list = Vendors(41, 42, 43)
         VendorHighRiskAnalyzer.CalculateMultipleParticipantComplaintsScore(list, 3D, 2D, {Row(41, part:=4), Row(42, part:=2)})
