@@ -32,10 +32,11 @@ Partial Public NotInheritable Class VendorHighRiskAnalyzer
                                               Group By VendorID = fiq.VendorID, Year = fiq.Year Into g = Group
                                               Select VendorID, Year, Part = g.Sum(Function(m) m.Part), Weight = g.Sum(Function(m) m.Weight)
 
-    ' A year with no actual figure uses the projected figure instead.
+    ' This analysis divides by SNAP sales. A year with no actual figure uses the projected figure
+    ' instead.
     Dim TotalSalesByVendorByYear = From fiq In VendorOperations
                                    Group By VendorID = fiq.VendorID, Year = fiq.SalesYear Into g = Group
-                                   Select VendorID, Year, Total = g.Sum(Function(m) If(m.ActualTotalSales Is Nothing, m.ProjectedTotalSales, m.ActualTotalSales))
+                                   Select VendorID, Year, Total = g.Sum(Function(m) If(m.ActualSNAPSales Is Nothing, m.ProjectedSNAPSales, m.ActualSNAPSales))
 
     ' Pooled ratio: all matched Part over all matched totals, not a mean of yearly ratios. Parts
     ' 50 and 30 against totals 1000 and 600 give 80 / 1600 = 0.05, stored as SafeRound(5.0).
@@ -71,18 +72,18 @@ Partial Public NotInheritable Class VendorHighRiskAnalyzer
                                               Group By VendorID = fiq.VendorID, Year = fiq.Year Into g = Group
                                               Select VendorID, Year, Part = g.Sum(Function(m) m.Part), Weight = g.Sum(Function(m) m.Weight)
 
-    ' This analysis divides by SNAP sales, taking the projected figure when the actual figure is
-    ' Nothing.
+    ' This analysis adds SNAP sales to WIC and divides by total sales, taking the projected figure
+    ' when the actual figure is Nothing.
     Dim TotalSalesByVendorByYear = From fiq In VendorOperations
                                    Group By VendorID = fiq.VendorID, Year = fiq.SalesYear Into g = Group
-                                   Select VendorID, Year, Total = g.Sum(Function(m) If(m.ActualSNAPSales Is Nothing, m.ProjectedSNAPSales, m.ActualSNAPSales))
+                                   Select VendorID, Year, SNAP = g.Sum(Function(m) If(m.ActualSNAPSales Is Nothing, m.ProjectedSNAPSales, m.ActualSNAPSales)), Total = g.Sum(Function(m) If(m.ActualTotalSales Is Nothing, m.ProjectedTotalSales, m.ActualTotalSales))
 
-    ' Same pooling and zero-total exclusion as above, applied here to SNAP sales.
+    ' Same pooling and zero-total exclusion as above, applied here to WIC plus SNAP over total sales.
     Dim WICToTotalSalesRatioByVendor = (From v In WICPartiticpationSumsByVendorByYear
                                         Join pg In TotalSalesByVendorByYear On v.VendorID Equals pg.VendorID And v.Year Equals CDbl(pg.Year)
                                         Where pg.Total <> 0
                                         Group By VendorID = v.VendorID Into g = Group
-                                        Select VendorID, Part = g.Sum(Function(m) m.v.Part) / g.Sum(Function(m) m.pg.Total)).
+                                        Select VendorID, Part = g.Sum(Function(m) m.v.Part.GetValueOrDefault + CDbl(m.pg.SNAP.GetValueOrDefault)) / g.Sum(Function(m) m.pg.Total)).
                                        ToDictionary(Function(m) m.VendorID, Function(m) m.Part)
 
     ' Reset for the same reason as the other score, so vendors left out of the join end at 0.
