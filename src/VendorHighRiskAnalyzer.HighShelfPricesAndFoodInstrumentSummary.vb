@@ -30,6 +30,7 @@ Partial Public NotInheritable Class VendorHighRiskAnalyzer
             Dim VendorsWithHighShelfPricesInPeerGroups = (From m In VendorAndValues
                                                           Where m.Value.HasValue AndAlso Threshold.HasValue AndAlso CDec(OneHundred * m.Value.Value) >= Threshold.Value).ToList
             VendorsWithHighShelfPricesInPeerGroups.ForEach(Sub(m) m.Vendor.HighShelfPricesInPeerGroups = True)
+            VendorsWithHighShelfPricesInPeerGroups.ForEach(Sub(m) ApplyWeight(m.Vendor, Weight))
         End If
         ' The same list is returned, updated in place.
         Return Vendors

@@ -108,6 +108,15 @@ Public Class RiskScoringTests
     End Sub
 
     <Fact>
+    Public Sub HighShelfPricesAtTheThresholdAreFlaggedAndWeighed()
+        Dim list = Vendors(38, 39)
+        VendorHighRiskAnalyzer.CalculateHighShelfPricesInPeerGroupsScore(list, 25D, 3D, {Row(38, part:=0.25), Row(39, part:=0.1)})
+        Assert.Equal({25D, 10D}, list.Select(Function(v) v.HighShelfPricesInPeerGroupScore.Value))
+        Assert.Equal({True, False}, list.Select(Function(v) v.HighShelfPricesInPeerGroups))
+        Assert.Equal({3D, 0D}, list.Select(Function(v) v.TotalHighRiskAssessment))
+    End Sub
+
+    <Fact>
     Public Sub ComplaintsScoreTheirCountAndAreWeightedFromTheThreshold()
         Dim list = Vendors(41, 42, 43)
         VendorHighRiskAnalyzer.CalculateMultipleParticipantComplaintsScore(list, 3D, 2D, {Row(41, part:=4), Row(42, part:=2)})
