@@ -37,6 +37,7 @@ Public Class FMNPVendorBatchFileProcessor
 
     Public Sub New(ByVal wicebtsystemid As Short,
                    ByVal wicstateagencyid As String)
+        Me.New()
         WicEbtSystemID = wicebtsystemid
         WicStateAgencyID = wicstateagencyid
     End Sub

@@ -34,12 +34,12 @@ Public Class WICCorporationBatchFileProcessor
 
 
     ''' <summary>
-    ''' Only the system and state agency IDs are set here. BatchProcessID, FileName and BatchGroup
-    ''' keep whatever the base constructor gives them.
+    ''' Sets BatchProcessID, FileName and BatchGroup as the parameterless constructor does, then
+    ''' the system and state agency IDs.
     ''' </summary>
     Public Sub New(ByVal wicEbtSystemID As Short, ByVal wicStateAgencyID As String)
 
-        MyBase.New()
+        Me.New()
 
         ' Set Options
         Me.WicEbtSystemID = wicEbtSystemID

@@ -30,10 +30,11 @@ Partial Public Class WICVendorBatchFileProcessor
     End Sub
 
     ''' <summary>
-    ''' This overload sets only the two IDs. FileName, BatchProcessID and BatchGroup are not
-    ''' assigned here.
+    ''' Sets FileName, BatchProcessID and BatchGroup as the parameterless constructor does, then
+    ''' the two IDs.
     ''' </summary>
     Public Sub New(ByVal wicebtsystemid As Short, ByVal wicstateagencyid As String)
+        Me.New()
         Me.WicEbtSystemID = wicebtsystemid
         Me.WicStateAgencyID = wicstateagencyid
     End Sub

@@ -176,6 +176,16 @@ Public Class BatchFileTests
     End Sub
 
     <Fact>
+    Public Sub FMNPVendorFileMadeForAnEBTSystemIsSentUnderTheFMNPProcess()
+        DataServices.InMemoryDataService.Keep(New FMNPVendorForBatchFile With {.ID = 3321, .WICId = "D33V3", .VendorName = "Hill Farm", .VendorStatusID = "1"})
+        If SystemConfiguration.Current.MessageVersion Is Nothing Then SystemConfiguration.Current.MessageVersion = "1.0"
+        Using writer As New FMNPVendorBatchFileProcessor(5S, "83")
+            writer.GenerateFile()
+            Assert.Equal(BatchProcessEnum.GenerateEBTFMNPVendorBatchFile + 1, writer.BatchProcessID)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub FMNPVendorFileHasARowPerVendorWithDefaultsForBlankFields()
         DataServices.InMemoryDataService.Keep(
             New PeerGroup With {.ID = 3301, .Name = "Area D FMNP peer group"},
