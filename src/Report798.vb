@@ -1558,6 +1558,8 @@ Public Class Report798
         Finally
             'Close the data file WITHOUT saving changes
             wb.Close()
+            env.Quit()
+            FNS798Report.releaseObject(env)
         End Try
         Return Nothing
     End Function
