@@ -129,6 +129,7 @@ Public Class Report798
 
         CalculateAdjustedGrossObligations()
         CalculateEstimatedRebates()
+        Me.NetFederalObligations = Me.AdjustedGrossObligations.Zip(Me.EstimatedRebates, Function(obligation, rebate) obligation - rebate).ToList()
         CalculateFoodLineItems()
         CalculateFederalParticipation()
         CalculateNsaLineItems()
