@@ -237,6 +237,7 @@ Public Class CacheFramework
     Private m_CacheableTypesWithIntegerKey As New Dictionary(Of Type, CacheConfigurationItem)
     Private m_CacheableBaseTypes As New List(Of Type)
     Private m_CleanUpTask As Task = Nothing
+    Private m_CleanUpWithIDTask As Task = Nothing
     Private m_CleanUpListTask As Task = Nothing
     Private m_CleanupIntervalInSeconds As Lazy(Of Integer)
     Private m_MaximumDiskSpaceUsage As Lazy(Of Integer)
@@ -519,7 +520,7 @@ Public Class CacheFramework
                                                                                                                             OldValue.CacheTime = TormevoDateTime.Now
                                                                                                                             Return OldValue
                                                                                                                         End Function)
-        If m_CleanUpTask Is Nothing Then m_CleanUpTask = Task.Factory.StartNew(AddressOf CleanUpWithID)
+        If m_CleanUpWithIDTask Is Nothing Then m_CleanUpWithIDTask = Task.Factory.StartNew(AddressOf CleanUpWithID)
     End Sub
 
     Private Sub _AddList(ByVal Value As IEnumerable(Of ICacheableWithID), ByVal T As Type, ByVal ID As Integer, ByVal MaxTime As DateTime)
@@ -699,7 +700,7 @@ Public Class CacheFramework
         If m_MemoryCacheWithID.Count() > 0 Then
             Task.Factory.StartNew(AddressOf CleanUpWithID)
         Else
-            m_CleanUpTask = Nothing
+            m_CleanUpWithIDTask = Nothing
         End If
     End Sub
 
