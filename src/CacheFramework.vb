@@ -626,6 +626,7 @@ Public Class CacheFramework
 
     Private Sub CleanUp()
         If m_MemoryCache.Count = 0 Then Return
+        Thread.Sleep(m_CleanupIntervalInSeconds.Value * 1000)
         Dim DeadItemsBag As New ConcurrentBag(Of Type)
         Try
             Dim Groups = From _Group In m_MemoryCache
@@ -656,7 +657,7 @@ Public Class CacheFramework
         Catch ex As Exception
             Logging.Logs.TormevoUnhandledException.Log(ex, Logging.NavModules.None)
         End Try
-        If m_MemoryCacheWithID.Count() > 0 Then
+        If m_MemoryCache.Count() > 0 Then
             Task.Factory.StartNew(AddressOf CleanUp)
         Else
             m_CleanUpTask = Nothing
