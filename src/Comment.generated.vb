@@ -44,10 +44,10 @@ Imports System.Windows.Markup
 			Return m_Content
 		End Get
 		Set(value As String)
-#If Not Silverlight Then
 			m_Content = value
+#If Not Silverlight Then
 			' Each Content set recomputes PlainText and overwrites any value assigned to PlainText
-			' directly. Under Silverlight this setter stores nothing.
+			' directly. Under Silverlight PlainText is not recomputed.
 			PlainText = GetPlainTextFromFlowDocument(m_Content)
 #End If
 		End Set
