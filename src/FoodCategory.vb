@@ -99,14 +99,13 @@ Public Class FoodCategory
                     End If
                 Next
 
-            End If
+                ' Runs once, when the list is built. The match on ALTERNATE and OPTIONAL is
+                ' case-sensitive, and the earliest matching entry in list order goes.
+                If m_FoodSubcategories.Where(Function(x) x.Description.Contains("ALTERNATE") Or x.Description.Contains("OPTIONAL")).Count() > 1 Then
+                    Dim RemoveIt As FoodSubcategory = m_FoodSubcategories.Where(Function(x) x.Description.Contains("ALTERNATE") Or x.Description.Contains("OPTIONAL")).FirstOrDefault()
+                    m_FoodSubcategories.Remove(RemoveIt)
+                End If
 
-            ' Runs on every read of the property, not only when the list is built, and removes
-            ' from the cached list itself. The match on ALTERNATE and OPTIONAL is case-sensitive,
-            ' and the earliest matching entry in list order goes first.
-            If m_FoodSubcategories.Where(Function(x) x.Description.Contains("ALTERNATE") Or x.Description.Contains("OPTIONAL")).Count() > 1 Then
-                Dim RemoveIt As FoodSubcategory = m_FoodSubcategories.Where(Function(x) x.Description.Contains("ALTERNATE") Or x.Description.Contains("OPTIONAL")).FirstOrDefault()
-                m_FoodSubcategories.Remove(RemoveIt)
             End If
 
             Return m_FoodSubcategories

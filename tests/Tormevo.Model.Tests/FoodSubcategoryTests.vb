@@ -140,6 +140,19 @@ Public Class FoodSubcategoryTests
     End Sub
 
     <Fact>
+    Public Sub ACategorysSubcategoriesWithAlternatesReadTheSameEachTime()
+        Dim milk = MakeSubcat("05", description:="AreaC milk", categoryID:=0)
+        Dim soy = MakeSubcat("05", description:="AreaC soy", categoryID:=0)
+        Dim rice = MakeSubcat("05", description:="AreaC rice", categoryID:=0)
+        milk.CanAlter = True : milk.AlternateSubcategory = soy.ID
+        soy.CanAlter = True : soy.AlternateSubcategory = rice.ID
+        rice.CanAlter = True : rice.AlternateSubcategory = milk.ID
+        Dim category = MakeCategory("05", 0)
+        Dim first = category.FoodSubcategories.Count
+        Assert.Equal(first, category.FoodSubcategories.Count)
+    End Sub
+
+    <Fact>
     Public Sub CategoryQuantityAsText()
         Dim cereal As New FoodSubcategory With {.FoodCategory = MakeCategory("09")}
         Dim formula As New FoodSubcategory With {.FoodCategory = MakeCategory("21")}
