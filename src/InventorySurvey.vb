@@ -178,10 +178,8 @@ Public Class InventorySurvey
     <DataMember()>
     Public Property ScannedDocuments As List(Of InventorySurveyToScannedDocument)
         Get
-            ' Each read replaces the stored list with a fresh copy and returns that copy. Changes
-            ' made through a list taken earlier stop reaching the survey after the next read.
-            If Not m_ScannedDocuments Is Nothing Then
-                m_ScannedDocuments = New List(Of InventorySurveyToScannedDocument)(m_ScannedDocuments)
+            If m_ScannedDocuments Is Nothing Then
+                m_ScannedDocuments = New List(Of InventorySurveyToScannedDocument)
             End If
             Return m_ScannedDocuments
         End Get
@@ -192,7 +190,7 @@ Public Class InventorySurvey
         End Set
     End Property
     ''' <summary>
-    ''' Starts empty so AddScannedDocument and the copying getters have a list to work on.
+    ''' Starts empty so AddScannedDocument and the copying InventorySurveyToScannedDocuments getter have a list to work on.
     ''' </summary>
     Private m_ScannedDocuments As List(Of InventorySurveyToScannedDocument) = New List(Of InventorySurveyToScannedDocument)
 
