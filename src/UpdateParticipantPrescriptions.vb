@@ -71,7 +71,7 @@ Partial Public Class UpdateParticipantPrescriptions
     End Sub
 
     Public Sub ProrateFoodPrescriptions(FirstUseDate As Date, LastUseDate As Date)
-        If m_Individuals Is Nothing Then
+        If m_Individuals Is Nothing OrElse m_OriginalPrescriptions Is Nothing OrElse m_NewPrescriptions Is Nothing Then
             Exit Sub
         End If
 
