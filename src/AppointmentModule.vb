@@ -1568,13 +1568,13 @@ Partial Public Module AppointmentModule
 
         searchCriteria.LanguageSpokenID = Appointments.First.LanguageSpokenID
 
-        ' A WIC staff ID takes precedence over a generic role. Single requires that exactly
-        ' one appointment carries a WIC staff ID (or, when none does, a generic role ID). Two
-        ' or more make it throw.
+        ' A WIC staff ID takes precedence over a generic role. As with clinic and language, the
+        ' first appointment that carries a WIC staff ID (or, when none does, a generic role ID)
+        ' gives it for the whole batch.
         If Appointments.Any(Function(_A) _A.WICStaffID.HasValue) Then
-            searchCriteria.WICStaffID = Appointments.Single(Function(_A) _A.WICStaffID.HasValue).WICStaffID.Value
+            searchCriteria.WICStaffID = Appointments.First(Function(_A) _A.WICStaffID.HasValue).WICStaffID.Value
         ElseIf Appointments.Any(Function(_A) _A.GenericStaffRoleID.HasValue) Then
-            searchCriteria.GenericStaffID = Appointments.Single(Function(_A) _A.GenericStaffRoleID.HasValue).GenericStaffRoleID.Value
+            searchCriteria.GenericStaffID = Appointments.First(Function(_A) _A.GenericStaffRoleID.HasValue).GenericStaffRoleID.Value
         End If
 
         Dim appointmentTypeSearchFilters As New List(Of AppointmentTypeSearchFilter)

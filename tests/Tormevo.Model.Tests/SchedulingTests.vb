@@ -53,4 +53,13 @@ Public Class SchedulingTests
         Assert.Same(slot, AppointmentModule.GetMasterCalendarSlotByID(slot.ID))
     End Sub
 
+    ' A batch whose appointments each name a staff member searches by the first one's, as it does for clinic and language
+    <Fact>
+    Public Sub ABatchWithSeveralStaffedAppointmentsSearchesByTheFirstOnesStaff()
+        Dim d1 = TormevoDate.Today.Date.AddDays(9)
+        Dim a1 As New Appointment With {.ClinicID = 9606, .ScheduledDate = d1, .AppointmentTypeID = 4, .WICStaffID = 7}
+        Dim a2 As New Appointment With {.ClinicID = 9606, .ScheduledDate = d1, .AppointmentTypeID = 5, .WICStaffID = 8}
+        Assert.Equal(7, AppointmentModule.GetAppointmentAvailabilitySearchCriteria(New List(Of Appointment) From {a1, a2}).WICStaffID)
+    End Sub
+
 End Class
