@@ -53,6 +53,21 @@ Public Class MotherAndChildRecordTests
         Assert.False(social.IsDyadEstablished)
     End Sub
 
+    ' A family holding the mother and the grandmother still answers whether the dyad is established
+    <Fact>
+    Public Sub TheDyadIsLookedUpWhenTheFamilyHoldsTwoWomen()
+        RiskSetup.Ensure()
+        Dim mother As New Woman With {.ID = 95025}
+        Dim pregnancy As New Pregnancy With {.WomanID = mother.ID}
+        DataServices.InMemoryDataService.Keep(pregnancy)
+        Dim outcome As New PregnancyOutcome With {.PregnancyID = pregnancy.ID}
+        DataServices.InMemoryDataService.Keep(outcome)
+        Dim family As New Family
+        family.AllIndividuals.AddRange({New Woman With {.ID = 95026}, mother})
+        Dim kid As New Child With {.DateOfBirth = #1/1/2024#, .Family = family, .Application = New Application, .PregnancyOutcome = outcome}
+        Assert.False(New ChildSocialContact With {.Child = kid}.IsDyadEstablished)
+    End Sub
+
     <Fact>
     Public Sub WomanSocialContactStartsTodayAndIsSaved()
         Dim social As New WomanSocialContact With {.WomanID = 95031, .IsDietarySupplementTakenDuringPregnancy = True}
