@@ -362,9 +362,8 @@ Public Class CommunicationQueue
         ' Defaults to 1, which GetCommunicationDeliveryMethod turns into Print.
         Dim _PreferredMethodOfContactID As Integer = 1
         Dim _Family As Family = GetFamily()
-        If _Family IsNot Nothing Then
-            ' Nullable.Value throws when the family has no preferred method, so a linked
-            ' family must have one set.
+        ' A family without a preferred method gets the same defaults as no family.
+        If _Family IsNot Nothing AndAlso _Family.PreferredMethodOfContactID.HasValue Then
             _PreferredMethodOfContactID = _Family.PreferredMethodOfContactID.Value
         ElseIf ctCommunicationTemplateTypeID = 6 Then
             _PreferredMethodOfContactID = 2

@@ -22,6 +22,14 @@ Public Class MessagingTests
         Assert.Null(New CommunicationQueue With {.TemplateEnumID = 9801, .ClinicID = 9802, .AppointmentID = 5, .ctCommunicationTemplateTypeID = 4}.GetCommunicationTemplate(2))
     End Sub
 
+    ' an entry of a family that recorded no preferred method of contact gets the default (Print)
+    <Fact>
+    Public Sub AFamilyWithoutAPreferredMethodOfContactGetsTheDefault()
+        Dim family As New Family
+        Keep(family)
+        Assert.Equal(1, New CommunicationQueue With {.FamilyID = family.ID}.GetPreferredMethodOfContact())
+    End Sub
+
     <Theory>
     <InlineData(CommunicationTemplateType.HighRiskRemoval, GetType(HighRiskDataDictionary))>
     <InlineData(CommunicationTemplateType.ViolationWarningLetter, GetType(InvestigationDataDictionary))>
