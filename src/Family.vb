@@ -1171,7 +1171,7 @@ Partial Public Class Family
                             End If
 
                             ClinicalElement.AppendChild(WomanElement)
-                            If l_Cert IsNot Nothing Then
+                            If l_Cert IsNot Nothing AndAlso l_Cert.Pregnancy IsNot Nothing Then
                                 If l_Cert.Pregnancy.WomanMedicalHealthConditions.Count > 0 Then
                                     Dim WomanMedicalConditionsElement As XmlElement = xmlDoc.CreateElement("MedicalConditions")
                                     WomanElement.AppendChild(WomanMedicalConditionsElement)

@@ -170,4 +170,16 @@ Public Class CareAndCaseTests
         Assert.Empty(Individual.GetFormulaIssuancesByClinicIDList(3, 2091, New List(Of Integer) From {84919}))
     End Sub
 
+    ' a woman certified without a pregnancy record is still in the care plan export
+    <Fact>
+    Public Sub ACarePlanIsExportedForAWomanCertifiedWithoutAPregnancy()
+        Dim today = TormevoDate.Today.Date
+        Dim family As New Family With {.ID = 84019}
+        Dim risk As New RiskContact
+        Keep(New Lookup.ApplicationStatus With {.ID = 1, .Name = "New"})
+        Keep(family, New Woman With {.ID = 84020, .FamilyID = 84019, .WicCategory = WicCategory.B, .DateOfBirth = today.AddYears(-30)}, New Application With {.IndividualID = 84020}, risk)
+        Keep(New Certification With {.IndividualID = 84020, .StartDate = today.AddDays(-10), .EndDate = today.AddDays(100), .RiskContact = risk})
+        Assert.Contains("<Participant ", family.GetCarePlanExport(today, today.AddDays(1)))
+    End Sub
+
 End Class
