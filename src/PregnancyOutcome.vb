@@ -488,10 +488,11 @@ Public Class PregnancyOutcome
     ''' </summary>
     Public Shared Function ConnectChild(ByVal Child As Child, ByVal Family As Family) As Boolean
         If Not Child.IsFosterChild Then
-            ' SingleOrDefault throws if the family holds more than one woman, and gives
-            ' Nothing if it holds none. In that case no link is made.
-            Dim mother As Woman = (From _Individual In Family.AllIndividuals
-                                   Where _Individual.IsWoman).Cast(Of Woman)().SingleOrDefault()
+            ' A family with no woman, or with more than one, gives no single mother, and no
+            ' link is made.
+            Dim women As List(Of Woman) = (From _Individual In Family.AllIndividuals
+                                   Where _Individual.IsWoman).Cast(Of Woman)().ToList()
+            Dim mother As Woman = If(women.Count = 1, women(0), Nothing)
             If mother IsNot Nothing Then
                 Dim _Pregnancy As Pregnancy = mother.Application.Pregnancy
                 If _Pregnancy IsNot Nothing Then

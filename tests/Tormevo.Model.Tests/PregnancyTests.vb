@@ -228,4 +228,13 @@ Public Class PregnancyTests
         Assert.Null(outcome.ChildID)
     End Sub
 
+    <Fact>
+    Public Sub NoChildIsLinkedInAFamilyWithAMotherAndAGrandmother()
+        Dim family As New Family With {.ID = 44630}
+        Dim baby As New Child With {.ID = 44633, .FamilyID = 44630, .DateOfBirth = #1/1/2025#}
+        Keep(New Woman With {.ID = 44631, .FamilyID = 44630, .DateOfBirth = #1/1/1995#},
+             New Woman With {.ID = 44632, .FamilyID = 44630, .DateOfBirth = #1/1/1970#}, baby)
+        Assert.False(PregnancyOutcome.ConnectChild(baby, family))
+    End Sub
+
 End Class
