@@ -141,8 +141,11 @@ Public Class EbtTests
 
     <Fact>
     Public Sub RedemptionDetailGivenANewUpcIDReadsThatUpc()
-        DataServices.InMemoryDataService.Keep(New UPC With {.ID = 8811, .Code = "0881100000", .Description = "Whole milk 1 gal"},
-                                              New UPC With {.ID = 8812, .Code = "0881200000", .Description = "Eggs 1 dozen"})
+        ' Kept UPCs are read by every job that lists all UPCs, so these carry a subcategory too.
+        Dim subcategory As New FoodSubcategory With {.SubcategoryCode = "001", .Description = "Dairy",
+            .FoodCategory = New FoodCategory With {.CategoryCode = "01", .Description = "Dairy"}}
+        DataServices.InMemoryDataService.Keep(New UPC With {.ID = 8811, .Code = "0881100000", .Description = "Whole milk 1 gal", .FoodSubcategory = subcategory},
+                                              New UPC With {.ID = 8812, .Code = "0881200000", .Description = "Eggs 1 dozen", .FoodSubcategory = subcategory})
         Dim detail As New EBTRedemptionTransactionDetail With {.UPCID = 8811}
         Assert.Equal("Whole milk 1 gal", detail.UPCDescription)
         detail.UPCID = 8812
