@@ -163,7 +163,8 @@ Public Class ChildSocialContact
             ' Reading Child first is what fills m_Child, which the later lines use directly.
             ' The mother is the woman of the family whose pregnancy the outcome records.
             If (Me.Child.PregnancyOutcome IsNot Nothing) Then
-                Dim Mother As Woman = m_Child.Family.AllIndividuals.Where(Function(_Individual) _Individual.IsWoman AndAlso _Individual.ID = If(m_Child.PregnancyOutcome.Pregnancy?.WomanID, 0)).Select(Function(_Individual) DirectCast(_Individual, Woman)).SingleOrDefault
+                Dim MotherID As Integer = If(m_Child.PregnancyOutcome.Pregnancy?.WomanID, 0)
+                Dim Mother As Woman = m_Child.Family.AllIndividuals.Where(Function(_Individual) _Individual.IsWoman AndAlso _Individual.ID = MotherID).Select(Function(_Individual) DirectCast(_Individual, Woman)).SingleOrDefault
                 If Mother Is Nothing Then
                     Return False
                 Else
