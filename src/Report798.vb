@@ -2117,7 +2117,7 @@ Public Class Report798
         Get
             Dim otherCreditMonths As New List(Of Integer)(12)
             For i As Integer = 0 To 11
-                otherCreditMonths.Add(ItemOrDefault(Me.FoodRebatesReceived, i) _
+                otherCreditMonths.Add(-ItemOrDefault(Me.FoodRebatesReceived, i) _
                     - ItemOrDefault(Me.FoodProgramIncome, i) _
                     - ItemOrDefault(Me.FoodPostPaymentVendorCollections, i) _
                     - ItemOrDefault(Me.FoodParticipantCollections, i) _

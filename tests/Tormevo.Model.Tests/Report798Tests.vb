@@ -169,4 +169,12 @@ Public Class Report798Tests
         Assert.Same(report, FNS798Report.RetriveFNS798ReportbyID(report.ID))
     End Sub
 
+    <Fact>
+    Public Sub TheAnnualNetFoodCostSubtractsTheRebatesReceivedAsLine12Does()
+        Dim report As New Report798 With {.FoodGrossOutlays = New List(Of Integer) From {1000},
+                                          .FoodRebatesReceived = New List(Of Integer) From {200},
+                                          .FoodProgramIncome = New List(Of Integer) From {50}}
+        Assert.Equal(750, report.AnnualNetFederalCostFood)
+    End Sub
+
 End Class
