@@ -2425,12 +2425,12 @@ Public Class Report798
     Public ReadOnly Property SpendforwardAttributedToCollections As Integer
         Get
             ' Takes the smaller of the year's NSA postpayment vendor and participant
-            ' collections and the stored spendforward to following year. CalculatePage2 holds
-            ' that spendforward negated.
+            ' collections and the spendforward to following year. CalculatePage2 holds
+            ' that spendforward negated, so it is negated back here.
             Return _
                 Math.Min(
                     Me.NsaPostpaymentVendorCollectionsTotal + Me.NsaParticipantCollectionsTotal,
-                    Me.SpendforwardToFollowingYear)
+                    -Me.SpendforwardToFollowingYear)
         End Get
     End Property
 #End Region

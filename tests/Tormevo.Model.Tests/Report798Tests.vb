@@ -177,4 +177,13 @@ Public Class Report798Tests
         Assert.Equal(750, report.AnnualNetFederalCostFood)
     End Sub
 
+    <Fact>
+    Public Sub Line43IsTheSmallerOfTheCollectionsAndTheSpendforwardToTheFollowingYear()
+        ' CalculatePage2 stores the spendforward to the following year negated: 400 forward is -400
+        Dim report As New Report798 With {.NsaPostpaymentVendorCollections = New List(Of Integer) From {300},
+                                          .NsaParticipantCollections = New List(Of Integer) From {200},
+                                          .SpendforwardToFollowingYear = -400}
+        Assert.Equal(400, report.SpendforwardAttributedToCollections)
+    End Sub
+
 End Class
