@@ -1632,13 +1632,13 @@ Public Class Report798
 
     Public ReadOnly Property FoodGrossOutlaysPlusUnliquidatedObligations As List(Of Integer)
         Get
-            ' Columns 0 to 10 hold gross outlays alone, and the twelfth column is added after
-            ' the loop.
+            ' Each column holds gross outlays, and the unliquidated amount is added to the
+            ' report month's column, which MonthToIndex finds, as for the NSA line.
             Dim result As New List(Of Integer)(12)
-            For i As Integer = 0 To 10
+            For i As Integer = 0 To 11
                 result.Add(ItemOrDefault(Me.FoodGrossOutlays, i))
             Next
-            result.Add(ItemOrDefault(Me.FoodGrossOutlays, 11) + Me.FoodUnliquidatedObligations.GetValueOrDefault())
+            result(MonthToIndex(Me.ReportMonth.Month)) += Me.FoodUnliquidatedObligations.GetValueOrDefault()
             Return result
         End Get
     End Property

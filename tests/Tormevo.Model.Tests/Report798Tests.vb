@@ -110,6 +110,15 @@ Public Class Report798Tests
         Assert.Equal(42D, Convert.ToDecimal(sheet.Range("B18").Value2))
     End Sub
 
+    <Fact>
+    Public Sub TheFoodUnliquidatedObligationsAreAddedInTheReportMonthsColumn()
+        ' March is the sixth month of the federal year, September the last
+        Dim report As New Report798 With {.ReportMonth = #3/1/2091#, .FoodUnliquidatedObligations = 50,
+            .FoodGrossOutlays = Enumerable.Repeat(100, 12).ToList()}
+        Assert.Equal(150, report.FoodGrossOutlaysPlusUnliquidatedObligations(5))
+        Assert.Equal(100, report.FoodGrossOutlaysPlusUnliquidatedObligations(11))
+    End Sub
+
     ''' <summary>A workbook of three sheets, as the 798 upload expects, with the given page-1 cells.</summary>
     Private Shared Function SavedUploadWorkbook(cells As Dictionary(Of String, Object)) As String
         Dim app As New Excel.Application
