@@ -1133,7 +1133,7 @@ Public Class Report798
                     For Each partMonth In PartMonths
 
                         ' Counts how many of the amount cells below are zero. The month's
-                        ' close record is saved unless this count equals 10.
+                        ' close record is saved unless all 11 of them are.
                         Dim monthEndclosedCounter As Integer = 0
 
                         Dim monthEndCloseRecord As New MonthEndClose
@@ -1477,7 +1477,7 @@ Public Class Report798
                         monthEndCloseRecord.ParticipationCount = ChildCount + FormulaInfantCount + BreastFedInfantPartialCount + BreastFedInfantFullCount + PostPartumWomenCount + BreastFeedingWomenFullCount + BreastFeedingWomenPartialCount + WomenPregnantCount
 
 
-                        If monthEndclosedCounter <> 10 Then
+                        If monthEndclosedCounter <> 11 Then
                             MonthEndCloses.Add(monthEndCloseRecord)
                         End If
 

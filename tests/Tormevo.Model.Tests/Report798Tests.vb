@@ -155,7 +155,7 @@ Public Class Report798Tests
         Dim october As New ParticipationMonth With {.Year = 2094, .Month = 10}, november As New ParticipationMonth With {.Year = 2094, .Month = 11}
         Keep(New FiscalYear With {.StartDate = #10/1/2094#, .YearTypeID = YearTypeEnum.Federal}, october, november, New FoodClassification With {.ctWicCategoryID = 1})
         ' each month the service lists (other tests keep some too) reads its own column from B on: a
-        ' food amount and a rebate (a month of one amount only is not closed) and pregnant women
+        ' food amount and a rebate (a month of no amounts is not closed) and pregnant women
         Dim cells As New Dictionary(Of String, Object) From {{"A8", 9130}, {"E6", 2095}}
         For Each column In "BCDEFGHIJKLMNOPQRSTUVWXYZ"
             cells(column & "11") = 400D : cells(column & "12") = 40D : cells(column & "29") = 5
@@ -169,6 +169,19 @@ Public Class Report798Tests
         Assert.Equal(400D, MonthEndClose.GetMonthEndCloseByParticipationMonth(9130, october.ID).FoodRedemptionAmountPaid)
         Assert.Equal(40D, MonthEndClose.GetMonthEndCloseByParticipationMonth(9130, november.ID).RebateAmount)
         Assert.Equal(5, Assert.Single(MonthlyTotalWICCategory.GetByParticipationMonthID(9130, november.ID)).ParticipationCount)
+    End Sub
+
+    <Fact>
+    Public Sub AnUploadKeepsNoCloseForAMonthWhoseAmountsAreAllBlank()
+        Dim march As New ParticipationMonth With {.Year = 2097, .Month = 3}
+        Keep(New FiscalYear With {.StartDate = #10/1/2096#, .YearTypeID = YearTypeEnum.Federal}, march)
+        Dim path = SavedUploadWorkbook(New Dictionary(Of String, Object) From {{"A8", 9136}, {"E6", 2097}})
+        Try
+            Assert.Equal("File has been uploaded successfully.", Report798.Upload798Report(path))
+        Finally
+            File.Delete(path)
+        End Try
+        Assert.Null(MonthEndClose.GetMonthEndCloseByParticipationMonth(9136, march.ID))
     End Sub
 
     <Fact>
