@@ -558,6 +558,7 @@ Public Class Report798
                     Me.WomenPregnantParticipation.Add(Participation.GetParticipationCountByStateMonthFoodClassifications(
                                                           Me.StateAgencyID, participationMonthId,
                                                           foodClassificationIds.ToList()))
+                    participationTotal = participationTotal + Me.WomenPregnantParticipation.Last()
                 Else
                     Me.WomenPregnantParticipation.Add(0)
                 End If
@@ -584,6 +585,7 @@ Public Class Report798
                     Me.WomenFullyBreastfeedingParticipation.Add(Participation.GetParticipationCountByStateMonthFoodClassifications(
                                                                     Me.StateAgencyID, participationMonthId,
                                                                     di1FoodClassificationIds.ToList()))
+                    participationTotal = participationTotal + Me.WomenFullyBreastfeedingParticipation.Last()
                 Else
                     Me.WomenFullyBreastfeedingParticipation.Add(0)
                 End If
@@ -618,6 +620,7 @@ Public Class Report798
                     Me.WomenPartiallyBreastfeedingParticipation.Add(Participation.GetParticipationCountByStateMonthFoodClassifications(
                                                                         Me.StateAgencyID, participationMonthId,
                 di2FoodClassificationIds.ToList()))
+                    participationTotal = participationTotal + Me.WomenPartiallyBreastfeedingParticipation.Last()
                 Else
                     Me.WomenPartiallyBreastfeedingParticipation.Add(0)
                 End If
@@ -643,6 +646,7 @@ Public Class Report798
                     Me.WomenPostPartumParticipation.Add(Participation.GetParticipationCountByStateMonthFoodClassifications(
                                                             Me.StateAgencyID, participationMonthId,
                                                             pp1FoodClassificationIds.ToList()))
+                    participationTotal = participationTotal + Me.WomenPostPartumParticipation.Last()
                 Else
                     Me.WomenPostPartumParticipation.Add(0)
                 End If
@@ -670,6 +674,7 @@ Public Class Report798
                         Participation.GetParticipationCountByStateMonthFoodClassifications(Me.StateAgencyID,
                                                                                            participationMonthId,
                 ifi1FoodClassificationIds.ToList()))
+                    participationTotal = participationTotal + Me.InfantsFullyBreastfedParticipation.Last()
                 Else
                     Me.InfantsFullyBreastfedParticipation.Add(0)
                 End If
@@ -700,6 +705,7 @@ Public Class Report798
                         Participation.GetParticipationCountByStateMonthFoodClassifications(Me.StateAgencyID,
                                                                                            participationMonthId,
                 ifi2FoodClassificationIds.ToList()))
+                    participationTotal = participationTotal + Me.InfantsPartiallyBreastfedParticipation.Last()
                 Else
                     Me.InfantsPartiallyBreastfedParticipation.Add(0)
                 End If
@@ -730,6 +736,7 @@ Public Class Report798
                         Participation.GetParticipationCountByStateMonthFoodClassifications(Me.StateAgencyID,
                                                                                            participationMonthId,
                 ifi3FoodClassificationIds.ToList()))
+                    participationTotal = participationTotal + Me.InfantsFullyFormulaFedParticipation.Last()
                 Else
                     Me.InfantsFullyFormulaFedParticipation.Add(0)
                 End If
@@ -758,6 +765,7 @@ Public Class Report798
                     Me.ChildrenParticipation.Add(Participation.GetParticipationCountByStateMonthFoodClassifications(
                                                     Me.StateAgencyID, participationMonthId,
             ch1FoodClassificationIds.ToList()))
+                    participationTotal = participationTotal + Me.ChildrenParticipation.Last()
                 Else
                     Me.ChildrenParticipation.Add(0)
                 End If
