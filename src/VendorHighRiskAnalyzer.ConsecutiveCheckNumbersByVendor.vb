@@ -24,14 +24,14 @@ Partial Public NotInheritable Class VendorHighRiskAnalyzer
                                           Key .Weight = CType(g.Count, Double?)
                                    }).ToList()
         Dim TotalIntermediateWeight = IntermediateWeights.Sum(Function(m) m.Weight)
-        ' The numerator reduces to the vendor's own Part, since the t2 weights sum to
-        ' TotalIntermediateWeight. The divisor is the vendor count. Example: Parts 0.5, 0.5 and
-        ' 0.2 give numerator 0.5 and divisor 3 for a 0.5 vendor.
+        ' The score is the vendor's Part weighted by the t2 weights over the sum of those
+        ' weights, which is the vendor's own Part, however many vendors there are. Example:
+        ' Parts 0.5, 0.5 and 0.2 give 0.5 for a 0.5 vendor.
         Dim ConsecutiveChecksWeights = (From t1 In ConsecutiveChecksFractionPerVendor
                                         From t2 In IntermediateWeights
                                         Group By t1.VendorID Into g = Group
                                         Select VendorID,
-                                               Part = g.Sum(Function(m) m.t1.Part * m.t2.Weight / TotalIntermediateWeight).DivideUnless0( 'Risky vendor must have many Consecutive Checks transactions
+                                               Part = g.Sum(Function(m) m.t1.Part * m.t2.Weight).DivideUnless0( 'Risky vendor must have many Consecutive Checks transactions
                                                           g.Select(Function(m) m.t2.Weight).Sum()
                                                )).ToList() 'divided by Total Vendor Transactions
         ' VendorID is unique after grouping, so no duplicate keys.

@@ -137,6 +137,15 @@ Public Class RiskScoringTests
     End Sub
 
     <Fact>
+    Public Sub ConsecutiveChecksScoreDoesNotShrinkWithTheNumberOfVendors()
+        Dim list = Vendors(48, 49)
+        ' vendor 48: 5 consecutive checks of 10, vendor 49: 2 of 10
+        VendorHighRiskAnalyzer.CalculateConsecutiveCheckNumbersScore(list, 40D, 2D, {Row(48, weight:=10), Row(49, weight:=10)}, {Row(48, weight:=5), Row(49, weight:=2)})
+        Assert.Equal({50D, 20D}, list.Select(Function(v) v.ConsecutiveCheckNumbersScore.Value))
+        Assert.Equal(100D, list(0).ConsecutiveCheckNumbersAmount)
+    End Sub
+
+    <Fact>
     Public Sub CheckErrorsAndRecordedInvestigationsAddTheWeightFromTheThreshold()
         Dim list = Vendors(44, 45)
         ' check errors: vendor 44 has 3 of 10 checks in error (30 %), vendor 45 1 of 10 (10 %)
