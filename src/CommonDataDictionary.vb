@@ -282,8 +282,8 @@ Public MustInherit Class CommonDataDictionary
         If Not Vendor.LocalAgency Is Nothing Then
             Dictionary.Add("<V_LA_NAME>", Vendor.LocalAgency.LocalAgencyName)
 
-            If Not Vendor.LocalAgency.FaxNumber Is Nothing Then
-                Dictionary.Add("<V_LA_PHONE>", Vendor.LocalAgency.FaxNumber.Phone.Number)
+            If Not Vendor.LocalAgency.Telephone Is Nothing Then
+                Dictionary.Add("<V_LA_PHONE>", Vendor.LocalAgency.Telephone.Phone.Number)
             End If
 
             If Not Vendor.LocalAgency.EmailAddress Is Nothing Then

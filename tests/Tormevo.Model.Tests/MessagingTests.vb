@@ -86,6 +86,16 @@ Public Class MessagingTests
     End Sub
 
     <Fact>
+    Public Sub TheLocalAgencyPhonePlaceholderTakesTheAgencysTelephoneNotItsFax()
+        Dim v As New Vendor With {.Name = "H4 Corner"}
+        Keep(v)
+        v.LocalAgency = New LocalAgency With {.LocalAgencyName = "H4 Agency", .Telephone = New LocalAgencyToPhone With {.Phone = New Phone With {.Number = "2175550100"}}, .FaxNumber = New LocalAgencyToPhone With {.Phone = New Phone With {.Number = "2175550199"}}}
+        Dim d As New Dictionary(Of String, String)
+        Call New CommonLetter(v.ID).PopulateValues(d)
+        Assert.Equal("2175550100", d("<V_LA_PHONE>"))
+    End Sub
+
+    <Fact>
     Public Sub AnUnknownLetterTypeHasNoDataDictionary()
         Assert.Null(CommunicationDataDictionaryFactory.GetDataDictionary(CType(99, CommunicationTemplateType), 9803, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing))
     End Sub
