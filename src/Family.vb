@@ -1013,7 +1013,7 @@ Partial Public Class Family
     End Sub
 
     ''' <summary>
-    ''' Reorders m_AllIndividuals and returns the first member. The base order is the one from
+    ''' Reorders m_AllIndividuals and returns the first member (Nothing if none). The base order is the one from
     ''' LocalIndividuals. When IsActiveInActiveSeparationNeeded is set, members with WicStatus A
     ''' or N then move ahead of all others, keeping their order within each group.
     ''' </summary>
@@ -1049,7 +1049,7 @@ Partial Public Class Family
                 l_Ind.Family = Me
             Next
         End If
-        Return Me.m_AllIndividuals(0)
+        Return Me.m_AllIndividuals.FirstOrDefault()
     End Function
 
     Public Sub GetUpdatedCertificationSignature()

@@ -22,6 +22,12 @@ Public Class FamilyTests
     End Sub
 
     <Fact>
+    Public Sub AFamilyWithNoMembersHasNoSelectedIndividual()
+        Dim fam As New Family With {.ID = 86012}
+        Assert.Null(fam.SetSelectedIndividual())
+    End Sub
+
+    <Fact>
     Public Sub ANewFamilyGetsItsIDAndItsAddressesTheirs()
         Dim fam As New Family With {.ParentGuardian1 = New ParentGuardianCareTaker With {.ID = 86903, .FirstName = "Gail"}}
         Dim home As New Address With {.StreetAddress1 = "5 Oak St", .City = "Salem", .ZipCode = "01970"}
