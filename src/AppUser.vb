@@ -538,7 +538,7 @@ Partial Public Class AppUser
     Public Function SavePasswordChange(ByVal UserID As Integer, ByVal Password As String, ByVal SelectedSecurityQuestionID As Integer?, ByVal SecurityQuestionAnswer As String, ByRef Status As ReturnCode) As IList(Of PasswordChange)
         Dim success As IList(Of PasswordChange)
 
-        success = DataServicesFactory.GetSecurityDataservice.SavePassordChange(UserID, Password, SelectedSecurityQuestionID.Value, SecurityQuestionAnswer, Status)
+        success = DataServicesFactory.GetSecurityDataservice.SavePassordChange(UserID, Password, SelectedSecurityQuestionID.GetValueOrDefault(), SecurityQuestionAnswer, Status)
 
         If (Status = ReturnCode.PasswordChanged) Then
             Dim clinicList As List(Of Clinic) = m_ClinicNames

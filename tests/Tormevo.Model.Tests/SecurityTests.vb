@@ -76,6 +76,14 @@ Public Class SecurityTests
     End Sub
 
     <Fact>
+    Public Sub APasswordChangeWithNoSecurityQuestionChosenIsStillSent()
+        Dim status As AppUser.ReturnCode = AppUser.ReturnCode.PasswordReset
+        Dim user As New AppUser With {.UserName = "areag.change"}
+        user.SavePasswordChange(9707, "Secret1!", Nothing, Nothing, status)
+        Assert.Equal(AppUser.ReturnCode.PasswordReset, status)
+    End Sub
+
+    <Fact>
     Public Sub GeneratedPasswordHoldsEveryRequiredClassEvenWhenLongerThanThePool()
         For i = 1 To 40
             Dim password = RandomPassword.Generate(12, 1, 1, 1, 1)
