@@ -1013,9 +1013,10 @@ Partial Public Class Family
     End Sub
 
     ''' <summary>
-    ''' Reorders m_AllIndividuals and returns the first member (Nothing if none). The base order is the one from
-    ''' LocalIndividuals. When IsActiveInActiveSeparationNeeded is set, members with WicStatus A
-    ''' or N then move ahead of all others, keeping their order within each group.
+    ''' Reorders m_AllIndividuals and returns the first member, or Nothing when there is none. The
+    ''' base order is the one from LocalIndividuals. When IsActiveInActiveSeparationNeeded is set,
+    ''' members with WicStatus A or N then move ahead of all others, keeping their order within
+    ''' each group.
     ''' </summary>
     Public Function SetSelectedIndividual(Optional ByVal IsActiveInActiveSeparationNeeded As Boolean = True) As Individual
         ' Reading AllIndividuals refreshes m_AllIndividuals first.
