@@ -29,6 +29,39 @@ Public Class ServicesTests
         Assert.Equal("AreaN 3", cache.Retrieve(Of County)(98101).CountyName)
     End Sub
 
+    ' the cache's own isolated-storage setting, switched on for one instance only
+    Private Shared Function StoringCache(cache As CacheFramework) As CacheFramework
+        GetType(CacheFramework).GetField("m_CacheUtilizesIsolatedStorage", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(cache, New Lazy(Of Boolean)(Function() True))
+        Return cache
+    End Function
+
+    <Fact>
+    Public Sub AStoredItemRewrittenShorterIsReadBackFromStorage()
+        Dim created As Integer = 0
+        Dim names = {"AreaN county with a long name", "AreaN short", "AreaN read again"}
+        Dim sourceModified As Date = #1/1/2024#
+        Dim cache = StoringCache(New CacheFramework)
+        cache.AddCacheableType(GetType(County), 10, 600, 0, True,
+            Function(id)
+                created += 1
+                Return New County With {.ID = id, .CountyName = names(created - 1)}
+            End Function,
+            Function(id) sourceModified)
+        cache.RemoveList(GetType(County), 98102)
+        Try
+            Assert.Equal(names(0), cache.Retrieve(Of County)(98102).CountyName)
+            cache.Remove(GetType(County), 98102)
+            sourceModified = Date.MaxValue
+            Threading.Thread.Sleep(20)
+            Assert.Equal(names(1), cache.Retrieve(Of County)(98102).CountyName)
+            cache.Remove(GetType(County), 98102)
+            Assert.Equal(names(1), cache.Retrieve(Of County)(98102).CountyName)
+            Assert.Equal(2, created)
+        Finally
+            cache.RemoveList(GetType(County), 98102)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub ApplicationCacheLoadsTheAgencyListFromTheService()
         Keep(New LocalAgency With {.ID = 98110, .LocalAgencyName = "AreaN Agency"})
