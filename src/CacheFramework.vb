@@ -832,7 +832,7 @@ Public Class CacheFramework
         Dim StorageFileName As String = CreateIsolatedStorageFileName(T, ID)
         Dim isStorage As IsolatedStorageFile = IsolatedStorageFile.GetMachineStoreForAssembly()
         Try
-            Using _file As New IsolatedStorageFileStream(StorageFileName, IO.FileMode.OpenOrCreate, IO.FileAccess.ReadWrite, IO.FileShare.ReadWrite, isStorage)
+            Using _file As New IsolatedStorageFileStream(StorageFileName, IO.FileMode.Create, IO.FileAccess.ReadWrite, IO.FileShare.ReadWrite, isStorage)
                 Using Writer As System.Xml.XmlDictionaryWriter = System.Xml.XmlDictionaryWriter.CreateBinaryWriter(_file)
                     Dim SerializationHelper As New DataContractSerializer(GetType(CachedListItemWithID), {T})
                     SerializationHelper.WriteObject(Writer, _Item)

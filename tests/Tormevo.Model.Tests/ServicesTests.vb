@@ -63,6 +63,29 @@ Public Class ServicesTests
     End Sub
 
     <Fact>
+    Public Sub AStoredListRewrittenShorterIsReadBackFromStorage()
+        Dim source As County() = {New County With {.ID = 1, .CountyName = "AreaN north"}, New County With {.ID = 2, .CountyName = "AreaN south"}}
+        Dim makeCache = Function(sourceModified As Date)
+                            Dim cache = StoringCache(New CacheFramework)
+                            cache.AddCacheableListType(GetType(County), 10, 600, 0, True, Function(id) source, Function(id) sourceModified)
+                            Return cache
+                        End Function
+        makeCache(Date.MinValue).RemoveList(GetType(County), 98103)
+        Try
+            ' the second read finds the file, so the store's version marker is written by now
+            makeCache(Date.MinValue).RetrieveList(Of County)(98103)
+            makeCache(Date.MinValue).RetrieveList(Of County)(98103)
+            source = {source(0)}
+            Threading.Thread.Sleep(20)
+            Assert.Equal(1, makeCache(Date.MaxValue).RetrieveList(Of County)(98103).Count())
+            source = {}
+            Assert.Equal(1, makeCache(Date.MinValue).RetrieveList(Of County)(98103).Count())
+        Finally
+            makeCache(Date.MinValue).RemoveList(GetType(County), 98103)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ApplicationCacheLoadsTheAgencyListFromTheService()
         Keep(New LocalAgency With {.ID = 98110, .LocalAgencyName = "AreaN Agency"})
         Cache.RemoveList(GetType(LocalAgency), 0)
