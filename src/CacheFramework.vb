@@ -336,10 +336,11 @@ Public Class CacheFramework
         If CachedItem IsNot Nothing Then
             ' For example, with a StorageSpan of 300 seconds, an entry cached 360 seconds ago is
             ' checked against the source. Types registered without SecondsToStore have a zero
-            ' StorageSpan, so they are checked on any hit with elapsed time.
-            If TormevoDateTime.Now.Subtract(CachedItem.CacheTime) > CachingConfigurationItem.StorageSpan Then
+            ' StorageSpan, so they are checked on any hit with elapsed time. Types registered
+            ' without a last-modified function (simply or through a base type) are not checked.
+            If TormevoDateTime.Now.Subtract(CachedItem.CacheTime) > CachingConfigurationItem.StorageSpan AndAlso CachingConfigurationItem.GetLastModifiedDateFunction IsNot Nothing Then
                 'Either need to kick it out, or kick it out and reload it.
-                LastModifiedDate = m_CacheableTypesWithIntegerKey(Type).GetLastModifiedDateFunction.Invoke(ID)
+                LastModifiedDate = CachingConfigurationItem.GetLastModifiedDateFunction.Invoke(ID)
                 ' Strictly older only. An equal date keeps the entry and restarts its StorageSpan.
                 If CachedItem.Item.LastModifiedDate < LastModifiedDate Then
                     ' TryRemove overwrites CachedItem with the removed value, or with Nothing when

@@ -29,6 +29,15 @@ Public Class ServicesTests
         Assert.Equal("AreaN 3", cache.Retrieve(Of County)(98101).CountyName)
     End Sub
 
+    <Fact>
+    Public Sub AnItemOfATypeRegisteredWithoutFunctionsStaysCachedByID()
+        Dim cache As New CacheFramework(Tuple.Create(GetType(County), 10, 600))
+        Dim county As New County With {.ID = 98104, .CountyName = "AreaN kept"}
+        cache.Add(county)
+        Threading.Thread.Sleep(20)
+        Assert.Same(county, cache.Retrieve(Of County)(98104))
+    End Sub
+
     ' the cache's own isolated-storage setting, switched on for one instance only
     Private Shared Function StoringCache(cache As CacheFramework) As CacheFramework
         GetType(CacheFramework).GetField("m_CacheUtilizesIsolatedStorage", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(cache, New Lazy(Of Boolean)(Function() True))
