@@ -357,9 +357,10 @@ Public Class CacheFramework
         If CachingConfigurationItem IsNot Nothing Then
             If CachedItem Is Nothing Then
                 'hmm.. so we didn't get it in the cache, nor in storage locally.  Time to go get it the hard way.
-                CachedItem = New CachedItemWithID() With {.Item = m_CacheableTypesWithIntegerKey(Type).CreateItemFunction.Invoke(ID),
+                CachedItem = New CachedItemWithID() With {.Item = CachingConfigurationItem.CreateItemFunction?.Invoke(ID),
                                                           .CacheTime = TormevoDateTime.Now}
-                ' A Nothing result is returned to the caller and is not kept in memory.
+                ' A Nothing result, as from a type registered without a create function, is
+                ' returned to the caller and is not kept in memory.
                 If CachedItem.Item IsNot Nothing Then
                     ' A freshly created item gets at least the date the source just reported.
                     ' Otherwise the next revalidation could find it older than the source and

@@ -38,6 +38,13 @@ Public Class ServicesTests
         Assert.Same(county, cache.Retrieve(Of County)(98104))
     End Sub
 
+    <Fact>
+    Public Sub AnUncachedItemOfABaseRegisteredTypeIsNothingByID()
+        Dim cache As New CacheFramework
+        cache.AddCacheableBaseType(GetType(ModelBase))
+        Assert.Null(cache.Retrieve(Of County)(98105))
+    End Sub
+
     ' the cache's own isolated-storage setting, switched on for one instance only
     Private Shared Function StoringCache(cache As CacheFramework) As CacheFramework
         GetType(CacheFramework).GetField("m_CacheUtilizesIsolatedStorage", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(cache, New Lazy(Of Boolean)(Function() True))
