@@ -23,7 +23,6 @@ Partial Public NotInheritable Class VendorHighRiskAnalyzer
                                           Key .Part = Part,
                                           Key .Weight = CType(g.Count, Double?)
                                    }).ToList()
-        Dim TotalIntermediateWeight = IntermediateWeights.Sum(Function(m) m.Weight)
         ' The score is the vendor's Part weighted by the t2 weights over the sum of those
         ' weights, which is the vendor's own Part, however many vendors there are. Example:
         ' Parts 0.5, 0.5 and 0.2 give 0.5 for a 0.5 vendor.
